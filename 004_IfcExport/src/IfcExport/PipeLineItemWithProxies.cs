@@ -1,0 +1,24 @@
+using System.Collections.Generic;
+
+using ClassOptimalReconstruction;
+
+namespace IfcExport
+{
+	/// <summary>
+	/// Groups the building-element proxies produced for one named pipeline and its type.
+	/// </summary>
+	public class PipeLineItemWithProxies
+	{		
+		#region Properties
+		public string PipeLineItemName
+		{
+			get; set;
+		}
+		public string PipeLineType
+		{
+			get; set;
+		}
+		public List<BuildingElementProxyWithPolygons> proxiesOfPipeLineItem = new List<BuildingElementProxyWithPolygons>();
+		#endregion
+	}
+}

@@ -1,0 +1,64 @@
+Partial Class Dimensions_frm
+    Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+    Public WithEvents Roadselect1 As System.Windows.Forms.ComboBox
+    Public WithEvents ModeBox2 As System.Windows.Forms.ListBox
+    Public WithEvents TypicalList As SDFGrid.SDFlexGrid
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Dist11 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents FrameDimen As System.Windows.Forms.Panel
+    Public WithEvents Wdata2 As System.Windows.Forms.Label
+    Public WithEvents Wdata1 As System.Windows.Forms.Panel
+    Public WithEvents CoordCross As System.Windows.Forms.Label
+    Public WithEvents CoordCrossFrame As System.Windows.Forms.Panel
+    Public WithEvents combo_topo As System.Windows.Forms.ComboBox
+    Public WithEvents ModePick As System.Windows.Forms.ListBox
+    Public WithEvents Exist As SDFGrid.SDFlexGrid
+    Public WithEvents Wdata As SDFGrid.SDFlexGrid
+    Public WithEvents Basin As SDFGrid.SDFlexGrid
+    Public WithEvents Modedx As System.Windows.Forms.ListBox
+    Public WithEvents Modebox As System.Windows.Forms.ListBox
+    Public WithEvents Modebox1 As System.Windows.Forms.ListBox
+    Public WithEvents HScroll1 As System.Windows.Forms.HScrollBar
+    Public WithEvents VScroll1 As System.Windows.Forms.VScrollBar
+    Public WithEvents Picture1 As System.Windows.Forms.PictureBox
+    Public WithEvents _Toolbar2_Button1 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar2_Button2 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar2_Button3 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar2_Button4 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar2_Button5 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Toolbar2 As ExtensionsUI.ToolStripEx
+    Public WithEvents Buttons1 As System.Windows.Forms.Panel
+    Public WithEvents Text2 As ExtensionsUI.TextBoxEx
+    Public WithEvents Frame222 As System.Windows.Forms.GroupBox
+    Public WithEvents _Toolbar1_Button1 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar1_Button2 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar1_Button3 As System.Windows.Forms.ToolStripButton
+    Public WithEvents _Toolbar1_Button4 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Toolbar1 As ExtensionsUI.ToolStripEx
+    Public WithEvents Exitbutton As System.Windows.Forms.Button
+    Public WithEvents okbutton As System.Windows.Forms.Button
+    Public WithEvents Roadselect As System.Windows.Forms.ComboBox
+    Public WithEvents Mode1 As System.Windows.Forms.ComboBox
+    Public WithEvents To1 As ExtensionsUI.TextBoxEx
+    Public WithEvents From1 As ExtensionsUI.TextBoxEx
+    Public WithEvents rtxtLength As ExtensionsUI.TextBoxEx
+    Public WithEvents rtxtHeight As ExtensionsUI.TextBoxEx
+    Public WithEvents Height55 As System.Windows.Forms.Label
+    Public WithEvents Long11 As System.Windows.Forms.Label
+    Public WithEvents Line1 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Public WithEvents Line3 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Public WithEvents Label77 As System.Windows.Forms.Label
+    Public WithEvents Dist1 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents FrameVer As System.Windows.Forms.Panel
+    Public WithEvents Elevations As SDFGrid.SDFlexGrid
+    Public WithEvents Pic As AxDXFINPro51.AxDXF
+    Public WithEvents Line5 As Microsoft.VisualBasic.PowerPacks.LineShape
+#End Region 
+End Class

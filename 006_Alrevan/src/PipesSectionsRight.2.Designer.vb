@@ -1,0 +1,4 @@
+Partial Class PipesSectionsRight
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class RoadSection
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Private WithEvents Line4 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Private WithEvents ShapeContainer4 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Public WithEvents Pic As AxDXFINPro51.AxDXF
+    Public WithEvents ToolStrip1 As ExtensionsUI.ToolStripEx
+    Public WithEvents SuperEle As System.Windows.Forms.ToolStripButton
+    Public WithEvents InterP As System.Windows.Forms.ToolStripButton
+    Public WithEvents UTIL5 As System.Windows.Forms.ToolStripButton
+    Public WithEvents AttachLine As System.Windows.Forms.ToolStripButton
+    Public WithEvents Statusbutton As System.Windows.Forms.ToolStripButton
+    Public WithEvents Layersb As System.Windows.Forms.ToolStripButton
+    Public WithEvents UpdateDesign As System.Windows.Forms.ToolStripButton
+    Public WithEvents News As System.Windows.Forms.ToolStripButton
+    Public WithEvents Loadfrom_button As System.Windows.Forms.ToolStripButton
+    Public WithEvents Saveas_button As System.Windows.Forms.ToolStripButton
+    Public WithEvents Erase_button As System.Windows.Forms.ToolStripButton
+    Public WithEvents TopoClear1 As System.Windows.Forms.ToolStripButton
+    Public WithEvents layout As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents PanelColors As System.Windows.Forms.Panel
+    Friend WithEvents btnColorStructure As System.Windows.Forms.Button
+    Friend WithEvents btnColorDesign As System.Windows.Forms.Button
+    Friend WithEvents btnColorExisting As System.Windows.Forms.Button
+    Public WithEvents BwR As System.Windows.Forms.Panel
+    Public WithEvents OffsR As ExtensionsUI.TextBoxEx
+    Public WithEvents Picture6 As System.Windows.Forms.Panel
+    Public WithEvents OptAtStR As System.Windows.Forms.RadioButton
+    Public WithEvents OptAtDesR As System.Windows.Forms.RadioButton
+    Public WithEvents Picture5 As System.Windows.Forms.Panel
+    Public WithEvents OptFrDesR As System.Windows.Forms.RadioButton
+    Public WithEvents OptFrStR As System.Windows.Forms.RadioButton
+    Public WithEvents SrRF As ExtensionsUI.TextBoxEx
+    Public WithEvents SlRF As ExtensionsUI.TextBoxEx
+    Public WithEvents DRF As ExtensionsUI.TextBoxEx
+    Public WithEvents DhR As ExtensionsUI.TextBoxEx
+    Public WithEvents ChGrR As System.Windows.Forms.CheckBox
+    Public WithEvents SrRC As ExtensionsUI.TextBoxEx
+    Public WithEvents SlRC As ExtensionsUI.TextBoxEx
+    Public WithEvents CmbShouldR As System.Windows.Forms.ComboBox
+    Public WithEvents DepthRF As ExtensionsUI.TextBoxEx
+    Public WithEvents DepthRC As ExtensionsUI.TextBoxEx
+    Public WithEvents FrSecEdR As ExtensionsUI.TextBoxEx
+    Public WithEvents DisR As ExtensionsUI.TextBoxEx
+    Public WithEvents DisR1 As ExtensionsUI.TextBoxEx
+    Public WithEvents DisRF As ExtensionsUI.TextBoxEx
+    Public WithEvents WidR As ExtensionsUI.TextBoxEx
+    Public WithEvents RR As ExtensionsUI.TextBoxEx
+End Class

@@ -1,0 +1,65 @@
+Partial Friend Class RoadSection
+    Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents Label54 As System.Windows.Forms.Label
+    Public WithEvents Label20 As System.Windows.Forms.Label
+    Public WithEvents Label29 As System.Windows.Forms.Label
+    Public WithEvents Label21 As System.Windows.Forms.Label
+    Public WithEvents Label55 As System.Windows.Forms.Label
+    Public WithEvents Label56 As System.Windows.Forms.Label
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Label23 As System.Windows.Forms.Label
+    Public WithEvents Label26 As System.Windows.Forms.Label
+    Public WithEvents Label41 As System.Windows.Forms.Label
+    Public WithEvents Label42 As System.Windows.Forms.Label
+    Public WithEvents Label57 As System.Windows.Forms.Label
+    Public WithEvents Pavement As SDFGrid.SDFlexGrid
+    Public WithEvents ToolStrip2 As ExtensionsUI.ToolStripEx
+    Public WithEvents Toolbar1 As ExtensionsUI.ToolStripEx
+    Public WithEvents TopoClear As System.Windows.Forms.ToolStripButton
+    Public WithEvents Get1 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Get2 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Copy_button1 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Paste_button As System.Windows.Forms.ToolStripButton
+    Public WithEvents Slopes As System.Windows.Forms.ToolStripButton
+    Public WithEvents Toolbar6 As ExtensionsUI.ToolStripEx
+    Public WithEvents Paste_All As System.Windows.Forms.ToolStripButton
+    Public WithEvents GetAll As System.Windows.Forms.ToolStripButton
+    Public WithEvents GetDall As System.Windows.Forms.ToolStripButton
+    Public WithEvents TopoClearall As System.Windows.Forms.ToolStripButton
+    Public WithEvents ramp As System.Windows.Forms.ToolStripButton
+    Public WithEvents DhCMD As System.Windows.Forms.ToolStripButton
+    Public WithEvents cmbInsertLayersL As System.Windows.Forms.ComboBox
+    Public WithEvents cmbInsertLayersR As System.Windows.Forms.ComboBox
+    Public WithEvents ColorLayerL As System.Windows.Forms.PictureBox
+    Public WithEvents ColorLayerR As System.Windows.Forms.PictureBox
+    Public WithEvents Label67 As System.Windows.Forms.Label
+    Public WithEvents ToolStrip3 As ExtensionsUI.ToolStripEx
+    Public WithEvents Extractb As System.Windows.Forms.ToolStripButton
+    Public WithEvents layoutb As System.Windows.Forms.ToolStripButton
+    Public WithEvents Statusb As System.Windows.Forms.ToolStripButton
+    Public WithEvents OptSideL As System.Windows.Forms.RadioButton
+    Public WithEvents OptEdgeL As System.Windows.Forms.RadioButton
+    Public WithEvents Panel3 As System.Windows.Forms.Panel
+    Public WithEvents OptSideR As System.Windows.Forms.RadioButton
+    Public WithEvents OptEdgeR As System.Windows.Forms.RadioButton
+    Public WithEvents Picture4 As System.Windows.Forms.Panel
+    Public WithEvents Right8 As System.Windows.Forms.Label
+    Public WithEvents Left8 As System.Windows.Forms.Label
+    Public WithEvents Slopes2 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Paste_button2 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Copy_button2 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Get4 As System.Windows.Forms.ToolStripButton
+    Public WithEvents Get3 As System.Windows.Forms.ToolStripButton
+    Public WithEvents DesClear As System.Windows.Forms.ToolStripButton
+    Public WithEvents Toolbar2 As ExtensionsUI.ToolStripEx
+    Public WithEvents FrBarrier As System.Windows.Forms.Panel
+    Public WithEvents Panel4 As System.Windows.Forms.Panel
+    Public WithEvents According As System.Windows.Forms.RadioButton
+    Public WithEvents Always As System.Windows.Forms.RadioButton
+    Public WithEvents Wwidth As SDFGrid.SDFlexGrid
+#End Region
+End Class

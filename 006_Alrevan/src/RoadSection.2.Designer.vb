@@ -1,0 +1,51 @@
+Partial Class RoadSection
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents TypicalList As SDFGrid.SDFlexGrid
+    Public WithEvents dist2 As System.Windows.Forms.Label
+    Public WithEvents Label777 As System.Windows.Forms.Label
+    Public WithEvents Label333 As System.Windows.Forms.Label
+    Public WithEvents CAP As System.Windows.Forms.Label
+    Public WithEvents Label111 As System.Windows.Forms.Label
+    Public WithEvents LENRO As System.Windows.Forms.Label
+    Public WithEvents Extract1 As System.Windows.Forms.Panel
+    Public WithEvents LeftT As System.Windows.Forms.ComboBox
+    Public WithEvents RightT As System.Windows.Forms.ComboBox
+    Public WithEvents CoordCross As System.Windows.Forms.Label
+    Public WithEvents CoordCrossFrame As System.Windows.Forms.Panel
+    Public WithEvents HideIntermediate As System.Windows.Forms.CheckBox
+    Public WithEvents Exitbutton As System.Windows.Forms.Button
+    Public WithEvents okbutton As System.Windows.Forms.Button
+    Public WithEvents panelAppyCloseButtons As System.Windows.Forms.Panel
+    Public WithEvents SectionsList As SDFGrid.SDFlexGrid
+    Public WithEvents block As System.Windows.Forms.CheckBox
+    Public WithEvents Roadselect As System.Windows.Forms.ComboBox
+    Public WithEvents Frame9 As System.Windows.Forms.Panel
+    Public WithEvents Find As System.Windows.Forms.ToolStripButton
+    Public WithEvents Toolbar5 As ExtensionsUI.ToolStripEx
+    Public WithEvents Lab7 As System.Windows.Forms.Label
+    Public WithEvents Lef1 As System.Windows.Forms.Label
+    Public WithEvents Righ1 As System.Windows.Forms.Label
+    Public WithEvents Left5 As System.Windows.Forms.Label
+    Public WithEvents Right5 As System.Windows.Forms.Label
+    Public WithEvents Lab1 As System.Windows.Forms.Label
+    Public WithEvents dist1 As System.Windows.Forms.Label
+    Public WithEvents RoadSectionsList1 As System.Windows.Forms.Panel
+    Public WithEvents SideSlope As SDFGrid.SDFlexGrid
+    Public WithEvents Berma1 As SDFGrid.SDFlexGrid
+    Public WithEvents Basin As SDFGrid.SDFlexGrid
+    Public WithEvents CostT As System.Windows.Forms.ComboBox
+    Public WithEvents Modedx As System.Windows.Forms.ListBox
+    Public WithEvents TYRFILL As ExtensionsUI.TextBoxEx
+    Public WithEvents TYRCUT As ExtensionsUI.TextBoxEx
+    Public WithEvents Label38 As System.Windows.Forms.Label
+    Public WithEvents Label37 As System.Windows.Forms.Label
+    Public WithEvents Label39 As System.Windows.Forms.Label
+    Public WithEvents TYRIGHT As System.Windows.Forms.Panel
+    Public WithEvents TYLFIL As ExtensionsUI.TextBoxEx
+    Public WithEvents TYLCUT As ExtensionsUI.TextBoxEx
+    Public WithEvents Label36 As System.Windows.Forms.Label
+    Public WithEvents Label34 As System.Windows.Forms.Label
+    Public WithEvents Label35 As System.Windows.Forms.Label
+    Public WithEvents TYLEFT As System.Windows.Forms.Panel
+End Class

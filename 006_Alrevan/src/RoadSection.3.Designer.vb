@@ -1,0 +1,53 @@
+Partial Class RoadSection
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Co As System.Windows.Forms.ComboBox
+    Public WithEvents Cost As System.Windows.Forms.ComboBox
+    Public WithEvents Co1 As System.Windows.Forms.ListBox
+    Public WithEvents CoSt1 As System.Windows.Forms.ListBox
+    Public WithEvents FillRight2 As ExtensionsUI.TextBoxEx
+    Public WithEvents CutRight2 As ExtensionsUI.TextBoxEx
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents RightSl2 As System.Windows.Forms.Panel
+    Public WithEvents CutLeft2 As ExtensionsUI.TextBoxEx
+    Public WithEvents FillLeft2 As ExtensionsUI.TextBoxEx
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents LeftSl2 As System.Windows.Forms.Panel
+    Public WithEvents HScroll1 As System.Windows.Forms.HScrollBar
+    Public WithEvents VScroll1 As System.Windows.Forms.VScrollBar
+    Public WithEvents CornerBoxPicture As System.Windows.Forms.PictureBox
+    Public WithEvents FillLeft1 As ExtensionsUI.TextBoxEx
+    Public WithEvents CutLeft1 As ExtensionsUI.TextBoxEx
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents LeftSl1 As System.Windows.Forms.Panel
+    Public WithEvents FillRight1 As ExtensionsUI.TextBoxEx
+    Public WithEvents CutRight1 As ExtensionsUI.TextBoxEx
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents RightSl1 As System.Windows.Forms.Panel
+    Public WithEvents Buttons1 As System.Windows.Forms.Panel
+    Public WithEvents Elevation2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents frame1 As System.Windows.Forms.Panel
+    Public WithEvents Buttons2 As System.Windows.Forms.Panel
+    Public WithEvents Land As SDFGrid.SDFlexGrid
+    Public WithEvents CommandBars1 As AxXtremeCommandBars.AxCommandBars
+    Public WithEvents ToolFrame As System.Windows.Forms.Panel
+    Public WithEvents TpDes As SDFGrid.SDFlexGrid
+    Public WithEvents Exist As SDFGrid.SDFlexGrid
+    Public WithEvents Right55 As System.Windows.Forms.Label
+    Public WithEvents Name2 As System.Windows.Forms.Label
+    Public WithEvents station3 As System.Windows.Forms.Label
+    Public WithEvents Label40 As System.Windows.Forms.Label
+    Public WithEvents Max5 As System.Windows.Forms.Label
+    Public WithEvents Left55 As System.Windows.Forms.Label
+    Public WithEvents Label19 As System.Windows.Forms.Label
+    Public WithEvents Label16 As System.Windows.Forms.Label
+End Class
