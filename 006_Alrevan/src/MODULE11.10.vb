@@ -4,15 +4,9 @@ Imports VB = Microsoft.VisualBasic
 Partial Module MODULE11
 	
 	
-	Public Const FS_HEBREW As Integer = 32 '  On-demand loading of Hebrew/ARABIC glyphs enabled
 	
 	
-	Public Const VK_ESCAPE As Integer = &H1BS
 	
-	Public Const VK_LEFT As Integer = &H25S
-	Public Const VK_RIGHT As Integer = &H27S
-	Public Const VK_UP As Integer = &H26S
-	Public Const VK_DOWN As Integer = &H28S
 	
 	
 	Public Structure breakline_type
@@ -548,7 +542,6 @@ ErrorHandler:
 	''' Also compared with Err.Number in FillSystemScale, so changing this value changes when the
 	''' default scales are used.
 	''' </summary>
-	Public Const VK_RETURN As Integer = &HDS
 	
 	Structure KnowPoints
 		Dim count As Short

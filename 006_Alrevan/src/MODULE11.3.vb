@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 Imports Microsoft.VisualBasic.Compatibility
 Partial Module MODULE11
-    Public Const KEY_WOW64_64KEY As Integer = 256       '&H0100&
     Sub ReadForDxfTraverse(ByRef PolyPoints As PolygonPoints, ByRef Polylines As PolygonLines)
         On Error GoTo err_
         Dim inputt As String

@@ -7,7 +7,6 @@ Imports log4net
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Module MODULE11
 
-    Public Const VK_ESCAPE As Integer = 27
 
     Public Sub Heights_finder(ByVal X As Double, ByVal Y As Double, ByRef Htopo As Single, ByRef Hdesign As Single, ByVal slotnumber As Short)
 

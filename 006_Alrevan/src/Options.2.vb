@@ -71,7 +71,7 @@ Partial Public Class Options
     ''' Shows the pipelines frame on tab 6 for the selected entry: 0 layout, 1 crossings, 2
     ''' sections.
     ''' </summary>
-    Private Sub cmbPipelinesCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPipelinesCategory.SelectedIndexChanged, cmbTopoCategory.SelectedIndexChanged
+    Private Sub cmbPipelinesCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPipelinesCategory.SelectedIndexChanged
         Dim pointFont As New System.Drawing.Font(Font.FontFamily, Font.Size, FontStyle.Regular, GraphicsUnit.Point, 0, False)
 
         Try

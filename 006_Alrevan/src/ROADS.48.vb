@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Module ROADS
+Partial Module ROADS
     Public db As DAO.Database
     Public INDEX5 As Integer
     Public INDEX8 As Integer

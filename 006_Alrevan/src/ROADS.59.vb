@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
 
-Module ROADS
+Partial Module ROADS
     Public EleDH As Short
     Public CSele As Boolean
 

@@ -4,13 +4,6 @@ Option Explicit On
 Imports DAO
 
 Partial Module ROADS
-    Public ws As Workspace
-    Public db As Database
-    Public Globalvalue As String
-    Public DbOpen As Boolean
-    Public CurrentRoad As Short
-    Public currentroadname As String
-    Friend DAODBEngine_definst As DBEngine
     Public Sub DeleteRoadLayers(ByVal Strlayers As String)
         Dim i As Object
         Dim DeclotsLimit As Short

@@ -1,12 +1,6 @@
 Imports DAO
 
 Partial Module ROADS
-	Public db As DAO.Database
-	''' <summary>
-	''' AttachDitchtoLine uses this road name for links, centreline and section list. Its Road
-	''' argument is used only for stations and ditch records.
-	''' </summary>
-	Public Globalvalue As String
 #If VBA7 = 0 Then
 
     ''' <summary>

@@ -1,7 +1,6 @@
 Partial Public Class TcoorA
     Inherits System.Windows.Forms.Form
 
-    Private Const LOGPIXELSY As Integer = 90
 
     ''' <summary>
     ''' Values match column positions: Name is the item text, X to Angle are SubItems 1 to 5.

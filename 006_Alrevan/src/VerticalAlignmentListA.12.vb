@@ -6,25 +6,7 @@ Imports VBA = Microsoft.VisualBasic
 Partial Friend Class VerticalAlignmentListA
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents templist As System.Windows.Forms.ListBox
-    Public WithEvents Sel3 As System.Windows.Forms.ComboBox
-    Public WithEvents Dist1 As System.Windows.Forms.Label
 #If Not CALCULATOR Then
-    ''' <summary>
-    ''' Buffers are 1-based to match grid rows; element 0 is never used. The Cent* set is separate
-    ''' so copying the centerline does not overwrite a plain grid copy.
-    ''' </summary>
-    Private Copyst() As String
-    Private Copyele() As String
-    Private CopySlope() As String
-    Private CopyTT() As String
-    Private NumCopySt As Short
-    'new for centerline
-    Private CentCopyst() As String
-    Private CentCopyele() As String
-    Private CentCopySlope() As String
-    Private CentCopyTT() As String
-    Private CentNumCopySt As Short
     Public Sub CutLength()
         On Error GoTo err_Renamed
         Dim param As GeneralParameters.Parameters

@@ -4,14 +4,10 @@ Imports System.Xml.Serialization
 Imports XtremeDockingPane
 Imports Alrevan.ActiveFormManager
 Imports System.Linq
-Partial Class eworks
+Partial Class ew
     Inherits System.Windows.Forms.Form
 
 #Region "Windows Form Designer generated code "
-    Private ToolBar As XtremeCommandBars.CommandBar
-    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents DockingPaneManager As AxXtremeDockingPane.AxDockingPane
-    Friend WithEvents ProgressBar As System.Windows.Forms.ToolStripProgressBar
 #End Region
 
     Private Sub mnuPipelines_Pipelines_List()

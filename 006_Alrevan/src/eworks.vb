@@ -495,7 +495,7 @@ ErrorHandler:
 #End Region
 
         Cursor.Current = Cursors.WaitCursor
-        If Not Check_Coordinates() Then
+        If Not TopographySurface.Check_Coordinates() Then
             printstatus("", 0)
             Exit Sub
         End If

@@ -25,10 +25,10 @@ Friend Class secscales
         Dim par As GeneralParameters.Parameters
         On Error GoTo error1
         GlobalParams.generalParam.readparameters(par)
-        If SecScaleFormsender = 1 Then
+        If TcoorDcoorFunctions.SecScaleFormsender = 1 Then
             Name_Renamed.Visible = False
             NewSysPic.Visible = True
-            GetCoordSystems(Names, dx, dy, nums)
+            TcoorDcoorFunctions.GetCoordSystems(Names, dx, dy, nums)
             If nums > 0 Then
                 SysList.Enabled = True
                 ' Items are added from index 1 upward, which keeps combo position i paired with
@@ -46,12 +46,12 @@ error1:
         Dim j As Short
         ' Any error jumps past Close, so the dialog stays open.
         On Error GoTo error1
-        If SecScaleFormsender = 1 Then
+        If TcoorDcoorFunctions.SecScaleFormsender = 1 Then
             If nums > 0 Then
                 ' SelectedIndex counts from 0 but the arrays are read from 1, so the first listed
                 ' system uses dx(1) and dy(1).
                 j = SysList.SelectedIndex + 1
-                ConvertToNewCoordSystem(tcoor.Coorlist, dx(j), dy(j))
+                TcoorDcoorFunctions.ConvertToNewCoordSystem(tcoor.Coorlist, dx(j), dy(j))
             End If
         Else
             ' Minimized during the export; an error skips the restore below.
