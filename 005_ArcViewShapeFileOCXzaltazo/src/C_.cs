@@ -212,7 +212,7 @@ namespace ArcViewShapeFileOCX_zaltazo
         {
             // Runs the Finalize cleanup now and then suppresses finalization, so the GC does not
             // run it a second time.
-            Finalize();
+            Release();
             GC.SuppressFinalize(this);
         }
     }
@@ -590,7 +590,7 @@ namespace ArcViewShapeFileOCX_zaltazo
         public void Dispose()
         {
             // Runs the cleanup now and suppresses finalization so it is not repeated by the GC.
-            Finalize();
+            Release();
             GC.SuppressFinalize(this);
         }
     }

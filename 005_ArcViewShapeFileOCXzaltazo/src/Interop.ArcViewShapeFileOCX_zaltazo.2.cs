@@ -10,7 +10,7 @@ namespace ArcViewShapeFileOCX_zaltazo
     [TypeLibType(TypeLibTypeFlags.FControl)]
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("ArcViewShapeFileOCX_zaltazo.__ShapeFiles\0\0")]
-    public class ShapeFilesClass : _ShapeFiles, ShapeFiles, __ShapeFiles_Event
+    public partial class ShapeFilesClass : _ShapeFiles, ShapeFiles, __ShapeFiles_Event
     {
         
         [MethodImpl(MethodImplOptions.InternalCall)]
@@ -241,7 +241,7 @@ namespace ArcViewShapeFileOCX_zaltazo
     [Guid("A58A38C0-7610-40B5-81E8-64D35C0B2C56")]
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("ArcViewShapeFileOCX_zaltazo.__Vertices\0\0")]
-    public class VerticesClass : _Vertices, Vertices, __Vertices_Event, System.Collections.IEnumerable
+    public partial class VerticesClass : _Vertices, Vertices, __Vertices_Event, System.Collections.IEnumerable
     {
         
         [MethodImpl(MethodImplOptions.InternalCall)]

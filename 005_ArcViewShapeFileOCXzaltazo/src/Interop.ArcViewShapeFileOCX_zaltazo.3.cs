@@ -116,6 +116,7 @@ namespace ArcViewShapeFileOCX_zaltazo
     public enum eShapeType
     {
         shpNull = 0,
+        eNullShapes = 0,
         shpPoint = 1,
         shpPolyLine = 3,
         shpPolygon = 5,
@@ -137,7 +138,7 @@ namespace ArcViewShapeFileOCX_zaltazo
     [ComImport]
     [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [Guid("03B90000-652F-4F76-9E40-DE5FE84065D8")]
-    public interface _ShapeFiles
+    public partial interface _ShapeFiles
     {
         /// <summary>
         /// With InternalCall and Runtime, the runtime supplies the body of each method through COM,
