@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.OleDb;
+using System.Data.Common;
 using System.Linq;
 
 namespace IfcDabaBase
@@ -56,7 +56,7 @@ namespace IfcDabaBase
     {
         private List<PipelineManholeItem> tableList;
         
-        public DBTablePipelinesManholes(OleDbConnection connection)
+        public DBTablePipelinesManholes(DbConnection connection)
         { 
             DataTable myDataTable = null;
             // Ordering by manholes_id fixes the list order. The order of every Select sequence and
@@ -71,10 +71,11 @@ namespace IfcDabaBase
                 connection.Open();
                 myDataTable = new DataTable();
                 tableList = new List<PipelineManholeItem>();
-                using (OleDbCommand Cmd = new OleDbCommand(strQuery, connection))
+                using (DbCommand Cmd = connection.CreateCommand())
                 {
                     // All rows are read into the DataTable before mapping. A column name below
                     // that the table lacks makes the indexer throw, and the whole load stops.
+                    Cmd.CommandText = strQuery;
                     myDataTable.Load(Cmd.ExecuteReader());
                     foreach (DataRow dr in myDataTable.Rows)
                     {

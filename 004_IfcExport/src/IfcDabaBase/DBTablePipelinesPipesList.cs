@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.OleDb;
+using System.Data.Common;
 using System.Linq;
 
 namespace IfcDabaBase
@@ -37,7 +37,7 @@ namespace IfcDabaBase
         {
             get { return tableList.Count; }
         }
-        public DBTablePipelinesPipesList(OleDbConnection connection)
+        public DBTablePipelinesPipesList(DbConnection connection)
         {
             DataTable myDataTable = null;
             // There is no ORDER BY, so the row order is whatever the provider returns. Only the
@@ -53,10 +53,11 @@ namespace IfcDabaBase
                 connection.Open();
                 myDataTable = new DataTable();
                 tableList = new List<PipesListItem>();
-                using (OleDbCommand Cmd = new OleDbCommand(strQuery, connection))
+                using (DbCommand Cmd = connection.CreateCommand())
                 {
                     // A column missing from pipes_list makes the mapping below throw, and no list
                     // is kept.
+                    Cmd.CommandText = strQuery;
                     myDataTable.Load(Cmd.ExecuteReader());
                     foreach (DataRow dr in myDataTable.Rows)
                     {

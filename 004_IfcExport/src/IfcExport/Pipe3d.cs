@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 
 using IfcDabaBase;
-using ClassOptimalReconstruction;
 
 namespace IfcExport
 {

@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 
-using ClassOptimalReconstruction;
 
 namespace IfcExport
 {

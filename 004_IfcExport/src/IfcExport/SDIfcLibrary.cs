@@ -917,7 +917,7 @@ namespace IfcExport
                 allFileLines.Add($"#{ifcProjectedCRS}= IFCPROJECTEDCRS('EPSG:2039','EPSG:2039','Israel 1993 / Israeli TM Grid',$,$,$,$);");
 
                 int ifcMapConversion = allFileLines.Count;   
-                allFileLines.Add($"#{ifcMapConversion}= IFCMAPCONVERSION(#{ifcGeometricRepresentationContext_related_to_ifcProject_23456789012},#{ifcProjectedCRS},192069.,585197.,,0.,0.,0.,0.);");
+                allFileLines.Add($"#{ifcMapConversion}= IFCMAPCONVERSION(#{ifcGeometricRepresentationContext_related_to_ifcProject_23456789012},#{ifcProjectedCRS},192069.,585197.,0.,0.,0.,0.);");
             }
 
 

@@ -9,7 +9,6 @@ namespace IfcExport
 	using System.Windows.Forms.Design;
 
 	using IfcDabaBase;
-	using ClassOptimalReconstruction;
 
 	#region GUI Controls
 
