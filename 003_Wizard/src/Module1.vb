@@ -34,7 +34,7 @@ Module Module1
     Public wizard_9 As Wizard09
     Public wizard_10 As Wizard10
 
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As IntPtr
     Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
     Public Const SW_HIDE = 0
     Public Const SW_SHOW = 5
@@ -102,6 +102,8 @@ Module Module1
 
             ' On any failure both outputs come back as "", so neither branch below matches.
             GetLocalPath(CivilDataPath, buf1)
+            ' Without PathData the data folder is the program's folder, as for the main program.
+            If CivilDataPath = "" Then CivilDataPath = My.Application.Info.DirectoryPath
             If buf1 = "AlreVan 10.4" Then
                 AlreVanVersion = True
 
@@ -171,6 +173,7 @@ Module Module1
             Topo_Coor_BlMode = True
             Roads_IP_BlMode = param.IPBlockMOde  'wizard_02 form
             PlanesMode = param.PlanesModeInt
+            CrossSectionStl = param.CloseDesignToExOrStruct
             GlScale = 10 'r wizard09 form
             ElevationOrdH = 1 'r wizard10 form
 

@@ -17,12 +17,14 @@ Public Class SplashWizard
                 ' The prototype files are copied each time Next leaves step 0, including after
                 ' returning to step 0 with Back.
                 If CurrentStep = 0 Then
-                    If Not IO.Directory.Exists("C:\NewTemp") Then
+                    If Not IO.Directory.Exists(GeneralParameters.NewTemp) Then
                         ' Directory not exists
-                        System.IO.Directory.CreateDirectory("C:\NewTemp")
+                        System.IO.Directory.CreateDirectory(GeneralParameters.NewTemp)
                     End If
-                    FileCopy(CivilDataPath + "\prototype.cap", "C:\NewTemp\prototype.cap")
-                    FileCopy(CivilDataPath + "\prototype.pr1", "C:\NewTemp\prototype.pr1")
+                    FileCopy(IO.Path.Combine(CivilDataPath, "prototype.cap"), IO.Path.Combine(GeneralParameters.NewTemp, "prototype.cap"))
+                    FileCopy(IO.Path.Combine(CivilDataPath, "prototype.pr1"), IO.Path.Combine(GeneralParameters.NewTemp, "prototype.pr1"))
+                    ' The steps start from the prototype just copied.
+                    RestorePrototype()
                 End If
                 If btnNext.Text <> "Finish" Then
                     CurrentStep += 1
@@ -285,8 +287,6 @@ Public Class SplashWizard
         Else
             pictureLabel.Image = My.Resources.Resources.ZWCAD_Logo
         End If
-        ' The prototype is restored each time the form loads, before the wizard can copy it again.
-        RestorePrototype()
         ' The window is placed from Rectan with 5 pixels more on each side and 5 more at the
         ' bottom. For example, Left 100 and Right 900 give x 95 and width 810.
         Dim Success As Object = SetWindowPos(Me.Handle.ToInt32, -1, Rectan.Left - 5, Rectan.Top, Rectan.Right - Rectan.Left + 10, Rectan.Bottom - Rectan.Top + 5, 512)

@@ -17,8 +17,8 @@ Public Class Wizard10
                     panelEnglish.Visible = True
                     panelHebrew.Visible = False
             End Select
-            If File.Exists("C:\NewTemp\prototype.cap") Then
-                Dim rParam1() As String = File.ReadAllLines("C:\NewTemp\prototype.cap")
+            If File.Exists(Path.Combine(GeneralParameters.NewTemp, "prototype.cap")) Then
+                Dim rParam1() As String = File.ReadAllLines(Path.Combine(GeneralParameters.NewTemp, "prototype.cap"))
                 Select Case Language
                     Case 0 'English
                         ' A file with fewer than five lines throws here; the empty Catch keeps the
@@ -61,7 +61,7 @@ Public Class Wizard10
                     rParam1(4) = txtGeneralHebrew.Text
             End Select
 
-            File.WriteAllLines("C:\NewTemp\prototype.cap", rParam1)
+            File.WriteAllLines(Path.Combine(GeneralParameters.NewTemp, "prototype.cap"), rParam1)
             Dim param As GeneralParameters.Parameters
             ' Read the stored parameters first so that fields not set below keep their saved
             ' values.
@@ -80,6 +80,7 @@ Public Class Wizard10
                 param.dx = DistanceFeet
             End If
             param.gunits = Grads_Degrees_Units
+            param.ElevationOrdH = ElevationOrdH
             param.Topo_Blocks_Mode = Topo_Coor_BlMode
 
             param.IPBlockMOde = Roads_IP_BlMode
@@ -105,13 +106,13 @@ Public Class Wizard10
             generalParam.writeparameters(param)
             ' Copies must run before the folder is deleted below, as it holds the only source
             ' files.
-            If File.Exists("C:\NewTemp\prototype.cap") Then
-                File.Copy("C:\NewTemp\prototype.cap", CivilDataPath & "\prototype.cap", True)
+            If File.Exists(Path.Combine(GeneralParameters.NewTemp, "prototype.cap")) Then
+                File.Copy(Path.Combine(GeneralParameters.NewTemp, "prototype.cap"), Path.Combine(CivilDataPath, "prototype.cap"), True)
             End If
-            If File.Exists("C:\NewTemp\prototype.pr1") Then
-                File.Copy("C:\NewTemp\prototype.pr1", CivilDataPath & "\prototype.pr1", True)
+            If File.Exists(Path.Combine(GeneralParameters.NewTemp, "prototype.pr1")) Then
+                File.Copy(Path.Combine(GeneralParameters.NewTemp, "prototype.pr1"), Path.Combine(CivilDataPath, "prototype.pr1"), True)
             End If
-            Directory.Delete("C:\NewTemp", True)
+            Directory.Delete(GeneralParameters.NewTemp, True)
 
             ' Command 5 shows the installer window; End then stops the process at once without
             ' closing forms.
@@ -142,7 +143,7 @@ Public Class Wizard10
             End Select
 
             ' Saving here lets InitDialog reload the entries when the user returns to this step.
-            File.WriteAllLines("C:\NewTemp\prototype.cap", rParam1)
+            File.WriteAllLines(Path.Combine(GeneralParameters.NewTemp, "prototype.cap"), rParam1)
         Catch ex As Exception
 
         End Try
