@@ -224,7 +224,7 @@ namespace AutoCADControl
                         {
                             try
                             {
-                                AcadApp = Marshal.GetActiveObject(acad_app);
+                                AcadApp = Microsoft.VisualBasic.Interaction.CreateObject(acad_app);
                                 break;
                             }
                             catch (Exception ex1)

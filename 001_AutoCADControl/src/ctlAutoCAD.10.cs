@@ -8,11 +8,6 @@ namespace AutoCADControl
     public partial class ctlAutoCAD : UserControl, IMessageFilter
     {
 
-        /// <summary>
-        /// Late-bound COM object; member names resolve only at run time, so a misspelt member
-        /// throws and the catch blocks below discard it.
-        /// </summary>
-        public dynamic AcadApp=null;
 
 
 

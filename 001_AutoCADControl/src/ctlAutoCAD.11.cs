@@ -2,7 +2,7 @@ using System;
 
 namespace AutoCADControl
 {
-	public partial class ctlAutoCAD : System.Windows.Forms.UserControl, System.Windows.Forms.IMessageFilter
+	public partial class ctlAutoCAD : System.Windows.Forms.UserControl, IMessageFilter
     {
 		public void GetSelectionObject(dynamic corner1, dynamic corner2, dynamic gpcode, dynamic dataValue, ref System.Collections.Generic.List<string> entityNameList, ref System.Collections.Generic.List<double[]> coordinatesList, ref System.Collections.Generic.List<string> layerList, ref System.Collections.Generic.List<float> explodeList)
 		{

@@ -41,29 +41,5 @@ namespace AutoCADControl
 			}
 			base.Dispose(disposing);
 		}
-
-		private void InitializeComponent()
-		{
-			acadPicture = new PictureBox();
-			((ISupportInitialize)acadPicture).BeginInit();
-			SuspendLayout();
-			acadPicture.BackColor = Color.Black;
-			acadPicture.Location = new Point(-33, -32);
-			acadPicture.Margin = new Padding(6, 6, 6, 6);
-			acadPicture.Name = "acadPicture";
-			acadPicture.Size = new Size(1462, 723);
-			acadPicture.TabIndex = 2;
-			acadPicture.TabStop = false;
-			acadPicture.Resize += new EventHandler(Picture1_Resize);
-			AutoScaleDimensions = new SizeF(11f, 24f);
-			AutoScaleMode = AutoScaleMode.Font;
-			Controls.Add(acadPicture);
-			Margin = new Padding(6, 6, 6, 6);
-			Name = "ctlAutoCAD";
-			Size = new Size(1434, 694);
-			Resize += new EventHandler(ctlAutoCAD_Resize);
-			((ISupportInitialize)acadPicture).EndInit();
-			ResumeLayout(performLayout: false);
-		}
 	}
 }

@@ -1,5 +1,3 @@
-using Acad;
-using AutoCADControl.Exceptions;
 using log4net;
 using Microsoft.CSharp.RuntimeBinder;
 using System;

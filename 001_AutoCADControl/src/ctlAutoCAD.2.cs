@@ -87,7 +87,7 @@ namespace AutoCADControl
 
                     // If creating the COM instance fails, the catch below launches the executable
                     // itself and then attaches to it as the running object.
-                    AcadApp = Activator.CreateInstance(Type.GetTypeFromProgID(acad_app));
+                    AcadApp = Microsoft.VisualBasic.Interaction.CreateObject(acad_app);
 
                     Logger.LogInfo("Finish AutoCAD CreateInstance");
                 }
@@ -105,7 +105,7 @@ namespace AutoCADControl
                     {
                         try
                         {
-                            AcadApp = Marshal.GetActiveObject(acad_app);
+                            AcadApp = Microsoft.VisualBasic.Interaction.CreateObject(acad_app);
                             break;
                         }
                         catch (Exception e)
@@ -187,7 +187,7 @@ namespace AutoCADControl
                     // while the version flag stays set.
                     isBricscadVersion = true;
                     acad_application = "BricscadApp.AcadApplication";
-                    IcadApp = Activator.CreateInstance(Type.GetTypeFromProgID(acad_application));
+                    IcadApp = Microsoft.VisualBasic.Interaction.CreateObject(acad_application);
                     IcadDoc = IcadApp.ActiveDocument;
                     IcadApp.Preferences.Display.CursorSize = 5;
                     IcadDoc.SetVariable("tilemode", 1);
@@ -261,7 +261,7 @@ namespace AutoCADControl
                     }
                     try
                     {
-                        AcadApp = Activator.CreateInstance(Type.GetTypeFromProgID(acad_app));
+                        AcadApp = Microsoft.VisualBasic.Interaction.CreateObject(acad_app);
                         Logger.LogInfo("ZwcadVer instance created");
                     }
                     catch (Exception ex)
@@ -276,7 +276,7 @@ namespace AutoCADControl
                         {
                             try
                             {
-                                AcadApp = Marshal.GetActiveObject(acad_app);
+                                AcadApp = Microsoft.VisualBasic.Interaction.CreateObject(acad_app);
                                 break;
                             }
                             catch (Exception e)

@@ -1,5 +1,3 @@
-using Autodesk.AutoCAD.Interop;
-using Autodesk.AutoCAD.Interop.Common;
 using System;
 using System.Windows.Forms;
 using Exception = System.Exception;

@@ -19,9 +19,8 @@ namespace AutoCADControl
         private uint acadPipesProcessId;
         private object mActiveLayer;
 
-        public object IcadApp;
-        public object IcadDoc;
-        public object AcadApp;
+        public dynamic IcadApp;
+        public dynamic IcadDoc;
         public object AcadDoc;
         public int Acad_Handle;
         public int tempAcadHandler;
