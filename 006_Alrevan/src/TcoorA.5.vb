@@ -84,9 +84,9 @@ L0:
 
             ' Each outer pass adds 99/Count percent, so the bar reaches about 99 at the end. With
             ' 500 points that is 0.198 per pass.
-            Dim prcnt = CSng(99 / Tpontslist.Count) : acad.percent = 0 : Application.DoEvents()
+            Dim prcnt = CSng(99 / Tpontslist.Count) : AcadFunctions.percent = 0 : Application.DoEvents()
             For i As Integer = 0 To Tpontslist.Count - 1
-                ew.ProgressBar.Value = acad.percent : acad.percent = acad.percent + prcnt
+                ew.ProgressBar.Value = AcadFunctions.percent : AcadFunctions.percent = AcadFunctions.percent + prcnt
                 ' Response is reused here as the inner bubble-sort index. After pass i, the last
                 ' i+1 entries are in place.
                 For Response = 0 To Tpontslist.Count - i - 2

@@ -1,4 +1,4 @@
-Module VBHASP1
+Module LicenseMainTrialActivation
     Public Function Chekplug(ByRef startunloaded As Boolean) As Object
 
 

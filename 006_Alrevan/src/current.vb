@@ -67,7 +67,7 @@ OutOfBounds:
                 Coordinate.update()
                 icadDoc.Regen(1)
             Else
-                acad.SetUnused()
+                AcadFunctions.SetUnused()
                 Xp(0) = left_Renamed
                 Yp(0) = bottom
                 Xp(1) = right_Renamed
