@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Config_GlobalSc
+Partial Class Config
 #Region "Windows Form Designer generated code "
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()
@@ -23,12 +23,14 @@ Partial Class Config_GlobalSc
 	Public WithEvents okbutton As System.Windows.Forms.Button
 	Public WithEvents ScaleList As SDFGrid.SDFlexGrid
 	Public WithEvents Label1 As System.Windows.Forms.Label
+	Public WithEvents Label2 As System.Windows.Forms.Label
+	Public WithEvents fromc As System.Windows.Forms.TextBox
 	'NOTE: The following procedure is required by the Windows Form Designer
 	'It can be modified using the Windows Form Designer.
 	'Do not modify it using the code editor.
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Config_GlobalSc))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Config))
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.Frame1 = New System.Windows.Forms.Panel()
         Me.Exitbutton = New System.Windows.Forms.Button()
@@ -122,7 +124,7 @@ Partial Class Config_GlobalSc
         Me.ScaleList.ScrollTrack = False
         Me.ScaleList.SelectionMode = CType(0, MSFlexGridLib.SelectionModeSettings)
         Me.ScaleList.SendTo = False
-        Me.ScaleList.Size = New System.Drawing.Size(240, 337)
+        Me.ScaleList.Size = New System.Drawing.Size(240, 305)
         Me.ScaleList.TabIndex = 2
         Me.ScaleList.TextStyle = CType(0, MSFlexGridLib.TextStyleSettings)
         Me.ScaleList.TextStyleFixed = CType(0, MSFlexGridLib.TextStyleSettings)
@@ -142,7 +144,7 @@ Partial Class Config_GlobalSc
         Me.Label1.TabIndex = 3
         Me.Label1.Text = "Scale:"
         '
-        'Config_GlobalSc
+        'Config
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -153,6 +155,10 @@ Partial Class Config_GlobalSc
         Me.Controls.Add(Me.okbutton)
         Me.Controls.Add(Me.ScaleList)
         Me.Controls.Add(Me.Label1)
+        Me.Label2 = New System.Windows.Forms.Label With {.Location = New System.Drawing.Point(11, 346), .Size = New System.Drawing.Size(130, 30), .Text = "Last point number (automatic names):"}
+        Me.fromc = New System.Windows.Forms.TextBox With {.Location = New System.Drawing.Point(151, 346), .Name = "fromc", .Size = New System.Drawing.Size(100, 22)}
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.fromc)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -160,7 +166,7 @@ Partial Class Config_GlobalSc
         Me.Margin = New System.Windows.Forms.Padding(4)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "Config_GlobalSc"
+        Me.Name = "Config"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen

@@ -1,4 +1,4 @@
-Friend Class Config_GlobalSc
+Friend Class Config
 	Inherits System.Windows.Forms.Form
 	Private Sub Exitbutton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Exitbutton.Click
 		Me.Close()
@@ -9,7 +9,7 @@ Friend Class Config_GlobalSc
         If Visible Then ew.SkinFrameworEw.ApplyWindow(Handle.ToInt32)
     End Sub
 
-    Private Sub Config_GlobalSc_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub Config_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Dim tmp As String
 		On Error GoTo reterr
 		Dim i, scaleValue As Short
@@ -106,7 +106,7 @@ reterr:
 
 	Private Sub okbutton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles okbutton.Click
 		Try
-			Scale_Gl.Clear()
+			Array.Clear(Scale_Gl, 0, Scale_Gl.Length)
 			FileClose(1)
 			' Output mode truncates the file; one line per row is written back in load order.
 			FileOpen(1, project & ".scl", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
@@ -123,6 +123,8 @@ reterr:
 				Scale_Gl(i) = ScaleList.get_TextMatrix(i, 1)
 			Next i
 			FileClose(1)
+			' A number typed in fromc restarts the automatic point names after it.
+			setnewauto(fromc.Text)
 			Me.Close()
 		Catch ex As Exception
 			FileClose(1)

@@ -369,7 +369,8 @@ L1:
 
         Dim aform As LicenseSettings
         aform = New LicenseSettings
-        result = aform.ShowDialog()
+        ' ShowLicenseSettings reads the stored settings into the form before showing it.
+        aform.ShowLicenseSettings(0, AppPath)
 
     End Sub
 

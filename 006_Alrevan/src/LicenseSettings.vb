@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 Imports System.Net
 Imports System.Net.Sockets
 
-Public Class NetClient
+Public Class LicenseSettings
     Public Const LOGPIXELSX As Integer = 88
 
     Public _serverName As String

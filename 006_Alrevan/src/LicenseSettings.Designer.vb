@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class NetClient
+Partial Class LicenseSettings
     Inherits System.Windows.Forms.Form
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
@@ -19,7 +19,7 @@ Partial Class NetClient
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(NetClient))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(LicenseSettings))
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog
         Me.Exitbutton = New System.Windows.Forms.Button
         Me.okbutton = New System.Windows.Forms.Button
@@ -216,7 +216,7 @@ Partial Class NetClient
         Me.btnCopyCode.Text = "ToolStripButton2"
         Me.btnCopyCode.ToolTipText = "Copy code to clipboard"
         '
-        'NetClient
+        'LicenseSettings
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(11.0!, 24.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -240,7 +240,7 @@ Partial Class NetClient
         Me.Margin = New System.Windows.Forms.Padding(6)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "NetClient"
+        Me.Name = "LicenseSettings"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "License settings"
