@@ -14,7 +14,7 @@ namespace DAO
 {
     public class Recordset
     {
-        internal class Col { public string Name; public DataTypeEnum? Type; public int Size; public bool Base; }
+        internal class Col { public string Name, Default; public DataTypeEnum? Type; public int Size; public bool Base; }
 
         readonly Database db;
         readonly string sql, table;
@@ -43,11 +43,11 @@ namespace DAO
         {
             this.db = db; this.sql = sql; this.pars = pars; this.type = type; this.table = table;
             Fields = new Fields(this);
-            var baseCols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            var baseCols = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);   // column -> default
             if (table != null)
                 using (var c = db.Cmd("PRAGMA table_info([" + table + "])", null))
                 using (var r = c.ExecuteReader())
-                    while (r.Read()) baseCols.Add(r.GetString(1));
+                    while (r.Read()) baseCols[r.GetString(1)] = r.IsDBNull(4) ? null : r.GetString(4);
             using (var c = db.Cmd(sql, pars))
                 try
                 {
@@ -55,7 +55,8 @@ namespace DAO
                     {
                         int n = r.FieldCount - (table != null ? 1 : 0);
                         for (int i = 0; i < n; i++)
-                            Cols.Add(new Col { Name = r.GetName(i), Type = JetSql.FromDecl(r.GetDataTypeName(i), out int size), Size = size, Base = baseCols.Contains(r.GetName(i)) });
+                            Cols.Add(new Col { Name = r.GetName(i), Type = JetSql.FromDecl(r.GetDataTypeName(i), out int size), Size = size,
+                                               Base = baseCols.TryGetValue(r.GetName(i), out string d), Default = d });
                         while (r.Read())
                         {
                             var row = new object[n + 1];
@@ -125,7 +126,8 @@ namespace DAO
             Check();
             if (ReadOnly) throw DaoErr.E(3027, "Cannot update. Database or object is read-only.");
             buf = new object[Cols.Count + 1];
-            for (int i = 0; i < Cols.Count; i++) buf[i] = DBNull.Value;
+            for (int i = 0; i < Cols.Count; i++)   // a new record shows the columns' default values
+                buf[i] = Cols[i].Default == null ? DBNull.Value : JetSql.FromDb(db.Scalar("SELECT " + Cols[i].Default, null), Cols[i].Type);
             adding = true;
             changed.Clear();
         }
@@ -282,7 +284,7 @@ namespace DAO
         public object DefaultValue
         {
             get => dflt ?? "";
-            set { dflt = value; Table?.Rebuild(); }
+            set { bool same = Equals(Convert.ToString(dflt), Convert.ToString(value)); dflt = value; if (!same) Table?.Rebuild(); }
         }
 
         public object Value
