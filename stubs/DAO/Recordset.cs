@@ -172,7 +172,7 @@ namespace DAO
             {
                 vals.Add(buf[Cols.Count]);
                 db.Exec("UPDATE [" + table + "] SET " + string.Join(", ", idx.Select((i, k) => "[" + Cols[i].Name + "] = @p" + k)) + " WHERE rowid = @p" + idx.Count, vals);
-                rows[pos] = buf;
+                Array.Copy(buf, rows[pos], buf.Length);
             }
             buf = null;
         }
@@ -194,7 +194,7 @@ namespace DAO
         {
             var got = new List<object[]>();
             int want = DaoErr.Given(NumRows) ? Convert.ToInt32(NumRows) : 1;
-            while (got.Count < want && !EOF) { got.Add(rows[pos]); Go(Math.Min(Step(pos, 1), rows.Count)); }
+            while (got.Count < want && !EOF) { if (Live(pos)) got.Add(rows[pos]); Go(Math.Min(Step(pos, 1), rows.Count)); }
             if (got.Count == 0) return null;
             var a = new object[Cols.Count, got.Count];
             for (int r = 0; r < got.Count; r++) for (int c = 0; c < Cols.Count; c++) a[c, r] = got[r][c];

@@ -117,8 +117,12 @@ namespace DAO
         internal void Rebuild()
         {
             if (db == null) return;
-            db.Exec("BEGIN; CREATE TABLE [" + name + "__dao] (" + string.Join(", ", List.Select(f => f.Sql(false))) + "); INSERT INTO [" + name
-                + "__dao] SELECT * FROM [" + name + "]; DROP TABLE [" + name + "]; ALTER TABLE [" + name + "__dao] RENAME TO [" + name + "]; COMMIT;", null);
+            try
+            {
+                db.Exec("BEGIN; CREATE TABLE [" + name + "__dao] (" + string.Join(", ", List.Select(f => f.Sql(false))) + "); INSERT INTO [" + name
+                    + "__dao] SELECT * FROM [" + name + "]; DROP TABLE [" + name + "]; ALTER TABLE [" + name + "__dao] RENAME TO [" + name + "]; COMMIT;", null);
+            }
+            catch (Exception) { try { db.Exec("ROLLBACK", null); } catch (Exception) { } throw; }
         }
     }
 
