@@ -134,17 +134,39 @@ Public Class SDFlexGrid
     Private mScrollBars As ScrollBarsSettings = ScrollBarsSettings.flexScrollBarBoth
     Private edited, dragging As Boolean
     Private lists As New Dictionary(Of Integer, List(Of String))
-    Private WithEvents vBar As New VScrollBar, hBar As New HScrollBar, combo As New ComboBox, menu As New ContextMenuStrip
+    Private WithEvents vBar As New VerticalBar, hBar As New HorizontalBar, combo As New CellList, menu As New ContextMenuStrip
     Private mnuInsert, mnuDelete, mnuSend As ToolStripItem
     Private tip As New ToolTip
+
+    ' Scroll bars and cell list that leave the focus with the grid.
+    Private Class CellList
+        Inherits ComboBox
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
+    End Class
+
+    Private Class VerticalBar
+        Inherits VScrollBar
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
+    End Class
+
+    Private Class HorizontalBar
+        Inherits HScrollBar
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
+    End Class
 
     Public Sub New()
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or
                  ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
         BackColor = SystemColors.Window
         vBar.Dock = DockStyle.Right : hBar.Dock = DockStyle.Bottom
-        vBar.Visible = False : hBar.Visible = False : vBar.TabStop = False : hBar.TabStop = False
-        combo.Visible = False : combo.TabStop = False : combo.DropDownStyle = ComboBoxStyle.DropDownList
+        vBar.Visible = False : hBar.Visible = False
+        combo.Visible = False : combo.DropDownStyle = ComboBoxStyle.DropDownList
         Controls.AddRange(New Control() {vBar, hBar, combo})
         mnuInsert = menu.Items.Add("Insert row", Nothing, Sub() RaiseEvent mnuInsertRowEvent(Me, EventArgs.Empty))
         mnuDelete = menu.Items.Add("Delete row", Nothing, Sub() RaiseEvent mnuDeleteRowEvent(Me, EventArgs.Empty))
@@ -469,16 +491,16 @@ Public Class SDFlexGrid
         combo.Items.Clear() : combo.Items.AddRange(lists(mCol).ToArray())
         combo.SelectedItem = Text
         combo.SetBounds(ColX(mCol), RowY(mRow), ColPx(mCol), RowPx(mRow))
-        combo.Visible = True : combo.Focus()
+        combo.Visible = True : combo.DroppedDown = True
     End Sub
 
     Private Sub combo_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles combo.SelectionChangeCommitted
         Text = CStr(combo.SelectedItem) : Change = True
-        combo.Visible = False : Focus()
+        combo.Visible = False
         RaiseEvent ListComboClick(Me, New ValidateEventArgs)
     End Sub
 
-    Private Sub combo_Leave(sender As Object, e As EventArgs) Handles combo.Leave
+    Private Sub combo_DropDownClosed(sender As Object, e As EventArgs) Handles combo.DropDownClosed
         combo.Visible = False
     End Sub
 
@@ -576,8 +598,8 @@ Public Class SDFlexGrid
         Dim r = Hit(e.Y, Rows, mFixedRows, mTopRow, AddressOf RowPx), c = Hit(e.X, Cols, mFixedCols, mLeftCol, AddressOf ColPx)
         If r >= mFixedRows AndAlso c >= mFixedCols Then
             SetCurrent(r, c, True)
-            dragging = e.Button = MouseButtons.Left
         End If
+        dragging = e.Button = MouseButtons.Left
         RaiseEvent MouseDownEvent(Me, MouseArgs(Of MouseDownEventArgs)(e))
     End Sub
 
@@ -594,12 +616,9 @@ Public Class SDFlexGrid
     End Sub
 
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
-        dragging = False
         MyBase.OnMouseUp(e)
-    End Sub
-
-    Protected Overrides Sub OnClick(e As EventArgs)
-        MyBase.OnClick(e)
+        If Not dragging Then Return
+        dragging = False
         RaiseEvent ClickEvent(Me, EventArgs.Empty)
         ShowCombo()
     End Sub
@@ -726,7 +745,7 @@ Public Class SDFlexGrid
                     g.FillRectangle(b, rc)
                 End Using
                 Dim align = If(aligns(c) = "^"c, TextFormatFlags.HorizontalCenter, If(aligns(c) = ">"c, TextFormatFlags.Right, TextFormatFlags.Left))
-                TextRenderer.DrawText(g, cells(r).Text(c), Font, rc, fore, align Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
+                TextRenderer.DrawText(g, cells(r).Text(c), Font, Rectangle.Inflate(rc, -2, 0), fore, align Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
                 If GridLines <> 0 OrElse fixedCell Then
                     g.DrawLine(SystemPens.ControlDark, rc.Right - 1, rc.Top, rc.Right - 1, rc.Bottom - 1)
                     g.DrawLine(SystemPens.ControlDark, rc.Left, rc.Bottom - 1, rc.Right - 1, rc.Bottom - 1)
