@@ -437,12 +437,12 @@ Public Class SDFlexGrid
 
     ''' <summary>Removes a row. Fixed rows and the last non-fixed row cannot be removed.</summary>
     Public Sub RemoveItem(index As Integer)
-        If index < mFixedRows OrElse Rows <= mFixedRows + 1 Then Throw New InvalidOperationException("Cannot remove last non-fixed row")
+        If index < mFixedRows OrElse Rows <= mFixedRows + 1 Then Throw New InvalidOperationException("Cannot remove a fixed row or the last non-fixed row")
         cells.RemoveAt(index)
         Clamp()
     End Sub
 
-    ''' <summary>Empties every cell, fixed ones included, and drops cell colours and lists.</summary>
+    ''' <summary>Empties every cell, fixed ones included, and drops their colours and list marks.</summary>
     Public Sub Clear()
         For Each r In cells : r.Resize(0) : r.Resize(Cols) : Next
         Repaint()
@@ -510,11 +510,12 @@ Public Class SDFlexGrid
     End Sub
 
     ''' <summary>Makes (r, c) the current cell and the selection. A move raises LeaveCell (after the
-    ''' cell's edit is formatted), then EnterCell and RowColChange; a user's move also SelChange.</summary>
+    ''' cell's edit is formatted), then EnterCell and RowColChange; a user's move also SelChange.
+    ''' A grid without its window yet (as while the designer sets it up) raises none.</summary>
     Private Sub SetCurrent(r As Integer, c As Integer, user As Boolean)
         If r < 0 OrElse r >= Rows Then Throw New ArgumentOutOfRangeException("Row", "Invalid Row value")
         If c < 0 OrElse c >= Cols Then Throw New ArgumentOutOfRangeException("Col", "Invalid Col value")
-        Dim moved = r <> mRow OrElse c <> mCol
+        Dim moved = (r <> mRow OrElse c <> mCol) AndAlso IsHandleCreated
         If moved Then
             CommitEdit() : combo.Visible = False
             RaiseEvent LeaveCell(Me, EventArgs.Empty)
