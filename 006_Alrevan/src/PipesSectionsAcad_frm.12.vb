@@ -69,7 +69,7 @@ Err_:
 		Dim rightrange As Single
 		Dim TopoLevel As Short
 		Dim DesignLevel As Short
-		Dim VALVES() As PipesDalmeza.Valve
+		Dim VALVES() As PipesDorot.Valve
 		Dim VALVES_cnt As Short
 
 		On Error GoTo Err_

@@ -280,7 +280,7 @@ Partial Friend Class PipesSectionsAcad_frm
             Toolbar_Vertical_Right.Items(4).Visible = True
             Toolbar_Vertical_Right.Items(5).Visible = True
 
-            If CurPipeType = Piping_Level.Watersupply Then
+            If CurPipeType = GlobalEnums.PipelineType.Watersupply Then
                 Toolbar_Vertical_Right.Items(5).ToolTipText = "Delete pipe design"
                 Toolbar_Vertical_Right.Items(4).Enabled = True
                 Toolbar_Vertical_Right.Items(5).Enabled = True
@@ -300,7 +300,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 Tool_VerticalLeft.Items(1).Visible = True
                 Tool_VerticalLeft.Items(7).Visible = True
 
-            ElseIf CurPipeType = Piping_Level.cables Then
+            ElseIf CurPipeType = GlobalEnums.PipelineType.cables Then
                 listmanholes.Visible = False
                 listdesign.Visible = False
                 listcables.Visible = True
@@ -337,7 +337,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 listcables.set_ColWidth(14, listcablesColsWidth * 0.09)
                 listcables.set_ColWidth(15, listcablesColsWidth * 0.08)
 
-            ElseIf CurPipeType = Piping_Level.Drainage Or CurPipeType = Piping_Level.Sewage Then
+            ElseIf CurPipeType = GlobalEnums.PipelineType.Drainage Or CurPipeType = GlobalEnums.PipelineType.Sewage Then
 
 
                 Toolbar_Vertical_Right.Items(5).ToolTipText = "Delete pipe design"
@@ -370,7 +370,7 @@ Partial Friend Class PipesSectionsAcad_frm
 
             ' Column widths are set after the FormatString above, which defines the columns they
             ' apply to. Only columns 0 to 16 are sized here.
-            If CurPipeType = Piping_Level.Drainage Then
+            If CurPipeType = GlobalEnums.PipelineType.Drainage Then
 
                 listmanholes.set_ColWidth(0, listmanholesColsWidth * 0.02)
                 listmanholes.set_ColWidth(1, listmanholesColsWidth * 0.05)
@@ -390,7 +390,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 listmanholes.set_ColWidth(15, listmanholesColsWidth * 0.08)
                 listmanholes.set_ColWidth(16, listmanholesColsWidth * 0.08)
 
-            ElseIf CurPipeType = Piping_Level.Sewage Then
+            ElseIf CurPipeType = GlobalEnums.PipelineType.Sewage Then
 
                 listmanholes.set_ColWidth(0, listmanholesColsWidth * 0.02)
                 listmanholes.set_ColWidth(1, listmanholesColsWidth * 0.06)
