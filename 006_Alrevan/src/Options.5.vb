@@ -651,7 +651,7 @@ Partial Public Class Options
                 ' Tab holds one digit per check box, read by position: "101" sets ch1 checked, Ch2
                 ' unchecked and Ch3 checked. A value shorter than three characters makes CSng fail
                 ' on the empty piece, and the handler leaves that box unchanged.
-                pageOptionsRoads.ch1.CheckState = CSng(Left(rsq.Fields("Tab").Value, 1))
+                pageOptionsRoads.ch1.CheckState = CSng(Strings.Left(rsq.Fields("Tab").Value, 1))
                 pageOptionsRoads.Ch2.CheckState = CSng(Mid(rsq.Fields("Tab").Value, 2, 1))
                 pageOptionsRoads.Ch3.CheckState = CSng(Mid(rsq.Fields("Tab").Value, 3, 1))
             Else
