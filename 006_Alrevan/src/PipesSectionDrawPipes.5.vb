@@ -1,6 +1,5 @@
 Imports AutoCADControl
 Imports SDFGrid
-Imports Interop.XtremeSuiteControls
 Imports Microsoft
 Imports VB = Microsoft.VisualBasic
 Partial Module PipesSectionDrawPipes

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports AutoCADControl
-Imports Alrevan.SDFGrid
-Imports Alrevan.SDFGrid.SDFlexGrid
+Imports SDFGrid
+Imports SDFGrid.SDFlexGrid
 Imports XtremeCommandBars
 Partial Class PipesSectionsAcad_frm
     Inherits System.Windows.Forms.Form

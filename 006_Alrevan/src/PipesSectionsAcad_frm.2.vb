@@ -9,14 +9,10 @@ Imports VB = Microsoft.VisualBasic
 Imports Alrevan.ConvertUtility
 
 
-Imports Interop.AcadApplication
 Imports Alrevan.AcadUtility
 Imports Alrevan.AcadElevation
 Imports Alrevan.ElevationEntity
 Imports Alrevan.FilterUtility
-Imports ACAD = Interop.AcadApplication
-Imports Interop.XtremeCommandBars
-Imports Interop.XtremeSuiteControls
 Imports Alrevan.PipelineEntity
 
 Imports Alrevan.ROADS

@@ -1,4 +1,3 @@
-Imports Interop.XtremeCommandBars
 Imports AxXtremeCommandBars.AxCommandBars
 Imports Microsoft.VisualBasic.Compatibility
 Imports VB = Microsoft.VisualBasic

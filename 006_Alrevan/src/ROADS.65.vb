@@ -6,7 +6,6 @@ Imports stdole
 Imports Xceed.Zip
 Imports Xceed.FileSystem
 Imports System.Net.Mail
-Imports Interop
 
 Partial Module ROADS
 	

@@ -2,7 +2,6 @@ Imports Microsoft.VisualBasic.Compatibility
 Imports System.Math
 Imports stdole
 Imports System.IO
-Imports Interop.DXFINPro51
 
 Partial Module ROADS
     

@@ -7,7 +7,7 @@ Option Explicit On
 ''' blocks drawn with them. SaveBorders keeps them in the project's .bor file.
 ''' </summary>
 Module bordercor2
-    Public Structure BorderType
+    Public Structure FramesType
         Dim cnt As Short
         Dim X() As Double
         Dim Y() As Double
@@ -19,7 +19,7 @@ Module bordercor2
         Dim TableBlockName As String
     End Structure
 
-    Public Border As BorderType
+    Public Border As FramesType
 
     ''' <summary>
     ''' Writes the frames to project.bor (Mode 1) as text: the block names, scale, steps and count,
