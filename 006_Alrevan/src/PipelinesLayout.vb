@@ -548,7 +548,7 @@ L6:
     Public Sub Playout2(ByRef layer1 As String, ByRef nr() As String, ByRef diameter() As Single, ByRef X() As Double, ByRef Y() As Double, ByRef nr2 As Object, ByRef sug As Short, ByRef sca As Single, _
 ByVal unitPipeDiameter As Short, ByRef styles() As String, ByRef profiles() As String, ByRef square_profile As Boolean)
 
-        Dim alfa67 As Single, slp As Object, c As Object, flag As Short, d As Object, locrad As Single
+        Dim alfa67 As Single, slp As Object, c As Object, flag As Short, d As Object, locrad As Single, txt As String
         Dim x1 As Double, y1 As Double, x2 As Double, y2 As Double, dist1 As Object, xMid As Double, yMid As Double, ang As Single, ernie As Object
         On Error GoTo L0
 

@@ -334,7 +334,7 @@ cntx:
             End If
             ' This line is reached only when no error occurred; any error is swallowed and the
             ' layer setting is skipped.
-            cil.Item(LayersName.Item("Designpointsnames")) = True
+            cil(LayersName("Designpointsnames")) = True
             Exit Sub
         Catch ex As Exception
         End Try

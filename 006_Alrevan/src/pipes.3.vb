@@ -75,6 +75,18 @@ Partial Module pipes
     ''' <summary>A round manhole: a circle of radius r at (x, y, z).</summary>
     Public Sub DrawCircleBlock(ByVal layer As String, ByVal x As Double, ByVal y As Double, ByVal z As Single, ByVal r As Single, ByVal name As String, ByVal f As Short)
         G(f, 0, "CIRCLE") : G(f, 8, layer) : G(f, 10, x) : G(f, 20, y) : G(f, 30, z) : G(f, 40, r)
+        ManholeBlock(layer, x, y, 2 * r, name, f)
+    End Sub
+
+    ''' <summary>
+    ''' The block reference of a manhole (MANHOLESBLOCK) at its centre, named by its NAME attribute,
+    ''' which the layout reads back when manholes are moved in the drawing. None for no name.
+    ''' </summary>
+    Public Sub ManholeBlock(ByVal layer As String, ByVal x As Double, ByVal y As Double, ByVal size As Double, ByVal name As String, ByVal f As Short)
+        If Trim(name) = "" Then Exit Sub
+        BlockStart(layer, "MANHOLESBLOCK", x, y, 0, size, 0, 256, f)
+        G(f, 0, "ATTRIB") : G(f, 8, layer) : G(f, 10, x) : G(f, 20, y) : G(f, 30, 0) : G(f, 40, 0.1) : G(f, 1, Trim(name)) : G(f, 2, "NAME")
+        BlockEnd(layer, f)
     End Sub
 
     ''' <summary>
@@ -89,6 +101,7 @@ Partial Module pipes
             pvertex(layer, x + a * Math.Cos(dir) - b * Math.Sin(dir), y + a * Math.Sin(dir) + b * Math.Cos(dir), 0, f)
         Next
         pqend(layer, f)
+        ManholeBlock(layer, x, y, length, name, f)
     End Sub
 
     ''' <summary>The horizontal side of a rectangular profile "120/80" or "120X80" (120).</summary>
