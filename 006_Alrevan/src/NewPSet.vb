@@ -109,7 +109,7 @@ Module NewPSet
                         Else
                             Hr = Mid$(ObjectLine, 5, 16)
                         End If
-                        Hr = MODULE11.makestring(PortVal(Hr), False)
+                        Hr = GlobalStringFunctions.makestring(PortVal(Hr), False)
                         Tortal = 1
 
                     Case "08"

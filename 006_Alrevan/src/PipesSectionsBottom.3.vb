@@ -62,7 +62,7 @@ Partial Friend Class PipesSectionsBottom
 					' the next pass.
 					ipC = PortVal(listdesign.TextMatrix(i - 1, 1))
 					If ipC > XgrF(iXgr) Then
-						ipC = PortVal(MODULE11.makestring(ipC)) - 0.01
+						ipC = PortVal(GlobalStringFunctions.makestring(ipC)) - 0.01
 					End If
 				Else
 					If ip > 0 Then
@@ -75,7 +75,7 @@ Partial Friend Class PipesSectionsBottom
 						quota = pen - PortVal(listdesign.TextMatrix(i, 4))
 						ipC = PortVal(listdesign.TextMatrix(i - 1, 1))
 						If ipC > xP(ip) Then
-							ipC = PortVal(MODULE11.makestring(ipC)) - 0.01
+							ipC = PortVal(GlobalStringFunctions.makestring(ipC)) - 0.01
 						End If
 					End If
 				End If
@@ -88,7 +88,7 @@ Partial Friend Class PipesSectionsBottom
 						End If
 						ipC = PortVal(listdesign.TextMatrix(i - 1, 1))
 						If ipC > XgrF(iXgr) Then
-							ipC = PortVal(MODULE11.makestring(ipC)) - 0.01
+							ipC = PortVal(GlobalStringFunctions.makestring(ipC)) - 0.01
 						End If
 						quota = PortVal(listdesign.TextMatrix(i, 3))
 					Else
@@ -99,7 +99,7 @@ Partial Friend Class PipesSectionsBottom
 							End If
 							ipC = PortVal(listdesign.TextMatrix(i - 1, 1))
 							If ipC > xP(ip) Then
-								ipC = PortVal(MODULE11.makestring(ipC)) - 0.01
+								ipC = PortVal(GlobalStringFunctions.makestring(ipC)) - 0.01
 							End If
 							quota = PortVal(listdesign.TextMatrix(i, 3))
 						Else
@@ -128,7 +128,7 @@ Partial Friend Class PipesSectionsBottom
 						PenB = (quota - ant) / (distB - distA) * 100
 						' Row 1 has no segment before it, so it never gets a slope.
 						If i > 1 Then
-							listdesign.TextMatrix(i, 5) = MODULE11.makestring(PenB)
+							listdesign.TextMatrix(i, 5) = GlobalStringFunctions.makestring(PenB)
 						End If
 						
 					Else
@@ -144,7 +144,7 @@ Partial Friend Class PipesSectionsBottom
 						If Not listdesign.TextMatrix(i, 3) = "" Then
 							If Not distB - distA = 0 Then
 								PenB = (quota - ant) / (distB - distA) * 100
-								listdesign.TextMatrix(i + 1, 5) = MODULE11.makestring(PenB)
+								listdesign.TextMatrix(i + 1, 5) = GlobalStringFunctions.makestring(PenB)
 								
 							Else
 							End If
@@ -157,7 +157,7 @@ Partial Friend Class PipesSectionsBottom
 				If i = 1 Then
 				Else
 					If Not listdesign.TextMatrix(i, 5) = "" And IsNumeric(listdesign.TextMatrix(i, 5)) And Not listdesign.TextMatrix(i, 1) = "" And IsNumeric(listdesign.TextMatrix(i, 1)) Then
-						listdesign.TextMatrix(i, 5) = MODULE11.makestring(listdesign.TextMatrix(i, 5))
+						listdesign.TextMatrix(i, 5) = GlobalStringFunctions.makestring(listdesign.TextMatrix(i, 5))
 						distA = PortVal(listdesign.TextMatrix(i - 1, 1))
 						distB = PortVal(listdesign.TextMatrix(i, 1))
 						PenB = PortVal(listdesign.TextMatrix(i, 5))
@@ -183,7 +183,7 @@ Partial Friend Class PipesSectionsBottom
 					If Not distB - distA = 0 Then
 						PenB = (quota - ant) / (distB - distA) * 100
 						If i > 1 Then
-							listdesign.TextMatrix(i, 5) = MODULE11.makestring(PenB)
+							listdesign.TextMatrix(i, 5) = GlobalStringFunctions.makestring(PenB)
 						End If
 						
 					Else
@@ -200,7 +200,7 @@ Partial Friend Class PipesSectionsBottom
 							If Not distB - distA = 0 Then
 								PenB = (quota - ant) / (distB - distA) * 100
 								
-								listdesign.TextMatrix(i + 1, 5) = MODULE11.makestring(PenB)
+								listdesign.TextMatrix(i + 1, 5) = GlobalStringFunctions.makestring(PenB)
 							Else
 							End If
 						End If
@@ -210,7 +210,7 @@ Partial Friend Class PipesSectionsBottom
 				If i = 1 Then
 				Else
 					If Not listdesign.TextMatrix(i, 5) = "" And IsNumeric(listdesign.TextMatrix(i, 5)) And Not listdesign.TextMatrix(i, 1) = "" And IsNumeric(listdesign.TextMatrix(i, 1)) Then
-						listdesign.TextMatrix(i, 5) = MODULE11.makestring(listdesign.TextMatrix(i, 5))
+						listdesign.TextMatrix(i, 5) = GlobalStringFunctions.makestring(listdesign.TextMatrix(i, 5))
 						distA = PortVal(listdesign.TextMatrix(i - 1, 1))
 						distB = PortVal(listdesign.TextMatrix(i, 1))
 						PenB = PortVal(listdesign.TextMatrix(i, 5))
@@ -334,7 +334,7 @@ Partial Friend Class PipesSectionsBottom
 					' If the fixed point is directly before i, there are no rows between to fill.
 					If Not ik + 1 = i Then ' se il punto da validare è successivo al trovato 
 						For ir = ik + 1 To i
-							listdesign.TextMatrix(ir, 5) = MODULE11.makestring(PenB)
+							listdesign.TextMatrix(ir, 5) = GlobalStringFunctions.makestring(PenB)
 							If Not listdesign.TextMatrix(ir, 1) = "" And IsNumeric(listdesign.TextMatrix(ir, 1)) Then
 								
 								distB = PortVal(listdesign.TextMatrix(ir, 1))
@@ -366,7 +366,7 @@ Partial Friend Class PipesSectionsBottom
 								' The slope is recomputed against the previous written row, and
 								' ant/distA advance, so each segment carries its own slope after
 								' makeC formatting.
-								listdesign.TextMatrix(ir, 5) = MODULE11.makestring((SA - ant) / (distB - distA) * 100)
+								listdesign.TextMatrix(ir, 5) = GlobalStringFunctions.makestring((SA - ant) / (distB - distA) * 100)
 								ant = SA
 								distA = PortVal(listdesign.TextMatrix(ir, 1))
 							End If
@@ -418,7 +418,7 @@ Partial Friend Class PipesSectionsBottom
 					End If
 					If Not ik + 1 = i Then ' se il punto da validare è successivo al trovato
 						For ir = ik + 1 To i
-							listdesign.TextMatrix(ir, 5) = MODULE11.makestring(PenB)
+							listdesign.TextMatrix(ir, 5) = GlobalStringFunctions.makestring(PenB)
 							If Not listdesign.TextMatrix(ir, 1) = "" And IsNumeric(listdesign.TextMatrix(ir, 1)) Then
 								
 								distB = PortVal(listdesign.TextMatrix(ir, 1))
@@ -458,7 +458,7 @@ Partial Friend Class PipesSectionsBottom
 								' both columns agree as stored.
 								listdesign.TextMatrix(ir, 3) = makeC(pen - valQ)
 								
-								listdesign.TextMatrix(ir, 5) = MODULE11.makestring((SA - ant) / (distB - distA) * 100)
+								listdesign.TextMatrix(ir, 5) = GlobalStringFunctions.makestring((SA - ant) / (distB - distA) * 100)
 								ant = SA
 								distA = PortVal(listdesign.TextMatrix(ir, 1))
 							End If
@@ -467,7 +467,7 @@ Partial Friend Class PipesSectionsBottom
 				End If
 			End If
 			
-			If listdesign.col = 6 And Not listdesign.TextMatrix(i, 6) = "" Then listdesign.TextMatrix(i, 6) = MODULE11.makestring(listdesign.TextMatrix(i, 6))
+			If listdesign.col = 6 And Not listdesign.TextMatrix(i, 6) = "" Then listdesign.TextMatrix(i, 6) = GlobalStringFunctions.makestring(listdesign.TextMatrix(i, 6))
 		Next 
 		' KeepW decides whether later rows are shifted to keep depths.
 		GlobalParams.generalParam.readparameters(Param)
@@ -476,7 +476,7 @@ Partial Friend Class PipesSectionsBottom
 		' moved by the same amount. For example, 1.80 to 2.00 adds 0.20, so a following 1.50
 		' becomes 1.70.
 		If Param.KeepW And Not cellselect = 0 And Not listdesign.TextMatrix(cellselect, 4) = "" Then
-			If Not CDbl(listdesign.TextMatrix(cellselect, 4)) = cellselectvalue And Not listdesign.TextMatrix(cellselect, 5) = MODULE11.makestring(cellselectvalue) Then
+			If Not CDbl(listdesign.TextMatrix(cellselect, 4)) = cellselectvalue And Not listdesign.TextMatrix(cellselect, 5) = GlobalStringFunctions.makestring(cellselectvalue) Then
 				If listdesign.col = 4 Then
 					For i = cellselect To listdesign.Rows - 2
 						If Not listdesign.TextMatrix(i + 1, 4) = "" Then listdesign.TextMatrix(i + 1, 4) = makeC(CDbl(listdesign.TextMatrix(i + 1, 4)) + (CDbl(listdesign.TextMatrix(cellselect, 4)) - cellselectvalue))
@@ -504,26 +504,26 @@ Partial Friend Class PipesSectionsBottom
 		End If
 		If listdesign.row > 0 And IsNumeric(listdesign.TextMatrix(listdesign.row - 1, 1)) Then
 			If listdesign.col = 2 And Not listdesign.TextMatrix(listdesign.row, 2) = "" And IsNumeric(listdesign.TextMatrix(listdesign.row, 2)) Then
-				listdesign.TextMatrix(listdesign.row, 2) = MODULE11.makestring(listdesign.TextMatrix(listdesign.row, 2))
+				listdesign.TextMatrix(listdesign.row, 2) = GlobalStringFunctions.makestring(listdesign.TextMatrix(listdesign.row, 2))
 				' Chainage = previous chainage + spacing, e.g. 20 + 15 = 35.
-				listdesign.TextMatrix(listdesign.row, 1) = MODULE11.makestring(PortVal(listdesign.TextMatrix(listdesign.row - 1, 1)) + PortVal(listdesign.TextMatrix(listdesign.row, 2)))
+				listdesign.TextMatrix(listdesign.row, 1) = GlobalStringFunctions.makestring(PortVal(listdesign.TextMatrix(listdesign.row - 1, 1)) + PortVal(listdesign.TextMatrix(listdesign.row, 2)))
 				If Not listdesign.row = listdesign.Rows - 1 Then
 					i = listdesign.row + 1
 					If Not listdesign.TextMatrix(i, 1) = "" And IsNumeric(listdesign.TextMatrix(i, 1)) And Not listdesign.TextMatrix(i - 1, 1) = "" And IsNumeric(listdesign.TextMatrix(i - 1, 1)) Then
 						' The next spacing is derived again from chainages, so the next row's
 						' chainage stays where it was: 50 - 35 = 15.
-						listdesign.TextMatrix(i, 2) = MODULE11.makestring(PortVal(listdesign.TextMatrix(i, 1)) - PortVal(listdesign.TextMatrix(i - 1, 1)))
+						listdesign.TextMatrix(i, 2) = GlobalStringFunctions.makestring(PortVal(listdesign.TextMatrix(i, 1)) - PortVal(listdesign.TextMatrix(i - 1, 1)))
 					End If
 				End If
 			ElseIf listdesign.col = 1 And Not listdesign.TextMatrix(listdesign.row, 1) = "" And IsNumeric(listdesign.TextMatrix(listdesign.row, 1)) And IsNumeric(listdesign.TextMatrix(listdesign.row - 1, 1)) Then 
-				listdesign.TextMatrix(listdesign.row, 1) = MODULE11.makestring(listdesign.TextMatrix(listdesign.row, 1))
+				listdesign.TextMatrix(listdesign.row, 1) = GlobalStringFunctions.makestring(listdesign.TextMatrix(listdesign.row, 1))
 				' A typed chainage gives this row's spacing as the difference from the previous
 				' chainage.
-				listdesign.TextMatrix(listdesign.row, 2) = MODULE11.makestring(PortVal(listdesign.TextMatrix(listdesign.row, 1)) - PortVal(listdesign.TextMatrix(listdesign.row - 1, 1)))
+				listdesign.TextMatrix(listdesign.row, 2) = GlobalStringFunctions.makestring(PortVal(listdesign.TextMatrix(listdesign.row, 1)) - PortVal(listdesign.TextMatrix(listdesign.row - 1, 1)))
 				If Not listdesign.row = listdesign.Rows - 1 Then
 					i = listdesign.row + 1
 					If Not listdesign.TextMatrix(i, 1) = "" And IsNumeric(listdesign.TextMatrix(i, 1)) And Not listdesign.TextMatrix(i - 1, 1) = "" And IsNumeric(listdesign.TextMatrix(i - 1, 1)) Then
-						listdesign.TextMatrix(i, 2) = MODULE11.makestring(PortVal(listdesign.TextMatrix(i, 1)) - PortVal(listdesign.TextMatrix(i - 1, 1)))
+						listdesign.TextMatrix(i, 2) = GlobalStringFunctions.makestring(PortVal(listdesign.TextMatrix(i, 1)) - PortVal(listdesign.TextMatrix(i - 1, 1)))
 					End If
 				End If
 			End If
