@@ -630,6 +630,15 @@ Public Class GeneralParameters
 
         Dim FramesMakerPaperPageMode As Short
 
+        ' Fields of the main program (006), later than the 2016 layout.
+        Dim PipesLayoutForceAllData As Boolean
+        Dim PipesLayoutFormat1 As Short
+        Dim PipesLayoutUsePrefixWaterSupply As Boolean
+        Dim PipesLayoutPrefixState As Short
+        Dim PipesLayoutWSDisplayAttribute As WSDisplayAttribute
+        Dim PipesSectionForceAllData As Boolean
+        Dim Slope1 As Single
+
         ''' <summary>
         ''' Call this on a freshly declared Parameters before indexing any array field. A new
         ''' structure value has every array set to Nothing, and indexing one throws
@@ -663,6 +672,34 @@ Public Class GeneralParameters
         Dim Dashed As Short
         Dim intervals As Single
     End Structure
+
+    ''' <summary>What the water supply layout writes beside each manhole.</summary>
+    Public Structure WSDisplayAttribute
+        Dim Name As Boolean
+        Dim TurnNumber As Boolean
+        Dim CoorX As Boolean
+        Dim CoorY As Boolean
+        Dim Angle As Boolean
+        Dim Station As Boolean
+    End Structure
+
+    ''' <summary>
+    ''' Writes param like writeparameters, in the 2016 layout: without the fields added since, so
+    ''' that the earlier version of the program reads the file of a project saved for it.
+    ''' </summary>
+    Public Sub SaveParametersToFormat2016(ByVal param As Parameters)
+        Try
+            Dim skip As New System.Xml.Serialization.XmlAttributeOverrides()
+            For Each name As String In New String() {"PipesLayoutForceAllData", "PipesLayoutFormat1", "PipesLayoutUsePrefixWaterSupply", "PipesLayoutPrefixState", "PipesLayoutWSDisplayAttribute", "PipesSectionForceAllData", "Slope1"}
+                skip.Add(GetType(Parameters), name, New System.Xml.Serialization.XmlAttributes() With {.XmlIgnore = True})
+            Next
+            Dim findconfig As New System.Xml.Serialization.XmlSerializer(GetType(Parameters), skip)
+            Using writefindconfig As New System.IO.StreamWriter(System.IO.Path.Combine(NewTemp, "prototype.pr1"))
+                findconfig.Serialize(writefindconfig, param)
+            End Using
+        Catch ex As Exception
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Replaces param with the contents of the prototype file. param is passed ByRef and is

@@ -362,4 +362,52 @@ Module AcadFunctions
             Changed = True
         End While
     End Sub
+    ''' <summary>
+    ''' True when (X, Y) lies inside the polygon given as x, y, z triplets (the form of a CAD
+    ''' polyline's coordinates and of MakeConvexHull's result).
+    ''' </summary>
+    Public Function SelectPoint(ByVal X As Double, ByVal Y As Double, ByVal Polygon() As Double) As Boolean
+        If Polygon Is Nothing Then Return False
+        Dim n As Integer = (UBound(Polygon) + 1) \ 3
+        Dim inside As Boolean = False
+        Dim j As Integer = n - 1
+        For i As Integer = 0 To n - 1
+            Dim xi As Double = Polygon(i * 3), yi As Double = Polygon(i * 3 + 1)
+            Dim xj As Double = Polygon(j * 3), yj As Double = Polygon(j * 3 + 1)
+            If (yi > Y) <> (yj > Y) AndAlso X < (xj - xi) * (Y - yi) / (yj - yi) + xi Then inside = Not inside
+            j = i
+        Next
+        Return inside
+    End Function
+
+    ''' <summary>
+    ''' Gives the CAD window the focus after Delay milliseconds, so that the user can answer its
+    ''' prompt at once (the panels call it before a CAD command).
+    ''' </summary>
+    Public Sub RestoreACADWindow(ByVal Delay As Integer)
+        Try
+            If Delay > 0 Then System.Threading.Thread.Sleep(Delay)
+            Dim ctl As Control = ew.CtlAutoCAD1
+            If ctl Is Nothing OrElse Not ctl.IsHandleCreated Then Exit Sub
+            If ctl.InvokeRequired Then
+                ctl.BeginInvoke(New MethodInvoker(Sub() ctl.Focus()))
+            Else
+                ctl.Focus()
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Regenerates the CAD drawing after its layers were rewritten; Message, when given, goes to
+    ''' the status line.
+    ''' </summary>
+    Public Sub ACADrefresh(ByVal Message As String)
+        Try
+            If MODULE11.acadapp IsNot Nothing Then MODULE11.acadapp.ActiveDocument.Regen(GlobalConst.acAllViewports)
+        Catch ex As Exception
+            Logger.LogError("ACADrefresh: " & ex.Message)
+        End Try
+        If Message <> "" Then somefunc.printstatus(Message, -1)
+    End Sub
 End Module
