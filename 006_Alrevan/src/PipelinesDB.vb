@@ -433,7 +433,7 @@ Err_Handler:
             End With
         End If
 
-        If i < 23 Then
+        If Not columnsCollectionForManholesTable.Contains("wall_thick") Then
             With op
                 .Fields.Append(.CreateField("wall_thick", DAO.DataTypeEnum.dbSingle))
                 .Fields.Append(.CreateField("receptor", DAO.DataTypeEnum.dbSingle))
@@ -441,7 +441,7 @@ Err_Handler:
             End With
         End If
 
-        If i < 24 Then
+        If Not columnsCollectionForManholesTable.Contains("profile_size") Then
             With op
                 .Fields.Append(.CreateField("profile_size", DAO.DataTypeEnum.dbText))
 
@@ -482,6 +482,9 @@ Err_Handler:
         If Not isFieldExist("Pipes_list", "NameFirstSt") Then op.Fields.Append(op.CreateField("NameFirstSt", DAO.DataTypeEnum.dbText, 30))
         If Not isFieldExist("Pipes_list", "DistBetweenStations") Then op.Fields.Append(op.CreateField("DistBetweenStations", DAO.DataTypeEnum.dbSingle))
         If Not isFieldExist("Pipes_list", "StDispayInterval") Then op.Fields.Append(op.CreateField("StDispayInterval", DAO.DataTypeEnum.dbSingle))
+        If Not isFieldExist("Pipes_list", "Smooth") Then op.Fields.Append(op.CreateField("Smooth", DAO.DataTypeEnum.dbBoolean))
+        If Not isFieldExist("Pipes_list", "pipes_elevation") Then op.Fields.Append(op.CreateField("pipes_elevation", DAO.DataTypeEnum.dbSingle))
+        If Not isFieldExist("Pipes_list", "first_number") Then op.Fields.Append(op.CreateField("first_number", DAO.DataTypeEnum.dbInteger))
 
 
 

@@ -185,14 +185,40 @@ Module PipesSections
             w.Close()
         Next
         If refresh AndAlso pipeName = LoadedPipeline AndAlso pipeName <> "" Then
-            With PipesSectionsAcad_frm
-                Dim wanted As Integer = If(kind = "Design", 1, 0)
-                If .combo_topo.SelectedIndex = wanted Then .combo_topo.SelectedIndex = -1
-                .combo_topo.SelectedIndex = wanted
-                If kind <> "Design" Then FillManholesGround(db, pipes.GetpipesID(db, pipeName))
-            End With
+            Dim id As Integer = pipes.GetpipesID(db, pipeName)
+            If PipesSectionsAcad_frm.combo_topo.SelectedIndex = If(kind = "Design", 1, 0) Then FillTopoGrid(db, id, PipesSectionsAcad_frm.combo_topo.SelectedIndex)
+            If kind <> "Design" Then FillManholesGround(db, id)
         End If
     End Function
+
+    ''' <summary>
+    ''' Fills the ground grid of the sections form (0 station, 1 distance, 2 level) with the
+    ''' pipeline's existing (index 0) or designed (1) ground; a gap (-5000) is a blank row.
+    ''' </summary>
+    Public Sub FillTopoGrid(ByVal db As DAO.Database, ByVal pipesid As Integer, ByVal index As Short)
+        Dim g As SDFGrid.SDFlexGrid = PipesSectionsAcad_frm.listtopo
+        Dim rs As DAO.Recordset
+        If index = 1 Then
+            rs = pipes.PipRows(db, "PARAMETERS [p0] Long; select station, elevation from designed_ground where pipes_id = [p0] order by indexput", pipesid)
+        Else
+            rs = pipes.PipRows(db, "PARAMETERS [p0] Long; select ground_station, ground_elevation from existing_ground where pipes_id = [p0] order by ground_station asc", pipesid)
+        End If
+        g.Rows = 1
+        g.Rows = 2
+        Dim r As Integer = 0, last As String = ""
+        Do While Not rs.EOF
+            r += 1
+            If g.Rows <= r + 1 Then g.Rows = r + 2
+            If pipes.Nz(rs.Fields(1).Value, -5000) <> -5000 Then
+                g.set_TextMatrix(r, 0, makestring(rs.Fields(0).Value))
+                g.set_TextMatrix(r, 2, makeC(rs.Fields(1).Value))
+                If last <> "" Then g.set_TextMatrix(r, 1, makestring(ROADS.PortVal(g.get_TextMatrix(r, 0)) - ROADS.PortVal(last)))
+                last = g.get_TextMatrix(r, 0)
+            End If
+            rs.MoveNext()
+        Loop
+        rs.Close()
+    End Sub
 
     ''' <summary>
     ''' Fills the ground (15), depth (6) and ground slope (16) of the manholes grid from the

@@ -208,7 +208,7 @@ Partial Friend Class PipesSectionsAcad_frm
                                     ' station is checked before any row is written, so one
                                     ' vertex off by more than 0.01 leaves the grid unchanged.
                                     If Math.Abs(Extensions.ToSingle(gridP.TextMatrix(p + 1, 2)) - Polyline2DVertices(p).X) > 0.01 Then
-                                        MsgBox(convertstring("Supports vertical shift of existing manhole only. Horizontally moved manhole will remain in place.", GP.lang), MsgBoxStyle.Information, Appname)
+                                        MsgBox(convertstring("Supports vertical shift of existing manhole only. Horizontally moved manhole will remain in place.", GP.lang), MsgBoxStyle.Information, AppVerName)
                                         Return False
                                     End If
                                 End If
@@ -253,7 +253,7 @@ Partial Friend Class PipesSectionsAcad_frm
                                 Next
                                 If Not IsFound And Polyline2DVertices.Count > cntRowNotEmpty Then
                                     ' Not found
-                                    MsgBox(convertstring("Supports vertical shift of existing manhole only. Horizontally moved manhole will remain in place.", GP.lang), MsgBoxStyle.Information, Appname)
+                                    MsgBox(convertstring("Supports vertical shift of existing manhole only. Horizontally moved manhole will remain in place.", GP.lang), MsgBoxStyle.Information, AppVerName)
                                     Return False
                                 End If
                             Next
@@ -362,7 +362,7 @@ Partial Friend Class PipesSectionsAcad_frm
                                     Next
                                     If Not IsFound And Polyline2DVertices.Count > cntRowNotEmpty Then
                                         ' Not found
-                                        MsgBox(convertstring("Supports vertical shift of existing manhole only. Horizontally moved manhole will remain in place.", GP.lang), MsgBoxStyle.Information, Appname)
+                                        MsgBox(convertstring("Supports vertical shift of existing manhole only. Horizontally moved manhole will remain in place.", GP.lang), MsgBoxStyle.Information, AppVerName)
                                         Return False
                                     End If
                                 End If

@@ -243,10 +243,11 @@ Partial Module pipes
 
     ''' <summary>
     ''' Writes the ground grid of the sections form (stations in column 0, levels in column 2)
-    ''' as the pipeline's existing (groundIndex 0) or designed (1) ground. A row with a station and
-    ''' no level is kept as a gap (-5000).
+    ''' as the pipeline's existing (groundIndex 0) or designed (1) ground, when the grid holds that
+    ''' pipeline. A row with a station and no level is kept as a gap (-5000).
     ''' </summary>
     Public Sub UpdateGround(ByVal db As DAO.Database, ByVal pipeName As String, ByVal groundIndex As Short, ByVal cadVersion As Boolean)
+        If pipeName <> PipesSections.LoadedPipeline Then Exit Sub
         Dim grid As SDFGrid.SDFlexGrid = PipesSectionsAcad_frm.listtopo
         Dim id As Integer = GetpipesID(db, pipeName)
         Dim rs As DAO.Recordset, r As Integer, n As Short
@@ -480,6 +481,57 @@ Partial Module pipes
             rs.MoveNext()
         Loop
         rs.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The auto design ranges of a pipeline (1 to count): from station, depth of the inverts below
+    ''' the ground, to station and the slope (%) the inverts fall by.
+    ''' </summary>
+    Public Sub GetAutoDesignStations(ByVal pipesid As Integer, ByRef fromSt() As Single, ByRef depths() As Single, ByRef toSt() As Single, ByRef slopes() As Single, ByRef count As Short)
+        Dim rs As DAO.Recordset = PipRows(pipesdb, "PARAMETERS [p0] Long; select * from AutoDesignStations where pipes_id = [p0] order by indexput", pipesid)
+        count = rs.RecordCount
+        ReDim fromSt(count), depths(count), toSt(count), slopes(count)
+        For i As Integer = 1 To count
+            fromSt(i) = Nz(rs.Fields("Fromst").Value, 0)
+            depths(i) = Nz(rs.Fields("depth").Value, 0)
+            toSt(i) = Nz(rs.Fields("Tost").Value, 0)
+            slopes(i) = Nz(rs.Fields("Slope").Value, 0)
+            rs.MoveNext()
+        Next
+        rs.Close()
+    End Sub
+
+    ''' <summary>Replaces the auto design ranges of a pipeline (1 to count, as GetAutoDesignStations).</summary>
+    Public Sub SetAutoDesignStations(ByVal pipesid As Integer, ByVal fromSt() As Single, ByVal depths() As Single, ByVal toSt() As Single, ByVal slopes() As Single, ByVal count As Short)
+        PipQuery(pipesdb, "PARAMETERS [p0] Long; Delete * from AutoDesignStations where pipes_id = [p0]", pipesid).Execute()
+        Dim rs As DAO.Recordset = pipesdb.OpenRecordset("AutoDesignStations", DAO.RecordsetTypeEnum.dbOpenTable)
+        For i As Integer = 1 To count
+            rs.AddNew()
+            rs.Fields("pipes_id").Value = pipesid
+            rs.Fields("Fromst").Value = fromSt(i)
+            rs.Fields("depth").Value = depths(i)
+            rs.Fields("Tost").Value = toSt(i)
+            rs.Fields("Slope").Value = slopes(i)
+            rs.Fields("indexput").Value = i
+            rs.Update()
+        Next
+        rs.Close()
+    End Sub
+
+    ''' <summary>The smoothing of a pipeline's section (pipes_list.Smooth).</summary>
+    Public Function GetSmoothMode(ByVal pipesid As Integer) As Boolean
+        Dim rs As DAO.Recordset = PipRows(pipesdb, "PARAMETERS [p0] Long; select Smooth from pipes_list where pipes_id = [p0]", pipesid)
+        If rs.RecordCount > 0 Then GetSmoothMode = CBool(Nz(rs.Fields(0).Value, False))
+        rs.Close()
+    End Function
+
+    Public Sub SetSmoothMode(ByVal pipesid As Integer, ByVal smooth As Boolean)
+        PipQuery(pipesdb, "PARAMETERS [p0] Bit, [p1] Long; update pipes_list set Smooth = [p0] where pipes_id = [p1]", smooth, pipesid).Execute()
+    End Sub
+
+    ''' <summary>Sets the smoothing of every pipeline.</summary>
+    Public Sub UpdateSmoothToAllPipes(ByVal smooth As Boolean)
+        PipQuery(pipesdb, "PARAMETERS [p0] Bit; update pipes_list set Smooth = [p0]", smooth).Execute()
     End Sub
 
     ''' <summary>Closes the pipelines database whatever its use count (project close).</summary>
