@@ -18,13 +18,13 @@ Partial Module GeneralFiltering
         Erase FilteredLots
         If t = MsgBoxResult.Yes Then
             ' Removing index 0 Count times empties the list whatever its size.
-            startfilter = RoadsLots.Controls("Planeslist").Items.Count - 1
+            startfilter = RoadsLots.Planeslist.Items.Count - 1
             For k = 0 To startfilter
-                RoadsLots.Controls("Planeslist").Items.RemoveAt(0)
+                RoadsLots.Planeslist.Items.RemoveAt(0)
             Next
             startfilter = 0
         ElseIf t = MsgBoxResult.No Then
-            startfilter = RoadsLots.Controls("Planeslist").Items.Count
+            startfilter = RoadsLots.Planeslist.Items.Count
         End If
         ' Keeps the list size from before this run so that only the new entries are added and the
         ' old ones are deselected.

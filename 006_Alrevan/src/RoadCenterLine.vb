@@ -264,27 +264,27 @@ Partial Public Module RoadCenterLine
     End Sub
 
     ''' <summary>
-    ''' The station and offset (negative to the left) of the point (px, py) on the centre line, and
-    ''' the number of the IP leg it falls on.
+    ''' The station and offset (negative to the left) of the point (px, py) on the centre line;
+    ''' inside is 1 when the point lies abreast of the centre line (station 0 to its length), else 0.
     ''' </summary>
-    Public Sub Oncenterline2A(ByRef X() As Double, ByRef Y() As Double, ByRef clo() As Single, ByRef r() As Single, ByRef clo2() As Single, ByVal nIP As Short, ByVal px As Double, ByVal py As Double, ByRef st As Object, ByRef off As Object, ByRef segment As Object, Optional ByVal a1 As Object = 0, Optional ByVal a2 As Object = 0)
+    Public Sub Oncenterline2A(ByRef X() As Double, ByRef Y() As Double, ByRef clo() As Single, ByRef r() As Single, ByRef clo2() As Single, ByVal nIP As Short, ByVal px As Double, ByVal py As Double, ByRef st As Object, ByRef off As Object, ByRef inside As Object, Optional ByVal a1 As Object = 0, Optional ByVal a2 As Object = 0)
         Dim a As Align = Build(X, Y, clo, r, clo2, nIP)
         Dim s, o As Double, g As Integer
         If a.n = 0 Then Exit Sub
         a.Project(px, py, s, o, g)
-        st = s : off = o : segment = g
+        st = s : off = o : inside = IIf(s >= -0.0001 And s <= a.Total + 0.0001, 1, 0)
     End Sub
 
-    ''' <summary>The station of (px, py) and its IP leg.</summary>
-    Public Sub RoadStation(ByRef X() As Double, ByRef Y() As Double, ByRef clo() As Single, ByRef r() As Single, ByRef clo2() As Single, ByVal nIP As Short, ByVal px As Double, ByVal py As Double, ByRef st As Object, ByRef segment As Object)
+    ''' <summary>The station of (px, py); inside as in Oncenterline2A.</summary>
+    Public Sub RoadStation(ByRef X() As Double, ByRef Y() As Double, ByRef clo() As Single, ByRef r() As Single, ByRef clo2() As Single, ByVal nIP As Short, ByVal px As Double, ByVal py As Double, ByRef st As Object, ByRef inside As Object)
         Dim o As Object = 0
-        Oncenterline2A(X, Y, clo, r, clo2, nIP, px, py, st, o, segment)
+        Oncenterline2A(X, Y, clo, r, clo2, nIP, px, py, st, o, inside)
     End Sub
 
     ''' <summary>As Oncenterline2A on a centre line without clothoids.</summary>
-    Public Sub Oncenterline2(ByRef X() As Double, ByRef Y() As Double, ByRef clo() As Single, ByRef r() As Single, ByVal nIP As Short, ByVal px As Double, ByVal py As Double, ByRef st As Object, ByRef off As Object, ByRef segment As Object)
+    Public Sub Oncenterline2(ByRef X() As Double, ByRef Y() As Double, ByRef clo() As Single, ByRef r() As Single, ByVal nIP As Short, ByVal px As Double, ByVal py As Double, ByRef st As Object, ByRef off As Object, ByRef inside As Object)
         Dim none(nIP) As Single
-        Oncenterline2A(X, Y, none, r, none, nIP, px, py, st, off, segment)
+        Oncenterline2A(X, Y, none, r, none, nIP, px, py, st, off, inside)
     End Sub
 
     ''' <summary>The point (x, y) and heading ang at station st; the other arrays are CenterLine2's.</summary>

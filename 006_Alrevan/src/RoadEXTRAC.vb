@@ -190,4 +190,17 @@ Partial Public Module RoadEXTRAC
         If LineOnRline(l, x1, y1, x2, y2, True, dd, xx, yy, zz) Then X = xx : Y = yy : z = zz
     End Sub
 
+    ''' <summary>True when (px, py) lies within the bounds of segment 1-2 (a point found on its line).</summary>
+    Public Function InsideLine(ByVal px As Double, ByVal py As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Boolean
+        Const e As Double = 0.000001
+        Return px >= Math.Min(x1, x2) - e And px <= Math.Max(x1, x2) + e And py >= Math.Min(y1, y2) - e And py <= Math.Max(y1, y2) + e
+    End Function
+
+    ''' <summary>True when segments 1-2 and 3-4 cross; d1 and d2 are the crossing's distances from 1 and from 3.</summary>
+    Public Function InsideLines(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef d1 As Object, ByRef d2 As Object, Optional ByVal a As Object = 0) As Boolean
+        Dim found As Object = 0
+        LineLine2(x1, y1, x2, y2, x3, y3, x4, y4, d1, d2, found)
+        Return found = 1
+    End Function
+
 End Module

@@ -1,0 +1,68 @@
+Option Strict Off
+Option Explicit On
+
+Partial Module ROADS
+
+    ''' <summary>The road's name as the user gave it (roadslist.RoadName) from its id (r1, r2 ...).</summary>
+    Public Function RoadUserName(ByVal Road As String) As String
+        Return Roadindid(Road)
+    End Function
+
+    ''' <summary>The road's id (roadslist.road) from its name.</summary>
+    Public Function getroadid(ByVal RoadName As String) As String
+        Return Roadindname(RoadName)
+    End Function
+
+    ''' <summary>Opens the project's roads database as ROADS.db when it is not open.</summary>
+    Friend Sub RodOpen()
+        If db Is Nothing Then
+            ws = DAODBEngine_definst.Workspaces(0)
+            db = ws.OpenDatabase(project & ".rod")
+            DbOpen = True
+        End If
+    End Sub
+
+    ''' <summary>True while the Escape key is down (the user cancels a pick or prompt).</summary>
+    Public Function EscPress() As Boolean
+        Return GetAsyncKeyState(27) < 0
+    End Function
+
+    ''' <summary>
+    ''' The selection filter (group 0, the entity types) for the horizontal alignment picks:
+    ''' "line" takes lines and polylines, "arc" arcs and circles, "alignment" both; any other name
+    ''' leaves the filter empty.
+    ''' </summary>
+    Public Sub HorzArrangeFilter(ByRef grCode() As Short, ByRef grVal() As Object, ByRef FilterName As String)
+        Dim types As String = ""
+        Select Case LCase(FilterName)
+            Case "line" : types = "LINE,LWPOLYLINE,POLYLINE"
+            Case "arc" : types = "ARC,CIRCLE"
+            Case "alignment" : types = "LINE,LWPOLYLINE,POLYLINE,ARC"
+        End Select
+        If types = "" Then
+            grCode = Nothing : grVal = Nothing
+            Exit Sub
+        End If
+        ReDim grCode(0) : ReDim grVal(0)
+        grCode(0) = 0 : grVal(0) = types
+    End Sub
+
+    ''' <summary>
+    ''' Brings an older roads database up to the tables the program writes: the copy of the
+    ''' previous centre lines (Oldcenterlines, laid out as centerlines) and the culverts table.
+    ''' </summary>
+    Public Sub AddToDB()
+        On Error GoTo L0
+        RodOpen()
+        If Not FindAnyDbTable(db, "Oldcenterlines", "road") Then
+            db.Execute("CREATE TABLE Oldcenterlines (road TEXT(20), ip TEXT(20), x TEXT(20), y TEXT(20), radius TEXT(20), INDEXPUT SMALLINT, clot TEXT(20), clotout TEXT(20))")
+        End If
+        If Not FindAnyDbTable(db, "RoadCulverts", "RoadId") Then
+            db.Execute("CREATE TABLE RoadCulverts (RoadId TEXT(20), Station TEXT(20), wArea TEXT(20), StreamLength TEXT(20), StreamDrop TEXT(20), RainDurance TEXT(20), Rainfall TEXT(20), LastStation TEXT(20), diameter TEXT(20), Dimensions TEXT(20), INDEXPUT SMALLINT)")
+        End If
+        Exit Sub
+L0:
+        Err.Clear()
+    End Sub
+
+End Module
