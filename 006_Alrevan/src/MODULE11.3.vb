@@ -217,7 +217,7 @@ err_:
         Dim filter As Object
         Dim i As Short
         fn = UCase(fn)
-        With ew.Controls("fileslist")
+        With ew.fileslist
             For i = 0 To .Items.Count - 1
                 ' The match ignores case, and names are stored in upper case.
                 If fn = UCase(VB6.GetItemString(CType(ew.Controls("fileslist"), ListBox), i)) Then

@@ -3,6 +3,7 @@ Option Explicit On
 
 Imports System.IO
 Imports System.Reflection
+Imports Microsoft.VisualBasic.Compatibility.VB6
 
 ''' <summary>
 ''' Writes each part of the open project to its own file next to the working project path. Errors
@@ -25,11 +26,11 @@ Module SAVING
         FileClose(1)
         FileOpen(1, project & ".dpl", OpenMode.Output)
         PrintLine(1, "Ver 1.1")
-        For index = 0 To dplanes.Controls("Planeslist").Items.Count - 1
+        For index = 0 To dplanes.Planeslist.Items.Count - 1
             ' A plane with no coordinates is skipped, except when plane "1" is the only one in the
             ' list. That way an empty default plane still gets a record.
             If deplanes(index).numberofcoor > 0 _
-                Or (deplanes(index).Name = "1" And dplanes.Controls("Planeslist").Items.Count = 1) Then
+                Or (deplanes(index).Name = "1" And dplanes.Planeslist.Items.Count = 1) Then
                 PrintLine(1, deplanes(index).Planetype)
                 PrintLine(1, deplanes(index).Name)
                 PrintLine(1, deplanes(index).plane_scale)
@@ -313,7 +314,7 @@ SaveError:
 
             File.WriteAllLines(project & ".dco", s)
         Catch ex As Exception
-            LogError("Error SAVEDCOOR = " & Dpontslist.Count.ToString)
+            Logger.LogError("Error SAVEDCOOR = " & Dpontslist.Count.ToString)
         End Try
 
     End Sub
