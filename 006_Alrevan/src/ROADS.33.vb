@@ -250,7 +250,7 @@ err1:
         ' Doubling apostrophes keeps a road name such as O'Hara from ending the SQL string
         ' literal.
         Dim rs As Object = db.OpenRecordset("select distinct * from roadslist where roadname='" & Replace(myroad, "'", "''") & "'")
-        Globalvalue = rs.Road
+        Globalvalue = rs.Fields("Road").Value
         Dim rs1 As Object = db.OpenRecordset("select * from centerlines", DAO.RecordsetTypeEnum.dbOpenDynaset)
         ' DAO's RecordCount on a dynaset counts only the records visited so far, so before any
         ' MoveLast it is 0 for an empty table and at least 1 otherwise. j > 0 therefore only tests
