@@ -668,6 +668,7 @@ ErrorHandler:
 
         Arc3 = New Arc3A
         GlobalPanesHandle = Arc3.Handle.ToInt32
+        Arc3.Show()
 
 
         PanesRight = Me.DockingPaneManager.CreatePane(3, GlobalParams.panesRightWidth, 170, XtremeDockingPane.DockingDirection.DockRightOf)
