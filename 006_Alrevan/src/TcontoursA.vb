@@ -643,7 +643,7 @@ LocalErrorHandler:
         Dim i As Short
 
         Try
-            Call AcadCommnadsMode.UpdateSelectModeGeneric(pselection, closepoly, tempx, tempy, tempz, countPoly)
+            Call UpdateSelectModeGeneric(pselection, closepoly, tempx, tempy, tempz, countPoly)
 
             If Not Coorlist Is Nothing Then
                 Coorlist.Items.Clear()
