@@ -55,10 +55,10 @@ Partial Module ROADS
         On Error GoTo L0
         RodOpen()
         If Not FindAnyDbTable(db, "Oldcenterlines", "road") Then
-            db.Execute("CREATE TABLE Oldcenterlines (road TEXT(20), ip TEXT(20), x TEXT(20), y TEXT(20), radius TEXT(20), INDEXPUT SMALLINT, clot TEXT(20), clotout TEXT(20))")
+            db.Execute("CREATE TABLE Oldcenterlines (road TEXT(20) COLLATE NOCASE, ip TEXT(20) COLLATE NOCASE, x TEXT(20) COLLATE NOCASE, y TEXT(20) COLLATE NOCASE, radius TEXT(20) COLLATE NOCASE, INDEXPUT SMALLINT, clot TEXT(20) COLLATE NOCASE, clotout TEXT(20) COLLATE NOCASE)")
         End If
         If Not FindAnyDbTable(db, "RoadCulverts", "RoadId") Then
-            db.Execute("CREATE TABLE RoadCulverts (RoadId TEXT(20), Station TEXT(20), wArea TEXT(20), StreamLength TEXT(20), StreamDrop TEXT(20), RainDurance TEXT(20), Rainfall TEXT(20), LastStation TEXT(20), diameter TEXT(20), Dimensions TEXT(20), INDEXPUT SMALLINT)")
+            db.Execute("CREATE TABLE RoadCulverts (RoadId TEXT(20) COLLATE NOCASE, Station TEXT(20) COLLATE NOCASE, wArea TEXT(20) COLLATE NOCASE, StreamLength TEXT(20) COLLATE NOCASE, StreamDrop TEXT(20) COLLATE NOCASE, RainDurance TEXT(20) COLLATE NOCASE, Rainfall TEXT(20) COLLATE NOCASE, LastStation TEXT(20) COLLATE NOCASE, diameter TEXT(20) COLLATE NOCASE, Dimensions TEXT(20) COLLATE NOCASE, INDEXPUT SMALLINT)")
         End If
         Exit Sub
 L0:

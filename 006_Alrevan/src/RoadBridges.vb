@@ -21,7 +21,7 @@ Public Module RoadBridges
     Private Sub MakeTable()
         ROADS.RodOpen()
         If Not FindAnyDbTable(ROADS.db, "RoadBridges", "road") Then
-            ROADS.db.Execute("CREATE TABLE RoadBridges (road TEXT(20), INDEXPUT SMALLINT, Name TEXT(50), type TEXT(20), Fromst TEXT(20), Tost TEXT(20))")
+            ROADS.db.Execute("CREATE TABLE RoadBridges (road TEXT(20) COLLATE NOCASE, INDEXPUT SMALLINT, Name TEXT(50) COLLATE NOCASE, type TEXT(20) COLLATE NOCASE, Fromst TEXT(20) COLLATE NOCASE, Tost TEXT(20) COLLATE NOCASE)")
         End If
     End Sub
 

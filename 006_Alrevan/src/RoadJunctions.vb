@@ -31,7 +31,7 @@ Public Module RoadJunctions
     Private Sub MakeTable()
         ROADS.RodOpen()
         If Not FindAnyDbTable(ROADS.db, "RoadJunctions", "road") Then
-            ROADS.db.Execute("CREATE TABLE RoadJunctions (road TEXT(20), INDEXPUT SMALLINT, X DOUBLE, Y DOUBLE, Fromst TEXT(20), Tost TEXT(20), LeftRoad TEXT(20), Ldirection SMALLINT, RightRoad TEXT(20), Rdirection SMALLINT, Main BIT)")
+            ROADS.db.Execute("CREATE TABLE RoadJunctions (road TEXT(20) COLLATE NOCASE, INDEXPUT SMALLINT, X DOUBLE, Y DOUBLE, Fromst TEXT(20) COLLATE NOCASE, Tost TEXT(20) COLLATE NOCASE, LeftRoad TEXT(20) COLLATE NOCASE, Ldirection SMALLINT, RightRoad TEXT(20) COLLATE NOCASE, Rdirection SMALLINT, Main BIT)")
         End If
     End Sub
 
