@@ -82,10 +82,10 @@ Partial Friend Class OptionsRoads
         RichR1 = OptTxt()
         RichL1 = OptTxt()
         Layer = OptTxt()
-        ' Each strip is a caption and its field, so enabling an item enables the field.
-        Toolbar1 = New ToolStrip(New ToolStripLabel("Right range:"), New ToolStripControlHost(RichR1)) With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None}
-        Toolbar2 = New ToolStrip(New ToolStripLabel("Left range:"), New ToolStripControlHost(RichL1)) With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None}
-        Toolbar3 = New ToolStrip(New ToolStripLabel("Layer:"), New ToolStripControlHost(Layer)) With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None}
+        ' Each strip is the caption of the field beside it, greyed with it.
+        Toolbar1 = New ToolStrip(New ToolStripLabel("Right"), New ToolStripLabel("range:")) With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None}
+        Toolbar2 = New ToolStrip(New ToolStripLabel("Left"), New ToolStripLabel("range:")) With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None}
+        Toolbar3 = New ToolStrip(New ToolStripLabel("Layer"), New ToolStripLabel("name:")) With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None}
         Ch = OptChk("Edges")
         Cl = OptChk("Center")
         Bylayer = OptChk("By layer")
@@ -118,7 +118,7 @@ Partial Friend Class OptionsRoads
         txtStructureDesignElevationScale = OptTxt()
         opt2CS = OptRadio("0.00")
         opt3CS = OptRadio("0.000")
-        frRoadsCrossSections = OptFrame(OptGroup("Data", List1), OptGroup("Table", List2), Toolbar1, Toolbar2, Ch, Cl, Bylayer, Toolbar3,
+        frRoadsCrossSections = OptFrame(OptGroup("Data", List1), OptGroup("Table", List2), OptRow(Toolbar1, RichR1), OptRow(Toolbar2, RichL1), Ch, Cl, Bylayer, OptRow(Toolbar3, Layer),
             OptRow("Minimum depth:", Mindepth), OptRow("Maximum depth:", Maxdepth), OptGroup("", OptElevation, OptdH), OptRow("Relate:", MinmAX),
             DesignOnlySegments, OptGroup("", OptDesign, OptEarthworks), ckbAddEarth, ch1, Ch2, Ch3, OptGroup("", CloseEx, CloseSt), EnableGuardRails,
             chbDevoteExist, OptRow("Minimum interval between offsets:", txtMinIntervalOffset), ckShowLayers, lstLayers, Cmbsub, OptGroup("", addto, notadd),
