@@ -68,6 +68,18 @@ int GetWindowRect(int h, RECT *r)
     *r = wins[i].r;
     return 1;
 }
+int GetClientRect(int h, RECT *r)
+{
+    int i = win(h);
+    if (i < 0) return 0;
+    *r = (RECT){ 0, 0, wins[i].r.right - wins[i].r.left, wins[i].r.bottom - wins[i].r.top };
+    return 1;
+}
+int GetSystemMetrics(int index) /* SM_CXSCREEN, SM_CYSCREEN, SM_CXFULLSCREEN, SM_CYFULLSCREEN, SM_MOUSEPRESENT */
+{
+    switch (index) { case 0: case 16: return 1280; case 1: case 17: return 1024; case 19: return 1; }
+    return 0;
+}
 int GetWindowLongA(int h, int index) { int i = win(h); return i < 0 || index != -16 ? 0 : wins[i].style; }
 int SetWindowLongA(int h, int index, int value)
 {
@@ -143,7 +155,19 @@ int GetTextExtentPoint32A(int dc, const char *s, int n, POINT *size) /* 8x16 pix
     return 1;
 }
 
+typedef struct { int height, ascent, descent, internal, external, ave, max, weight, overhang, aspx, aspy; unsigned char first, last, def, brk, italic, under, struck, pitch, charset; } TEXTMETRICA;
+int GetTextMetricsA(int dc, TEXTMETRICA *tm) /* the same 8x16 pixel characters */
+{
+    memset(tm, 0, sizeof *tm);
+    tm->height = 16; tm->ascent = 13; tm->descent = 3; tm->ave = tm->max = 8; tm->weight = 400;
+    tm->aspx = tm->aspy = 96; tm->first = 32; tm->last = 255; tm->def = '?'; tm->brk = ' ';
+    return 1;
+}
+int CloseMetaFile(int dc) { return next_obj++; } /* the (empty) metafile's handle */
+
 /* ---- kernel32 and shell32: paths and files ---- */
+int GetVersion(void) { return 0x1DB10106; } /* 6.1, build 7601 */
+
 static void unix_path(const char *in, char *out, size_t n)
 {
     size_t i;
