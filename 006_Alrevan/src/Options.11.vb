@@ -382,9 +382,9 @@ Partial Public Class Options
                     ' CShort on the check state passes 0, 1 or 2, so an indeterminate box reaches
                     ' the title builder as 2.
                     If PipesCadVersion Then
-                        PipesSections.DesignTableTitle(CShort(pageOptionsPipes.chbAirValve.CheckState), param.lang, param.MetricSystem, tablesCaptions)
+                        PipesSections.DesignTableTitle(CShort(pageOptionsPipes.chbAirValve.CheckState), param.lang, param.MetricSystem, a14)
                     Else
-                        PipesSectionsAcad_frm.ListDesignTitle(CShort(pageOptionsPipes.chbAirValve.CheckState), tablesCaptions)
+                        PipesSectionsAcad_frm.ListDesignTitle(CShort(pageOptionsPipes.chbAirValve.CheckState), a14)
                     End If
 
                     If pageOptionsPipes.checkFlags.CheckState = System.Windows.Forms.CheckState.Checked Then
