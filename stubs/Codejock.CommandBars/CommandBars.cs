@@ -20,6 +20,12 @@ namespace XtremeCommandBars
     /// <summary>Icons of an image manager; the stand-in holds none.</summary>
     public class ImageManagerIcons { }
 
+    /// <summary>Options of the bars; icon sizes are accepted and ignored.</summary>
+    public class CommandBarsOptions
+    {
+        public void SetIconSize(bool LargeIcons, int cx, int cy) { }
+    }
+
     /// <summary>A menu bar, toolbar or popup list; Strip is the WinForms strip showing it.</summary>
     public class CommandBar
     {
@@ -190,6 +196,7 @@ namespace AxXtremeCommandBars
 
         public XTPVisualTheme VisualTheme { get; set; }
         public ImageManagerIcons Icons { get; set; }
+        public CommandBarsOptions Options { get; } = new CommandBarsOptions();
         public CommandBar ActiveMenuBar => Attach(bars[0]);
         [IndexerName("Item")]
         public CommandBar this[int Index] => Attach(bars[Index - 1]);
