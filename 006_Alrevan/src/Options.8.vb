@@ -77,8 +77,8 @@ Partial Class Options
         ' unselected planes keep their own values.
         If View_Option_Selectes = 402 Then
 
-            For i = 0 To dplanes.Controls("Planeslist").Items.Count - 1 'scan all planes
-                If dplanes.Controls("Planeslist").GetSelected(i) Then
+            For i = 0 To dplanes.Planeslist.Items.Count - 1 'scan all planes
+                If dplanes.Planeslist.GetSelected(i) Then
                     If _
                         pageOptionsDesign.DScalesTPlanes.
                             SelectedIndex <> -1 Then

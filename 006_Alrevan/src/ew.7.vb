@@ -208,7 +208,7 @@ Partial Friend Class ew
             kiam5 = Nothing
             metuch5 = Nothing
             Struc5 = Nothing
-            RJunctions.Clear()
+            Array.Clear(RJunctions, 0, RJunctions.Length)
             BridgesR = Nothing
             nBridges = 0
             ' The extents are zeroed before any drawing is loaded.
