@@ -221,15 +221,19 @@ Partial Friend Class PipesSectionsAcad_frm
         Return "PIPES_" & key.ToUpper
     End Function
 
-    ''' <summary>
-    ''' Writes the long section of the pipeline the form shows to AppPath\vertical.dxf, lengths at
-    ''' 1:sca and levels at 1:sch (so levels are drawn hfactor = sca/sch times higher, above the
-    ''' datum pipesbas): the existing and designed ground, the pipes (invert and crown), the
-    ''' manholes, the datum line and the data rows below it (ground, invert, depth, slope,
-    ''' station, name). Returns 0, or 1 when there is nothing to draw.
-    ''' </summary>
+    ''' <summary>The long section of the pipeline the form shows, written to AppPath\vertical.dxf (SectionDxf).</summary>
     Private Function longp2(ByVal db As DAO.Database, ByVal sca As Single, ByVal sch As Single, ByVal dxf As Short) As Short
-        Dim id As Integer = pipes.GetpipesID(db, PipesSections.LoadedPipeline)
+        Return SectionDxf(db, pipes.GetpipesID(db, PipesSections.LoadedPipeline), CurPipeType, sca, sch, AppPath & "\vertical.dxf")
+    End Function
+
+    ''' <summary>
+    ''' Writes the long section of a pipeline to a DXF file, lengths at 1:sca and levels at 1:sch
+    ''' (so levels are drawn hfactor = sca/sch times higher, above the datum pipesbas): the existing
+    ''' and designed ground, the pipes (invert and crown), the manholes, the datum line and the
+    ''' data rows below it (ground, invert, depth, slope, station, name). Returns 0, or 1 when there
+    ''' is nothing to draw.
+    ''' </summary>
+    Public Function SectionDxf(ByVal db As DAO.Database, ByVal id As Integer, ByVal pipeType As Short, ByVal sca As Single, ByVal sch As Single, ByVal fileName As String) As Short
         If id = 0 Then Return 1
         If sca <= 0 Or sch <= 0 Then sca = 1000 : sch = 100
         pipes.hfactor = sca / sch
@@ -239,12 +243,12 @@ Partial Friend Class PipesSectionsAcad_frm
         ' The points along the pipe: station, invert, start of the leaving pipe, crown rise, ground, name.
         Dim st As New List(Of Double), il As New List(Of Double), outl As New List(Of Double), rise As New List(Of Double), grd As New List(Of Double), nm As New List(Of String)
         Dim diamFactor As Single
-        Select Case pipes.GetDiamUnitByPipeType(CurPipeType, GlobalEnums.UnitType.PipeDiameter)
+        Select Case pipes.GetDiamUnitByPipeType(pipeType, GlobalEnums.UnitType.PipeDiameter)
             Case "Mm" : diamFactor = 0.001
             Case "Inches" : diamFactor = 0.0254
             Case Else : diamFactor = 0.01
         End Select
-        Select Case CurPipeType
+        Select Case pipeType
             Case 2
                 Dim s() As Double = Nothing, l() As Double = Nothing, d() As Single = Nothing, m As String = "", dh() As Single = Nothing, n As Short
                 pipes.getdat3(db, id, s, l, d, m, dh, n)
@@ -281,7 +285,7 @@ Partial Friend Class PipesSectionsAcad_frm
         Dim Yl = Function(level As Double) level * pipes.hfactor - pipes.pipesbas
         Dim th As Double = 0.0025 * sca
         Dim f As Integer = FreeFile()
-        FileOpen(f, AppPath & "\vertical.dxf", OpenMode.Output)
+        FileOpen(f, fileName, OpenMode.Output)
         Dim G = Sub(code As Integer, v As Object)
                     PrintLine(f, CStr(code))
                     PrintLine(f, If(TypeOf v Is String, v, Convert.ToString(v, CultureInfo.InvariantCulture)))
@@ -305,14 +309,14 @@ Partial Friend Class PipesSectionsAcad_frm
                     Line(SecLayer("Pipes"), st(i - 1), Yl(outl(i - 1)), st(i), Yl(il(i)))
                     Line(SecLayer("Pipes"), st(i - 1), Yl(outl(i - 1) + rise(i - 1)), st(i), Yl(il(i) + rise(i - 1)))
                 End If
-                If CurPipeType <> 2 And grd(i) > il(i) Then Line(SecLayer("Manholes"), st(i), Yl(il(i)), st(i), Yl(grd(i)))
+                If pipeType <> 2 And grd(i) > il(i) Then Line(SecLayer("Manholes"), st(i), Yl(il(i)), st(i), Yl(grd(i)))
             End If
         Next
         Dim x0 As Double = If(st.Count > 0, st(0), ts(1)), x9 As Double = If(st.Count > 0, st(st.Count - 1), ts(nt))
         If nt > 1 Then x0 = Math.Min(x0, ts(1)) : x9 = Math.Max(x9, ts(nt))
         Line(SecLayer("Lines"), x0, 0, x9, 0)
         Text(SecLayer("Data"), x0 - 12 * th, th / 2, 0, "Datum " & makestring(datum))
-        Dim rowNames() As String = {"Ground", If(CurPipeType = 2, "Level", "Invert"), "Depth", "Slope (%)", "Station", "Name"}
+        Dim rowNames() As String = {"Ground", If(pipeType = 2, "Level", "Invert"), "Depth", "Slope (%)", "Station", "Name"}
         For k As Integer = 0 To rowNames.Length - 1
             Dim y As Double = -(k + 1) * 3 * th
             Line(SecLayer("Lines"), x0 - 12 * th, y - 1.5 * th, x9, y - 1.5 * th)
