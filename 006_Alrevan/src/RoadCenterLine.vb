@@ -301,7 +301,7 @@ Partial Public Module RoadCenterLine
         Dim t, u As Double
         For i As Integer = 1 To l1.num - 1
             For j As Integer = 1 To l2.num - 1
-                If RoadEXTRAC.Cross(l1.points(i).X, l1.points(i).Y, l1.points(i + 1).X, l1.points(i + 1).Y, l2.points(j).X, l2.points(j).Y, l2.points(j + 1).X, l2.points(j + 1).Y, t, u) Then
+                If RoadEXTRAC.SegCross(l1.points(i).X, l1.points(i).Y, l1.points(i + 1).X, l1.points(i + 1).Y, l2.points(j).X, l2.points(j).Y, l2.points(j + 1).X, l2.points(j + 1).Y, t, u) Then
                     If t >= 0 And t <= 1 And u >= 0 And u <= 1 Then Return True
                 End If
             Next
@@ -312,7 +312,7 @@ Partial Public Module RoadCenterLine
     ''' <summary>True when segments 1-2 and 3-4 cross; (X, Y) is the crossing.</summary>
     Public Function LineSegment(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef X As Object, ByRef Y As Object) As Boolean
         Dim t, u As Double
-        If Not RoadEXTRAC.Cross(x1, y1, x2, y2, x3, y3, x4, y4, t, u) Then Return False
+        If Not RoadEXTRAC.SegCross(x1, y1, x2, y2, x3, y3, x4, y4, t, u) Then Return False
         If t < 0 Or t > 1 Or u < 0 Or u > 1 Then Return False
         X = x1 + t * (x2 - x1) : Y = y1 + t * (y2 - y1)
         Return True
@@ -484,7 +484,7 @@ Partial Public Module RoadCenterLine
         b = MakeLeg(l2, l1.points(e1).X, l1.points(e1).Y)
         Dim t, u As Double
         Ret = 1
-        If Not RoadEXTRAC.Cross(a.Ex, a.Ey, a.Ex + a.rx, a.Ey + a.ry, b.Ex, b.Ey, b.Ex + b.rx, b.Ey + b.ry, t, u) Then Return False
+        If Not RoadEXTRAC.SegCross(a.Ex, a.Ey, a.Ex + a.rx, a.Ey + a.ry, b.Ex, b.Ey, b.Ex + b.rx, b.Ey + b.ry, t, u) Then Return False
         jx = a.Ex + t * a.rx : jy = a.Ey + t * a.ry
         If (sx <> 0 Or sy <> 0) And Intersect(l1, l2) Then
             ' (sx - jx, sy - jy) = p * ray1 + q * ray2: the signs of p and q give the parts kept.

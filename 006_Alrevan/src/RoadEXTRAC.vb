@@ -105,7 +105,7 @@ Partial Public Module RoadEXTRAC
     ''' Where the line through 1-2 meets the line through 3-4, as fractions t of 1-2 and u of 3-4.
     ''' False for parallel lines.
     ''' </summary>
-    Friend Function Cross(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef t As Double, ByRef u As Double) As Boolean
+    Friend Function SegCross(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef t As Double, ByRef u As Double) As Boolean
         Dim dx1 As Double = x2 - x1, dy1 As Double = y2 - y1, dx2 As Double = x4 - x3, dy2 As Double = y4 - y3
         Dim det As Double = dx1 * dy2 - dy1 * dx2
         Dim scale As Double = Math.Sqrt((dx1 * dx1 + dy1 * dy1) * (dx2 * dx2 + dy2 * dy2))
@@ -122,7 +122,7 @@ Partial Public Module RoadEXTRAC
     Public Sub LineLine2(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef d1 As Object, ByRef d2 As Object, ByRef found As Object)
         Dim t, u As Double
         found = 0
-        If Not Cross(x1, y1, x2, y2, x3, y3, x4, y4, t, u) Then Exit Sub
+        If Not SegCross(x1, y1, x2, y2, x3, y3, x4, y4, t, u) Then Exit Sub
         d1 = t * Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2)
         d2 = u * Math.Sqrt((x4 - x3) ^ 2 + (y4 - y3) ^ 2)
         If t >= 0 And t <= 1 And u >= 0 And u <= 1 Then found = 1
@@ -134,7 +134,7 @@ Partial Public Module RoadEXTRAC
     ''' </summary>
     Public Sub LineLine3(ByRef status As Object, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef X As Object, ByRef Y As Object, Optional ByRef unused As Object = Nothing)
         Dim t, u As Double
-        If Not Cross(x1, y1, x2, y2, x3, y3, x4, y4, t, u) Then status = 1 : Exit Sub
+        If Not SegCross(x1, y1, x2, y2, x3, y3, x4, y4, t, u) Then status = 1 : Exit Sub
         X = x1 + t * (x2 - x1) : Y = y1 + t * (y2 - y1)
         status = 0
     End Sub
@@ -152,7 +152,7 @@ Partial Public Module RoadEXTRAC
         best = Double.MaxValue
         For k = 1 To last
             k2 = IIf(k = l.num, 1, k + 1)
-            If Cross(x1, y1, x2, y2, l.points(k).X, l.points(k).Y, l.points(k2).X, l.points(k2).Y, t, u) Then
+            If SegCross(x1, y1, x2, y2, l.points(k).X, l.points(k).Y, l.points(k2).X, l.points(k2).Y, t, u) Then
                 If u >= 0 And u <= 1 And (endless Or (t >= 0 And t <= 1)) And Math.Abs(t) < best Then
                     best = Math.Abs(t) : found = True
                     d = t * Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2)
