@@ -218,9 +218,9 @@ Partial Module GeneralFiltering
 
         Do Until EOF(1)
             lineText = LineInput(1)
-            dd.AddItem(lineText)
+            dd.Items.Add(lineText)
         Loop
-        dd.AddItem("")
+        dd.Items.Add("")
         FileClose(1)
 
         Exit Sub

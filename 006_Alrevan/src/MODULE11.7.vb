@@ -1,3 +1,4 @@
+Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 Partial Module MODULE11
     'starting page of sections print
     'zoom factor
@@ -193,9 +194,9 @@ errt1:
         Dim tsudab As Short
         Dim Flag As Boolean
         Dim index As Integer
-        While index < Coorlist.ListCount And Not Flag
+        While index < Coorlist.Items.Count And Not Flag
 
-            tn = Coorlist.list(index)
+            tn = Coorlist.Items(index)
             coor_find(tn)
             'findn, findX, findY, findh
             If CSng(findx) = CSng(InsertPoint(0)) And CSng(findY) = CSng(InsertPoint(1)) Then
@@ -207,7 +208,7 @@ errt1:
                 ' Radians to whole degrees, rounded on conversion to Short: 0.7854 gives 45.
                 tsudab = angle * 180 / 3.14159265359
                 tstr = findn & " " & findx & " " & findY & " " & findh & "  " & gCOD & " " & tsudab & " "
-                Coorlist.list(index) = tstr
+                Coorlist.Items(index) = New ListViewItem(New String() {findn, findx, findY, findh, gCOD, tsudab})
             End If
             index += 1
         End While

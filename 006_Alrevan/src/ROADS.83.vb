@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.IO.Compression
+Imports Microsoft.VisualBasic.CompilerServices.StringType
 
 Partial Module ROADS
     ''' <summary>
@@ -42,8 +43,8 @@ Partial Module ROADS
         ReDim lefta(UBound(st))
         ReDim righta(UBound(st))
         nullstr = " "
-        RoadEarthworks_frm.DitchList.Items.Clear()
-        RoadEarthworks_frm.DitchList.Refresh()
+        RoadRbt.DitchList.Items.Clear()
+        RoadRbt.DitchList.Refresh()
         ' Hebrew (lang = 1) uses its own template, whose columns sit at different offsets below.
         If lang <> 1 Then
             ' Channel 8 is closed first so that it is free before the template is opened on it.
@@ -73,15 +74,15 @@ Partial Module ROADS
         righta(1) = rditch(1)
         PrintLine(Name, nullstr)
         PrintLine(Name, Namestr)
-        RoadEarthworks_frm.DitchList.Items.Add(Namestr)
+        RoadRbt.DitchList.Items.Add(Namestr)
         PrintLine(Name, subtitle1)
-        RoadEarthworks_frm.DitchList.Items.Add(subtitle1)
+        RoadRbt.DitchList.Items.Add(subtitle1)
         PrintLine(Name, Dimenstr)
-        RoadEarthworks_frm.DitchList.Items.Add(Dimenstr)
+        RoadRbt.DitchList.Items.Add(Dimenstr)
         PrintLine(Name, leftstr)
-        RoadEarthworks_frm.DitchList.Items.Add(leftstr)
+        RoadRbt.DitchList.Items.Add(leftstr)
         PrintLine(Name, subtitle2)
-        RoadEarthworks_frm.DitchList.Items.Add(subtitle2)
+        RoadRbt.DitchList.Items.Add(subtitle2)
 
         For i = 0 To UBound(st) - 2
             ' Sections with an empty name are skipped, and numsect counts only the named ones.
@@ -99,7 +100,7 @@ Partial Module ROADS
                     MidStmtStr(rightstr, 68, 9, makestring(rarea(sectind(i)), False))
                 End If
                 PrintLine(Name, rightstr)
-                RoadEarthworks_frm.DitchList.Items.Add(rightstr)
+                RoadRbt.DitchList.Items.Add(rightstr)
 
                 dela = RightTotal
                 ' Interval length is the next station minus this one, e.g. 120 - 100 = 20, so a
@@ -120,7 +121,7 @@ Partial Module ROADS
                 End If
                 MidStmtStr(dela, 59, 9, makestring(lefta(sectind(i)), False))
                 PrintLine(Name, dela)
-                RoadEarthworks_frm.DitchList.Items.Add(dela)
+                RoadRbt.DitchList.Items.Add(dela)
             End If
         Next i
 
@@ -137,9 +138,9 @@ Partial Module ROADS
                 MidStmtStr(rightstr, 68, 9, makestring(lastRar, False))
             End If
             PrintLine(Name, rightstr)
-            RoadEarthworks_frm.DitchList.Items.Add(rightstr)
+            RoadRbt.DitchList.Items.Add(rightstr)
             PrintLine(Name, LeftTotal)
-            RoadEarthworks_frm.DitchList.Items.Add(LeftTotal)
+            RoadRbt.DitchList.Items.Add(LeftTotal)
             dela = RightTotal
 
             Totalleft = lefta(numsect - 1)
@@ -151,9 +152,9 @@ Partial Module ROADS
                 MidStmtStr(dela, 92, 9, makestring(righta(numsect - 1), False))
             End If
             PrintLine(Name, dela)
-            RoadEarthworks_frm.DitchList.Items.Add(dela)
+            RoadRbt.DitchList.Items.Add(dela)
             PrintLine(Name, LeftTotal)
-            RoadEarthworks_frm.DitchList.Items.Add(LeftTotal)
+            RoadRbt.DitchList.Items.Add(LeftTotal)
         End If
         Exit Sub
 merror:

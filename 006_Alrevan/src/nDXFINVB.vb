@@ -1,3 +1,4 @@
+Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 Module nDXFINVB
 
     '********************************************************
