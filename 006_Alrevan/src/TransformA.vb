@@ -308,6 +308,7 @@ erro_Renamed:
 		Dim temp As Boolean
 		If Topo.CheckState = CheckState.Checked Then
 			temp = True
+			surfaceFrm.InitFormData(GlobalEnums.SurfacesType.Topography)
 			' The point names travel with the coordinates, so after Pick mode both systems pass
 			' "<Noname>" rather than real point names.
 			surfaceFrm.TransformationCoordinates(start1.Text, oEnd1x, oEnd1y, start2.Text, nEnd1x, nEnd1y, end1.Text, oEnd2x, oEnd2y, end2.Text, nEnd2x, nEnd2y, temp)
@@ -320,6 +321,7 @@ erro_Renamed:
 			Else
 				temp = True
 			End If
+			surfaceFrm.InitFormData(GlobalEnums.SurfacesType.Design)
 			surfaceFrm.TransformationCoordinates(start1.Text, oEnd1x, oEnd1y, start2.Text, nEnd1x, nEnd1y, end1.Text, oEnd2x, oEnd2y, end2.Text, nEnd2x, nEnd2y, temp)
 		End If
 		' Clears the "Changing points list..." status once both conversions have run.
