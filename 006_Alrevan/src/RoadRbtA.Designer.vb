@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class RoadRbtA
+Partial Class RoadEarthworks_frm
 #Region "Windows Form Designer generated code "
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()
@@ -51,7 +51,7 @@ Partial Class RoadRbtA
 	'Do not modify it using the code editor.
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
-		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RoadRbtA))
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RoadEarthworks_frm))
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
 		Me.block = New System.Windows.Forms.CheckBox
 		Me.ExDitch = New System.Windows.Forms.CheckBox

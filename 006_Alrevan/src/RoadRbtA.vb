@@ -9,7 +9,7 @@ Imports Microsoft.VisualBasic.FileIO
 ''' This is the side panel for road earthworks reports. Stripping depths, table and ditch options
 ''' are saved to the general parameters on close and read back on load.
 ''' </summary>
-Friend Class RoadRbtA
+Friend Class RoadEarthworks_frm
 	Inherits System.Windows.Forms.Form
 	Dim RECORD As DAO.Recordset
 	Dim ws As DAO.Workspace
