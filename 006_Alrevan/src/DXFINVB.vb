@@ -17,6 +17,9 @@ Module DXFINVB
     Public gsScaler As Single
     Public gDrawingSurfaceHeight As Integer
     Public gCurrZoom As LogRECT
+    ' Entity types of the drawing sequence (nDXFINVB.nSequence): 1 line, 2 polyline.
+    Public Const LineType As Integer = 1
+    Public Const Polyline As Integer = 2
 
     Public Structure LogRECT
         Dim left_Renamed As Single

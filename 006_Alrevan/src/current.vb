@@ -11,17 +11,17 @@ Module current
         ' written and is cleared before Sequence is touched.
         Dim ErrorCode As Object = 1
         I += 1
-        Lines(I).EndPts.left_Renamed = left_Renamed
-        Lines(I).EndPts.Top = bottom
-        Lines(I).EndPts.right_Renamed = right_Renamed
-        Lines(I).EndPts.bottom = Top
-        Lines(I).LayerID = SetLayerID("CURRENT")
-        Lines(I).EntityColor = colour
-        Lines(I).Linetype = 0
+        nlines(I).EndPts.left_Renamed = left_Renamed
+        nlines(I).EndPts.Top = bottom
+        nlines(I).EndPts.right_Renamed = right_Renamed
+        nlines(I).EndPts.bottom = Top
+        nlines(I).LayerID = nSetLayerID("CURRENT")
+        nlines(I).EntityColor = colour
+        nlines(I).Linetype = 0
         ErrorCode = 0
         COUNT += 1
-        Sequence(COUNT).EntityType = LineType
-        Sequence(COUNT).EntityID = I
+        nSequence(COUNT).EntityType = LineType
+        nSequence(COUNT).EntityID = I
         expandextents(left_Renamed, bottom)
         expandextents(right_Renamed, Top)
         Exit Sub
@@ -32,12 +32,12 @@ OutOfBounds:
                 Select Case ErrorCode
                     Case LineType
                         ' Grows Lines by 100 slots; Resume then retries the failing statement.
-                        ReDim Preserve Lines(I + 100)
+                        ReDim Preserve nlines(I + 100)
                         Resume
                     Case Else
                         ' If the sequence array cannot grow, the sub exits without recording the
                         ' entity.
-                        If ExpandSeqArray() Then Resume
+                        If nExpandSeqArray() Then Resume
                 End Select
         End Select
     End Sub
@@ -82,10 +82,10 @@ OutOfBounds1:
             Case 9
                 Select Case ErrorCode
                     Case Polyline
-                        ReDim Preserve Polylines(COUNT + 100)
+                        ReDim Preserve nPolynlines(COUNT + 100)
                         Resume
                     Case Else
-                        If ExpandSeqArray() Then Resume
+                        If nExpandSeqArray() Then Resume
                 End Select
         End Select
     End Sub

@@ -258,6 +258,9 @@ int ShellExecuteA(int h, const char *op, const char *file, const char *params, c
     return 2;
 }
 
+/* ---- mapi32: no mail program here; MAPI_E_FAILURE ---- */
+int MAPISendMail(void *session, void *ui, void *message, int flags, int reserved) { return 2; }
+
 /* ---- ole32: the message filter is accepted; there was none before ---- */
 int CoRegisterMessageFilter(void *filter, void **previous) { if (previous) *previous = 0; return 0; }
 
