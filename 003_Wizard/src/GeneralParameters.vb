@@ -5,6 +5,8 @@
 Public Class GeneralParameters
     ''' <summary>The wizard's working folder (C:\NewTemp on Windows), a temp folder on every system.</summary>
     Public Shared ReadOnly NewTemp As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "NewTemp")
+    ''' <summary>The settings file the methods read and write: the wizard's NewTemp\prototype.pr1 unless the program names another (006: its project's .pr1).</summary>
+    Public SettingsFile As Func(Of String) = Function() System.IO.Path.Combine(NewTemp, "prototype.pr1")
 
     ''' <summary>
     ''' Every field is public, so XmlSerializer writes each one as an element named after the field.
@@ -694,7 +696,7 @@ Public Class GeneralParameters
                 skip.Add(GetType(Parameters), name, New System.Xml.Serialization.XmlAttributes() With {.XmlIgnore = True})
             Next
             Dim findconfig As New System.Xml.Serialization.XmlSerializer(GetType(Parameters), skip)
-            Using writefindconfig As New System.IO.StreamWriter(System.IO.Path.Combine(NewTemp, "prototype.pr1"))
+            Using writefindconfig As New System.IO.StreamWriter(SettingsFile())
                 findconfig.Serialize(writefindconfig, param)
             End Using
         Catch ex As Exception
@@ -711,10 +713,10 @@ Public Class GeneralParameters
             ' This Return leaves the Sub, so when the file is absent the two range checks at the
             ' end do not run. Slopes_precision and Use_Blocks then keep whatever the caller
             ' passed, including 0 for a fresh structure.
-            If Not System.IO.File.Exists(System.IO.Path.Combine(NewTemp, "prototype.pr1")) Then Return
+            If Not System.IO.File.Exists(SettingsFile()) Then Return
 
             Dim findconfig As New System.Xml.Serialization.XmlSerializer(GetType(Parameters))
-            Using readfindconfig As New System.IO.StreamReader(System.IO.Path.Combine(NewTemp, "prototype.pr1"))
+            Using readfindconfig As New System.IO.StreamReader(SettingsFile())
 
                 ' The assignment runs only after Deserialize returns. If the XML is malformed,
                 ' Deserialize throws first and param is not touched.
@@ -749,7 +751,7 @@ Public Class GeneralParameters
             ' one, but it does not create the folder. If Serialize throws part way through, the
             ' file is left truncated or partly written. The next read then fails and keeps the
             ' caller's value.
-            Using writefindconfig As New System.IO.StreamWriter(System.IO.Path.Combine(NewTemp, "prototype.pr1"))
+            Using writefindconfig As New System.IO.StreamWriter(SettingsFile())
                 findconfig.Serialize(writefindconfig, param)
                 writefindconfig.Close()
 

@@ -3,11 +3,12 @@ Option Explicit On
 
 ''' <summary>
 ''' Settings and screen measures the whole program shares. generalParam reads and writes the
-''' settings record (GeneralParameters, the class the setup wizard shares). The screen measures
+''' settings record (GeneralParameters, the class the setup wizard shares) in the current
+''' project's .pr1: AppPath\prototype.pr1 while Main2 loads, the open project's after. The screen measures
 ''' are set once by GlobalFunctions.Init from the screen's DPI, before any window is made.
 ''' </summary>
 Module GlobalParams
-    Public generalParam As New GeneralParameters()
+    Public generalParam As New GeneralParameters() With {.SettingsFile = Function() MODULE11.project & ".pr1"}
 
     ' Screen DPI (96 at 100 %), the font DPI the road panels test against 120, and the scale of
     ' the forms' designed sizes to the screen (1 at 96 DPI).
