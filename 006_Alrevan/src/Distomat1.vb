@@ -20,6 +20,7 @@ Partial Friend Class Distomat1
     Private Sub Distomat1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Grid.Cols = 12
         Grid.FormatString = "#|Station|Code|Point|H|V|Sd|Height|Fr|X|Y|Z"
+        For c As Integer = 1 To 11 : Grid.set_ColWidth(c, If(c = 8, 400, 1000)) : Next
         updatelines()
         Raw.Clear()
         If System.IO.File.Exists(project & ".dis") Then Raw.AddRange(System.IO.File.ReadAllLines(project & ".dis"))
