@@ -528,6 +528,8 @@ Err_:
         Try
             For i = 0 To Tpontslist.Count - 1
                 If Tpontslist(i).name <> "" Then
+                    CoorFindFromList(Tpontslist(i))
+                    If findh = -5000 Then findh = -999
                     findx = Tpontslist.Item(i).x.ToDouble() + dx
                     findY = Tpontslist.Item(i).y.ToDouble() + dy
                     surfaceFrm.UpdatePointsListAndCoorList(i, Tpontslist(i).name, findx, findY, findh, gCOD)
@@ -611,7 +613,7 @@ Err_:
         End Try
     End Function
 
-    Public Sub AddRowToUndo(ByVal Action As Short, ByVal linen As Integer, ByVal strng As String, ByVal sender As GlobalEnums.SurfacesType)
+    Public Sub AddRowToUndo(ByVal Action As Short, Optional ByVal linen As Integer = 0, Optional ByVal strng As String = "", Optional ByVal sender As GlobalEnums.SurfacesType = GlobalEnums.SurfacesType.Topography)
         Dim undorec As GlobalStructures.UndoField
         Dim rec As Integer
         Dim strPath As String
