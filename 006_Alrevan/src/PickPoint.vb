@@ -4,17 +4,17 @@ Option Explicit On
 ''' <summary>A point picked in the drawing, kept as the point picked last.</summary>
 Module PickPoint
 
-    Public LastX As Double, LastY As Double
+    Public PickedX As Double, PickedY As Double
 
     ''' <summary>
-    ''' Asks for a point in the drawing with the prompt; pt(0..2) and LastX/LastY get it. An
+    ''' Asks for a point in the drawing with the prompt; pt(0..2) and PickedX/PickedY get it. An
     ''' interrupted pick (Esc) reaches the caller as the CAD's error.
     ''' </summary>
     Public Function a14pickpoint(ByRef pt() As Double, ByVal prompt As String) As Boolean
         Dim p() As Double = MODULE11.acadapp.ActiveDocument.Utility.GetPoint(, prompt)
         If pt Is Nothing OrElse pt.Length < 3 Then ReDim pt(2)
         pt(0) = p(0) : pt(1) = p(1) : pt(2) = p(2)
-        LastX = p(0) : LastY = p(1)
+        PickedX = p(0) : PickedY = p(1)
         Return True
     End Function
 

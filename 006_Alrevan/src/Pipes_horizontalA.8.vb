@@ -40,7 +40,7 @@ Partial Friend Class Pipes_horizontalA
     ''' segment (1 the first), or 0 when the line is farther than dist.
     ''' </summary>
     Private Sub OnPipeline(ByVal pipeName As String, ByVal x As Object, ByVal y As Object, ByRef dist As Single, ByRef sid As Short)
-        Dim px As Double = If(x Is Nothing, PickPoint.LastX, CDbl(x)), py As Double = If(y Is Nothing, PickPoint.LastY, CDbl(y))
+        Dim px As Double = If(x Is Nothing, PickPoint.PickedX, CDbl(x)), py As Double = If(y Is Nothing, PickPoint.PickedY, CDbl(y))
         Dim rs As DAO.Recordset = pipes.ManholeRows(pipes.pipesdb, pipes.GetpipesID(pipes.pipesdb, pipeName))
         Dim X1(), Y1() As Double, st() As Single, n As Short
         ReDim X1(rs.RecordCount), Y1(rs.RecordCount), st(rs.RecordCount)
