@@ -90,10 +90,12 @@ Module GlobalFunctions
     End Sub
 
     ''' <summary>
-    ''' Reads a triangulated surface: the points file (one point a line: x y z) into X, Y, Z and
-    ''' the triangles file (one triangle a line: the 1-based numbers of its three points) into T1,
-    ''' T2, T3. Arrays are 1-based and keep the element type the caller declared. PointsCount and
-    ''' TrianglesCount receive the counts; a missing file gives no points or no triangles.
+    ''' Reads a triangulated surface as the IFC export (part 004) reads it: the points file (.cor,
+    ''' .dor: one point a line "x y z", z in hundredths as stored) into X, Y, Z and the triangles
+    ''' file (.tri, .dri: one triangle a line, the 0-based line numbers of its three points in the
+    ''' points file) into T1, T2, T3. Arrays are 1-based (the point on line n, 0-based, is X(n + 1); the
+    ''' triangles' numbers are raised by one to match) and keep the element type the caller
+    ''' declared. PointsCount and TrianglesCount receive the counts; a missing file gives none.
     ''' </summary>
     Public Sub ReadFromFiles(ByRef X As Object, ByRef Y As Object, ByRef Z As Object, ByRef T1 As Object, ByRef T2 As Object, ByRef T3 As Object, ByVal PointsFile As String, ByVal TrianglesFile As String, ByRef PointsCount As Object, ByRef TrianglesCount As Object)
         Dim pts As List(Of Double()) = ReadRows(PointsFile, 3)
@@ -104,7 +106,7 @@ Module GlobalFunctions
             X(i + 1) = pts(i)(0) : Y(i + 1) = pts(i)(1) : Z(i + 1) = pts(i)(2)
         Next
         For i As Integer = 0 To tri.Count - 1
-            T1(i + 1) = CInt(tri(i)(0)) : T2(i + 1) = CInt(tri(i)(1)) : T3(i + 1) = CInt(tri(i)(2))
+            T1(i + 1) = CInt(tri(i)(0)) + 1 : T2(i + 1) = CInt(tri(i)(1)) + 1 : T3(i + 1) = CInt(tri(i)(2)) + 1
         Next
         PointsCount = pts.Count
         TrianglesCount = tri.Count
