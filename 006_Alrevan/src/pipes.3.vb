@@ -15,7 +15,7 @@ Partial Module pipes
     End Sub
 
     ''' <summary>Starts a TEXT entity; the caller writes its text line next (group 1 is written).</summary>
-    Public Sub pText(ByVal layer As String, ByVal x As Double, ByVal y As Double, ByVal height As Single, ByVal angle As Double, ByVal f As Short, ByVal color As Short, ByVal style As String)
+    Public Sub pText(ByVal layer As String, ByVal x As Double, ByVal y As Double, ByVal height As Single, ByVal angle As Double, ByVal f As Short, ByVal color As Short, Optional ByVal style As String = "")
         G(f, 0, "TEXT") : G(f, 8, layer)
         If color <> 0 Then G(f, 62, color)
         G(f, 10, x) : G(f, 20, y) : G(f, 30, 0) : G(f, 40, height) : G(f, 50, angle)

@@ -534,6 +534,36 @@ Partial Module pipes
         PipQuery(pipesdb, "PARAMETERS [p0] Bit; update pipes_list set Smooth = [p0]", smooth).Execute()
     End Sub
 
+    ''' <summary>The units of the pipe diameters of each pipe type (0 sewage ... 3 cables).</summary>
+    Public Sub GetDiamUnits(ByRef units() As String)
+        For t As Short = 0 To 3
+            units(t) = GetDiamUnitByPipeType(t, GlobalEnums.UnitType.PipeDiameter)
+        Next
+    End Sub
+
+    ''' <summary>Stores the units of the pipe diameters of the named pipe types (pipes_types.midot).</summary>
+    Public Sub SetDiamUnits(ByVal units() As String, ByVal typeNames() As String)
+        For t As Integer = 0 To Math.Min(units.Length, typeNames.Length) - 1
+            If Trim(units(t)) = "" Then Continue For
+            Dim rs As DAO.Recordset = PipRows(pipesdb, "PARAMETERS [p0] Text ( 255 ); select * from pipes_types where pipes_type = [p0]", typeNames(t))
+            If rs.RecordCount = 0 Then
+                rs.AddNew()
+                rs.Fields("pipes_type").Value = typeNames(t)
+            Else
+                rs.Edit()
+            End If
+            rs.Fields("midot").Value = Trim(units(t))
+            rs.Update()
+            rs.Close()
+        Next
+        pipelinesUnitList.Clear()
+    End Sub
+
+    ''' <summary>The depth segments of the current report's pipe type (drainage or sewage depths).</summary>
+    Public Sub Fill_segments(ByVal db As DAO.Database, ByRef rs As DAO.Recordset)
+        rs = db.OpenRecordset(If(MODULE11.Pipe_Report_Name = "Drainage", "select * from drainage_depths order by depth", "select * from sewage_depths order by depth"), DAO.RecordsetTypeEnum.dbOpenDynaset)
+    End Sub
+
     ''' <summary>Closes the pipelines database whatever its use count (project close).</summary>
     Public Sub Closepip()
         On Error Resume Next
