@@ -1082,7 +1082,7 @@ err_:
 
         ' Item 6 of the bottom strip is Report, by the order in which items were added. It is
         ' shown only when the main sender box is checked.
-        If ew.Controls("sender").CheckState = 0 Then
+        If CObj(ew.Controls("sender")).CheckState = 0 Then
             ToolTBreakBottom.Items(6).Visible = False
         Else
             ToolTBreakBottom.Items(6).Visible = True
@@ -1114,7 +1114,7 @@ err_:
         Dim code As Object
 
         If FileName = "" Then
-            code = ew.Controls("sender").CheckState
+            code = CObj(ew.Controls("sender")).CheckState
             If code = 0 Then
 
                 If DecimalComma Then
@@ -1139,7 +1139,7 @@ err_:
             FileOpen(1, FileName, OpenMode.Input, OpenAccess.Default, OpenShare.Default)
         End If
 
-        SenderCheck.CheckState = ew.Controls("sender").CheckState
+        SenderCheck.CheckState = CObj(ew.Controls("sender")).CheckState
 
         lineFlag = 0
         tbreak_lastx = -5000.55
@@ -1188,7 +1188,7 @@ err_:
         updatebreakline(1)
         lineslist.SelectedIndex = 0
         lineslist.SetSelected(0, True)
-        SenderCheck.CheckState = ew.Controls("sender").CheckState
+        SenderCheck.CheckState = CObj(ew.Controls("sender")).CheckState
         Cursor.Current = Cursors.Default
 
 

@@ -263,8 +263,8 @@ Partial Public Class TopographySurface_frm
 				If eventArgs.Shift = 2 Then
 					delete_all()
 					VB6.Support.ShowForm(Config, 0, Me)
-					Config.Controls.Item("fromc").SelectionStart = 0
-					Config.Controls.Item("fromc").SelectionLength = 50
+					CObj(Config.Controls.Item("fromc")).SelectionStart = 0
+					CObj(Config.Controls.Item("fromc")).SelectionLength = 50
 				End If
 			Case System.Windows.Forms.Keys.Enter
 				Dim Itm As Short
