@@ -384,7 +384,7 @@ Module AcadFunctions
     ''' Gives the CAD window the focus after Delay milliseconds, so that the user can answer its
     ''' prompt at once (the panels call it before a CAD command).
     ''' </summary>
-    Public Sub RestoreACADWindow(ByVal Delay As Integer)
+    Public Sub RestoreACADWindow(Optional ByVal Delay As Integer = 0)
         Try
             If Delay > 0 Then System.Threading.Thread.Sleep(Delay)
             Dim ctl As Control = ew.CtlAutoCAD1
@@ -402,7 +402,7 @@ Module AcadFunctions
     ''' Regenerates the CAD drawing after its layers were rewritten; Message, when given, goes to
     ''' the status line.
     ''' </summary>
-    Public Sub ACADrefresh(ByVal Message As String)
+    Public Sub ACADrefresh(Optional ByVal Message As String = "")
         Try
             If MODULE11.acadapp IsNot Nothing Then MODULE11.acadapp.ActiveDocument.Regen(GlobalConst.acAllViewports)
         Catch ex As Exception

@@ -63,7 +63,17 @@ Public Module Extensions
         Array.Resize(Items, Length)
     End Sub
 
-    <Extension()> Public Function Format(ByVal Expression As Object, Optional ByVal Style As String = "") As String
+    ' Format is given for values, not for any object: an extension of Object would also extend the
+    ' forms, and a form's own Format(x, "0.0") would then mean Me.Format.
+    <Extension()> Public Function Format(ByVal Expression As Double, Optional ByVal Style As String = "") As String
+        Return Strings.Format(Expression, Style)
+    End Function
+
+    <Extension()> Public Function Format(ByVal Expression As Single, Optional ByVal Style As String = "") As String
+        Return Strings.Format(Expression, Style)
+    End Function
+
+    <Extension()> Public Function Format(ByVal Expression As String, Optional ByVal Style As String = "") As String
         Return Strings.Format(Expression, Style)
     End Function
 End Module

@@ -17,6 +17,10 @@ Public Module ExtensionsUI
 
         Private Const WM_MOUSEACTIVE As Integer = &H21
 
+        Public Sub New()
+            MyBase.New()
+        End Sub
+
         Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
 
             ' WM_MOUSEACTIVATE: take focus on the click before normal handling.

@@ -337,7 +337,7 @@ error_Renamed:
     ''' Returns True when the points are at least the radius apart, with equality counting as far
     ''' enough. Example: (0,0) and (3,4) with radius 5 gives True. On error the result stays False.
     ''' </summary>
-    Public Function CheckPolyPointsDistance(ByRef curX As Double, ByRef curY As Double, ByRef lastx As Double, ByRef lasty As Double, ByRef Maxdist As Single) As Boolean
+    Public Function CheckPolyPointsDistance(ByRef curX As Double, ByRef curY As Double, ByRef lastx As Double, ByRef lasty As Double, Optional ByRef Maxdist As Single = 0) As Boolean
         On Error GoTo error_Renamed
         Dim Radius As Single
         Dim tmp As Double

@@ -77,6 +77,10 @@ Module GlobalFunctions
         End If
     End Sub
 
+    Public Sub ArrayCopy(Of T)(ByVal Source() As T, ByRef Target() As T)
+        Target = If(Source Is Nothing, Nothing, CType(Source.Clone(), T()))
+    End Sub
+
     ''' <summary>
     ''' Icon size of a command bar set, from the screen scale (16 pixels at 96 DPI).
     ''' </summary>

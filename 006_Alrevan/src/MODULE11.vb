@@ -20,7 +20,7 @@ Partial Module MODULE11
     ''' of a millimetre. EnableInterpolation and FindClosest are 16-bit Shorts rather than Boolean,
     ''' which the marshaller would send as 4 bytes.
     ''' </summary>
-    Public Declare Function GetHeightDll3 Lib "DLL3.dll" (ObjPtr As Integer, X As Double, Y As Double, EnableInterpolation As Short, FindClosest As Short, SearchRadius As Double) As Single
+    Public Declare Function GetHeightDll3 Lib "DLL3.dll" (ObjPtr As Integer, X As Double, Y As Double, Optional EnableInterpolation As Short = 1, Optional FindClosest As Short = 0, Optional SearchRadius As Double = 10) As Single
     Public Declare Function CreateDll3 Lib "DLL3.dll" () As Integer
     Public Declare Sub DestroyDll3 Lib "DLL3.dll" (ObjPtr As Integer)
 

@@ -1,7 +1,7 @@
 Imports System.Math
 
 Partial Module ROADS
-    Public Sub PaintROW(ByRef SDGrid As SDFGrid.SDFlexGrid, ByRef cols As Short, ByRef Norm As Short)
+    Public Sub PaintROW(ByRef SDGrid As SDFGrid.SDFlexGrid, ByRef cols As Short, Optional ByRef Norm As Short = 0)
         Dim t As Integer, i As Integer, r As Integer, c As Integer
         Try
             c = SDGrid.row

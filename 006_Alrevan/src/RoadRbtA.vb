@@ -759,7 +759,7 @@ report:
                                 Mid(NAME, 13, 9) = makestring(cutA, False)
                                 ' Slopes ending in "00" or without a decimal point are printed as
                                 ' whole numbers; for example, 2.00 becomes 1:2.
-                                If Right(CStr(A9.Fields(drh).Value), 2) = "00" Or InStr(CStr(A9.Fields(drh).Value), ".") = 0 Then
+                                If Strings.Right(CStr(A9.Fields(drh).Value), 2) = "00" Or InStr(CStr(A9.Fields(drh).Value), ".") = 0 Then
                                     Mid(NAME, 35, 9) = "1:" & CStr(CShort(makestring(A9.Fields(drh).Value, False)))
                                 Else
                                     If A9.Fields(drh).Value <> "" Then
@@ -768,7 +768,7 @@ report:
                                         Mid(NAME, 35, 9) = "1:" & makestring(0, False)
                                     End If
                                 End If
-                                If Right(CStr(A9.Fields(drh1).Value), 2) = "00" Or InStr(CStr(A9.Fields(drh1).Value), ".") = 0 Then
+                                If Strings.Right(CStr(A9.Fields(drh1).Value), 2) = "00" Or InStr(CStr(A9.Fields(drh1).Value), ".") = 0 Then
                                     If A9.Fields(drh1).Value <> "" Then
                                         Mid(NAME, 24, 9) = "1:" & CStr(CShort(makestring(A9.Fields(drh1).Value, False)))
                                     Else
@@ -801,7 +801,7 @@ report:
                             Case 7
                                 Mid(NAME, 2, 9) = makestring(lenght, False)
                                 Mid(NAME, 13, 9) = makestring(Area, False)
-                                If Right(CStr(A9.Fields(swh).Value), 2) = "00" Or InStr(CStr(A9.Fields(swh).Value), ".") = 0 Then
+                                If Strings.Right(CStr(A9.Fields(swh).Value), 2) = "00" Or InStr(CStr(A9.Fields(swh).Value), ".") = 0 Then
                                     Mid(NAME, 35, 9) = "1:" & CStr(CShort(makestring(A9.Fields(swh).Value, False)))
                                 Else
                                     If A9.Fields(swh).Value <> "" Then
@@ -811,7 +811,7 @@ report:
                                     End If
                                 End If
 
-                                If Right(CStr(A9.Fields(swh1).Value), 2) = "00" Or InStr(CStr(A9.Fields(swh1).Value), ".") = 0 Then
+                                If Strings.Right(CStr(A9.Fields(swh1).Value), 2) = "00" Or InStr(CStr(A9.Fields(swh1).Value), ".") = 0 Then
                                     Mid(NAME, 24, 9) = "1:" & CStr(CShort(makestring(A9.Fields(swh1).Value, False)))
                                 Else
                                     If A9.Fields(swh1).Value <> "" Then

@@ -110,8 +110,8 @@ Partial Friend Class VerticalAlignmentListA
             If VASorted = False And Longtdu.Pick8 Then
 
                 Longtdu.Pick8 = False
-                LastxEnd = Longtdu.Lastx1()
-                LastyEnd = Longtdu.Lasty1()
+                LastxEnd = Longtdu.Lastx1
+                LastyEnd = Longtdu.Lasty1
 
                 obd.Col = 1
                 ' TotalCol becomes True if any row carries the "*" marker in column 5.

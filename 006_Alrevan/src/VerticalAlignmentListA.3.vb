@@ -71,10 +71,10 @@ Partial Friend Class VerticalAlignmentListA
                         If tem <> "" Then
                             .col = 1
                             If InStr(1, Trim(tem), vbTab) <> 0 Then
-                                .Text = makestring(Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
+                                .Text = makestring(Strings.Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
                             Else
-                                .Text = makestring(Left(tem, 5), False)
-                                .Text = makestring(Left(tem, InStr(1, Trim(tem), Chr(32)) - 1), False)
+                                .Text = makestring(Strings.Left(tem, 5), False)
+                                .Text = makestring(Strings.Left(tem, InStr(1, Trim(tem), Chr(32)) - 1), False)
                             End If
                             pointer = 0
                             .col = 2
@@ -111,11 +111,11 @@ Partial Friend Class VerticalAlignmentListA
                         tem = LineInput(3)
                         If tem <> "" Then
                             .col = 1
-                            .Text = makestring(Left(tem, 5), False)
-                            .Text = makestring(Left(tem, InStr(1, Trim(tem), Chr(32)) - 1), False)
+                            .Text = makestring(Strings.Left(tem, 5), False)
+                            .Text = makestring(Strings.Left(tem, InStr(1, Trim(tem), Chr(32)) - 1), False)
 
                             If InStr(1, Trim(tem), vbTab) <> 0 Then
-                                .Text = makestring(Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
+                                .Text = makestring(Strings.Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
                             End If
                             .col = 2
                             .Text = makestring(Mid(tem, 13, 11), False)
@@ -166,7 +166,7 @@ Partial Friend Class VerticalAlignmentListA
                             Else
                                 .Text = makestring([variant], False)
                                 If InStr(1, Trim(tem), vbTab) <> 0 Then
-                                    .Text = makestring(Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
+                                    .Text = makestring(Strings.Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
                                 End If
                             End If
                             pointer = 0

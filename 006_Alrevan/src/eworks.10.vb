@@ -350,7 +350,7 @@ Partial Module eworks
     ''' color is not 0, 7 style, 10 and 20 the insertion point, 40 the height from the module-level
     ''' d, and 1 the text.
     ''' </summary>
-    Public Sub makegridtext(ByVal X As Object, ByVal Y As Object, ByVal A As String, ByVal Layer As String, ByVal slot As Short, Optional ByRef style As String = "", Optional ByRef color As Short = 0)
+    Public Sub makegridtext(ByVal X As Object, ByVal Y As Object, ByVal A As String, ByVal Layer As String, Optional ByVal slot As Short = 1, Optional ByRef style As String = "", Optional ByRef color As Short = 0)
         ' style is ByRef, so a caller's empty variable comes back set to the default.
         If style = "" Then style = "ALREVANMAIN"
         PrintLine(slot, "0")

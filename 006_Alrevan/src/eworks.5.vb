@@ -16,7 +16,7 @@ Partial Module eworks
         Dim xp, yp, stabx, stabsx, stcfx, sttflvx As Single
         Dim xtotv, yt As Double
         Dim tabletmarks, tabletstart As Short
-        Dim layer As String
+        Dim layer, layersNames As String
         Dim den1 As Short
         Dim mark As Single
         Dim yc, ytop As Single

@@ -11,7 +11,7 @@ Module somefunc
     ''' Shows Text in the status line of the main window. Mode 11 shows the progress bar (a long
     ''' task starts), 0 hides it (the task ended), -1 leaves it as it is.
     ''' </summary>
-    Public Sub printstatus(ByVal Text As String, ByVal Mode As Short)
+    Public Sub printstatus(ByVal Text As String, Optional ByVal Mode As Short = -1)
         Try
             ew._sbStatusBar_Panel1.Text = If(Text = "", "Status:", Text)
             If Mode = 11 Then
@@ -130,7 +130,7 @@ Module somefunc
     ''' <summary>
     ''' True when the road database (ROADS.db) has the table, and the field when one is named.
     ''' </summary>
-    Public Function FindDbTable(ByVal TableName As String, ByVal FieldName As String) As Boolean
+    Public Function FindDbTable(ByVal TableName As String, Optional ByVal FieldName As String = "") As Boolean
         Return FindAnyDbTable(ROADS.db, TableName, FieldName)
     End Function
 

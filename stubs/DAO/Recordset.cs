@@ -84,7 +84,7 @@ namespace DAO
         int Step(int from, int dir) { int i = from + dir; while (i >= 0 && i < rows.Count && rows[i] == null) i += dir; return i; }
 
         public void MoveFirst() { if (RecordCount == 0) throw NoCurrent(); Go(Step(-1, 1)); }
-        public void MoveLast() { if (RecordCount == 0) throw NoCurrent(); Go(Step(rows.Count, -1)); }
+        public void MoveLast(int Options = 0) { if (RecordCount == 0) throw NoCurrent(); Go(Step(rows.Count, -1)); }
         public void MoveNext() { if (EOF) throw NoCurrent(); Go(Math.Min(Step(pos, 1), rows.Count)); }
         public void MovePrevious() { if (BOF) throw NoCurrent(); Go(Math.Max(Step(pos, -1), -1)); }
         public void Move(int Rows, object StartBookmark = null)
