@@ -91,7 +91,7 @@ Partial Module eworks
         End While
         FileClose(2)
 
-        If Ewgen.Controls("Fullgrid").CheckState = 1 Then
+        If CObj(Ewgen.Controls("Fullgrid")).CheckState = 1 Then
             ' Pre-sized so rows can be written by index; trimmed to tablc + 1 entries at the end.
             Extensions.Resize(tabl, 10000)
             If computegrid() Then

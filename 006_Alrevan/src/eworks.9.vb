@@ -91,7 +91,7 @@ Partial Module eworks
             makepolyline(.num, .points, ss1, ss2)
         End With
 
-        If Ewgen.Controls("Fullgrid").CheckState = 1 Then
+        If CObj(Ewgen.Controls("Fullgrid")).CheckState = 1 Then
             With ewborders
                 ' On failure all six layers are switched off and flagged, and the function returns
                 ' False.
