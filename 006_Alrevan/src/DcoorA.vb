@@ -804,7 +804,7 @@ error1:
             For i = 0 To CShort(Coorlist.Items.Count - 1)
                 If Coorlist.Items(i).Selected Then
                     If Trim(Coorlist.Items.Item(i).Text) <> "" Then
-                        coor_findList(Dpontslist(i))
+                        CoorFindFromList(Dpontslist(i))
                         ' Heights are looked up from the road, then the planes, then the design
                         ' surface, then the topo surfaces. The first result that is neither 0 nor
                         ' "-99999.99" is kept. A planes result is used as returned. Design and
@@ -975,7 +975,7 @@ error2:
 				If Block_mode.CheckState = 1 Then
 					For i = 0 To Dpontslist.Count - 1
 						If Coorlist.Items.Item(i).Selected = True Then
-							coor_findList(Dpontslist(i))
+							CoorFindFromList(Dpontslist(i))
 							' Points whose X reads back as -5000.555 are skipped. cnt counts only
 							' written points, starting at 1, and k selects the Leica layout.
 							If findx <> -5000.555 Then
@@ -987,7 +987,7 @@ error2:
 					Next
 				Else
 					For i = 0 To Dpontslist.Count - 1
-						coor_findList(Dpontslist(i))
+						CoorFindFromList(Dpontslist(i))
 						If findx <> -5000.555 Then
 							cnt = cnt + 1
 							prn_str1 = tcoor.MakeLeicaFormat(cnt, k)
@@ -1003,7 +1003,7 @@ error2:
 					For i = 0 To Dpontslist.Count - 1
 						If Coorlist.Items.Item(i).Selected = True Then
 							If k = 1 Or k = 2 Or k = 7 Then
-								coor_findList(Dpontslist(i))
+								CoorFindFromList(Dpontslist(i))
 								If findx <> -5000.555 Then
 									' Index 7 layout within a 50-character line: the first 6
 									' characters of the name at columns 4 to 9, then X, Y and Z
@@ -1066,7 +1066,7 @@ error2:
 				Else
 					For i = 0 To Dpontslist.Count - 1
 						If k = 1 Or k = 2 Or k = 7 Then
-							coor_findList(Dpontslist(i))
+							CoorFindFromList(Dpontslist(i))
 							If findx <> -5000.555 Then
 								
 								If k = 7 Then
@@ -1404,7 +1404,7 @@ error1:
 			Case "Update" 'The "Update" toolbar..
 				Call UpdateBlocksRotation()
 			Case "Filtertext"
-				Call Filter_Text_Standard_Mode(FilterMode.SAVE_TO_TEXT_MODE)
+				Call Filter_Text_Standard_Mode(SurfacesType.Design)
 		End Select
 	End Sub
 	

@@ -74,7 +74,7 @@ Friend Class Findform_Renamed
             i = currentplist.Count
             If i > 0 Then
                 While FirstTime < i - 1
-                    coor_findList(currentplist.Item(FirstTime - 1))
+                    CoorFindFromList(currentplist.Item(FirstTime - 1))
                     ' Entries with a blank findn are skipped in every mode.
                     If Microsoft.VisualBasic.Trim(findn) <> "" Then
                         If findwhat.SelectedIndex = 2 Then
@@ -186,7 +186,7 @@ Friend Class Findform_Renamed
         ' Rows are addressed by point index, so Coorlist and the points list must stay in the same
         ' order.
         For FirstTime = 0 To Tdlist.Count - 1
-            coor_findList(Tdlist.Item(FirstTime))
+            CoorFindFromList(Tdlist.Item(FirstTime))
             If findwhat.SelectedIndex = 2 Then
                 If Microsoft.VisualBasic.Trim(UCase(gCOD)) = Microsoft.VisualBasic.Trim(UCase(findstr)) Then
                     s.Items(FirstTime).Selected = True

@@ -485,7 +485,7 @@ ErrorHandler:
 
                         ' Coordinates come from Tpontslist at the same index, which relies on it
                         ' staying aligned with Coorlist.
-                        coor_findList(Tpontslist.Item(a))
+                        CoorFindFromList(Tpontslist.Item(a))
                         tmpc = Level3(findx, findY, Xn, Yn, Zn, Tr, nu, nt, 0)
 
                         ' Level3 gives -5000 when it finds no height, and such rows are left as

@@ -143,7 +143,7 @@ L0:
 
                         If Coorlist.Items.Item(n).Selected Then
 
-                            Call coor_findList(Tpontslist(n))
+                            Call CoorFindFromList(Tpontslist(n))
 
                             ' Points whose findx is still -5000.555 after coor_findList are
                             ' skipped.
@@ -163,7 +163,7 @@ L0:
 
                     For n = 0 To Tpontslist.Count - 1
 
-                        Call coor_findList(Tpontslist(n))
+                        Call CoorFindFromList(Tpontslist(n))
 
                         If findx <> -5000.555 Then
                             coorcount += 1
@@ -180,7 +180,7 @@ L0:
             Case 11
                 convertCivil.ConvertToCRD(SaveFileDialog1.FileName)
             Case 12
-                sdr.NTS660MeasureSet(SaveFileDialog1.FileName, Block_mode.CheckState)
+                CovnertFormat.NTS660MeasureSet(SaveFileDialog1.FileName, Block_mode.CheckState)
             Case 13
                 FileOpen(1, d, OpenMode.Output)
 
@@ -190,7 +190,7 @@ L0:
 
                         If Coorlist.Items.Item(n).Selected Then
 
-                            Call coor_findList(Tpontslist(n))
+                            Call CoorFindFromList(Tpontslist(n))
 
                             If findx <> -5000.555 Then
                                 kappa = Space(50)
@@ -209,7 +209,7 @@ L0:
 
                     For n = 0 To Tpontslist.Count - 1
 
-                        Call coor_findList(Tpontslist(n))
+                        Call CoorFindFromList(Tpontslist(n))
 
                         If findx <> -5000.555 Then
                             kappa = Space(50)
@@ -233,7 +233,7 @@ L0:
 
                             If v = 1 Or v = 2 Or v = 7 Then
 
-                                Call coor_findList(Tpontslist(n))
+                                Call CoorFindFromList(Tpontslist(n))
 
                                 If findx <> -5000.555 Then
                                     ' This is a fixed 50-column record. Mid replaces characters in
@@ -322,7 +322,7 @@ L0:
 
                         If v = 1 Or v = 2 Or v = 7 Then
 
-                            Call coor_findList(Tpontslist(n))
+                            Call CoorFindFromList(Tpontslist(n))
 
                             If findx <> -5000.555 Then
                                 kappa = Space(50)

@@ -352,7 +352,7 @@ L0:
             str_Renamed = ss
             If Block_mode.CheckState = CheckState.Unchecked Or _
                 (Block_mode.CheckState = CheckState.Checked And Coorlist.Items.Item(l).Selected) Then
-                coor_findList(Tpontslist(CInt(l)))
+                CoorFindFromList(Tpontslist(CInt(l)))
                 ' Fixed columns are name 2 (15 characters), X 20 (11), Y 34 (11), height 49 (8)
                 ' and code 64 (5). Mid truncates longer values to these widths.
                 Mid(str_Renamed, 2, 15) = findn

@@ -25,12 +25,12 @@ Partial Public Class TcoorA
         End If
         ' A layer scale below 1 means none is set for GeneralEW, so the scale is derived from the
         ' drawing extents instead.
-        If layersscale(LayersName("GeneralEW")) < 1 Then
+        If layersScaleIndex(LayersName("GeneralEW")) < 1 Then
             scaleEW = scale_check(
                                       EXTENTS_MAX.right_Renamed - EXTENTS_MAX.left_Renamed,
                                       EXTENTS_MAX.top - EXTENTS_MAX.bottom)
         Else
-            scaleEW = scale_c(layersscale(LayersName("GeneralEW")))
+            scaleEW = scale_c(layersScaleIndex(LayersName("GeneralEW")))
         End If
         ScalePoints = scaleEW * 0.004
         TextScale = ScalePoints * 1.5
@@ -101,7 +101,7 @@ L0:
             Case 1
                 Dim j As [Object]
                 For j = MyTopo.Tpontslist.Count - 1 To 1 Step -1
-                    Call coor_findList(MyTopo.Tpontslist.Item(j))
+                    Call CoorFindFromList(MyTopo.Tpontslist.Item(j))
                     ' findn is the name that coor_findList extracted from the row just passed.
                     If findn = Pname Then
                         tcoor.Coorlist.Items.RemoveAt(j)
@@ -112,7 +112,7 @@ L0:
             Case 2
                 Dim i As Object
                 For i = MyTopo.Dpontslist.Count - 1 To 1 Step -1
-                    Call coor_findList(MyTopo.Dpontslist.Item(i))
+                    Call CoorFindFromList(MyTopo.Dpontslist.Item(i))
                     If findn = Pname Then
                         dcoor.Coorlist.Items.RemoveAt(i)
                         MyTopo.RemoveRowTDlist(i, MyTopo.Dpontslist)

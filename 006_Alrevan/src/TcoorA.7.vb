@@ -105,7 +105,7 @@ Partial Public Class TcoorA
                         FileClose(10)
                         ' Random access, one record per undofield; tundoc counts the records
                         ' written.
-                        FileOpen(10, AppPath() + "\tundo", OpenMode.Random, , , Len(myundo))
+                        FileOpen(10, AppPath + "\tundo", OpenMode.Random, , , Len(myundo))
                         Dim tempname As String
                         For i = 0 To Me.Coorlist.Items.Count - 1
                             If Me.Coorlist.Items(i).Selected Then
@@ -192,7 +192,7 @@ Partial Public Class TcoorA
                         End If
                         If Not undoMod Then addtundo(3, 0, "")
                         FileClose(10)
-                        FileOpen(10, AppPath() + "\tundo", OpenMode.Random, , , Len(myundo))
+                        FileOpen(10, AppPath + "\tundo", OpenMode.Random, , , Len(myundo))
                         Dim tempname As String
                         For i = 0 To Me.Coorlist.Items.Count - 1
                             If Me.Coorlist.Items(i).Selected Then
@@ -329,7 +329,7 @@ Partial Public Class TcoorA
                     End If
                     If Not undoMod Then addtundo(3, 0, "")
                     FileClose(10)
-                    FileOpen(10, AppPath() + "\tundo", OpenMode.Random, , , Len(myundo))
+                    FileOpen(10, AppPath + "\tundo", OpenMode.Random, , , Len(myundo))
                     Dim i As Integer
                     Dim tempi As String
                     Dim tempname As String

@@ -362,7 +362,7 @@ getout:
             If Items(i).name <> "" And Left(Items(i).name, 1) <> _
                  "/" Then
                 'Get coordinate of point
-                coor_findList(Items(i))
+                CoorFindFromList(Items(i))
                 arr_CheckCoords(RecordCount).Name = findn
                 arr_CheckCoords(RecordCount).X = findx
                 arr_CheckCoords(RecordCount).Y = findy
