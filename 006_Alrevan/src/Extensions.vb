@@ -58,6 +58,11 @@ Public Module Extensions
         Return Strings.Mid(Text, Start, Length)
     End Function
 
+    ''' <summary>Sets every element of the array back to its default, keeping its size.</summary>
+    <Extension()> Public Sub Clear(Of T)(ByVal Items() As T)
+        If Items IsNot Nothing Then Array.Clear(Items, 0, Items.Length)
+    End Sub
+
     ''' <summary>Grows or shrinks the array to Length elements, keeping its contents.</summary>
     <Extension()> Public Sub Resize(Of T)(ByRef Items() As T, ByVal Length As Integer)
         Array.Resize(Items, Length)

@@ -64,7 +64,7 @@ Partial Module ROADS
         vsmacro = Nothing
         recvsmacro = Nothing
 
-        Dim RL2 As DAO.Recordset = db.OpenRecordset("SELECT * FROM roadslist WHERE road='" & Replace(Globalvalue, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        Dim RL2 As DAO.Recordset = db.OpenRecordset("SELECT * FROM roadslist WHERE road='" & Strings.Replace(Globalvalue, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
         ' With no roadslist row, MoveFirst raises an error; the handler resumes at the next line
         ' for any error other than 91.
         RL2.MoveFirst()
@@ -83,7 +83,7 @@ Partial Module ROADS
 
         Dim Basin As DAO.Recordset = db.OpenRecordset("select * from " & tableB & " order by indexput")
         tableB = Trim(Globalvalue) & "STRUCTURE1"
-        vsmacro = db.OpenRecordset("select *  from roadslist where road='" & Replace(Globalvalue, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        vsmacro = db.OpenRecordset("select *  from roadslist where road='" & Strings.Replace(Globalvalue, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
         vsmacro.MoveFirst()
         Dim closingss As Boolean
         ' Left closure default: True unless closeto is 1.

@@ -37,14 +37,15 @@ Module somefunc
         End Try
     End Sub
 
-    ''' <summary>The drawing's active selection set (the entities the user selected).</summary>
-    Public Sub ACAD_GetActiveSelectionSet(ByRef SelectionSet As Object)
+    ''' <summary>The drawing's active selection set (the entities the user selected); True when there is one.</summary>
+    Public Function ACAD_GetActiveSelectionSet(ByRef SelectionSet As Object) As Boolean
         Try
             SelectionSet = MODULE11.acadapp.ActiveDocument.ActiveSelectionSet
         Catch ex As Exception
             SelectionSet = Nothing
         End Try
-    End Sub
+        Return SelectionSet IsNot Nothing
+    End Function
 
     ''' <summary>
     ''' The value at x on the straight line through (x1, v1) and (x2, v2); v1 when x1 = x2.
