@@ -70,10 +70,10 @@ Module Horizontal
             Return 1
         End If
         rs = pipes.ManholeRows(db, id)
+        Dim atEnd As Boolean = rs.EOF
         For r = 1 To grid.Rows - 1
             If IsDBNull(Cell(grid, r, 2)) Then Continue For
-            Dim adding As Boolean = rs.EOF
-            If adding Then
+            If atEnd Then
                 rs.AddNew()
                 rs.Fields("pipes_id").Value = id
             Else
@@ -95,9 +95,9 @@ Module Horizontal
             Dim ip As String = Trim(grid.get_TextMatrix(r, 6))
             rs.Fields("ip").Value = (ip = "True" Or ip = "-1" Or ip = "1")
             rs.Update()
-            If Not adding Then rs.MoveNext()
+            If Not atEnd Then rs.MoveNext() : atEnd = rs.EOF
         Next
-        Do While Not rs.EOF
+        Do While Not atEnd AndAlso Not rs.EOF
             rs.Delete()
             rs.MoveNext()
         Loop

@@ -80,10 +80,10 @@ Module PipesSections
             Case Else
                 Dim g As SDFGrid.SDFlexGrid = f.listmanholes
                 rs = pipes.ManholeRows(db, id)
+                Dim atEnd As Boolean = rs.EOF
                 For r = 1 To g.Rows - 1
                     If IsDBNull(V(g, r, 2)) Then Continue For
-                    Dim adding As Boolean = rs.EOF
-                    If adding Then
+                    If atEnd Then
                         rs.AddNew()
                         rs.Fields("pipes_id").Value = id
                     Else
@@ -107,10 +107,10 @@ Module PipesSections
                     rs.Fields("height").Value = If(IsDBNull(V(g, r, 6)), V(g, r, 21), V(g, r, 6))
                     rs.Fields("ip").Value = (T(g, r, 19) = "True" Or T(g, r, 19) = "-1" Or T(g, r, 19) = "1")
                     rs.Update()
-                    If Not adding Then rs.MoveNext()
+                    If Not atEnd Then rs.MoveNext() : atEnd = rs.EOF
                     n += 1
                 Next
-                Do While Not rs.EOF
+                Do While Not atEnd AndAlso Not rs.EOF
                     rs.Delete()
                     rs.MoveNext()
                 Loop
