@@ -1,8 +1,8 @@
 /* DLL3: the program's surface engine for heights. It loads a triangulated surface (the points
  * file .cor/.dor: one point a line "x y z"; the triangles file .tri/.dri: one triangle a line,
- * the 1-based numbers of its three points), sorts the triangles into square cells, and answers
- * the height at a point: planar interpolation inside the triangle that holds it; outside every
- * triangle, the height of the closest point within the search radius (FindClosest) or the
+ * the 0-based line numbers of its three points in the points file), sorts the triangles into
+ * square cells, and answers the height at a point: planar interpolation inside the triangle
+ * that holds it; outside every triangle, the height of the closest point within the search radius (FindClosest) or the
  * inverse-distance mean of the points within it (EnableInterpolation), else -99999.99.
  * Heights come back as stored (topography and design store hundredths above the base level).
  * Handles are small numbers (1..MAXOBJ), so they fit the program's 32-bit Integer. */
@@ -102,7 +102,7 @@ int LoadDataAndCreateCellsDll3(int h, const char *corfile, const char *trifile)
     for (i = 0; i < np; i++) { s->x[i] = pts[3 * i]; s->y[i] = pts[3 * i + 1]; s->z[i] = pts[3 * i + 2]; }
     s->t = malloc(nt * 3 * sizeof(int));
     for (i = 0, j = 0; i < nt; i++) {
-        int a = (int)tri[3 * i] - 1, b = (int)tri[3 * i + 1] - 1, d = (int)tri[3 * i + 2] - 1;
+        int a = (int)tri[3 * i], b = (int)tri[3 * i + 1], d = (int)tri[3 * i + 2];
         if (a < 0 || b < 0 || d < 0 || a >= np || b >= np || d >= np) continue;
         s->t[3 * j] = a; s->t[3 * j + 1] = b; s->t[3 * j + 2] = d; j++;
     }
