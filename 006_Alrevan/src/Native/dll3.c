@@ -2,8 +2,9 @@
  * file .cor/.dor: one point a line "x y z"; the triangles file .tri/.dri: one triangle a line,
  * the 0-based line numbers of its three points in the points file), sorts the triangles into
  * square cells, and answers the height at a point: planar interpolation inside the triangle
- * that holds it; outside every triangle, the height of the closest point within the search radius (FindClosest) or the
- * inverse-distance mean of the points within it (EnableInterpolation), else -99999.99.
+ * that holds it; outside every triangle, the height of the closest point within the search
+ * radius (FindClosest) or the inverse-distance mean of the points within it
+ * (EnableInterpolation), else -99999.99.
  * Heights come back as stored (topography and design store hundredths above the base level).
  * Handles are small numbers (1..MAXOBJ), so they fit the program's 32-bit Integer. */
 #include <stdio.h>
