@@ -125,6 +125,10 @@ Public Class GeneralParameters
         Dim Tewtbarracks As Short
         Dim Tewintervals As Short
         Dim lang As Short
+        ''' <summary>The values of lang that 006 names (3 Spanish).</summary>
+        Public Enum Language As Short
+            Spanish = 3
+        End Enum
         <VBFixedArray(4)> Dim Televations() As Short
         <VBFixedArray(4)> Dim Delevations() As Short
         Dim only As Short

@@ -236,6 +236,30 @@ Module AcadFunctions
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Select mode of a panel's point grid: the polylines the user selects (gpcode/dataValue filter
+    ''' them) give their vertices to the grid one by one, as picked points do (the grid's panel
+    ''' places them: its UpdatePickLocateModeGrid with userFlag). Counter numbers the selection
+    ''' set. True when a polyline was selected; lastx/lasty keep its last vertex.
+    ''' </summary>
+    Public Function a14selectmodegrid(ByVal Grid As Control, ByVal Counter As Short, ByRef lastx As Double, ByRef lasty As Double, ByVal gpcode() As Short, ByVal dataValue() As Object, ByVal userFlag As Short, ByVal closePoly As Short) As Boolean
+        Try
+            Dim ss As Object = ACAD_SelectionSet("CIVILSELECT" & Counter)
+            ss.SelectOnScreen(gpcode, dataValue)
+            For i As Integer = 0 To ss.Count - 1
+                Dim c() As Double = CType(ss.Item(i).Coordinates, Double())
+                Dim stride As Integer = If(UCase(ss.Item(i).ObjectName) = "ACDBPOLYLINE", 2, 3)
+                For j As Integer = 0 To c.Length - stride Step stride
+                    lastx = c(j) : lasty = c(j + 1)
+                    CObj(Grid.FindForm()).UpdatePickLocateModeGrid(userFlag, "", New Double() {lastx, lasty, 0}, True)
+                Next
+            Next
+            Return ss.Count > 0
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
     ''' <summary>A fresh selection set of the given name in the active drawing.</summary>
     Friend Function ACAD_SelectionSet(ByVal Name As String) As Object
         Dim doc As Object = MODULE11.acadapp.ActiveDocument

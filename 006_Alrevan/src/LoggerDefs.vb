@@ -27,4 +27,11 @@ Module LoggerDefs
         leInfo ' 1
         leDebug ' 2
     End Enum
+
+    ''' <summary>The levels by letter, as some callers give them.</summary>
+    Public Class MyEnums
+        Public Enum Level As Short
+            I = LOG_LEVEL.leInfo
+        End Enum
+    End Class
 End Module
