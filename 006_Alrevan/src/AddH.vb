@@ -1,6 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports System.IO
+Imports System.Math
 
 Module AddH
 
