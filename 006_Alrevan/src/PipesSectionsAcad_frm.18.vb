@@ -270,7 +270,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 pipes.Getdat2(db, id, ils, drops, i2, sl, dp, rc, iv, wt, sz, sh)
                 For i As Integer = 0 To n - 1
                     st.Add(s(i)) : il.Add(If(ils(i) = "", Double.NaN, iv(i))) : outl.Add(il(i) + ROADS.PortVal(drops(i)))
-                    rise.Add(If(d(i) > 0, d(i), pipes.HorSide(pr(i))) * diamFactor) : grd.Add(gr(i)) : nm.Add(names(i))
+                    rise.Add(If(d(i) > 0, d(i), ROADS.PortVal(Mid(pr(i), pr(i).IndexOfAny("/Xx".ToCharArray) + 2))) * diamFactor) : grd.Add(gr(i)) : nm.Add(names(i))
                 Next
         End Select
         If st.Count = 0 And nt < 2 Then Return 1
