@@ -1876,7 +1876,7 @@ EarthworksContourCreateExit:
 
                         ' If the right-hand cells give no match, the left neighbour is tried from
                         ' the same crossing.
-                        z = (g(colum - 1, row) + parm) / dst1
+                        z = If(colum > 0, (g(colum - 1, row) + parm) / dst1, y1)
                         m1 = Int(z)
                         If column = m1 Then
                             d5 = (y1 - m) / (y1 - z)

@@ -37,7 +37,8 @@ Partial Module eworks
     ''' sized to the polygon's extent, or to at least the whole grid when WholeGrid is 1.
     ''' </summary>
     Public Sub rangeP(ByRef X() As Double, ByRef Y() As Double, ByVal num As Short, ByRef xa As Double, ByRef ya As Double, ByRef xb As Double, ByRef yb As Double, ByRef yes(,) As Boolean, ByVal WholeGrid As Short)
-        xa = Double.MaxValue : ya = Double.MaxValue : xb = Double.MinValue : yb = Double.MinValue
+        xa = 0 : ya = 0 : xb = -1 : yb = -1
+        If num > 0 Then xa = Double.MaxValue : ya = Double.MaxValue : xb = Double.MinValue : yb = Double.MinValue
         For k As Integer = 1 To num
             xa = Math.Min(xa, X(k)) : ya = Math.Min(ya, Y(k))
             xb = Math.Max(xb, X(k)) : yb = Math.Max(yb, Y(k))
