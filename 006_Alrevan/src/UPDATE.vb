@@ -284,7 +284,7 @@ Sub updateDesignplanes()
 
 
 
-    Dim c As Short = dplanes.Controls("Planeslist").Items.Count - 1
+    Dim c As Short = dplanes.Planeslist.Items.Count - 1
     ew.ProgressBar.Visible = True
     For j = 0 To c
 
