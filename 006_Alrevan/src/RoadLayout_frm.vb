@@ -81,9 +81,9 @@ L1:
 
                 Dimensions_frm.WindowState = FormWindowState.Maximized
                 Me.Close()
-                WallVerDimensions_frm.BringToFront()
-                WallVerDimensions_frm.Activate()
-                WallVerDimensions_frm.BringToFront()
+                Dimensions_frm.BringToFront()
+                Dimensions_frm.Activate()
+                Dimensions_frm.BringToFront()
                 Exit Sub
 
         End Select

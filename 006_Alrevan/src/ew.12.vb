@@ -437,13 +437,13 @@ Partial Friend Class ew
                 ' 2). The scale dialog is modal, so this handler waits until it closes.
                 LongOrCross = True
                 PrintSect = 0
-                Dim VertAlignDxfScale As New VerticalAlignmentDxfScale
+                Dim VertAlignDxfScale As New RoadScale
                 VertAlignDxfScale.ShowDialog()
 
             Case 1203
                 LongOrCross = True
                 PrintSect = 2
-                Dim VertAlignDxfScale As New VerticalAlignmentDxfScale
+                Dim VertAlignDxfScale As New RoadScale
                 VertAlignDxfScale.ShowDialog()
 
             Case 1205
