@@ -14,11 +14,11 @@ Partial Module GeneralFiltering
         Dim firstplane As Short
         Dim arcflag As Boolean
         If t = vbYes Then 'if you chose to select new design planes
-            planecount = dplanes.Controls("Planeslist").Items.Count - 1
+            planecount = dplanes.Planeslist.Items.Count - 1
             ' planecount is Count - 1, so this removes item 0 exactly Count times; an empty list
             ' gives -1 and no removals.
             For c = 0 To planecount
-                dplanes.Controls("Planeslist").Items.RemoveAt(0)
+                dplanes.Planeslist.Items.RemoveAt(0)
             Next
             update_plane(0, True)
             ClearUnusedDPlanes(False)
@@ -26,7 +26,7 @@ Partial Module GeneralFiltering
             planeind = 0
         ElseIf t = vbNo Then 'if you chose to append additional design planes
             planeind = FindLastPlanes()
-            planecount = dplanes.Controls("Planeslist").Items.Count
+            planecount = dplanes.Planeslist.Items.Count
         End If
         ' Index of the first new plane: 0 when replacing, or the old count when appending, e.g. 5
         ' existing planes puts the first new one at 5.

@@ -66,7 +66,7 @@ L0:
     ''' </summary>
     Private Sub Sortbutton_Click()
         On Error GoTo ERROR_Renamed
-        Dim myparam As Parameters
+        Dim myparam As GeneralParameters.Parameters
 
         Dim msg(5) As String, Response As Double
         generalParam.readparameters(myparam)
@@ -122,7 +122,7 @@ ERROR_Renamed:
         Err.Clear()
     End Sub
     Private Sub SSCommand1_Click()
-        Dim anst As Object, myparam As Parameters
+        Dim anst As Object, myparam As GeneralParameters.Parameters
         generalParam.readparameters(myparam)
         If Block_mode.CheckState = CheckState.Checked Then
             anst = MsgBox(convertstring("Block mode is on", myparam.lang) & Chr(10) & convertstring("Sending only block section", myparam.lang), MsgBoxStyle.OkCancel, convertstring("Attention!", myparam.lang))
@@ -303,7 +303,7 @@ L0:
         On Error GoTo L0
         Dim ans, l, k
         Dim str_Renamed As String
-        Dim myparam As Parameters, nopp As Boolean
+        Dim myparam As GeneralParameters.Parameters, nopp As Boolean
         Dim ss, st As String
 
         generalParam.readparameters(myparam)
