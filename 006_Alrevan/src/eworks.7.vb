@@ -8,11 +8,11 @@ Partial Module eworks
         Dim pH, pV, hb, hV, hT As Integer
         Dim chb As Object, cht As Object
 
-        pH = FreeFile()
-        pV = FreeFile()
-        hb = FreeFile()
-        hV = FreeFile()
-        hT = FreeFile()
+        pH = 2
+        pV = 3
+        hb = 4
+        hV = 5
+        hT = 8
 
         If Ewgen.Coorlist.Items.Count > 0 Then
             If Ewgen.Coorlist.Items.Item(0).ToString = "Extents" Then
