@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Reservoirs: the capacity of a reservoir, bounded by a selected polyline, at each liquid level
+''' Reservoirs (border and levels kept in .rsv): the capacity of a reservoir, bounded by a selected polyline, at each liquid level
 ''' from From level to To level every Step: the volume between the level and the surface below
 ''' it (the design where there is one, else the topography: the second levels of the earthworks
 ''' grid .g), the water surface area and their ratio, the average depth. Apply writes the report
@@ -12,8 +12,26 @@ Partial Friend Class CapaA
 
     Private bx(), by() As Double, bn As Short
 
+    ''' <summary>The border and the levels of the last session, kept in the project's .rsv (from, to, step, count, then x, y a point).</summary>
     Private Sub CapaA_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Modebox.SelectedIndex = 0
+        If Not IO.File.Exists(project & ".rsv") Then Exit Sub
+        Dim v() As String = IO.File.ReadAllLines(project & ".rsv")
+        If v.Length < 4 + 2 * Val(v(Math.Min(3, v.Length - 1))) Then Exit Sub
+        Fromlevel.Text = v(0) : Tolevel.Text = v(1) : Steplevel.Text = v(2) : bn = Val(v(3))
+        ReDim bx(bn), by(bn)
+        For i As Integer = 1 To bn
+            bx(i) = Val(v(2 + 2 * i)) : by(i) = Val(v(3 + 2 * i))
+            Coorlist.Items.Add(makestring(bx(i), False) & "    " & makestring(by(i), False))
+        Next
+    End Sub
+
+    Private Sub CapaA_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Dim v As New List(Of String) From {Fromlevel.Text, Tolevel.Text, Steplevel.Text, CStr(bn)}
+        For i As Integer = 1 To bn
+            v.Add(makestring(bx(i), True)) : v.Add(makestring(by(i), True))
+        Next
+        IO.File.WriteAllLines(project & ".rsv", v.ToArray())
     End Sub
 
     Private Sub Modebox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Modebox.SelectedIndexChanged
