@@ -17,7 +17,7 @@ Partial Friend Class CapaA
         Modebox.SelectedIndex = 0
         If Not IO.File.Exists(project & ".rsv") Then Exit Sub
         Dim v() As String = IO.File.ReadAllLines(project & ".rsv")
-        If v.Length < 4 + 2 * Val(v(Math.Min(3, v.Length - 1))) Then Exit Sub
+        If v.Length < 4 OrElse v.Length < 4 + 2 * Val(v(3)) Then Exit Sub
         Fromlevel.Text = v(0) : Tolevel.Text = v(1) : Steplevel.Text = v(2) : bn = Val(v(3))
         ReDim bx(bn), by(bn)
         For i As Integer = 1 To bn
