@@ -1174,7 +1174,7 @@ Partial Friend Class RoadSection
 		RsRoads = db.OpenRecordset("SELECT * FROM roadslist WHERE ROAD='" & Globalvalue & "'")
 		' GeTAll is skipped whenever DontGetTAll is 1.
 		If (getparam.DontGetTAll = 0 Or StR = 0) And Not (getparam.DontGetTAll = 1) Then
-			GeTAll(EaCH2)
+			ROADS.GeTAll(EaCH2)
 		End If
 		If (GetAsyncKeyState(27) < 0) Then
 			printstatus("<Cancel>")

@@ -172,7 +172,7 @@ L:
             p1 = pn(0)
             p2 = pn(1)
             'UPDATE COORDS LIST
-            Call GEtRoadData(sectionNames, x, y, Direc, radi, INDEX0, Globalvalue, False, "")
+            Call GEtRoadData(sectionNames, x, y, Direc, radi, Nothing, INDEX0, Globalvalue, False, "")
             ' FindStation2 gives the distance along the road for the picked point. Nothing is
             ' added unless index5 comes back as 1.
             Call FindStation2(x, y, radi, INDEX0, p1, p2, Distance, index5)
