@@ -209,7 +209,7 @@ er:
                             ByVal FromSt As Double, ByVal ToSt As Double, ByRef Wtab As Object, ByVal nW As Integer,
                             ByRef p1s As Object, ByRef p1e As Object, ByVal n1 As Integer, ByRef p2s As Object, ByRef p2e As Object, ByVal n2 As Integer,
                             ByRef p3s As Object, ByRef p3e As Object, ByVal n3 As Integer, ByVal lenScale As Single, ByVal hScale As Single,
-                            ByVal FirstNum As Integer, ByVal Prefix As String, ByVal Named As Boolean)
+                            ByVal FirstNum As Integer, ByVal Prefix As String, ByVal Named As Boolean, Optional ByVal FileName As String = "")
         Try
             Dim ws As New List(Of Double()), lo As Double = Double.MaxValue
             For i As Integer = 1 To nW
@@ -241,7 +241,7 @@ er:
             Dim ex As Double = If(lenScale > 0 And hScale > 0, lenScale / hScale, 1)
             Dim th As Double = Math.Max(0.2, (ToSt - FromSt) / 100)
             FileClose(3)
-            FileOpen(3, AppPath & "\wall.dxf", OpenMode.Output)
+            FileOpen(3, If(FileName = "", AppPath & "\wall.dxf", FileName), OpenMode.Output)
             PrintLine(3, "0" & vbCrLf & "SECTION" & vbCrLf & "2" & vbCrLf & "ENTITIES")
             ProfileLine("exist", p1s, p1e, n1, FromSt, ToSt, ex)
             ProfileLine("basin", p2s, p2e, n2, FromSt, ToSt, ex)
@@ -309,6 +309,25 @@ er:
                          ByVal DxfType As Short, ByVal a1 As Short, ByVal a2 As Short, ByVal FirstNum As Short, ByVal Prefix As String)
         Dim none(nIP) As Single
         WallProfile(X, Y, none, r, none, nIP, FromSt, ToSt, Wtab, nW, frSt, frEl, nFr, bkSt, bkEl, nBk, exSt, exEl, nEx, lenScale, hScale, Math.Max(FirstNum, 0), Prefix, True)
+    End Sub
+
+    ''' <summary>
+    ''' The current wall's profile, as the walls vertical alignment screen shows it (its grids, its
+    ''' From and To and the format of the options), to FileName at the scales 1:lenScale, 1:hScale.
+    ''' </summary>
+    Public Sub WallDxf(ByVal FileName As String, ByVal lenScale As Single, ByVal hScale As Single)
+        Dim p As GeneralParameters.Parameters
+        Dim ip() As String, X(), Y() As Double, clo(), r(), clo2() As Single, n As Short
+        Dim wt(,) As String, nw, nb, ne, nl As Short, bs(), be(), es(), ee(), ls(), le() As Single
+        GlobalParams.generalParam.readparameters(p)
+        GEtWallData(ip, X, Y, clo, r, clo2, n, SpecialValue)
+        Longtdu.GetLocData(wt, nw, bs, be, nb, es, ee, ne, ls, le, nl)
+        Dim f As Single = Val(RoadsVAList.rtxtFrom.Text), t As Single = Val(RoadsVAList.rtxtTo.Text)
+        If p.FormatWall = 0 Then
+            WallProfile(X, Y, clo, r, clo2, n, f, t, wt, nw, es, ee, ne, bs, be, nb, ls, le, nl, lenScale, hScale, 0, "", False, FileName)
+        Else
+            WallProfile(X, Y, clo, r, clo2, n, f, t, wt, nw, es, ee, ne, bs, be, nb, ls, le, nl, lenScale, hScale, Math.Max(GetWallFirstTurnNum(SpecialValue), 0), GetWallPrefix(SpecialValue), True, FileName)
+        End If
     End Sub
 
     ''' <summary>The designed ground (surface .dor/.dri) every 5 m along the wall's alignment.</summary>
