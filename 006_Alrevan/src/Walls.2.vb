@@ -373,7 +373,7 @@ er:
             Dim prevS As Double = Double.NaN, prevO As Double
             For s As Double = 0 To tot + 0.0001 Step 1
                 Dim rs, ro, ins As Object
-                RoadCenterLine.OnCenterLine(wx, wy, wc, wr, wc2, nw, Math.Min(s, tot), 0, px, py, tot)
+                RoadCenterLine.OnCenterLine(wx, wy, wc, wr, wc2, nw, Math.Min(s, CDbl(tot)), 0, px, py, tot)
                 RoadCenterLine.Oncenterline2A(rx, ry, rc, rr, rc2, nr, px, py, rs, ro, ins)
                 If Not Double.IsNaN(prevS) Then
                     For ni As Integer = 1 To UBound(metuch5)
@@ -426,7 +426,7 @@ er:
                     st(k) = s : el(k) = z
                 End If
                 If s >= tot Then Exit Do
-                s = Math.Min(s + 5, tot)
+                s = Math.Min(s + 5, CDbl(tot))
             Loop
         Catch
         End Try
