@@ -445,18 +445,18 @@ er:
         Return l
     End Function
 
-    ''' <summary>The points (offset, level and the other columns) of one section of a section table.</summary>
+    ''' <summary>The rows of a section table whose station is st (stations are kept as text, "12.5" or "12.50").</summary>
     Private Function SectRows(ByVal table As String, ByVal st As Double) As List(Of Object())
         Dim l As New List(Of Object())
-        Dim qd As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Text; select * from " & table & " where trim(st)=[pSt] order by indexput")
-        qd.Parameters("pSt").Value = ConvertPoint(CSng(st))
-        Dim rs As DAO.Recordset = qd.OpenRecordset()
+        Dim rs As DAO.Recordset = db.OpenRecordset("select * from " & table & " order by indexput")
         Do While Not rs.EOF
-            Dim v(rs.Fields.Count - 1) As Object
-            For f As Integer = 0 To rs.Fields.Count - 1
-                v(f) = rs.Fields(f).Value
-            Next
-            l.Add(v)
+            If Math.Abs(Val(rs.Fields(0).Value & "") - st) < 0.005 Then
+                Dim v(rs.Fields.Count - 1) As Object
+                For f As Integer = 0 To rs.Fields.Count - 1
+                    v(f) = rs.Fields(f).Value
+                Next
+                l.Add(v)
+            End If
             rs.MoveNext()
         Loop
         rs.Close()
@@ -465,9 +465,11 @@ er:
 
     ''' <summary>Replaces the rows of station st in a section table.</summary>
     Private Sub PutSectRows(ByVal table As String, ByVal st As Double, ByVal rows As List(Of Object()))
-        Dim qd As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Text; delete * from " & table & " where trim(st)=[pSt]")
-        qd.Parameters("pSt").Value = ConvertPoint(CSng(st))
-        qd.Execute()
+        For Each v As Object() In SectRows(table, st)
+            Dim qd As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Text; delete * from " & table & " where st=[pSt]")
+            qd.Parameters("pSt").Value = v(0) & ""
+            qd.Execute()
+        Next
         Dim rs As DAO.Recordset = db.OpenRecordset(table, DAO.RecordsetTypeEnum.dbOpenDynaset)
         For Each v As Object() In rows
             rs.AddNew()
