@@ -1,0 +1,194 @@
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports Alrevan
+Imports XtremeCommandBars
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Begins behind the licence check. Start prepares what Main1 prepares before the check (a data
+''' folder AppPath holding the prototype files, the logger, the number culture, the NONAME
+''' project, the splash), creates the main window without its Load event, does what ew_Load and
+''' Main2 do after a passed check (the window's panes, the project's parameters and layers, the CAD
+''' stand-in and its drawing), and runs commands through the window's own dispatcher by their menu
+''' ids. Everything runs on one thread with a message loop, as the program's own thread.
+''' </summary>
+Module Session
+    Private window As ew
+    ''' <summary>The folder of the tests and of the program they reference.</summary>
+    Public ReadOnly Bin As String = Path.GetDirectoryName(GetType(Session).Assembly.Location)
+    Private ui As Control
+    Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private ReadOnly seen As New List(Of Form)
+    ''' <summary>Captions of the modal dialogs (message boxes included) that no test answered.</summary>
+    Public ReadOnly Unanswered As New List(Of String)
+
+    ''' <summary>Runs work on the program's thread (starting the program first) and rethrows its failure.</summary>
+    Sub Run(ByVal work As Action)
+        If ui Is Nothing Then
+            Dim ready As New ManualResetEvent(False)
+            Dim t As New Thread(Sub()
+                                    ui = New Control()
+                                    ui.CreateControl()
+                                    Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+                                    AddHandler timer.Tick, AddressOf AnswerDialogs
+                                    timer.Start()
+                                    ready.Set()
+                                    Application.Run()
+                                End Sub)
+            t.IsBackground = True
+            t.SetApartmentState(ApartmentState.STA)
+            t.Start()
+            ready.WaitOne()
+            ' The windows go while the display is there: Mono's finalizers fail without it.
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() ui.Invoke(New MethodInvoker(AddressOf CloseAll))
+            Run(AddressOf Start)
+        End If
+        Dim failure As Exception = Nothing
+        ui.Invoke(New MethodInvoker(Sub()
+                                        Try
+                                            work()
+                                        Catch ex As Exception
+                                            failure = ex
+                                        End Try
+                                    End Sub))
+        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    Private Sub Start()
+        ' As Main1 before the licence check.
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "AlrevanTests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(dir, "Log"))
+        For Each f As String In Directory.GetFiles(Session.Bin)
+            Dim n As String = Path.GetFileName(f)
+            If n.StartsWith("prototype.") OrElse n = "NONAME.tran" OrElse n.EndsWith(".prt") Then File.Copy(f, Path.Combine(dir, n))
+        Next
+        ROADS.FLAG_MainResize = True
+        LoggerDefs.g_AppLogger = New CLogger()
+        LoggerDefs.g_AppLogger.InitFromFile("")
+        GlobalFunctions.Init()
+        g_bStartingApplication = True
+        g_DefaultStartupProject = "NONAME"
+        AppPath = dir
+        project = AppPath & "\" & g_DefaultStartupProject
+        trueproject = project
+        swidth = Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsX(Screen.PrimaryScreen.Bounds.Width) / 9600.0#
+        sheight = Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsY(Screen.PrimaryScreen.Bounds.Height) / 7200.0#
+        sTwipsX = Microsoft.VisualBasic.Compatibility.VB6.TwipsPerPixelX()
+        sTwipsY = Microsoft.VisualBasic.Compatibility.VB6.TwipsPerPixelY()
+        TransArray()
+        a14 = True
+        CADFound = False
+        AcadLoadFlag = True
+        If Application.CurrentCulture.NumberFormat.NumberDecimalSeparator = "," Then
+            DecimalComma = True
+            Application.CurrentCulture = New CultureInfo("EN-US")
+        End If
+        AppVerName = "AlreVan " & GetType(ew).Assembly.GetName().Version.Major & "." & GetType(ew).Assembly.GetName().Version.Minor
+        AppVerEnum = eAutocadNetVer.AutoCAD2009
+        startdlg = New start()
+        startdlg.Show()
+        ' No licence check runs: the edition flags keep their defaults.
+
+        ' The main window as My.Application makes it, without its Load event, then what ew_Load
+        ' does after Main1.
+        window = Global.Alrevan.My.MyProject.Forms.ew
+        RemoveHandler window.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), window, GetType(ew).GetMethod("ew_Load", BindingFlags.Instance Or BindingFlags.NonPublic)), EventHandler)
+        AcadCommands.AcadCommnadsMode.InitAcadBackgroundWorker()
+        ' The pointer stays off the windows: under a still pointer Mono's ListView repeats MouseMove.
+        Cursor.Position = New Drawing.Point(0, 0)
+        window.StartPosition = FormStartPosition.Manual
+        window.Location = New Drawing.Point(1, 1)
+        window.Show()
+        window.checknonamefiles()
+        FileCopy(AppPath & "\prototype.prj", project & ".prj")
+        ControlFile = window.CommandBarsMain.ActiveMenuBar.Controls.Add(XTPControlType.xtpControlPopup, 0, "&File")
+        For i As Integer = 0 To 3
+            ControlRecent(i) = ControlFile.CommandBar.Controls.Add(XTPControlType.xtpControlButton, i + 1, "")
+            ControlRecent(i).Visible = False
+        Next
+        surfaceFrm = New TopographySurface_frm()
+        surfaceFrm.InitFormData(GlobalEnums.SurfacesType.Topography, False)
+        GlobalPanesHandleBottom = surfaceFrm.Handle.ToInt32()
+        surfaceFrm.Show()
+        surfaceFrm.Hide()
+        PanesBottom = window.DockingPaneManager.CreatePane(1, 200, GlobalParams.panesBottomHeight, XtremeDockingPane.DockingDirection.DockBottomOf, Nothing)
+        PanesBottom.Title = "Topography coordinates"
+        FileOpen(1, project & ".par", OpenMode.Input)
+        Input(1, di) : Input(1, dj) : Input(1, Nx) : Input(1, ny) : Input(1, lx) : Input(1, ly) : Input(1, lh)
+        FileClose(1)
+        Dim gp As GeneralParameters.Parameters
+        GlobalParams.generalParam.readparameters(gp)
+        FillSystemScale()
+        angleunits = gp.gunits
+        globalauto = gp.Autoc
+        If Not globalauto Then globalcounter = gp.fromc
+        LayersSettings.GetGlobalLayers(project, globalLayersList, pipelinesLayersList, layersNamesGlobal, AlreVanLayersNames, layersScaleIndex, isLayerOn, LayersName, GlobalParams.PrototypeLayersNum, LayersNum, True)
+        window.fillfileslist()
+        initborders()
+        zoomsf = 1
+        zoomse = 1
+        DegreesDistomat = gp.gunits
+        ' As Main2 without a project on the command line.
+        project = AppPath & "\prototype"
+        language = gp.lang
+        CrossFontName = gp.FontNameCross
+        GlobalParams.acadLaunchVersion = gp.acad14
+        AcadFunctions.acadload(GlobalParams.acadLaunchVersion)
+        AcadFunctions.loaddrawings()
+        startdlg.Close()
+        RestoreRecent()
+        g_bStartingApplication = False
+        project = AppPath & "\noname"
+    End Sub
+
+    ''' <summary>Runs a menu or toolbar command through the window's dispatcher, as its click does.</summary>
+    Sub Execute(ByVal id As Integer)
+        Dim e As New AxXtremeCommandBars._DCommandBarsEvents_ExecuteEvent(New CommandBarButton With {.Id = id})
+        GetType(ew).GetMethod("CommandBarsMain_Execute", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(window, New Object() {window.CommandBarsMain, e})
+        Pump(Function() True)
+    End Sub
+
+    ''' <summary>Answers the next modal dialog (a form's ShowDialog or a message box) with answer.</summary>
+    Sub Answer(ByVal answer As Action(Of Form))
+        answers.Enqueue(answer)
+    End Sub
+
+    ''' <summary>Lets the program handle its messages until done (or 20 s) and the CAD worker is idle.</summary>
+    Sub Pump(ByVal done As Func(Of Boolean))
+        Dim limit As Date = Now.AddSeconds(20)
+        Do
+            Application.DoEvents()
+            If done() AndAlso (AcadCommands.AcadBackgroundWorker Is Nothing OrElse Not AcadCommands.AcadBackgroundWorker.IsBusy) Then Exit Do
+            Thread.Sleep(10)
+        Loop While Now < limit
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The CAD stand-in's drawing: the entities of model space.</summary>
+    Function Drawing() As List(Of AcadStub.Entity)
+        Return DirectCast(acadapp, AcadStub.AcadApplication).ActiveDocument.ModelSpace.Cast(Of AcadStub.Entity).ToList()
+    End Function
+
+    Private Sub CloseAll()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            f.Dispose()
+        Next
+        If window IsNot Nothing Then window.Dispose()
+    End Sub
+
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If Not f.Modal OrElse seen.Contains(f) Then Continue For
+            seen.Add(f)
+            If answers.Count > 0 Then
+                answers.Dequeue()(f)
+            Else
+                Unanswered.Add(f.Text)
+                f.Close()
+            End If
+        Next
+    End Sub
+End Module

@@ -1,0 +1,57 @@
+Imports System.Globalization
+Imports System.Threading
+Imports Alrevan
+
+''' <summary>Rules of the code that every part of the program shares.</summary>
+Public Class SharedRulesTests
+
+    <Fact>
+    Public Sub SettingsAreTheCurrentProjectsPr1()
+        Session.Run(Sub()
+                        Dim saved As String = MODULE11.project
+                        Try
+                            MODULE11.project = MODULE11.AppPath & "\A"
+                            Dim p As GeneralParameters.Parameters
+                            p.lang = 3
+                            GlobalParams.generalParam.writeparameters(p)
+                            Assert.True(File.Exists(Path.Combine(MODULE11.AppPath, "A.pr1")))
+                            Dim q As GeneralParameters.Parameters
+                            MODULE11.project = MODULE11.AppPath & "\B"
+                            GlobalParams.generalParam.readparameters(q)
+                            Assert.Equal(0S, q.lang)
+                            MODULE11.project = MODULE11.AppPath & "\A"
+                            GlobalParams.generalParam.readparameters(q)
+                            Assert.Equal(3S, q.lang)
+                        Finally
+                            MODULE11.project = saved
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SurfaceFilesReadAsTheIfcExportWritesThem()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "AlrevanTests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "s.cor"), {"0 0 100", "10 0 200", "0 10 300"})
+        File.WriteAllLines(Path.Combine(dir, "s.tri"), {"2 0 1"})
+        Dim x(0), y(0) As Double, z(0) As Single, t1(0), t2(0), t3(0) As Integer, np, nt As Integer
+        GlobalFunctions.ReadFromFiles(x, y, z, t1, t2, t3, Path.Combine(dir, "s.cor"), Path.Combine(dir, "s.tri"), np, nt)
+        Assert.Equal({3, 1}, {np, nt})
+        Assert.Equal({300.0F, 100.0F, 200.0F}, {z(t1(1)), z(t2(1)), z(t3(1))})
+        Assert.Equal(10.0, x(t3(1)))
+    End Sub
+
+    <Fact>
+    Public Sub NumbersAreTextWithAPointInAnyCulture()
+        Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            Assert.Equal("12.5", GlobalStringFunctions.ConvertPoint("12,5"))
+            Assert.Equal("12.5", GlobalStringFunctions.ConvertPoint(12.5))
+            Assert.Equal("12.50", GlobalStringFunctions.makestring(12.5))
+            Assert.Equal("1234.500", GlobalStringFunctions.makeC("1234,5"))
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,39 @@
+Imports System.Diagnostics
+Imports Alrevan
+
+''' <summary>The start (the README's command, the licence check) and the main window's dispatcher.</summary>
+Public Class StartTests
+
+    <Fact>
+    Public Sub ReadmeStartEndsAtTheRefusedLicence()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "AlrevanTests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        For Each f As String In Directory.GetFiles(Session.Bin)
+            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        File.WriteAllText(Path.Combine(dir, "AlreVan 10.lic"), "licence")
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", "Alrevan.exe") With {.WorkingDirectory = dir, .UseShellExecute = False})
+            Dim ended As Boolean = p.WaitForExit(120000)
+            If Not ended Then p.Kill()
+            Assert.True(ended, "the program did not end at the licence check")
+            Assert.Equal(0, p.ExitCode)
+        End Using
+        Dim log As String = File.ReadAllText(Path.Combine(dir, "Log", "ErrorLog.log"))
+        Assert.Contains("Start Loading AlreVan", log)
+        Assert.Contains("Licence refused", log)
+        Assert.DoesNotContain("Finish  Loading", log)
+        Assert.False(File.Exists(Path.Combine(dir, "NONAME.prj")), "the main window was built")
+    End Sub
+
+    <Fact>
+    Public Sub DispatcherOpensTheCommandsPanelDocked()
+        Session.Run(Sub()
+                        Session.Execute(1017) ' Geometry, Locate point, by Azimuth
+                        Assert.NotNull(MODULE11.Locazi)
+                        Assert.False(MODULE11.Locazi.TopLevel)
+                        Assert.Same(Global.Alrevan.My.MyProject.Forms.ew, MODULE11.Locazi.TopLevelControl)
+                        Assert.True(MODULE11.Locazi.Visible)
+                        Assert.Equal("Locate Point by Azimuth", MODULE11.PanesRight.Title)
+                    End Sub)
+    End Sub
+End Class
