@@ -61,7 +61,7 @@ Module TcoorDcoorFunctions
                     ' them.
                     If findh <> -5000.0# Then
                         findh = findh + newdh
-                        myark.SubItems(3).Text = make3(findh)
+                        myark.SubItems(3).Text = makeC(findh)
                         'update data in list of tcoor/dcoor
                         '*************************************************************************************
                         MyTopo.updateRowToTDlist(mylist.Items(i), items, i)
