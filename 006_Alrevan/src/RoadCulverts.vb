@@ -71,7 +71,7 @@ L0: ErrorMsg()
 		For i = 0 To UBound(CurrentRoadCulverts.CulvertsArray(indc).Dimensions)
 			If CurrentRoadCulverts.CulvertsArray(indc).Dimensions(i) <> "" Then
 				DimensionsList.AddItem("", 0)
-				DimensionsList.set_TextMatrix(i, 0, CurrentRoadCulverts.CulvertsArray(indc).Dimensions(i))
+				DimensionsList.set_TextMatrix(DimensionsList.Rows - 1, 0, CurrentRoadCulverts.CulvertsArray(indc).Dimensions(i))
 			End If
 		Next 
 		' Keep one blank row at the end of the dimensions grid for a new entry.
