@@ -167,6 +167,19 @@ Module Session
         Application.DoEvents()
     End Sub
 
+    ''' <summary>The shown panel of type T docked in the main window (a pane's window).</summary>
+    Function Panel(Of T As Control)() As T
+        Dim found As T = Nothing
+        Dim look As Action(Of Control) = Sub(c As Control)
+                                             For Each k As Control In c.Controls
+                                                 If found Is Nothing AndAlso TypeOf k Is T AndAlso k.Visible Then found = DirectCast(k, T)
+                                                 look(k)
+                                             Next
+                                         End Sub
+        look(window)
+        Return found
+    End Function
+
     ''' <summary>The CAD stand-in's drawing: the entities of model space.</summary>
     Function Drawing() As List(Of AcadStub.Entity)
         Return DirectCast(acadapp, AcadStub.AcadApplication).ActiveDocument.ModelSpace.Cast(Of AcadStub.Entity).ToList()
