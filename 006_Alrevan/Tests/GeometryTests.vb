@@ -7,8 +7,7 @@ Public Class GeometryTests
     ''' Opens the panel of the command, fills its rows from the top ("x,y" for a point row, a value
     ''' otherwise, rows split by "|"), presses Compute and gives the panel and its result text.
     ''' </summary>
-    Friend Shared Function Compute(ByVal id As Integer, ByVal rows As String, Optional ByVal units As Short = 1) As CogoPanel
-        angleunits = units
+    Friend Shared Function Compute(ByVal id As Integer, ByVal rows As String) As CogoPanel
         Session.Execute(id)
         Dim panel As CogoPanel = Session.Panel(Of CogoPanel)()
         Dim values As New Queue(Of String)(rows.Split("|"c))
@@ -47,11 +46,27 @@ Public Class GeometryTests
     End Sub
 
     <Fact>
-    Public Sub AnglesFollowTheUnitsOfTheSettings()
+    Public Sub AnglesFollowTheUnitsChosenInGeometryParameters()
         Session.Run(Sub()
-                        Assert.Contains("Point: X 100.000  Y 0.000", Compute(1017, "0,0|100|100", 0).Result.Text)
-                        Assert.Contains("Point: X 70.711  Y 70.711", Compute(1017, "0,0|45|100", 1).Result.Text)
+                        Try
+                            SetUnits(grads:=True)
+                            Dim p As GeneralParameters.Parameters
+                            GlobalParams.generalParam.readparameters(p)
+                            Assert.Equal(0S, p.gunits)
+                            Assert.Contains("Point: X 100.000  Y 0.000", Compute(1017, "0,0|100|100").Result.Text)
+                        Finally
+                            SetUnits(grads:=False)
+                        End Try
+                        Assert.Contains("Point: X 70.711  Y 70.711", Compute(1017, "0,0|45|100").Result.Text)
                     End Sub)
+    End Sub
+
+    Private Shared Sub SetUnits(ByVal grads As Boolean)
+        Session.Execute(1022)
+        Dim panel As GparamA = Session.Panel(Of GparamA)()
+        panel.Grads.Checked = grads
+        panel.Degrees.Checked = Not grads
+        panel.okbutton.PerformClick()
     End Sub
 
     <Fact>
