@@ -153,23 +153,28 @@ Public Module RoadLongt
     Public Sub GetLongData(ByRef X As Object, ByRef Y As Object, ByRef clo As Object, ByRef r As Object, ByRef clo2 As Object, ByVal nIP As Integer, ByVal flag As Object,
                            ByRef st As Object, ByRef el As Object, ByRef n As Object, ByVal gFile As Object, ByVal pointsFile As Object, ByVal trianglesFile As Object,
                            Optional ByVal interval As Object = 5, Optional ByVal flag2 As Object = 0, Optional ByVal s As Object = "")
+        SampleProfile(X, Y, clo, r, clo2, nIP, 0, st, el, n, CStr(pointsFile), CStr(trianglesFile), Val(interval & ""))
+    End Sub
+
+    ''' <summary>The ground profile along the line at offset off (as RoadCenterLine.OnCenterLine takes it) of a centre line.</summary>
+    Public Sub SampleProfile(ByRef X As Object, ByRef Y As Object, ByRef clo As Object, ByRef r As Object, ByRef clo2 As Object, ByVal nIP As Integer, ByVal off As Double,
+                             ByRef st As Object, ByRef el As Object, ByRef n As Object, ByVal pointsFile As String, ByVal trianglesFile As String, ByVal interval As Double)
         Dim px(), py() As Double, pz() As Single, t1(), t2(), t3() As Integer, np, nt As Object
         Dim xs() As Single = {0}, ys() As Single = {0}
         n = 0
         EXIT5 = False
         Try
             If nIP < 2 Then EXIT5 = True : GoTo done
-            GlobalFunctions.ReadFromFiles(px, py, pz, t1, t2, t3, CStr(pointsFile), CStr(trianglesFile), np, nt)
+            GlobalFunctions.ReadFromFiles(px, py, pz, t1, t2, t3, pointsFile, trianglesFile, np, nt)
             If nt = 0 Then EXIT5 = True : GoTo done
             Dim ox, oy, total As Object
             RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, 0, 0, ox, oy, total)
-            Dim stp As Double = Val(interval & "")
-            If stp <= 0 Then stp = 5
+            Dim stp As Double = If(interval > 0, interval, 5)
             Dim k As Integer = 0
             Dim d As Double = 0
             Do
                 If d > total Then d = total
-                RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, d, 0, ox, oy, total)
+                RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, d, off, ox, oy, total)
                 Dim h As Single = Level3(ox, oy, px, py, pz, t1, t2, t3)
                 If h <> -5000 Then
                     k += 1
