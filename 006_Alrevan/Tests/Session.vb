@@ -180,6 +180,26 @@ Module Session
         Return found
     End Function
 
+    ''' <summary>The file of the current project with this extension (".rod"), found in any letter case.</summary>
+    Function ProjectFile(ByVal ext As String) As String
+        Dim name As String = Path.GetFileName(project.Replace("\", "/")) & ext
+        Return Directory.GetFiles(AppPath).FirstOrDefault(Function(f) String.Equals(Path.GetFileName(f), name, StringComparison.OrdinalIgnoreCase))
+    End Function
+
+    ''' <summary>The rows of a query on one of the project's databases, each value as text.</summary>
+    Function Rows(ByVal ext As String, ByVal sql As String) As List(Of String())
+        Dim result As New List(Of String())
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & ProjectFile(ext))
+            c.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand(sql, c), r As Mono.Data.Sqlite.SqliteDataReader = cmd.ExecuteReader()
+                While r.Read()
+                    result.Add(Enumerable.Range(0, r.FieldCount).Select(Function(i) Convert.ToString(r.GetValue(i), Globalization.CultureInfo.InvariantCulture)).ToArray())
+                End While
+            End Using
+        End Using
+        Return result
+    End Function
+
     ''' <summary>The CAD stand-in's drawing: the entities of model space.</summary>
     Function Drawing() As List(Of AcadStub.Entity)
         Return DirectCast(acadapp, AcadStub.AcadApplication).ActiveDocument.ModelSpace.Cast(Of AcadStub.Entity).ToList()
