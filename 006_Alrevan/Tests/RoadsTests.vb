@@ -28,27 +28,52 @@ Public Class RoadsTests
                     End Sub)
     End Sub
 
+    ''' <summary>A new road with the IPs (0,0), (100,0) radius 50 with the clothoids given, (100,100), computed in its pane.</summary>
+    Friend Shared Function Alignment(ByVal clothoid As String) As CenterA
+        Dim road() As String = NewRoad()
+        Session.Execute(701)
+        Dim c As CenterA = Session.Panel(Of CenterA)()
+        c.Roadselect.SelectedIndex = c.Roadselect.Items.IndexOf(road(1))
+        c.IPGrid.Rows = 4
+        Dim ips()() As String = {New String() {"A", "0", "0", "", "", ""}, New String() {"B", "100", "0", "50", clothoid, clothoid}, New String() {"C", "100", "100", "", "", ""}}
+        For r As Integer = 1 To 3
+            For k As Integer = 0 To 5
+                c.IPGrid.set_TextMatrix(r, k, ips(r - 1)(k))
+            Next
+        Next
+        c.Computebutton.PerformClick()
+        Return c
+    End Function
+
     <Theory>
     <InlineData("", "50.00 50.00 128.54 128.54", "178.54")>
     <InlineData("20", "39.68 59.68 118.22 138.22", "177.90")>
     Public Sub AlignmentGivesTheCurvePointsOfAnIP(ByVal clothoid As String, ByVal points As String, ByVal length As String)
         Session.Run(Sub()
-                        Dim road() As String = NewRoad()
-                        Session.Execute(701)
-                        Dim c As CenterA = Session.Panel(Of CenterA)()
-                        c.Roadselect.SelectedIndex = c.Roadselect.Items.IndexOf(road(1))
-                        c.IPGrid.Rows = 4
-                        Dim ips()() As String = {New String() {"A", "0", "0", "", "", ""}, New String() {"B", "100", "0", "50", clothoid, clothoid}, New String() {"C", "100", "100", "", "", ""}}
-                        For r As Integer = 1 To 3
-                            For k As Integer = 0 To 5
-                                c.IPGrid.set_TextMatrix(r, k, ips(r - 1)(k))
-                            Next
-                        Next
-                        c.Computebutton.PerformClick()
+                        Dim c As CenterA = Alignment(clothoid)
                         Assert.Equal(points, String.Join(" ", Enumerable.Range(3, 4).Select(Function(k) c.ElemGrid.get_TextMatrix(1, k))))
                         Assert.Equal(length, c.dist2.Text)
                         c.okbutton.PerformClick()
-                        Assert.Equal({"A", "B", "C"}, Session.Rows(".rod", "select ip from centerlines where road = '" & road(0) & "' order by indexput").Select(Function(r) r(0)))
+                        Assert.Equal({"A", "B", "C"}, Session.Rows(".rod", "select ip from centerlines where road = '" & ROADS.Globalvalue & "' order by indexput").Select(Function(r) r(0)))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StationAndOffsetToCoordinatesAndBackFromAPick()
+        Session.Run(Sub()
+                        Alignment("").okbutton.PerformClick()
+                        Session.Execute(702)
+                        Dim s As RStaCompA = Session.Panel(Of RStaCompA)()
+                        s.Roadselect.SelectedIndex = s.Roadselect.Items.Count - 1
+                        s.CoordGrid.Rows = 2
+                        s.CoordGrid.set_TextMatrix(1, 1, "60")
+                        s.CoordGrid.set_TextMatrix(1, 2, "-5")
+                        s.ToCoord.PerformClick()
+                        Assert.Equal({"58.94", "5.90"}, {s.CoordGrid.get_TextMatrix(1, 3), s.CoordGrid.get_TextMatrix(1, 4)})
+                        AcadStub.Input.Add(New Double() {58.94, 5.897, 0})
+                        s.Pickbutton.PerformClick()
+                        Dim last As Integer = Enumerable.Range(1, s.CoordGrid.Rows - 1).Last(Function(r) s.CoordGrid.get_TextMatrix(r, 3) <> "")
+                        Assert.Equal({"60.00", "-5.00"}, {s.CoordGrid.get_TextMatrix(last, 1), s.CoordGrid.get_TextMatrix(last, 2)})
                     End Sub)
     End Sub
 End Class

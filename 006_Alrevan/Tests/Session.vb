@@ -65,6 +65,9 @@ Module Session
             Dim n As String = Path.GetFileName(f)
             If n.StartsWith("prototype.") OrElse n = "NONAME.tran" OrElse n.EndsWith(".prt") Then File.Copy(f, Path.Combine(dir, n))
         Next
+        ' The drawing program the setup wizard chose (the shipped settings name none).
+        Dim settings As String = Path.Combine(dir, "prototype.pr1")
+        File.WriteAllText(settings, File.ReadAllText(settings).Replace("<acad14>0</acad14>", "<acad14>2022</acad14>"))
         ROADS.FLAG_MainResize = True
         LoggerDefs.g_AppLogger = New CLogger()
         LoggerDefs.g_AppLogger.InitFromFile("")

@@ -34,6 +34,7 @@ Public Class StartTests
                         Assert.Same(Global.Alrevan.My.MyProject.Forms.ew, MODULE11.Locazi.TopLevelControl)
                         Assert.True(MODULE11.Locazi.Visible)
                         Assert.Equal("Locate Point by Azimuth", MODULE11.PanesRight.Title)
+                        Assert.True(MODULE11.CADFound)
                     End Sub)
     End Sub
 End Class
