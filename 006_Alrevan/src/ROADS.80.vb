@@ -287,15 +287,15 @@ Partial Module ROADS
         If W191 <> 0 And W191 <> 100 And L <> 7 Then
             Select Case W19
                 Case 0
-                    strline = RoadSect.AllLayers.Item(W191).LayerName
+                    strline = RoadSect.AllLayers(W191).LayerName
                     table = strline
                     layerType = 0
                 Case 1
-                    strline = RoadSect.AllDesignLayers.Item(W191).LayerName
+                    strline = RoadSect.AllDesignLayers(W191).LayerName
                     table = strline
                     layerType = 1
                 Case 2
-                    strline = RoadSect.AllStructureLayers.Item(W191).LayerName
+                    strline = RoadSect.AllStructureLayers(W191).LayerName
                     table = strline
                     layerType = 2
             End Select

@@ -677,7 +677,7 @@ L0: Err.Clear()
         tblName = "Tstructure1"
         tblGrid = TpStruc
         ROADS.FillAllTbls2(db, tblName, tblGrid)
-        RoadEXTRAC.ShowTypical()
+        ShowTypical()
         FILLcODE()
 
         tblGrid.Redraw = True

@@ -163,8 +163,8 @@ L:
         Dim INDEX0 As Short
         Dim Distance As Single
         Dim sectionNames() As String
-        Dim tmppar As New DataParams
-        GetParameters(tmppar)
+        Dim tmppar As New GeneralParameters.Parameters
+        generalParam.readparameters(tmppar)
         ' The wall index is read before the Try, so a failure in GetParameters is not swallowed
         ' here.
         InDex7 = tmppar.WallIndex
@@ -185,7 +185,7 @@ L:
                 ' Rows stay ordered by station. A blank row goes before the first row with a
                 ' larger station, and the new station is written into it.
                 For rowIndex = 1 To TypicalList.Rows - 1
-                    If CSng(alpha.ConvertPoint(TypicalList.get_TextMatrix(rowIndex, 1))) > CSng(alpha.ConvertPoint(Station)) Then
+                    If CSng(ConvertPoint(TypicalList.get_TextMatrix(rowIndex, 1))) > CSng(ConvertPoint(Station)) Then
                         TypicalList.AddItem("", rowIndex)
                         ' A row without an id gets "r" plus the next counter, for example INDEX6 =
                         ' 4 gives "r5". The counter is written to the parameters at once, so ids
