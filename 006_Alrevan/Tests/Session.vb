@@ -20,7 +20,7 @@ Module Session
     ''' <summary>The folder of the tests and of the program they reference.</summary>
     Public ReadOnly Bin As String = Path.GetDirectoryName(GetType(Session).Assembly.Location)
     Private ui As Control
-    Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private ReadOnly answers As New List(Of KeyValuePair(Of String, Action(Of Form)))
     Private ReadOnly seen As New List(Of Form)
     ''' <summary>Captions of the modal dialogs (message boxes included) that no test answered.</summary>
     Public ReadOnly Unanswered As New List(Of String)
@@ -54,6 +54,7 @@ Module Session
                                             failure = ex
                                         End Try
                                     End Sub))
+        answers.Clear()
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
@@ -119,6 +120,7 @@ Module Session
         surfaceFrm.Hide()
         PanesBottom = window.DockingPaneManager.CreatePane(1, 200, GlobalParams.panesBottomHeight, XtremeDockingPane.DockingDirection.DockBottomOf, Nothing)
         PanesBottom.Title = "Topography coordinates"
+        window.Text = AppVerName & "\Standard- " & project ' no edition flag is set without a licence
         FileOpen(1, project & ".par", OpenMode.Input)
         Input(1, di) : Input(1, dj) : Input(1, Nx) : Input(1, ny) : Input(1, lx) : Input(1, ly) : Input(1, lh)
         FileClose(1)
@@ -154,10 +156,32 @@ Module Session
         Pump(Function() True)
     End Sub
 
-    ''' <summary>Answers the next modal dialog (a form's ShowDialog or a message box) with answer.</summary>
-    Sub Answer(ByVal answer As Action(Of Form))
-        answers.Enqueue(answer)
+    ''' <summary>
+    ''' Answers the next modal dialog (a form's ShowDialog, a file dialog or a message box) whose
+    ''' caption begins with title. Other dialogs are closed unanswered (Cancel).
+    ''' </summary>
+    Sub Answer(ByVal title As String, ByVal answer As Action(Of Form))
+        answers.Add(New KeyValuePair(Of String, Action(Of Form))(title, answer))
     End Sub
+
+    ''' <summary>Types the file name into an open or save dialog (Mono's) and presses its Open or Save button.</summary>
+    Sub ChooseFile(ByVal dialog As Form, ByVal name As String)
+        Dim all As New List(Of Control)
+        Dim walk As Action(Of Control) = Sub(c As Control)
+                                             all.Add(c)
+                                             For Each k As Control In c.Controls
+                                                 walk(k)
+                                             Next
+                                         End Sub
+        walk(dialog)
+        all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).Text = name
+        all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+    End Sub
+
+    ''' <summary>The texts of a form and all its controls, joined by "|".</summary>
+    Function Texts(ByVal c As Control) As String
+        Return c.Text & String.Concat(c.Controls.Cast(Of Control).Select(Function(k) "|" & Texts(k)))
+    End Function
 
     ''' <summary>Lets the program handle its messages until done (or 20 s) and the CAD worker is idle.</summary>
     Sub Pump(ByVal done As Func(Of Boolean))
@@ -219,8 +243,11 @@ Module Session
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If Not f.Modal OrElse seen.Contains(f) Then Continue For
             seen.Add(f)
-            If answers.Count > 0 Then
-                answers.Dequeue()(f)
+            Dim i As Integer = answers.FindIndex(Function(a) f.Text.StartsWith(a.Key))
+            If i >= 0 Then
+                Dim answer As Action(Of Form) = answers(i).Value
+                answers.RemoveAt(i)
+                answer(f)
             Else
                 Unanswered.Add(f.Text)
                 f.Close()
