@@ -8,7 +8,8 @@ Partial Friend Class VerticalAlignmentListA
     Private Sub SaveProfile(ByVal g As Object, ByVal table As String, ByVal withTT As Boolean)
         Dim p As GeneralParameters.Parameters
         GlobalParams.generalParam.readparameters(p)
-        db.Execute("delete * from " & table & " where road='" & Replace(Globalvalue, "'", "''") & "'")
+        Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pR Text; delete * from " & table & " where road=[pR]")
+        q.Parameters(0).Value = Globalvalue : q.Execute()
         Dim rs As DAO.Recordset = db.OpenRecordset(table, DAO.RecordsetTypeEnum.dbOpenDynaset)
         Dim k As Integer = 0
         For r As Integer = 1 To g.Rows - 1
@@ -76,7 +77,8 @@ e:
         SaveProfile(Longtdu.sdflexBasin, "wallDES", False)
         SaveProfile(Longtdu.sdflexElevations, "wallelev", False)
         Globalvalue = keep
-        db.Execute("delete * from walldata where road='" & Replace(SpecialValue, "'", "''") & "'")
+        Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pR Text; delete * from walldata where road=[pR]")
+        q.Parameters(0).Value = SpecialValue : q.Execute()
         Dim rs As DAO.Recordset = db.OpenRecordset("walldata", DAO.RecordsetTypeEnum.dbOpenDynaset)
         With Longtdu.sdflexWallData
             For r As Integer = 1 To .Rows - 1
