@@ -12,7 +12,6 @@ Partial Module ROADS
         Dim G As Object
         Dim rscomm1 As DAO.Recordset
         Dim i As Short, element1 As Short, smoothnum As Short
-        Dim ca() As String, cb(), cc() As Double, ce(), cf(), cg() As Single, ch As Short
         Dim Acomm1 As String
         ' Reset first so that every early exit reports no match on either side.
         foundl = 0 : foundr = 0
