@@ -177,4 +177,120 @@ e:
 e:
         Err.Clear()
     End Sub
+
+    ''' <summary>Set when a guard rail value of the shown section changed (saved with the section).</summary>
+    Public ChangeGuardrails As Boolean
+    ''' <summary>Which slopes the slopes inheritance dialog works on: 1 design, 2 structure.</summary>
+    Public SlopeSender As Short
+
+    ''' <summary>The slope (percent) of every point of a section (slots 0..80, centre 40) from the next point toward the centre.</summary>
+    Public Sub ComputeAllSlopes(ByRef xh() As Single, ByRef h() As Single, ByRef sl() As Single)
+        If sl Is Nothing OrElse UBound(sl) < UBound(xh) Then ReDim sl(UBound(xh))
+        For i As Integer = 0 To UBound(xh)
+            sl(i) = 0
+            If xh(i) = 0 And h(i) = 0 Then Continue For
+            Dim stp As Integer = If(i < 40, 1, -1)
+            Dim j As Integer = i + stp
+            Do While j >= 0 And j <= UBound(xh) AndAlso xh(j) = 0 And h(j) = 0 And j <> 40
+                j += stp
+            Loop
+            If i <> 40 And j >= 0 And j <= UBound(xh) AndAlso xh(j) <> xh(i) Then sl(i) = (h(i) - h(j)) / Math.Abs(xh(i) - xh(j)) * 100
+        Next
+    End Sub
+
+    ''' <summary>A slope as it is stored: the number with two decimals, "" for none.</summary>
+    Public Function xsectslopes(ByVal s As String) As String
+        If Trim(s) = "" OrElse Not IsNumeric(ConvertPoint(s)) Then Return ""
+        Return makestring(Math.Round(CDbl(ConvertPoint(s)), 2), False)
+    End Function
+
+    ''' <summary>Puts the design point of the current record (offset, level, cover, slope) in its slot (indexput - 1).</summary>
+    Public Sub GetSeCutOnly(ByRef rs As DAO.Recordset, ByRef xg() As Single, ByRef g() As Single, ByRef slope As Single, ByRef cover() As Short, ByRef xh2() As Single, ByRef h2() As Single)
+        On Error Resume Next
+        Dim i As Integer = rs.Fields("INDEXPUT").Value - 1
+        If i < 0 Or i > UBound(xh2) Then Exit Sub
+        xh2(i) = MyCsng(ConvertPoint(rs.Fields("offset").Value & ""))
+        h2(i) = MyCsng(ConvertPoint(rs.Fields("Elevation").Value & ""))
+        If Not IsDBNull(rs.Fields("Cover").Value) Then cover(i) = Val(rs.Fields("Cover").Value & "")
+        If Not IsDBNull(rs.Fields("Slope").Value) Then slope = MyCsng(ConvertPoint(rs.Fields("Slope").Value & ""))
+    End Sub
+
+    ''' <summary>The side slopes of a station from its variable slopes (first height step: left cut, left fill, right cut, right fill in s(1..4)); False when it has none.</summary>
+    Public Function GetSide2(ByRef s() As Single, ByVal st As String) As Boolean
+        Dim v As RoadLayout.VarSlopes
+        v.Initialize()
+        RoadSect.GetSideAt(MyCsng(ConvertPoint(st)), v)
+        If Trim(v.Lslope1(1) & v.Lslope2(1) & v.Rslope1(1) & v.Rslope2(1)) = "" Then Return False
+        s(1) = MyCsng(ConvertPoint(v.Lslope1(1))) : s(2) = MyCsng(ConvertPoint(v.Lslope2(1)))
+        s(3) = MyCsng(ConvertPoint(v.Rslope1(1))) : s(4) = MyCsng(ConvertPoint(v.Rslope2(1)))
+        Return True
+    End Function
+
+    ''' <summary>Copies a section record (all its arrays) into another.</summary>
+    Public Sub TypeClone(ByRef a As SectionDes3, ByRef b As SectionDes3)
+        b = a
+        If a.offset IsNot Nothing Then b.offset = a.offset.Clone() : b.Elev = a.Elev.Clone() : b.INDEXPUT = a.INDEXPUT.Clone() : b.Cover = a.Cover.Clone() : b.WALL = a.WALL.Clone()
+        If a.Slope IsNot Nothing Then b.Slope = a.Slope.Clone()
+        If a.SlopeIN IsNot Nothing Then b.SlopeIN = a.SlopeIN.Clone()
+        If a.sublayer IsNot Nothing Then b.sublayer = a.sublayer.Clone()
+    End Sub
+
+    ''' <summary>The level of the pipe profile (stations st, levels el, 1..n) at a station, as the gas profile runs straight between its points.</summary>
+    Public Function OnGAS2A(ByRef st As Object, ByRef el As Object, ByRef d As Object, ByVal n As Short, ByVal station As Single) As Single
+        Dim z As Object = 0
+        RoadLongt.OnLong(st, el, n, station, z)
+        Return z
+    End Function
+
+    ''' <summary>The gas pipe's level at a station (level), its top (gasHeight: level plus the diameter in mm) and the diameter (gas).</summary>
+    Public Sub OnGAS3(ByRef st As Object, ByRef el As Object, ByRef tt As Object, ByVal n As Short, ByRef dia As Object, ByRef typ As Object, ByRef gas As Object, ByRef gasHeight As Object, ByRef level As Object, ByVal station As Single)
+        Dim z As Object = 0
+        RoadLongt.OnLong(st, el, n, station, z)
+        level = z
+        gas = 0
+        For i As Integer = 1 To n - 1
+            If station >= st(i) And station <= st(i + 1) Then gas = dia(i) : Exit For
+        Next
+        gasHeight = level + gas / 1000
+    End Sub
+
+    ''' <summary>The design profile as saved in the roads database (LONGDES): stations, levels and curve lengths (1..n).</summary>
+    Public Sub getdesigndata2(ByRef st() As Single, ByRef el() As Single, ByRef tt() As Single, ByRef n As Short, ByVal side As Short, ByRef a As Object, ByRef b As Object, ByRef c As Object)
+        n = 0
+        Try
+            Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pR Text; select distinct road,ST,ELEVATION,tt,INDEXPUT from LONGDES WHERE road=[pR] ORDER BY INDEXPUT")
+            q.Parameters(0).Value = Globalvalue
+            Dim rs As DAO.Recordset = q.OpenRecordset()
+            ReDim st(0), el(0), tt(0)
+            Do While Not rs.EOF
+                If Trim(rs.Fields(1).Value & "") <> "" Then
+                    n += 1
+                    ReDim Preserve st(n) : ReDim Preserve el(n) : ReDim Preserve tt(n)
+                    st(n) = MyCsng(ConvertPoint(rs.Fields(1).Value & "")) : el(n) = MyCsng(ConvertPoint(rs.Fields(2).Value & ""))
+                    tt(n) = MyCsng(ConvertPoint(rs.Fields(3).Value & ""))
+                End If
+                rs.MoveNext()
+            Loop
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>Moves each station's section arrays so that its offset 0 point is the centre slot (40, grid row 41).</summary>
+    Public Sub MoveZeroSegments(ByRef s() As StrSubStations, ByVal n As Short)
+        For i As Integer = 1 To n
+            If s(i).offset Is Nothing Then Continue For
+            Dim z As Integer = -1
+            For j As Integer = 0 To 80
+                If s(i).offset(j) = 0 And s(i).Elev(j) <> 0 Then z = j : Exit For
+            Next
+            Dim d As Integer = 40 - z
+            If z < 0 Or d = 0 Then Continue For
+            Dim o(80), e(80) As Single, l(80) As TemplLay, x(80) As Int16
+            For j As Integer = 0 To 80
+                Dim k As Integer = j - d
+                If k >= 0 And k <= 80 Then o(j) = s(i).offset(k) : e(j) = s(i).Elev(k) : l(j) = s(i).Layers_Renamed(k) : x(j) = s(i).INDEXPUT(k)
+            Next
+            s(i).offset = o : s(i).Elev = e : s(i).Layers_Renamed = l : s(i).INDEXPUT = x
+        Next
+    End Sub
 End Module
