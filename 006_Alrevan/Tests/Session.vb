@@ -72,6 +72,11 @@ Module Session
         ROADS.FLAG_MainResize = True
         LoggerDefs.g_AppLogger = New CLogger()
         LoggerDefs.g_AppLogger.InitFromFile("")
+        ' The program's log4net settings (its .exe.config), its file in the data folder's Log.
+        log4net.Config.XmlConfigurator.Configure(New FileInfo(Path.Combine(Bin, "Alrevan.exe.config")))
+        Dim fileAppender As log4net.Appender.FileAppender = DirectCast(log4net.LogManager.GetRepository().GetAppenders()(0), log4net.Appender.FileAppender)
+        fileAppender.File = Path.Combine(dir, "Log", "ErrorLog.log")
+        fileAppender.ActivateOptions()
         GlobalFunctions.Init()
         g_bStartingApplication = True
         g_DefaultStartupProject = "NONAME"
@@ -146,7 +151,9 @@ Module Session
         startdlg.Close()
         RestoreRecent()
         g_bStartingApplication = False
-        project = AppPath & "\noname"
+        ' Main2 names the session's project "noname"; its files are NONAME.* (ew_Load, Main1), which
+        ' only a case-blind file system finds under that name.
+        project = AppPath & "\" & g_DefaultStartupProject
     End Sub
 
     ''' <summary>Runs a menu or toolbar command through the window's dispatcher, as its click does.</summary>
@@ -162,6 +169,12 @@ Module Session
     ''' </summary>
     Sub Answer(ByVal title As String, ByVal answer As Action(Of Form))
         answers.Add(New KeyValuePair(Of String, Action(Of Form))(title, answer))
+    End Sub
+
+    ''' <summary>Clicks a toolbar button as the user does: its Click and its toolbar's ItemClicked (Mono's PerformClick raises only the first).</summary>
+    Sub Click(ByVal item As ToolStripItem)
+        item.PerformClick()
+        GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(item.Owner, New Object() {New ToolStripItemClickedEventArgs(item)})
     End Sub
 
     ''' <summary>Types the file name into an open or save dialog (Mono's) and presses its Open or Save button.</summary>
