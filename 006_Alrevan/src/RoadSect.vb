@@ -8,7 +8,7 @@ Option Explicit On
 ''' section drawings. Section arrays hold slots 0..80 (grid rows 1..81, centre slot 40); a slot
 ''' whose offset and level are both 0 is empty.
 ''' </summary>
-Module RoadSect
+Partial Module RoadSect
 
     ''' <summary>A section layer: name, shown or not, colour.</summary>
     Public Structure SectLayer
