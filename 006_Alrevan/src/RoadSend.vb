@@ -7,7 +7,7 @@ Option Explicit On
 ''' stations and names (1-based); when a send was prepared (Tab1 set by SendForAll or a closure
 ''' box), the value is copied from the shown section to the chosen ones: the column colL (value
 ''' vall, or the shown section's own when none), or all the rows of Tab1 at the station when the
-''' whole item is sent (ONE1 2, or no column).
+''' whole item is sent (ONE1 2, or no column). Titled "Delete Sections", it deletes the chosen sections.
 ''' </summary>
 Partial Friend Class RoadSend
     Inherits System.Windows.Forms.Form
@@ -55,7 +55,11 @@ Partial Friend Class RoadSend
             Next
         End With
         NoCancel = True
-        If Tab1 <> "" Then Send(k)
+        If Text = "Delete Sections" Then
+            DeleteSections(k)
+        ElseIf Tab1 <> "" Then
+            Send(k)
+        End If
         Tab1 = ""
         Close()
     End Sub
@@ -63,6 +67,20 @@ Partial Friend Class RoadSend
     Private Sub Exitbutton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Exitbutton.Click
         NoCancel = False
         Close()
+    End Sub
+
+    ''' <summary>Deletes the chosen sections from all the road's section tables and reloads the list.</summary>
+    Private Sub DeleteSections(ByVal k As Integer)
+        For i As Integer = 1 To k
+            For Each t As String In {"names", "exist1", "basin1", "structure1", "DITCHL1", "DITCHR1", "Super", "Berma", "Utilities", "land", "Beside", "SideSlope", "sectLayers", "slopeLayer"}
+                Try
+                    Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Text; delete * from [" & Globalvalue & t & "] where trim(st)=[pSt]")
+                    q.Parameters(0).Value = makestring(ROWS8(i), False) : q.Execute()
+                Catch
+                End Try
+            Next
+        Next
+        RoadSection.Roadselect_SelectedIndexChanged(RoadSection.Roadselect, New EventArgs())
     End Sub
 
     Private Sub Send(ByVal k As Integer)
