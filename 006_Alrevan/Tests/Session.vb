@@ -262,7 +262,8 @@ Module Session
                 answers.RemoveAt(i)
                 answer(f)
             Else
-                Unanswered.Add(f.Text)
+                Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                Unanswered.Add(f.Text & If(message Is Nothing, "", ": " & CStr(message.GetValue(f))))
                 f.Close()
             End If
         Next
