@@ -240,6 +240,16 @@ Module Session
         Return result
     End Function
 
+    ''' <summary>Runs a statement on one of the project's databases (input a test makes).</summary>
+    Sub Sql(ByVal ext As String, ByVal statement As String)
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & ProjectFile(ext))
+            c.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand(statement, c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>The CAD stand-in's drawing: the entities of model space.</summary>
     Function Drawing() As List(Of AcadStub.Entity)
         Return DirectCast(acadapp, AcadStub.AcadApplication).ActiveDocument.ModelSpace.Cast(Of AcadStub.Entity).ToList()
