@@ -1,0 +1,34 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>The roads of the project to tick for the earthworks reports; the ticked ones fill the earthworks panel's Roadssel list.</summary>
+Partial Friend Class RoadRepTag
+    Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub RoadRepTag_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        RoadsList.Items.Clear()
+        If RoadRbt Is Nothing Then Exit Sub
+        For Each r As Object In RoadRbt.Roadselect.Items
+            RoadsList.Items.Add(r, RoadRbt.Roadssel.Items.Contains(r))
+        Next
+    End Sub
+
+    Private Sub RoadsList_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles RoadsList.ItemCheck
+        If RoadRbt Is Nothing Then Exit Sub
+        Dim r As Object = RoadsList.Items(e.Index)
+        If e.NewValue = CheckState.Checked Then
+            If Not RoadRbt.Roadssel.Items.Contains(r) Then RoadRbt.Roadssel.Items.Add(r)
+        Else
+            RoadRbt.Roadssel.Items.Remove(r)
+        End If
+    End Sub
+
+    Private Sub RoadRepTag_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        PanesRightSelectRoads = Nothing
+    End Sub
+End Class
