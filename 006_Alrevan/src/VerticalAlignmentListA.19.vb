@@ -5,7 +5,7 @@ Partial Friend Class VerticalAlignmentListA
     Inherits System.Windows.Forms.Form
 
     ''' <summary>Writes the rows of a profile grid (station 1, level 2, and column 4 as tt when given) to a profile table of the current road.</summary>
-    Private Sub SaveProfile(ByVal g As Object, ByVal table As String, ByVal withTT As Boolean)
+    Friend Sub SaveProfile(ByVal g As Object, ByVal table As String, ByVal withTT As Boolean)
         Dim p As GeneralParameters.Parameters
         GlobalParams.generalParam.readparameters(p)
         Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pR Text; delete * from " & table & " where road=[pR]")
