@@ -215,15 +215,15 @@ e:
         If Not IsDBNull(rs.Fields("Slope").Value) Then slope = MyCsng(ConvertPoint(rs.Fields("Slope").Value & ""))
     End Sub
 
-    ''' <summary>The side slopes of a station from its variable slopes (first height step: left cut, left fill, right cut, right fill in s(1..4)); False when it has none.</summary>
-    Public Function GetSide2(ByRef s() As Single, ByVal st As String) As Boolean
-        Dim v As RoadLayout.VarSlopes
-        v.Initialize()
+    ''' <summary>The variable side slopes of a station (&lt;road&gt;SideSlope) into v; False when it has none.</summary>
+    Public Function GetSide2(ByRef v As RoadLayout.VarSlopes, ByVal st As String) As Boolean
         RoadSect.GetSideAt(MyCsng(ConvertPoint(st)), v)
-        If Trim(v.Lslope1(1) & v.Lslope2(1) & v.Rslope1(1) & v.Rslope2(1)) = "" Then Return False
-        s(1) = MyCsng(ConvertPoint(v.Lslope1(1))) : s(2) = MyCsng(ConvertPoint(v.Lslope2(1)))
-        s(3) = MyCsng(ConvertPoint(v.Rslope1(1))) : s(4) = MyCsng(ConvertPoint(v.Rslope2(1)))
-        Return True
+        Return Trim(v.Lslope1(1) & v.Lslope2(1) & v.Rslope1(1) & v.Rslope2(1)) <> ""
+    End Function
+
+    ''' <summary>The volume between two sections of the given areas (or widths) the length apart: the average end area.</summary>
+    Public Function CompVol(ByVal a1 As Double, ByVal a2 As Double, ByVal length As Double) As Double
+        Return (a1 + a2) / 2 * length
     End Function
 
     ''' <summary>Copies a section record (all its arrays) into another.</summary>
