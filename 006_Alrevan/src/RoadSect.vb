@@ -253,12 +253,39 @@ done:
     End Sub
 
     ''' <summary>
-    ''' The ends of the section at a station taken from the extraction layer's lines; (0, 0) when the
-    ''' layer gives none, and the callers then take the road's section limits.
+    ''' The ends of the section at a station from the road's reference layer (roadslist Layer): the
+    ''' section line, across the centre line out to 1000 m a side, cut with the layer's lines; the
+    ''' nearest crossing left and right gives (xLeft, yLeft) / (xRight, yRight) and their offsets.
+    ''' (0, 0) where none is found: the callers then take the road's section limits.
     ''' </summary>
     Public Sub LeftRightXYbyLayer(ByRef X As Object, ByRef Y As Object, ByRef clo As Object, ByRef r As Object, ByRef clo2 As Object, ByVal nIP As Object, ByVal station As Object,
                                   ByRef xLeft As Object, ByRef yLeft As Object, ByRef xRight As Object, ByRef yRight As Object, ByVal Road As String, ByRef leftOff As Object, ByRef rightOff As Object)
         xLeft = 0 : yLeft = 0 : xRight = 0 : yRight = 0
+        Try
+            Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pR Text; select Layer from roadslist where road=[pR]")
+            q.Parameters(0).Value = Road
+            Dim rs As DAO.Recordset = q.OpenRecordset()
+            If rs.EOF OrElse Trim(rs.Fields(0).Value & "") = "" Then Exit Sub
+            Dim lines() As RoadEXTRAC.Rline = LayerLines(rs.Fields(0).Value & "")
+            Dim cx, cy, lx, ly, rx, ry, tot As Object
+            RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, station, 0, cx, cy, tot)
+            RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, station, 1000, lx, ly, tot)
+            RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, station, -1000, rx, ry, tot)
+            Dim bl As Double = Double.MaxValue, br As Double = Double.MaxValue
+            For Each l As RoadEXTRAC.Rline In lines.Skip(1)
+                For j As Integer = 1 To l.num - 1
+                    For Each s In {New Object() {lx, ly, True}, New Object() {rx, ry, False}}
+                        Dim ix, iy As Object
+                        If RoadCenterLine.LineSegment(cx, cy, s(0), s(1), l.points(j).X, l.points(j).Y, l.points(j + 1).X, l.points(j + 1).Y, ix, iy) Then
+                            Dim dd As Double = Math.Sqrt((ix - cx) ^ 2 + (iy - cy) ^ 2)
+                            If s(2) And dd < bl Then bl = dd : xLeft = ix : yLeft = iy : leftOff = dd
+                            If Not s(2) And dd < br Then br = dd : xRight = ix : yRight = iy : rightOff = dd
+                        End If
+                    Next
+                Next
+            Next
+        Catch
+        End Try
     End Sub
 
     ''' <summary>The first and last stations of a road's cross sections.</summary>
@@ -532,4 +559,31 @@ done:
         Catch
         End Try
     End Sub
+
+    ''' <summary>The lines and polylines of a drawing layer as lines 1..n (index 0 unused).</summary>
+    Public Function LayerLines(ByVal layer As String) As RoadEXTRAC.Rline()
+        Dim l As New List(Of RoadEXTRAC.Rline) From {Nothing}
+        Try
+            For Each e As Object In acadapp.ActiveDocument.ModelSpace
+                If UCase(e.Layer) <> UCase(layer) Then Continue For
+                Dim nm As String = UCase(e.ObjectName), p() As Double, d As Integer = 3
+                If InStr(nm, "LINE") = 0 Then Continue For
+                If nm = "ACDBLINE" Then
+                    p = CType(e.StartPoint, Double()).Concat(CType(e.EndPoint, Double())).ToArray()
+                Else
+                    p = e.Coordinates : d = If(InStr(nm, "3D") > 0, 3, 2)
+                End If
+                Dim r As RoadEXTRAC.Rline
+                r.num = p.Length \ d
+                ReDim r.points(r.num) : ReDim r.Bulges(r.num)
+                For k As Integer = 1 To r.num
+                    r.points(k).X = p((k - 1) * d) : r.points(k).Y = p((k - 1) * d + 1)
+                    If d = 3 Then r.points(k).Z = p((k - 1) * d + 2)
+                Next
+                l.Add(r)
+            Next
+        Catch
+        End Try
+        Return l.ToArray()
+    End Function
 End Module
