@@ -208,7 +208,7 @@ done:
     ''' metres when there are none) between FromSt and ToSt, the station and both levels under the
     ''' datum. Stations are drawn 1:1 from FromSt, levels exaggerated by HScale / VScale above the
     ''' datum. The datum (a whole metre 2 m under the lowest level) is returned in Datum; a Datum
-    ''' given with fixDatum is kept.
+    ''' given with fixDatum is kept. For the frames division (PrintSect 2) sheet frames follow.
     ''' </summary>
     Public Sub longROAD2(ByVal FileName As Object, ByVal smooth As Object, ByRef sectSt As Object, ByRef sectNames As Object, ByVal nSect As Object,
                          ByRef exSt As Object, ByRef exEl As Object, ByVal nEx As Object, ByRef desSt As Object, ByRef desEl As Object, ByRef desTT As Object, ByVal nDes As Object,
@@ -278,6 +278,25 @@ done:
                 If ze <> 0 Then RoadLayout.Text(ly, s - a, -2 * th - th, th * 0.8, 90) : PrintLine(3, "E" & makestring(ze, False))
                 If zd <> 0 Then RoadLayout.Text(ly, s - a + th, -2 * th - th, th * 0.8, 90) : PrintLine(3, "D" & makestring(zd, False))
             Next
+            If ROADS.PrintSect = 2 And Val(HScale & "") > 0 Then
+                ' Frames division: a sheet frame (LONGFRAME) every 0.8 m of paper at the horizontal scale.
+                Dim fw As Double = 0.8 * Val(HScale & ""), top As Double = (lo - dat) * ex
+                For i As Integer = 1 To ne
+                    top = Math.Max(top, (exEl(i) - dat) * ex)
+                Next
+                For i As Integer = 1 To nd
+                    top = Math.Max(top, (desEl(i) - dat) * ex)
+                Next
+                Dim fx As Double = 0, fl As String = "LONGFRAME"
+                Do While fx < b - a
+                    RoadLayout.Qstart(fl, 1)
+                    For Each c In {New Double() {fx, -4 * th}, New Double() {fx + fw, -4 * th}, New Double() {fx + fw, top + 2 * th}, New Double() {fx, top + 2 * th}}
+                        RoadLayout.vertex(fl, c(0), c(1))
+                    Next
+                    RoadLayout.qend(fl)
+                    fx += fw
+                Loop
+            End If
             PrintLine(3, "0" & vbCrLf & "ENDSEC" & vbCrLf & "0" & vbCrLf & "EOF")
         Catch
         Finally
