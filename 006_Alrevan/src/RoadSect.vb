@@ -162,7 +162,7 @@ Partial Module RoadSect
 
     ''' <summary>
     ''' The section of the surface (points px, py, pz; triangles t1..t3) along the line from
-    ''' (xL, yL) to (xR, yR): its crossings of the triangles' edges, as offsets from leftOff (the
+    ''' (xL, yL) to (xR, yR): its ends and its crossings of the triangles' edges, as offsets from leftOff (the
     ''' left end) and levels in ox, oy (slots 0..80: left of the centre 0..39, centre 40, right
     ''' 41..80; at most 40 a side). result is 1 when the line meets no triangle.
     ''' </summary>
@@ -187,6 +187,10 @@ Partial Module RoadSect
                         If s <= len + 0.0001 Then pts(Math.Round(s, 4)) = (pz(a) + f * (pz(b) - pz(a))) / 100 + lh
                     End If
                 Next
+            Next
+            For Each e In {New Double() {xL, yL, 0}, New Double() {xR, yR, len}}
+                Dim z As Single = RoadLongt.Level3(e(0), e(1), px, py, pz, t1, t2, t3)
+                If z <> -5000 Then pts(Math.Round(e(2), 4)) = z
             Next
             If pts.Count = 0 Then GoTo done
             Dim left As New List(Of KeyValuePair(Of Double, Double)), right As New List(Of KeyValuePair(Of Double, Double))
