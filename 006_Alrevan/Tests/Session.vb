@@ -20,12 +20,17 @@ Module Session
     ''' <summary>The folder of the tests and of the program they reference.</summary>
     Public ReadOnly Bin As String = Path.GetDirectoryName(GetType(Session).Assembly.Location)
     Private ui As Control
+    Private broken As Exception
     Private ReadOnly answers As New List(Of KeyValuePair(Of String, Action(Of Form)))
     Private ReadOnly seen As New List(Of Form)
     ''' <summary>Captions of the modal dialogs (message boxes included) that no test answered.</summary>
     Public ReadOnly Unanswered As New List(Of String)
 
-    ''' <summary>Runs work on the program's thread (starting the program first) and rethrows its failure.</summary>
+    ''' <summary>
+    ''' Runs work on the program's thread (starting the program first) and rethrows its failure.
+    ''' A start that failed, or a test that kept the thread longer than two minutes, fails every
+    ''' later test at once.
+    ''' </summary>
     Sub Run(ByVal work As Action)
         If ui Is Nothing Then
             Dim ready As New ManualResetEvent(False)
@@ -43,17 +48,26 @@ Module Session
             t.Start()
             ready.WaitOne()
             ' The windows go while the display is there: Mono's finalizers fail without it.
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() ui.Invoke(New MethodInvoker(AddressOf CloseAll))
-            Run(AddressOf Start)
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not TypeOf broken Is TimeoutException Then ui.Invoke(New MethodInvoker(AddressOf CloseAll))
+            Try
+                Run(AddressOf Start)
+            Catch ex As Exception
+                broken = New InvalidOperationException("The session did not start: " & ex.Message, ex)
+            End Try
         End If
+        If broken IsNot Nothing Then Throw broken
         Dim failure As Exception = Nothing
-        ui.Invoke(New MethodInvoker(Sub()
-                                        Try
-                                            work()
-                                        Catch ex As Exception
-                                            failure = ex
-                                        End Try
-                                    End Sub))
+        Dim done As IAsyncResult = ui.BeginInvoke(New MethodInvoker(Sub()
+                                                                        Try
+                                                                            work()
+                                                                        Catch ex As Exception
+                                                                            failure = ex
+                                                                        End Try
+                                                                    End Sub))
+        If Not done.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then
+            broken = New TimeoutException("The program's thread did not come back (dialogs: " & String.Join(" / ", Unanswered) & ")")
+            Throw broken
+        End If
         answers.Clear()
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
