@@ -174,7 +174,7 @@ Module Session
     Sub Execute(ByVal id As Integer)
         Dim e As New AxXtremeCommandBars._DCommandBarsEvents_ExecuteEvent(New CommandBarButton With {.Id = id})
         GetType(ew).GetMethod("CommandBarsMain_Execute", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(window, New Object() {window.CommandBarsMain, e})
-        Pump(Function() True)
+        Settle()
     End Sub
 
     ''' <summary>
@@ -205,20 +205,14 @@ Module Session
         all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
     End Sub
 
-    ''' <summary>The texts of a form and all its controls, joined by "|".</summary>
-    Function Texts(ByVal c As Control) As String
-        Return c.Text & String.Concat(c.Controls.Cast(Of Control).Select(Function(k) "|" & Texts(k)))
-    End Function
-
-    ''' <summary>Lets the program handle its messages until done (or 20 s) and the CAD worker is idle.</summary>
-    Sub Pump(ByVal done As Func(Of Boolean))
+    ''' <summary>Lets the program handle its messages until the CAD worker is idle (at most 20 s).</summary>
+    Private Sub Settle()
         Dim limit As Date = Now.AddSeconds(20)
         Do
             Application.DoEvents()
-            If done() AndAlso (AcadCommands.AcadBackgroundWorker Is Nothing OrElse Not AcadCommands.AcadBackgroundWorker.IsBusy) Then Exit Do
+            If AcadCommands.AcadBackgroundWorker Is Nothing OrElse Not AcadCommands.AcadBackgroundWorker.IsBusy Then Exit Do
             Thread.Sleep(10)
         Loop While Now < limit
-        Application.DoEvents()
     End Sub
 
     ''' <summary>The shown panel of type T docked in the main window (a pane's window).</summary>
@@ -263,11 +257,6 @@ Module Session
             End Using
         End Using
     End Sub
-
-    ''' <summary>The CAD stand-in's drawing: the entities of model space.</summary>
-    Function Drawing() As List(Of AcadStub.Entity)
-        Return DirectCast(acadapp, AcadStub.AcadApplication).ActiveDocument.ModelSpace.Cast(Of AcadStub.Entity).ToList()
-    End Function
 
     Private Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
