@@ -747,11 +747,11 @@ ErrorHandler:
         End If
 
         GetDir = 1
-        ' Counts back from the second-to-last character to the last backslash. For example,
+        ' Counts back from the second-to-last character to the last backslash or slash. For example,
         ' "C:\a\bc.x" (length 9, backslash at 5) returns 4, the length of "bc.x". A trailing
         ' backslash is never matched because the last character is skipped. A path with no
         ' backslash reaches a start of 0 and raises an error.
-        Do While Not (Mid(last, Len(last) - GetDir, 1) = "\")
+        Do While Not (Mid(last, Len(last) - GetDir, 1) = "\" Or Mid(last, Len(last) - GetDir, 1) = "/")
             GetDir = CShort(GetDir + 1)
         Loop
 

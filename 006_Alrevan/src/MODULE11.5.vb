@@ -82,11 +82,11 @@ Partial Module MODULE11
             gchange = False
         End If
         g_bStartingApplication = False
-        project = AppPath & "\noname"
+        project = AppPath & "\" & g_DefaultStartupProject
         Exit Sub
 
 L0:
-        project = AppPath & "\noname"
+        project = AppPath & "\" & g_DefaultStartupProject
         Logger.LogError("Error  in Loading Main2 = " & Err.Description)
         startdlg.Close()
         MsgBox(Convertstring("Error in loading " & AppVerName, systemParams.lang) & vbLf & Convertstring(Err.Description, systemParams.lang), MsgBoxStyle.Information, AppVerName)
