@@ -2,6 +2,7 @@
 // AxXtremeDockingPane). Not the real library: a pane is a WinForms panel docked in the control's
 // parent, with a caption and a close button; the window whose handle AttachPane hands back is
 // shown inside it as a child. Themes and resource images are accepted and ignored.
+using System.Reflection;
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -59,11 +60,18 @@ namespace XtremeDockingPane
                 handle = value;
                 var c = Control.FromHandle(new IntPtr(value));
                 if (c == null) return;
+                // Mono raises Load again when TopLevel recreates the handle: a form already shown
+                // keeps the one Load it had.
+                var key = typeof(Form).GetField("LoadEvent", BindingFlags.NonPublic | BindingFlags.Static)?.GetValue(null);
+                var events = (EventHandlerList)typeof(Component).GetProperty("Events", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(c);
+                var load = c is Form && c.Visible && key != null ? events[key] : null;
+                if (load != null) events.RemoveHandler(key, load);
                 if (c is Form f) { f.TopLevel = false; f.FormBorderStyle = FormBorderStyle.None; }
                 c.Dock = DockStyle.Fill;
                 body.Controls.Clear();
                 body.Controls.Add(c);
                 c.Show();
+                if (load != null) events.AddHandler(key, load);
             }
         }
 
