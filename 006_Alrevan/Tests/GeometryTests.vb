@@ -1,3 +1,4 @@
+Imports System.IO
 Imports Alrevan
 
 ''' <summary>The Geometry menu: each panel opened by its menu id, filled row by row, computed.</summary>
@@ -41,8 +42,70 @@ Public Class GeometryTests
     <InlineData(1021, "0,0|100,0|60", "Tangent length: 80.000")>
     <InlineData(1003, "0,0|100,0|50", "Arc length: 157.080")>
     <InlineData(1004, "0,100|100,0|0,-100", "Radius: 100.000")>
+    <InlineData(1002, "0,0|0,100|157.0796", "Point: X 100.000  Y 0.000")>
+    <InlineData(1005, "0,-100|0,0|100,0|50", "Center: X 50.000  Y -50.000")>
+    <InlineData(1006, "0,0|100,0|100", "Arc length: 104.720")>
+    <InlineData(1018, "0,0|0,100|90|100", "Point: X 100.000  Y 0.000")>
+    <InlineData(1020, "0,0|100,0|10", "From: X 0.000  Y -10.000")>
+    <InlineData(1024, "0,0|100,0|10|50,-100|50,100|10", "Point: X 60.000  Y -10.000")>
+    <InlineData(1026, "0,0|90|50,30|50", "Point 1: X 90.000  Y 0.000")>
     Public Sub PanelGivesTheHandComputedResult(ByVal id As Integer, ByVal rows As String, ByVal expected As String)
         Session.Run(Sub() Assert.Contains(expected, Compute(id, rows).Result.Text))
+    End Sub
+
+    ''' <summary>The panels that read points named in the points list: a 100 m square P1 to P4.</summary>
+    <Theory>
+    <InlineData(1001, "P1,P2,P3,P4", "Area: 10000.00")>
+    <InlineData(1007, "P1,P2,P3", "Total: 200.000")>
+    <InlineData(1027, "0,0|0,100|P2", "P2: 90.0000  100.000")>
+    Public Sub ListedPointsPanelGivesTheHandComputedResult(ByVal id As Integer, ByVal rows As String, ByVal expected As String)
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {100, 100, 100}, {0, 100, 100})
+                        Assert.Contains(expected, Compute(id, rows).Result.Text)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DistomatReadingsBecomePoints()
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, 0, 100}, {0, 100, 100})
+                        Dim data As String = Path.Combine(Path.GetTempPath(), "geometry.dis")
+                        File.WriteAllLines(data, {"P1                  1.50", Obs("P2", "0000000", "0900000", 100),
+                                                  Obs("N1", "0900000", "0900000", 50), Obs("N2", "1800000", "0800000", 100)})
+                        Session.Execute(1000)
+                        Dim d As Distomat1 = Application.OpenForms.OfType(Of Distomat1)().First()
+                        Session.Answer("Open", Sub(f) Session.ChooseFile(f, data))
+                        d.Loadbutton.PerformClick()
+                        File.Delete(data)
+                        d.okbutton.PerformClick()
+                        Assert.Equal({"0.000", "-98.481", "117.365"}, {d.Grid.TextMatrix(4, 9), d.Grid.TextMatrix(4, 10), d.Grid.TextMatrix(4, 11)})
+                        d.addbutton.PerformClick()
+                        Dim n1 As MyTopo.TDpoints = MyTopo.Tpontslist.First(Function(p) p.name = "N1")
+                        Assert.Equal({"50.000", "0.000", "100.000"}, {n1.x, n1.y, n1.z})
+                        d.Close()
+                    End Sub)
+    End Sub
+
+    ''' <summary>An observation line in the distomat's default columns: point, H, V, slope distance, prism height.</summary>
+    Private Shared Function Obs(ByVal name As String, ByVal h As String, ByVal v As String, ByVal sd As Double) As String
+        Return String.Format("{0,-10}{1,-10}{2,-10}{3,-10}1.50", name, h, v, sd)
+    End Function
+
+    <Fact>
+    Public Sub TransformationMovesThePointsOntoTheNewSystem()
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {50, 0, 100})
+                        Session.Execute(1008)
+                        Dim t As TransformA = Session.Panel(Of TransformA)()
+                        t.Topo.Checked = True
+                        t.start1.Text = "P1" : t.end1.Text = "P2"
+                        t.Op1x.Text = "0" : t.Op1y.Text = "0" : t.Op2x.Text = "100" : t.Op2y.Text = "0"
+                        t.Np1x.Text = "10" : t.Np1y.Text = "10" : t.Np2x.Text = "10" : t.Np2y.Text = "110"
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        t.okbutton.PerformClick()
+                        Dim p As MyTopo.TDpoints = MyTopo.Tpontslist.First(Function(k) k.name = "P3")
+                        Assert.Equal({"10.000", "60.000"}, {p.x, p.y})
+                    End Sub)
     End Sub
 
     <Fact>
