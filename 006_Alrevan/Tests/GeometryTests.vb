@@ -92,7 +92,7 @@ Public Class GeometryTests
     End Function
 
     <Fact>
-    Public Sub TransformationMovesThePointsOntoTheNewSystem()
+    Public Sub TransformationMovesThePointsOntoTheNewSystemAndClearClearsIt()
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {50, 0, 100})
                         Session.Execute(1008)
@@ -105,6 +105,8 @@ Public Class GeometryTests
                         t.okbutton.PerformClick()
                         Dim p As MyTopo.TDpoints = MyTopo.Tpontslist.First(Function(k) k.name = "P3")
                         Assert.Equal({"10.000", "60.000"}, {p.x, p.y})
+                        Session.Click(t.Deleteb)
+                        Assert.Equal({"", "", ""}, {t.start1.Text, t.Op1x.Text, t.Np2y.Text})
                     End Sub)
     End Sub
 
