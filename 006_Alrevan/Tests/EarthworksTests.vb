@@ -3,13 +3,9 @@ Imports Alrevan
 ''' <summary>Earthworks: the cut and fill between the topography and the design surfaces.</summary>
 Public Class EarthworksTests
 
-    ''' <summary>
-    ''' The topography z = 100 + x / 10 and a flat design at 105 over the square 0..100 (corners and
-    ''' centre), each surface built by its Contours command, then the Triangles report with dH.
-    ''' Gives the Total row: area, 3D area, cut area, cut, fill area, fill.
-    ''' </summary>
-    Private Shared Function TrianglesTotal(ByVal dH As String) As Double()
-        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
+    ''' <summary>The topography from its points (x, y, z) and a flat design at level over their outline, each built by its Contours command.</summary>
+    Friend Shared Sub Surfaces(ByVal level As Single, ByVal ParamArray topo()() As Double)
+        TopoTests.TopoPoints(topo)
         Session.Execute(301)
         Session.Panel(Of TcontoursA)().layer.PerformClick()
         ' Opened twice: without a .dco file the first opening leaves the design list unbound (reported).
@@ -17,12 +13,30 @@ Public Class EarthworksTests
         Session.Execute(400)
         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
         Session.Click(surfaceFrm.ToolbarTopo.Items("Clearall"))
-        For Each p() As Double In {New Double() {0, 0}, New Double() {100, 0}, New Double() {100, 100}, New Double() {0, 100}, New Double() {50, 50}}
-            surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), 105)
+        For Each p() As Double In topo
+            surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), level)
         Next
         Session.Execute(401)
         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
         Session.Panel(Of DcontoursA)().btnApply.PerformClick()
+    End Sub
+
+    ''' <summary>Lets the CAD worker finish a pick the panel started.</summary>
+    Friend Shared Sub Settle()
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While AcadCommands.AcadBackgroundWorker.IsBusy
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' The topography z = 100 + x / 10 and a flat design at 105 over the square 0..100 (corners and
+    ''' centre), each surface built by its Contours command, then the Triangles report with dH.
+    ''' Gives the Total row: area, 3D area, cut area, cut, fill area, fill.
+    ''' </summary>
+    Private Shared Function TrianglesTotal(ByVal dH As String) As Double()
+        Surfaces(105, {0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
         Session.Execute(501)
         Dim t As TrianglesA = Session.Panel(Of TrianglesA)()
         t.dH.Text = dH
@@ -39,6 +53,26 @@ Public Class EarthworksTests
                         Dim t() As Double = TrianglesTotal(dH)
                         Assert.Equal(10000.0, t(0), 2)
                         Assert.Equal({cutArea, cut, fillArea, fill}, {t(2), t(3), t(4), t(5)})
+                    End Sub)
+    End Sub
+
+    ''' <summary>J046/J184: z = 100 + x / 10 under a flat design at 101, the border picked as the square (5,5)-(15,15): cut and fill 12.5 each (on the grid's nodes).</summary>
+    <Fact>
+    Public Sub GeneralApplyReportsTheCutAndFillInsideThePickedBorder()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Session.Execute(500)
+                        Dim g As EwgenA = Session.Panel(Of EwgenA)()
+                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5}, New Double() {15, 15}, New Double() {5, 15})
+                        g.Modebox.SelectedIndex = 1
+                        Settle()
+                        g.reportbutton.PerformClick()
+                        Assert.Equal(5, g.Coorlist.Items.Count)
+                        Dim v() As Double = CStr(greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
+                        Assert.Equal(12.5, v(0), 0.2)
+                        Assert.Equal(12.5, v(1), 0.2)
+                        Assert.Equal(50.0, v(2), 1.0)
+                        Assert.Equal(50.0, v(3), 1.0)
                     End Sub)
     End Sub
 End Class

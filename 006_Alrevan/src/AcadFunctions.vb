@@ -127,9 +127,12 @@ Module AcadFunctions
         Dim index As Integer = If(SelectedCount > 0, SelectedIndex0 + 1, ItemsCount)
         Dim first As Boolean = True
         While GetPoint(If(first, prompt1, prompt2), px, py, Not first, lastx, lasty)
-            Dim n As Integer = If(x Is Nothing, 1, UBound(x) + 1)
-            ReDim Preserve x(n) : ReDim Preserve y(n)
+            ' The arrays are 1-based like the list (a panel may pass spare slots): the point goes in the list's place.
+            Dim n As Integer = index + 1
+            If x Is Nothing OrElse UBound(x) < n Then ReDim Preserve x(n) : ReDim Preserve y(n)
             x(n) = px : y(n) = py
+            If names IsNot Nothing AndAlso UBound(names) < n Then ReDim Preserve names(n)
+            If names IsNot Nothing Then names(n) = PointLine(px, py)
             lastx = px : lasty = py
             Dim r As New AcadWorkerReturnArgument
             r.parentControl = parentControl : r.operationType = AcadOperationType.a14pickmode
