@@ -68,7 +68,7 @@ Public Class EarthworksTests
                         Settle()
                         g.reportbutton.PerformClick()
                         Assert.Equal(5, g.Coorlist.Items.Count)
-                        Dim v() As Double = CStr(greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
+                        Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
                         Assert.Equal(12.5, v(0), 0.2)
                         Assert.Equal(12.5, v(1), 0.2)
                         Assert.Equal(50.0, v(2), 1.0)
