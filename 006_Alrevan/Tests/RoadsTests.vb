@@ -76,4 +76,72 @@ Public Class RoadsTests
                         Assert.Equal({"60.00", "-5.00"}, {s.CoordGrid.get_TextMatrix(last, 1), s.CoordGrid.get_TextMatrix(last, 2)})
                     End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Runs a horizontal alignment tool on the entities drawn first ("L x1 y1 x2 y2" lines, "A xc yc r a0 a1"
+    ''' arcs in degrees, split by "|") with the answers queued ("x,y" a pick, else typed text); gives what
+    ''' it left on layer HorzEdit: "LINE x1 y1 x2 y2", "ARC xc yc r a0 a1", "POLYLINE x0 y0 xn yn".
+    ''' </summary>
+    Friend Shared Function Tool(ByVal id As Integer, ByVal entities As String, ByVal answers As String) As String
+        Dim doc As Object = acadapp.ActiveDocument, dxf As String = Path.Combine(AppPath, "tool.dxf")
+        For Each e As Object In doc.ModelSpace
+            e.Delete()
+        Next
+        Dim g As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
+        For Each e As String() In entities.Split("|"c).Select(Function(t) t.Split(" "c))
+            g.AddRange(If(e(0) = "L", {"0", "LINE", "8", "0", "10", e(1), "20", e(2), "11", e(3), "21", e(4)}, {"0", "ARC", "8", "0", "10", e(1), "20", e(2), "40", e(3), "50", e(4), "51", e(5)}))
+        Next
+        File.WriteAllLines(dxf, g.Concat({"0", "ENDSEC", "0", "EOF"}))
+        doc.Import(dxf, New Double(2) {}, 1.0)
+        AcadStub.Input.Clear()
+        AcadStub.Input.Add(answers.Split("|"c).Select(Function(a) If(a.Contains(","), CObj(a.Split(","c).Select(Function(v) Val(v)).Concat({0.0}).ToArray()), a)).ToArray())
+        Session.Execute(id)
+        Dim f As Func(Of Object, String) = Function(v) Math.Round(CDbl(v), 2).ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim drawn As New List(Of String)
+        For Each e As Object In doc.ModelSpace
+            If e.Layer <> "HorzEdit" Then Continue For
+            If e.ObjectName = "AcDbArc" Then
+                drawn.Add(String.Join(" ", "ARC", f(e.Center(0)), f(e.Center(1)), f(e.Radius), f((e.StartAngle * 180 / Math.PI + 360) Mod 360), f((e.EndAngle * 180 / Math.PI + 360) Mod 360)))
+            Else
+                drawn.Add(String.Join(" ", e.ObjectName.Substring(4).ToUpper(), f(e.StartPoint(0)), f(e.StartPoint(1)), f(e.EndPoint(0)), f(e.EndPoint(1))))
+            End If
+        Next
+        Return String.Join("; ", drawn)
+    End Function
+
+    <Theory>
+    <InlineData(710, "L 0 0 190 0|L 200 10 200 300", "90,0|200,100|0|50|0", "LINE 0 0 150 0; ARC 150 50 50 270 0; LINE 200 50 200 300")>
+    <InlineData(711, "L 0 0 100 0|L 200 20 300 20", "50,0|250,20|0|100", "LINE 0 0 100 0; ARC 100 100 100 270 295.84; ARC 187.18 -80 100 90 115.84; POLYLINE 187.18 20 300 20")>
+    <InlineData(713, "L 0 0 190 0|L 200 10 200 300", "90,0|200,100|50", "LINE 0 0 106.5 0; POLYLINE 106.5 0 180.33 19.67; POLYLINE 180.33 19.67 200 93.5; LINE 200 93.5 200 300")>
+    <InlineData(714, "L 0 0 190 0|L 200 10 200 300", "90,0|200,100|60|60", "LINE 0 0 128.57 0; POLYLINE 128.57 0 184.97 15.03; POLYLINE 184.97 15.03 200 71.43; LINE 200 71.43 200 300")>
+    <InlineData(715, "L 0 0 100 0|L 200 20 300 20", "50,0|250,20|100", "LINE 0 0 100 0; POLYLINE 100 0 131.72 1.68; POLYLINE 131.72 1.68 162.37 10; POLYLINE 162.37 10 193.02 18.32; POLYLINE 193.02 18.32 224.74 20; LINE 224.74 20 300 20")>
+    <InlineData(712, "L 0 0 190 0|A 154 46 45 270 360|L 200 10 200 300", "90,0|199,46|200,100", "LINE 0 0 137.6 0; POLYLINE 137.6 0 170.11 3.98; ARC 154 46 45 290.97 339.03; POLYLINE 196.02 29.89 200 62.4; LINE 200 62.4 200 300")>
+    <InlineData(718, "L 0 0 90 0|A 146 -46 45 90 180|L 100 10 100 200", "45,0|101,-46|100,100", "POLYLINE 0 0 129.6 0; POLYLINE 129.6 0 162.11 -3.98; ARC 146 -46 45 200.97 69.03; POLYLINE 103.98 -62.11 100 -29.6; POLYLINE 100 -29.6 100 200")>
+    <InlineData(716, "A 0 0 50 180 300|A 200 0 50 240 360", "-50,1|250,1|20|10", "ARC 0 0 50 180 258.61; POLYLINE -9.87 -49.02 10.05 -50.32; LINE 10.05 -50.32 195.06 -50.09; POLYLINE 195.06 -50.09 205.05 -49.74; ARC 200 0 50 275.8 0")>
+    <InlineData(717, "A 0 0 50 180 300|A 200 0 50 240 360", "-50,1|250,1|20", "ARC 0 0 50 180 258.54; POLYLINE -9.93 -49 9.99 -50.33; LINE 9.99 -50.33 190.01 -50.33; POLYLINE 190.01 -50.33 209.93 -49; ARC 200 0 50 281.46 0")>
+    <InlineData(719, "A 0 0 50 150 250", "-43.3,25|100,-50|0", "ARC 0 0 50 150 270; LINE 0 -50 100 -50")>
+    <InlineData(721, "L 0 0 50 0|L 100 10 100 200", "25,0|100,100", "ARC 50 50 50 270 0; LINE 100 50 100 200")>
+    <InlineData(722, "L 0 0 50 0", "25,0|100,50", "ARC 50 50 50 270 0")>
+    <InlineData(723, "L 0 0 50 0", "25,0|80,60|40", "ARC 50 40 40 270 33.69")>
+    <InlineData(724, "A 0 0 100 0 120|A 30 0 50 0 360", "100,1|80,1|A", "ARC 0 0 100 0 299.05; POLYLINE 48.56 -87.42 -12.77 25.9; ARC 30 0 50 148.81 0")>
+    <InlineData(732, "L 0 0 100 0|A 150 46 45 270 360", "50,0|195,46", "POLYLINE 0 0 133.6 0; POLYLINE 133.6 0 166.11 3.98; ARC 150 46 45 290.97 0")>
+    <InlineData(733, "A 0 0 50 180 270|A 200 0 50 180 270", "-50,1|150,1", "ARC 0 150 200 270 323.13")>
+    Public Sub ToolFitsTheHandComputedSegments(ByVal id As Integer, ByVal entities As String, ByVal answers As String, ByVal expected As String)
+        Session.Run(Sub()
+                        Dim t As String = Tool(id, entities, answers)
+                        IO.File.AppendAllText("/tmp/out.txt", id & " " & t & " // " & String.Join("/", Session.Unanswered) & vbLf)
+                        Assert.Equal(expected, t)
+                    End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData("L 0 0 100 0|L 0 10 100 10", "50,0|50,10|0|50|0", "Can't create requested segment")>
+    <InlineData("L 0 0 190 0|L 200 10 200 300", "90,0|200,100|80|50|80", "Cloto. in - Cloto. out overlap")>
+    <InlineData("L 0 0 190 0|L 200 10 200 300", "90,0|200,100|0|0|0", "No radius or no selected arc")>
+    Public Sub LineLineCurveTellsWhyNoCurveFits(ByVal entities As String, ByVal answers As String, ByVal message As String)
+        Session.Run(Sub()
+                        Assert.Equal("", Tool(710, entities, answers))
+                        Assert.EndsWith(message, Session.Unanswered.Last())
+                    End Sub)
+    End Sub
 End Class
