@@ -33,7 +33,8 @@ Partial Friend Class VerticalAlignmentListA
                         t = ""
                     End Try
                 End If
-                rs.Fields("tt").Value = t
+                ' No curve is stored as 0: the readers take tt as a number (CSng, CStr), not blank or Null.
+                rs.Fields("tt").Value = If(t = "", "0", t)
             End If
             rs.Update()
         Next

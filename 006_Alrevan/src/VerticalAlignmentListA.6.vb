@@ -458,9 +458,9 @@ l0:
         Longtdu.Design.Focus()
 
         Longtdu.BringToFront()
-        d.Refresh()
-        d.ZOrder()
-        d.SetFocus()
+        Longtdu.Refresh() ' d (the VB6 pane form) was never set: the bottom pane is meant
+        Longtdu.BringToFront()
+        Longtdu.Focus()
 
 
         Longtdu.Design.Focus()
