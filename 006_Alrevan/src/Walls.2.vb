@@ -222,14 +222,14 @@ er:
             If ToSt <= FromSt Then
                 Dim ox, oy, tot As Object
                 tot = 0
-                If nIP >= 2 Then RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, 0, 0, ox, oy, tot)
+                If nIP >= 2 AndAlso X IsNot Nothing Then RoadCenterLine.OnCenterLine(X, Y, clo, r, clo2, nIP, 0, 0, ox, oy, tot)
                 FromSt = 0 : ToSt = tot
                 For Each w As Double() In ws
                     If w IsNot Nothing Then ToSt = Math.Max(ToSt, w(0))
                 Next
             End If
             For Each w As Double() In ws
-                If w IsNot Nothing AndAlso w(0) >= FromSt And w(0) <= ToSt Then lo = Math.Min(lo, Math.Min(w(1), w(2) - w(3)))
+                If w IsNot Nothing AndAlso w(0) >= FromSt AndAlso w(0) <= ToSt Then lo = Math.Min(lo, Math.Min(w(1), w(2) - w(3)))
             Next
             For Each pr As Object() In New Object() {New Object() {p1s, p1e, n1}, New Object() {p2s, p2e, n2}, New Object() {p3s, p3e, n3}}
                 For i As Integer = 1 To pr(2)
@@ -250,7 +250,7 @@ er:
             Dim run As New List(Of Double())
             Dim num As Integer = FirstNum
             For Each w As Double() In ws
-                If w IsNot Nothing AndAlso w(0) >= FromSt And w(0) <= ToSt Then
+                If w IsNot Nothing AndAlso w(0) >= FromSt AndAlso w(0) <= ToSt Then
                     run.Add(w)
                     Dim xs As Double = w(0)
                     RoadLayout.kav1("text", xs, 0, xs, -3 * th)

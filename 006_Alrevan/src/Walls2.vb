@@ -71,7 +71,7 @@ Public Module Walls2
     Public Sub CreateWallDB()
         On Error Resume Next
         CreateWalls()
-        NewTable("walldata", "road", "st", "walltop", "wallfront", "wallbase", "indexput:i")
+        NewTable("walldata", "road", "st", "walltop", "wallbase", "basedrop", "indexput:i")
         For Each t As String In New String() {"wallDES", "WaLLExist", "wallfrontdes", "wallelev"}
             NewTable(t, "road", "st", "elevation", "indexput:i")
         Next
