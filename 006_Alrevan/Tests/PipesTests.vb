@@ -1,4 +1,5 @@
 Imports Alrevan
+Imports System.Text.RegularExpressions
 
 ''' <summary>Pipelines: the pipelines list and the reports, on the project's .pip database.</summary>
 Public Class PipesTests
@@ -42,6 +43,42 @@ Public Class PipesTests
                         Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".erp"))
                         Assert.Equal({"M1", "0.00", "102.00", "100.000", "2.00"}, rows.First(Function(l) l.Trim().StartsWith("M1 ")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Take(5))
                         Assert.Equal({"M2", "50.00", "102.50", "99.500", "3.00", "1.00"}, rows.First(Function(l) l.Trim().StartsWith("M2 ")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Take(6))
+                    End Sub)
+    End Sub
+    ''' <summary>The Layout pane on the pipeline: the manholes (name, station, x, y) typed in its grid, then Apply.</summary>
+    Private Shared Function Layout(ByVal name As String, ByVal ParamArray manholes()() As String) As Pipes_horizontalA
+        Session.Execute(901)
+        Dim h As Pipes_horizontalA = Session.Panel(Of Pipes_horizontalA)()
+        h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(name)
+        h.listmanholes.Rows = manholes.Length + 2
+        For r As Integer = 1 To manholes.Length
+            For Each c As Integer() In {New Integer() {1, 0}, New Integer() {2, 1}, New Integer() {4, 2}, New Integer() {5, 3}}
+                h.listmanholes.set_TextMatrix(r, c(0), manholes(r - 1)(c(1)))
+            Next
+        Next
+        h.okbutton.PerformClick()
+        Return h
+    End Function
+
+    <Fact>
+    Public Sub LayoutApplyStoresTheManholesAndDrawsTheirBlocks()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Assert.Equal({"M1 0 10 10", "M2 50 40 50", "M3 150 100 130"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
+                        ' The manholes layer file holds a manhole block at each.
+                        Dim dxf As String = String.Join("|", File.ReadAllLines(project & ".l" & LayersName("Sewage_manholes")))
+                        Assert.Equal({"10,10", "40,50", "100,130"}, Regex.Matches(dxf, "MANHOLESBLOCK\|10\|([^|]+)\|20\|([^|]+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value & "," & m.Groups(2).Value))
+                        ' Export to IFC lists the pipeline under its type.
+                        Dim listed As String = Nothing
+                        Session.Answer("", Sub(f)
+                                               Dim tree As TreeView = f.Controls(0).Controls.OfType(Of TreeView).Single()
+                                               listed = String.Join(",", tree.Nodes(1).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                                               f.Close()
+                                           End Sub)
+                        Session.Click(h.ToolPipes_Horizontal.Items("update"))
+                        Assert.Contains(name, listed)
                     End Sub)
     End Sub
 End Class
