@@ -81,4 +81,27 @@ Public Class PipesTests
                         Assert.Contains(name, listed)
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub CrossingsFindTheDrawnLineAndItsClearanceOverThePipe()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, il_lt) values " &
+                                        "(" & id & ", 'M1', 0, 10, 0, '99'), (" & id & ", 'M2', 100, 110, 0, '98')")
+                        acadapp.ActiveDocument.Layers.Add("UTIL")
+                        Dim line As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {50, -10, 97}, New Double() {50, 10, 97})
+                        line.Layer = "UTIL"
+                        Session.Execute(902)
+                        Dim c As Pipes_crossingsA = Session.Panel(Of Pipes_crossingsA)()
+                        c.Combo1.SelectedIndex = c.Combo1.Items.IndexOf(name)
+                        c.Filterbutton.PerformClick()
+                        EditFilt.LayesList.SetSelected(EditFilt.LayesList.Items.IndexOf("UTIL"), True)
+                        EditFilt.type1.SetSelected(2, True)
+                        EditFilt.Allbutton.PerformClick()
+                        line.Delete()
+                        Assert.Equal({"40.00", "97.000"}, {c.listcross.get_TextMatrix(1, 0), c.listcross.get_TextMatrix(1, 1)})
+                        c.okbutton.PerformClick()
+                        Assert.Equal({"40", "97", "-1.6"}, Session.Rows(".pip", "select station, i_l, round(dh, 2) from crossings where pipes_id = " & id).Single())
+                    End Sub)
+    End Sub
 End Class

@@ -29,6 +29,9 @@ namespace AcadStub
         public double Radius, StartAngle, EndAngle, Rotation, Height, Width, Elevation;
         public bool Closed, ViewportOn, Is3D;
         public int Color = 256;
+        private static int handles;
+        /// <summary>The entity's handle, a hexadecimal number given in creation order.</summary>
+        public readonly string Handle = (++handles).ToString("X");
 
         internal Entity(string type, double[] pts = null) { Type = type; Pts = pts ?? new double[3]; }
 
