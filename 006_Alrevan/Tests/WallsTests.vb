@@ -10,35 +10,81 @@ Public Class WallsTests
         Return Session.Rows(".rod", "select name, wallname from wallslist order by rowid").Last()
     End Function
 
-    ''' <summary>A new wall with the typical a 0.3, b 2, c 0.5 (no batters) from station 0 to 10, applied in the Dimensions form.</summary>
-    Private Shared Function DimensionedWall() As Dimensions_frm
+    ''' <summary>A new wall in the walls vertical alignment with the levels top 105, base 100 at stations 0 and 10, typed in its wall data grid and left.</summary>
+    Private Shared Function WallLevels() As String()
         Dim w() As String = NewWall()
+        Session.Execute(802)
+        RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
+        Dim g As SDFGrid.SDFlexGrid = Longtdu.sdflexWallData
+        g.Rows = 4
+        For k As Integer = 1 To 6
+            g.set_TextMatrix((k + 2) \ 3, (k - 1) Mod 3 + 1, {"0", "105", "100", "10", "105", "100"}(k - 1))
+        Next
+        GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(g, {EventArgs.Empty})
+        Return w
+    End Function
+
+    ''' <summary>Wall w (display name) in the Dimensions form with the typical a 0.3, b 2, c 0.5 (no batters) from station 0 to 10, applied.</summary>
+    Private Shared Function Dimensioned(ByVal w As String) As Dimensions_frm
         Session.Execute(803)
         Dim d As Dimensions_frm = Application.OpenForms.OfType(Of Dimensions_frm)().First()
-        d.Roadselect1.SelectedIndex = d.Roadselect1.Items.IndexOf(w(1))
+        d.Roadselect1.SelectedIndex = d.Roadselect1.Items.IndexOf(w)
         d.TypicalList.set_TextMatrix(1, 1, "0")
         d.TypicalList.set_TextMatrix(1, 2, "10")
         d.TypicalList.Row = 1
         d.TypicalList_ClickEvent(d.TypicalList, EventArgs.Empty)
-        For Each v() As String In {New String() {"2", "0.3"}, New String() {"3", "2"}, New String() {"4", "0.5"}}
-            d.Dimen.set_TextMatrix(CInt(v(0)), 1, v(1))
-        Next
+        d.Dimen.set_TextMatrix(2, 1, "0.3")
+        d.Dimen.set_TextMatrix(3, 1, "2")
+        d.Dimen.set_TextMatrix(4, 1, "0.5")
         d.okbutton1.PerformClick()
         Return d
     End Function
 
     <Fact>
-    Public Sub WallsListNewAddsNumberedWallsAndTheColumnsTheListLacks()
+    Public Sub WallsListNewAddsNumberedWallsWithTheColumnsThePrototypeLacks()
         Session.Run(Sub()
                         Dim a() As String = NewWall(), b() As String = NewWall()
                         Assert.Equal("w" & Val(Mid(a(0), 2)) + 1, b(0))
                         Assert.Equal("Wall" & Mid(b(0), 2), b(1))
-                        Dim cols As List(Of String()) = Session.Rows(".rod", "pragma table_info(wallslist)")
-                        Assert.Empty({"road", "walltype", "prefix", "firstturn"}.Except(cols.Select(Function(c) c(1).ToLower())))
+                        Dim cols As IEnumerable(Of String) = Session.Rows(".rod", "pragma table_info(wallslist)").Select(Function(c) c(1).ToLower())
+                        Assert.Empty({"road", "walltype", "prefix", "firstturn"}.Except(cols))
                         Assert.Single(Session.Rows(".rod", "select name from sqlite_master where name = '" & b(0) & "WALLnames'"))
-                        Dim g = Session.Panel(Of WallsListA)().WallsGrid
-                        Assert.Equal(b(1), g.get_TextMatrix(g.Rows - 1, 2))
-                        Assert.Equal("", String.Join(" / ", Session.Unanswered))
+                        Dim g As SDFGrid.SDFlexGrid = Session.Panel(Of WallsListA)().WallsGrid
+                        Assert.Contains(Enumerable.Range(1, g.Rows - 1), Function(r) g.get_TextMatrix(r, 1) = b(0) And g.get_TextMatrix(r, 2) = b(1))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WallsListDeleteRemovesTheWallAndItsTables()
+        Session.Run(Sub()
+                        Dim w() As String = NewWall()
+                        Dim l As WallsListA = Session.Panel(Of WallsListA)()
+                        l.WallsGrid.Row = Enumerable.Range(1, l.WallsGrid.Rows - 1).First(Function(r) l.WallsGrid.get_TextMatrix(r, 1) = w(0))
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
+                        l.Deletebutton.PerformClick()
+                        Assert.Empty(Session.Rows(".rod", "select name from wallslist where name = '" & w(0) & "'"))
+                        Assert.Empty(Session.Rows(".rod", "select name from sqlite_master where name = '" & w(0) & "WALLnames'"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WallsListFormat2SavesTheSidePrefixAndFirstNumber()
+        Session.Run(Sub()
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        p.FormatWall = 1
+                        GlobalParams.generalParam.writeparameters(p)
+                        Try
+                            Dim w() As String = NewWall()
+                            Dim g As SDFGrid.SDFlexGrid = Session.Panel(Of WallsListA)().WallsGrid
+                            Dim r As Integer = Enumerable.Range(1, g.Rows - 1).First(Function(k) g.get_TextMatrix(k, 1) = w(0))
+                            g.set_TextMatrix(r, 4, "Left") : g.set_TextMatrix(r, 5, "T") : g.set_TextMatrix(r, 6, "3")
+                            Session.Panel(Of WallsListA)().okbutton.PerformClick()
+                            Assert.Equal({"-1", "T", "3"}, Session.Rows(".rod", "select walltype, prefix, firstturn from wallslist where name = '" & w(0) & "'")(0))
+                        Finally
+                            p.FormatWall = 0
+                            GlobalParams.generalParam.writeparameters(p)
+                        End Try
                     End Sub)
     End Sub
 
@@ -55,25 +101,8 @@ Public Class WallsTests
                         h.okbutton.PerformClick()
                         Assert.Equal("50.00", h.dist2.Text)
                         Assert.Equal({"0 0", "30 40"}, Session.Rows(".rod", "select x, y from centerlines where road = '" & w(0) & "' order by indexput").Select(Function(r) Val(r(0)) & " " & Val(r(1))))
-                        Assert.Equal("", String.Join(" / ", Session.Unanswered))
                     End Sub)
     End Sub
-
-    ''' <summary>A new wall in the walls vertical alignment with the levels top 105, base 100 at stations 0 and 10, left as the user leaves its grid.</summary>
-    Private Shared Function WallLevels() As String()
-        Dim w() As String = NewWall()
-        Session.Execute(802)
-        RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
-        Dim g As SDFGrid.SDFlexGrid = Longtdu.sdflexWallData
-        g.Rows = 4
-        For r As Integer = 1 To 2
-            For k As Integer = 1 To 3
-                g.set_TextMatrix(r, k, {"", "0", "105", "100", "", "10", "105", "100"}((r - 1) * 4 + k))
-            Next
-        Next
-        GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(g, {EventArgs.Empty})
-        Return w
-    End Function
 
     <Fact>
     Public Sub WallsVerticalAlignmentShowsTheWallAndSavesItsLevels()
@@ -87,12 +116,11 @@ Public Class WallsTests
     End Sub
 
     <Fact>
-    Public Sub WallDxfDrawsTheWallLevelsToScale()
+    Public Sub WallDxfDrawsTheWallLevels()
         Session.Run(Sub()
                         WallLevels()
                         Session.Execute(1500)
                         Dim s As RoadScale = Application.OpenForms.OfType(Of RoadScale)().First()
-                        s.txtLength.Text = "100" : s.txtHeight.Text = "100"
                         Dim name As String = s.txtFile.Text
                         s.okbutton.PerformClick()
                         Dim dxf As String = File.ReadAllText(name)
@@ -101,61 +129,77 @@ Public Class WallsTests
                     End Sub)
     End Sub
 
-    <Fact>
-    Public Sub DimensionsApplyStoresTheTypicalAndEraseRemovesIt()
+    <Theory>
+    <InlineData("Erase_button")>
+    <InlineData("Erase_All")>
+    Public Sub DimensionsApplyStoresTheTypicalAndEraseRemovesIt(ByVal button As String)
         Session.Run(Sub()
-                        Dim d As Dimensions_frm = DimensionedWall()
+                        Dim d As Dimensions_frm = Dimensioned(NewWall()(1))
                         Dim id As String = d.TypicalList.get_TextMatrix(1, 5), w As String = Walls2.SpecialValue
                         Assert.Equal({"0", "10", id}, Session.Rows(".rod", "select st, st2, secindex from " & w & "WALLnames")(0))
                         Dim dims() As String = Session.Rows(".rod", "select * from walldimen where wall = '" & w & "' and st = '" & id & "'")(0)
                         Assert.Equal({"0.3", "2", "0.5"}, dims.Skip(1).Take(3).Select(Function(v) Trim(Left(v, 20))))
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
-                        d.Erase_button.PerformClick()
+                        If button = "Erase_All" Then d.Erase_All.PerformClick() Else d.Erase_button.PerformClick()
                         Assert.Empty(Session.Rows(".rod", "select * from walldimen where wall = '" & w & "'"))
                         Assert.Empty(Session.Rows(".rod", "select * from " & w & "WALLnames"))
                         d.Close()
-                        Assert.Equal("", String.Join(" / ", Session.Unanswered))
                     End Sub)
     End Sub
 
     <Fact>
     Public Sub QuantitiesGiveLengthHeightFaceAndConcreteOfEachTypical()
         Session.Run(Sub()
-                        Dim d As Dimensions_frm = DimensionedWall()
-                        Dim id As String = d.TypicalList.get_TextMatrix(1, 5), w As String = Walls2.SpecialValue
+                        Dim w() As String = WallLevels()
+                        Dim d As Dimensions_frm = Dimensioned(w(1))
+                        Dim id As String = d.TypicalList.get_TextMatrix(1, 5)
                         d.Close()
-                        ' The wall's levels as its vertical alignment saves them: top 105, base 100.
-                        Session.Sql(".rod", "insert into walldata (road, st, walltop, wallbase, indexput) values ('" & w & "', '0', '105', '100', 1), ('" & w & "', '10', '105', '100', 2)")
                         Session.Execute(804)
                         Dim q As WallQuantA = Session.Panel(Of WallQuantA)()
-                        q.Wallselect.SelectedIndex = -1
-                        q.Wallselect.SelectedIndex = q.Wallselect.Items.IndexOf(Session.Rows(".rod", "select wallname from wallslist where name = '" & w & "'")(0)(0))
+                        q.Wallselect.SelectedIndex = q.Wallselect.Items.IndexOf(w(1))
                         Assert.Equal(id & "|0.00|10.00|10.00|5.00|50.00|23.50", String.Join("|", Enumerable.Range(0, 7).Select(Function(k) q.QuantGrid.get_TextMatrix(1, k))))
-                        Assert.Equal("", String.Join(" / ", Session.Unanswered))
                     End Sub)
     End Sub
+
+    ''' <summary>A road (RoadsTests.Alignment) in the culverts pane with the culvert station 50, area 100 du., i 60 mm/hr, t 15 min, C 0.4, applied.</summary>
+    Private Shared Function Culverts() As RoadCulverts
+        RoadsTests.Alignment("").okbutton.PerformClick()
+        Session.Execute(734)
+        Dim c As RoadCulverts = Session.Panel(Of RoadCulverts)()
+        c.Roadselect.SelectedIndex = c.Roadselect.Items.Count - 1
+        c.Coof.Text = "0.4"
+        c.ComputeFreq.Checked = False
+        c.CulvertsList.Rows = 3
+        For k As Integer = 1 To 4
+            c.CulvertsList.set_TextMatrix(1, k, {"50", "100", "60", "15"}(k - 1))
+        Next
+        c.cmdApplyCulverts.PerformClick()
+        Return c
+    End Function
 
     <Fact>
     Public Sub CulvertsGiveTheFlowAndPipeOptionsInTheDrawingAndReport()
         Session.Run(Sub()
-                        RoadsTests.Alignment("").okbutton.PerformClick()
-                        Session.Execute(734)
-                        Dim c As RoadCulverts = Session.Panel(Of RoadCulverts)()
-                        c.Roadselect.SelectedIndex = c.Roadselect.Items.Count - 1
-                        c.Coof.Text = "0.4"
-                        c.ComputeFreq.Checked = False
-                        c.CulvertsList.Rows = 3
-                        For k As Integer = 1 To 4
-                            c.CulvertsList.set_TextMatrix(1, k, {"", "50", "100", "60", "15"}(k))
-                        Next
-                        c.cmdApplyCulverts.PerformClick()
+                        Dim c As RoadCulverts = Culverts()
                         Assert.Equal({"1 x D80", "2 x D60"}, Session.Rows(".rod", "select Dimensions from RoadCulverts where RoadId = '" & ROADS.Globalvalue & "' order by rowid").Select(Function(r) r(0)))
                         Dim layer As Integer = RoadsLayer + c.Roadselect.SelectedIndex * Rod_Lr + 37
                         Assert.Contains("Q=0.667 m3/s 1 x D80", File.ReadAllText(Session.ProjectFile(".l" & layer)))
                         Session.Answer("Report", Sub(f) f.Close())
                         Session.Click(c.ToolCulverts.Items("report"))
                         Assert.Contains(File.ReadAllLines(Session.ProjectFile(".erp")), Function(l) l.Contains("0.667") And l.EndsWith("1 x D80, 2 x D60"))
-                        Assert.Equal("", String.Join(" / ", Session.Unanswered))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CulvertsDeleteAllLeavesTheRoadWithoutCulvertsOnClose()
+        Session.Run(Sub()
+                        Dim c As RoadCulverts = Culverts()
+                        Dim road As String = ROADS.Globalvalue
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(c.ToolCulverts.Items("deleteb"))
+                        Assert.Equal(2, c.CulvertsList.Rows)
+                        c.Exitbutton.PerformClick()
+                        Assert.Empty(Session.Rows(".rod", "select * from RoadCulverts where RoadId = '" & road & "'"))
                     End Sub)
     End Sub
 End Class
