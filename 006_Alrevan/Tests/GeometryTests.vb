@@ -69,7 +69,7 @@ Public Class GeometryTests
     Public Sub DistomatReadingsBecomePoints()
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, 0, 100}, {0, 100, 100})
-                        Dim data As String = Path.Combine(Path.GetTempPath(), "geometry.dis")
+                        Dim data As String = Path.Combine(AppPath, "geometry.dis")
                         File.WriteAllLines(data, {"P1                  1.50", Obs("P2", "0000000", "0900000", 100),
                                                   Obs("N1", "0900000", "0900000", 50), Obs("N2", "1800000", "0800000", 100)})
                         Session.Execute(1000)
