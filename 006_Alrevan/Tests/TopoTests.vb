@@ -42,4 +42,262 @@ Public Class TopoTests
                         Assert.Equal(-99999.99F, GetHeightDll3(ObjptrTopo, 130, 0, 1, 1, 10))
                     End Sub)
     End Sub
+
+    ''' <summary>The plane z = 100 + x / 10 (corners and centre of 0..100) as the topography surface.</summary>
+    Private Shared Sub TopoPlane()
+        TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
+        Session.Execute(301)
+        Session.Panel(Of TcontoursA)().layer.PerformClick()
+    End Sub
+
+    Private Shared Sub Toolbar(ByVal name As String)
+        Session.Click(surfaceFrm.ToolbarTopo.Items(name))
+    End Sub
+
+    ''' <summary>The named topography points as "name x y z".</summary>
+    Private Shared Function Names() As String()
+        Return MyTopo.Tpontslist.Where(Function(p) Trim(p.name) <> "").Select(Function(p) Trim(p.name) & " " & p.x & " " & p.y & " " & p.z).ToArray()
+    End Function
+
+    ''' <summary>Waits for the CAD worker to end (a mode box's picks run there).</summary>
+    Private Shared Sub WaitCad()
+        Application.DoEvents()
+        While AcadCommands.AcadBackgroundWorker.IsBusy
+            Application.DoEvents()
+        End While
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A key pressed in a control, as the keyboard raises it.</summary>
+    Private Shared Sub Press(ByVal c As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {New KeyEventArgs(key)})
+    End Sub
+
+    <Fact>
+    Public Sub PointsSavedAsTextLoadBackIntoTheList()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30}, {40, 50, 60})
+                        Dim f As String = Path.Combine(AppPath, "points.txt")
+                        Session.Answer("Save as text file", Sub(d) Session.ChooseFile(d, f))
+                        Toolbar("Saveas")
+                        Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                        Toolbar("Clearall")
+                        Assert.Empty(Names())
+                        Session.Answer("Load from text file", Sub(d) Session.ChooseFile(d, f))
+                        Toolbar("LoadFrom")
+                        Assert.Equal({"P1 10.000 20.000 30.000", "P2 40.000 50.000 60.000"}, Names())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExchangeXYIsUndoneRowByRow()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                        Toolbar("Exchange")
+                        Assert.Equal({"P1 20.000 10.000 30.000"}, Names())
+                        Toolbar("Undo")
+                        Assert.Equal({"P1 10.000 20.000 30.000"}, Names())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HeightsComeFromTheSurfaceAndDHRaisesThem()
+        Session.Run(Sub()
+                        TopoPlane()
+                        surfaceFrm.AddRowToList("Q", 30, 40, -999)
+                        surfaceFrm.SelectedRowByIndex(surfaceFrm.CoorListTopo.Items.Count - 1, False)
+                        Toolbar("Plush")
+                        Assert.Equal("Q 30.000 40.000 103.000", Names().Last())
+                        Session.Answer("Add dH", Sub(d)
+                                                     Dim all As New List(Of Control)
+                                                     Dim walk As Action(Of Control) = Sub(c)
+                                                                                          all.Add(c)
+                                                                                          For Each k As Control In c.Controls
+                                                                                              walk(k)
+                                                                                          Next
+                                                                                      End Sub
+                                                     walk(d)
+                                                     all.OfType(Of TextBox)().First().Text = "1.5"
+                                                     d.DialogResult = DialogResult.OK
+                                                 End Sub)
+                        surfaceFrm.SelectedRowByIndex(surfaceFrm.CoorListTopo.Items.Count - 1, False)
+                        Toolbar("dH")
+                        Assert.Equal("Q 30.000 40.000 104.500", Names().Last())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CoordinatesReportListsThePointsInTheReportWindow()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Toolbar("Report")
+                        Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".rptn"))
+                        Assert.Equal("COORDINATES", rows(1).Trim())
+                        Assert.Contains(rows, Function(r) r.StartsWith("|P1") AndAlso r.Contains("10.000") AndAlso r.Contains("20.000") AndAlso r.Contains("30.000"))
+                        Assert.Contains(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of Object)(), Function(r) CStr(r).StartsWith("|P1"))
+                        Global.Alrevan.My.MyProject.Forms.greport.Close()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FindSelectsThePointOfTheName()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30}, {40, 50, 60})
+                        Session.Answer("Find", Sub(d)
+                                                   Dim f As TopographyFind = DirectCast(d, TopographyFind)
+                                                   f.Findstring.Text = "P2"
+                                                   f.FindNext.PerformClick()
+                                                   f.Close()
+                                               End Sub)
+                        Toolbar("Find")
+                        Assert.Equal({"P2"}, surfaceFrm.CoorListTopo.SelectedItems.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewCoordinatesSystemShiftsThePoints()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Session.Sql(".prj", "delete from CoordSystem")
+                        Session.Sql(".prj", "insert into CoordSystem values ('S', '100', '-5', 1)")
+                        Session.Answer("New coordinates system", Sub(d) DirectCast(d, TopoNewCoorSystem).okbutton.PerformClick())
+                        Toolbar("NewSystem")
+                        Assert.Equal({"P1 110.000 15.000 30.000"}, Names())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PickModeAddsThePickedPoints()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        AcadStub.Input.Add(New Double() {7, 8, 0})
+                        surfaceFrm.ModeBox.SelectedIndex = 1
+                        WaitCad()
+                        surfaceFrm.ModeBox.SelectedIndex = 0
+                        Assert.Equal(2, MyTopo.Tpontslist.Where(Function(p) p.x = "7.000" AndAlso p.y = "8.000").Count() + Names().Length)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DesignContoursBuildTheDesignSurface()
+        Session.Run(Sub()
+                        TopoPlane()
+                        Session.Execute(400)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Toolbar("Clearall")
+                        For Each p() As Double In {New Double() {0, 0}, New Double() {100, 0}, New Double() {100, 100}, New Double() {0, 100}}
+                            surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), CSng(102 + p(1) / 50))
+                        Next
+                        Session.Execute(401)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Panel(Of DcontoursA)().btnApply.PerformClick()
+                        Session.Execute(300)
+                        Assert.Equal(4, File.ReadAllLines(Session.ProjectFile(".dor")).Count(Function(l) l.Trim() <> ""))
+                        Assert.Equal(2, File.ReadAllLines(Session.ProjectFile(".dri")).Count(Function(l) l.Trim() <> ""))
+                        Assert.Equal(103.0F, DXFpoints.GetHeightByXY(30, 50, GlobalEnums.SurfacesType.Design), 3)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AMissingPointsFileGivesTheSurfacesOwnList()
+        Session.Run(Sub() Assert.Same(MyTopo.Dpontslist, TopographySurface.LoadPointsFromFileToList(Path.Combine(AppPath, "none.dco"), GlobalEnums.SurfacesType.Design)))
+    End Sub
+
+    <Fact>
+    Public Sub PlaneReportsItsAreaAndPerimeter()
+        Session.Run(Sub()
+                        Session.Execute(302)
+                        Dim t As TplanesA = Session.Panel(Of TplanesA)()
+                        t.PlaneName.Text = "L1"
+                        t.NewPlane.PerformClick()
+                        t.Coordeal.Text = "0 0,10 0,10 10,0 10"
+                        Press(t.Coordeal, Keys.Enter)
+                        t.Apply.PerformClick()
+                        Dim data() As String = File.ReadAllLines(project & ".l" & LayersName("topodata"))
+                        t.ErasePlane.PerformClick()
+                        Assert.Contains("L1", data)
+                        Assert.Contains("A=100.00", data)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CodesAreSavedToTheLabelSet()
+        Session.Run(Sub()
+                        Session.Execute(304)
+                        Dim c As CodesA = Session.Panel(Of CodesA)()
+                        c.Code.Text = "TR" : c.Block.Text = "TREE" : c.Layer.Text = "TREES" : c.Color.Text = "3"
+                        c.SetCode.PerformClick()
+                        c.Save.PerformClick()
+                        loadmyblock()
+                        Assert.Contains(myblock, Function(b) Trim(b.Code & "") = "TR" AndAlso Trim(b.block & "") = "TREE" AndAlso b.color = 3)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SectionListsTheHeightsAlongThePickedLine()
+        Session.Run(Sub()
+                        TopoPlane()
+                        Session.Execute(404)
+                        Dim s As TsectA = Session.Panel(Of TsectA)()
+                        s.StepBox.Text = "25"
+                        AcadStub.Input.Add(New Double() {0, 50, 0}, New Double() {100, 50, 0})
+                        s.PickLine.PerformClick()
+                        Assert.Equal(5, s.Heights.Items.Count)
+                        Assert.StartsWith("25.00  102.50", CStr(s.Heights.Items(1)))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub View3DShowsTheTriangles()
+        Session.Run(Sub()
+                        Session.Execute(301)
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        c.Triangles.Checked = True
+                        TopoPlane()
+                        c.Triangles.Checked = False
+                        Session.Execute(405)
+                        Session.Panel(Of D3viewA)().View.PerformClick()
+                        Assert.True(Global.Alrevan.My.MyProject.Forms.d3viewpic.Visible)
+                        Global.Alrevan.My.MyProject.Forms.d3viewpic.Close()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FlowDirectionPointsDownTheSlope()
+        Session.Run(Sub()
+                        TopoPlane()
+                        Session.Click(Session.Panel(Of TcontoursA)().ToolTcontours2.Items("flow"))
+                        Dim l() As String = File.ReadAllLines(project & ".l" & LayersName("FlowDirection"))
+                        Dim i As Integer = Array.IndexOf(l, "LINE")
+                        Assert.True(i > 0)
+                        ' From (x1, y1) to (x2, y2): downhill is towards smaller x, y unchanged.
+                        Assert.True(Val(l(i + 10)) < Val(l(i + 4)))
+                        Assert.Equal(Val(l(i + 6)), Val(l(i + 12)), 3)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BorderLeavesTheOutsideOffTheSurface()
+        Session.Run(Sub()
+                        TopoPlane()
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        Try
+                            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                            c.Clearall.PerformClick()
+                            c.shrink.Checked = True
+                            c.Coordeal.Text = "20 20,80 20,80 80,20 80"
+                            Press(c.Coordeal, Keys.Enter)
+                            c.Setb.PerformClick()
+                            c.layer.PerformClick()
+                            Assert.Equal(-99999.99F, GetHeightDll3(ObjptrTopo, 10, 10, 0, 0, 10))
+                            Assert.Equal(105.0F, GetHeightDll3(ObjptrTopo, 50, 50, 0, 0, 10) / 100 + lh, 3)
+                        Finally
+                            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                            c.Clearall.PerformClick()
+                            c.shrink.Checked = False
+                            c.layer.PerformClick()
+                        End Try
+                    End Sub)
+    End Sub
 End Class

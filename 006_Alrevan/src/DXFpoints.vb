@@ -1794,7 +1794,7 @@ erro_roterr:
                 Case GlobalEnums.SurfacesType.Design
                     ReturnHeight = GetHeightDll3(ObjptrRoad, x, y, 0, 0, 10.0#)
 
-                    If ReturnHeight = 0 Or ReturnHeight = -99999.99 Then
+                    If ReturnHeight = 0 Or CStr(ReturnHeight) = -99999.99 Then
                         ReturnHeight = GetHeightDll3(ObjptrPlanes, x, y, 0, 0, 10.0#)
 
                         If ReturnHeight = 0 Or CStr(ReturnHeight) = -99999.99 Then

@@ -302,11 +302,11 @@ err_:
                 ' field and never grows the string.
                 outputLine = Space(173)
                 Mid(outputLine, 3, 10) = listitem.Text
-                ' X, Y and Z start earlier by the name's length. A name like "P12" puts X at
-                ' column 34, Y at 58 and Z at 83, while the code always starts at 113.
-                Mid(outputLine, 37 - listitem.Text.Length, 10) = listitem.SubItems(1).Text
-                Mid(outputLine, 61 - listitem.Text.Length, 10) = listitem.SubItems(2).Text
-                Mid(outputLine, 86 - listitem.Text.Length, 10) = listitem.SubItems(3).Text
+                ' X, Y and Z are right-aligned to end at columns 36, 60 and 85 (as
+                ' MakeCoorlistLineFromCoorDeal), while the code always starts at 113.
+                Mid(outputLine, 37 - listitem.SubItems(1).Text.Length, 10) = listitem.SubItems(1).Text
+                Mid(outputLine, 61 - listitem.SubItems(2).Text.Length, 10) = listitem.SubItems(2).Text
+                Mid(outputLine, 86 - listitem.SubItems(3).Text.Length, 10) = listitem.SubItems(3).Text
                 Mid(outputLine, 113, 10) = listitem.SubItems(4).Text
             End If
         Catch ex As Exception

@@ -546,9 +546,9 @@ Err_:
         Dim LineArr(5) As String
         Dim pointsList As List(Of MyTopo.TDpoints)
         Try
-            ' A missing file returns Nothing, not an empty list.
+            ' A missing file gives the surface's own list as it stands.
             If Not File.Exists(filePath) Then
-                Return pointsList
+                Return If(senderSurface = SurfacesType.Design, Dpontslist, Tpontslist)
             End If
             allFileString = System.IO.File.ReadAllLines(filePath)
             If senderSurface = SurfacesType.Topography Then
@@ -624,7 +624,7 @@ Err_:
             strPath = AppPath & "\dundo"
             rec = dundoc
         End If
-        ' The record number is the current count plus 1. tundoc and dundoc are not advanced here.
+        ' The record number is the current count plus 1, and the count advances to it.
         rec = rec + 1
         undorec.Action = Action
         undorec.linen = linen
@@ -635,6 +635,7 @@ Err_:
             FileClose(10)
             FileOpen(10, strPath, OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(undorec))
             FilePut(10, undorec, rec)
+            If sender = SurfacesType.Topography Then tundoc = rec Else If sender = SurfacesType.Design Then dundoc = rec
             FileClose(10)
         Catch ex As Exception
             FileClose(10)

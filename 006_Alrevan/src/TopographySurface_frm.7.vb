@@ -364,7 +364,7 @@ Partial Public Class TopographySurface_frm
                 If findh <> -5000 Then
 
                     findh = findh + deltaH
-                    item.SubItems(3).Text = CStr(findh)
+                    item.SubItems(3).Text = makeC(findh)
                     UpdateRowToTDlist(currentCoorList.Items(i), currentPointsList, i)
                     MakeCoorlistLine(currentCoorList.Items(i), coorlistline)
                     Select Case currentSurface

@@ -18,7 +18,7 @@ Module acad
     ''' Fills a list row from a coordinate line: the item's text is the name, sub-items 1 to 4
     ''' are x, y, z and code (columns 3-12, ending at 36, 60 and 85, and from 113).
     ''' </summary>
-    Public Sub makeListitems(ByVal Line As String, ByRef Item As ListViewItem)
+    Public Sub makeListitems(ByVal Line As String, ByVal Item As ListViewItem)
         Dim fields() As String = {Cut(Line, 1, 12), Cut(Line, 13, 24), Cut(Line, 37, 24), Cut(Line, 61, 25), Cut(Line, 86, 88)}
         If Item Is Nothing Then Item = New ListViewItem()
         Item.Text = fields(0)
