@@ -75,4 +75,39 @@ Public Class EarthworksTests
                         Assert.Equal(50.0, v(3), 1.0)
                     End Sub)
     End Sub
+
+    ''' <summary>The texts of a layer file the program wrote, in order.</summary>
+    Friend Shared Function LayerTexts(ByVal layer As String) As List(Of String)
+        Dim l() As String = File.ReadAllLines(Session.ProjectFile(".l" & LayersName(layer)))
+        Return Enumerable.Range(0, l.Length - 1).Where(Function(i) l(i).Trim() = "TEXT").Select(Function(i) Enumerable.Range(i, l.Length - i).Where(Function(k) l(k).Trim() = "1").Select(Function(k) l(k + 1).Trim()).First()).ToList()
+    End Function
+
+    ''' <summary>
+    ''' J048/J049: the square (5,5)-(15,15) typed as a topography (302) or design (402) plane, then its
+    ''' Planes Earthworks table (502/503) over z = 100 + x / 10 and a flat design at 101.
+    ''' </summary>
+    <Theory>
+    <InlineData(302, 502)>
+    <InlineData(402, 503)>
+    Public Sub PlanesTableHoldsThePlanesCutFillAreaAndPerimeter(ByVal planes As Integer, ByVal earthworks As Integer)
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Session.Execute(planes)
+                        Dim d As Object = If(planes = 302, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
+                        d.PlaneName.Text = "SQ"
+                        d.NewPlane.PerformClick()
+                        d.Coordeal.Text = "5 5,15 5,15 15,5 15"
+                        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d.Coordeal, {New KeyEventArgs(Keys.Enter)})
+                        Session.Execute(earthworks)
+                        Dim e As EwplanesA = Session.Panel(Of EwplanesA)()
+                        e.planeslist.SelectedIndex = e.planeslist.Items.IndexOf("SQ")
+                        AcadStub.Input.Add(New Double() {100, 100})
+                        e.reportbutton.PerformClick()
+                        Dim t As List(Of String) = LayerTexts("PlanesEW")
+                        Dim v() As Double = t.Skip(t.IndexOf("SQ") + 1).Select(Function(x) Val(x)).ToArray()
+                        Assert.Equal(12.5, v(0), 0.2)
+                        Assert.Equal(12.5, v(1), 0.2)
+                        Assert.Equal({100.0, 40.0}, {v(4), v(5)})
+                    End Sub)
+    End Sub
 End Class
