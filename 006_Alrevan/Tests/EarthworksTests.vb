@@ -108,6 +108,34 @@ Public Class EarthworksTests
                         Assert.Equal(12.5, v(0), 0.2)
                         Assert.Equal(12.5, v(1), 0.2)
                         Assert.Equal({100.0, 40.0}, {v(4), v(5)})
+                        ' The plane goes again: a design plane would shape the next tests' designs.
+                        Session.Execute(planes)
+                        d = If(planes = 302, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
+                        d.Planeslist.SelectedIndex = d.Planeslist.Items.IndexOf("SQ")
+                        d.ErasePlane.PerformClick()
+                    End Sub)
+    End Sub
+
+    ''' <summary>J050: a 20 by 20 grid of 10 m cells from (0,0) over a flat topography at 100 and design at 101: each cell fills 100.</summary>
+    <Fact>
+    Public Sub GridApplyReportsEachCellsCutAndFill()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {100, 0, 100}, {100, 100, 100}, {0, 100, 100})
+                        ' The grid's report is an option of the earthworks (General earthworks' Options button).
+                        Session.Execute(500)
+                        Session.Answer(" Options", Sub(f)
+                                                       DirectCast(GetType(Options).GetField("pageOptionsEarthworks", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), OptionsEarthworks).VolumesGrid.Checked = True
+                                                       DirectCast(f, Options).cmd_ok.PerformClick()
+                                                   End Sub)
+                        Session.Click(Session.Panel(Of EwgenA)().Status)
+                        Session.Execute(504)
+                        Dim g As EwgridA = Session.Panel(Of EwgridA)()
+                        g.BFX.Text = "0" : g.BFY.Text = "0" : g.BSX.Text = "20" : g.BSY.Text = "0" : g.ECX.Text = "20" : g.ECY.Text = "20"
+                        g.Xsteps.Text = "10" : g.Ysteps.Text = "10"
+                        g.reportbutton.PerformClick()
+                        Dim r As List(Of String) = Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of String).ToList()
+                        Assert.Equal({100.0, 100.0, 100.0, 100.0}, r.Skip(7).Take(4).Select(Function(l) Val(l.Split("|"c)(4))))
+                        Assert.Equal({0.0, 400.0}, r.First(Function(l) l.Contains("|Total")).Split("|"c).Skip(3).Take(2).Select(Function(v) Val(v)))
                     End Sub)
     End Sub
 End Class
