@@ -76,10 +76,14 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>The texts of a layer file the program wrote, in order.</summary>
-    Friend Shared Function LayerTexts(ByVal layer As String) As List(Of String)
-        Dim l() As String = File.ReadAllLines(Session.ProjectFile(".l" & LayersName(layer)))
-        Return Enumerable.Range(0, l.Length - 1).Where(Function(i) l(i).Trim() = "TEXT").Select(Function(i) Enumerable.Range(i, l.Length - i).Where(Function(k) l(k).Trim() = "1").Select(Function(k) l(k + 1).Trim()).First()).ToList()
+    ''' <summary>The entities of a type (LINE, TEXT) in a layer file the program wrote, each as its group codes and values.</summary>
+    Friend Shared Function Entities(ByVal layer As String, ByVal type As String) As List(Of Dictionary(Of String, String))
+        Dim l() As String = File.ReadAllLines(Session.ProjectFile(".l" & LayersName(layer))).Select(Function(s) s.Trim()).ToArray()
+        Dim all As New List(Of Dictionary(Of String, String))
+        For i As Integer = 0 To l.Length - 2 Step 2
+            If l(i) = "0" Then all.Add(New Dictionary(Of String, String) From {{"0", l(i + 1)}}) Else If all.Count > 0 Then all.Last()(l(i)) = l(i + 1)
+        Next
+        Return all.Where(Function(e) e("0") = type).ToList()
     End Function
 
     ''' <summary>
@@ -103,7 +107,7 @@ Public Class EarthworksTests
                         e.planeslist.SelectedIndex = e.planeslist.Items.IndexOf("SQ")
                         AcadStub.Input.Add(New Double() {100, 100})
                         e.reportbutton.PerformClick()
-                        Dim t As List(Of String) = LayerTexts("PlanesEW")
+                        Dim t As List(Of String) = Entities("PlanesEW", "TEXT").Select(Function(x) x("1")).ToList()
                         Dim v() As Double = t.Skip(t.IndexOf("SQ") + 1).Select(Function(x) Val(x)).ToArray()
                         Assert.Equal(12.5, v(0), 0.2)
                         Assert.Equal(12.5, v(1), 0.2)
@@ -136,6 +140,26 @@ Public Class EarthworksTests
                         Dim r As List(Of String) = Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of String).ToList()
                         Assert.Equal({100.0, 100.0, 100.0, 100.0}, r.Skip(7).Take(4).Select(Function(l) Val(l.Split("|"c)(4))))
                         Assert.Equal({0.0, 400.0}, r.First(Function(l) l.Contains("|Total")).Split("|"c).Skip(3).Take(2).Select(Function(v) Val(v)))
+                    End Sub)
+    End Sub
+
+    ''' <summary>J051: z = 100 + x / 10 under a flat design at 101, every 0.5: the cut/fill depth is 1 - x / 10.</summary>
+    <Fact>
+    Public Sub ContoursDrawTheLinesOfEqualCutAndFill()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Session.Execute(505)
+                        Dim c As EcontoursA = Session.Panel(Of EcontoursA)()
+                        c.Intervals.Text = "0.5"
+                        c.Elevations.Checked = True
+                        c.reportbutton.PerformClick()
+                        Dim lines As List(Of Dictionary(Of String, String)) = Entities("EWcontours0", "LINE")
+                        Dim x As Func(Of Double, Double) = Function(depth) lines.Where(Function(l) Val(l("30")) = depth).Average(Function(l) Val(l("10")))
+                        ' Within a cell of the levels' grid (0.05).
+                        Assert.Equal(5.0, x(0.5), 0.1)
+                        Assert.Equal(10.0, x(0), 0.1)
+                        Assert.Equal(15.0, x(-0.5), 0.1)
+                        Assert.Contains("-0.50", Entities("EWcontoursH", "TEXT").Select(Function(l) l("1")))
                     End Sub)
     End Sub
 End Class
