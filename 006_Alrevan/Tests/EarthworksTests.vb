@@ -75,4 +75,91 @@ Public Class EarthworksTests
                         Assert.Equal(50.0, v(3), 1.0)
                     End Sub)
     End Sub
+
+    ''' <summary>The entities of a type (LINE, TEXT) in a layer file the program wrote, each as its group codes and values.</summary>
+    Friend Shared Function Entities(ByVal layer As String, ByVal type As String) As List(Of Dictionary(Of String, String))
+        Dim l() As String = File.ReadAllLines(Session.ProjectFile(".l" & LayersName(layer))).Select(Function(s) s.Trim()).ToArray()
+        Dim all As New List(Of Dictionary(Of String, String))
+        For i As Integer = 0 To l.Length - 2 Step 2
+            If l(i) = "0" Then all.Add(New Dictionary(Of String, String) From {{"0", l(i + 1)}}) Else If all.Count > 0 Then all.Last()(l(i)) = l(i + 1)
+        Next
+        Return all.Where(Function(e) e("0") = type).ToList()
+    End Function
+
+    ''' <summary>
+    ''' J048/J049: the square (5,5)-(15,15) typed as a topography (302) or design (402) plane, then its
+    ''' Planes Earthworks table (502/503) over z = 100 + x / 10 and a flat design at 101.
+    ''' </summary>
+    <Theory>
+    <InlineData(302, 502)>
+    <InlineData(402, 503)>
+    Public Sub PlanesTableHoldsThePlanesCutFillAreaAndPerimeter(ByVal planes As Integer, ByVal earthworks As Integer)
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Session.Execute(planes)
+                        Dim d As Object = If(planes = 302, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
+                        d.PlaneName.Text = "SQ"
+                        d.NewPlane.PerformClick()
+                        d.Coordeal.Text = "5 5,15 5,15 15,5 15"
+                        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d.Coordeal, {New KeyEventArgs(Keys.Enter)})
+                        Session.Execute(earthworks)
+                        Dim e As EwplanesA = Session.Panel(Of EwplanesA)()
+                        e.planeslist.SelectedIndex = e.planeslist.Items.IndexOf("SQ")
+                        AcadStub.Input.Add(New Double() {100, 100})
+                        e.reportbutton.PerformClick()
+                        Dim t As List(Of String) = Entities("PlanesEW", "TEXT").Select(Function(x) x("1")).ToList()
+                        Dim v() As Double = t.Skip(t.IndexOf("SQ") + 1).Select(Function(x) Val(x)).ToArray()
+                        Assert.Equal(12.5, v(0), 0.2)
+                        Assert.Equal(12.5, v(1), 0.2)
+                        Assert.Equal({100.0, 40.0}, {v(4), v(5)})
+                        ' The plane goes again: a design plane would shape the next tests' designs.
+                        Session.Execute(planes)
+                        d = If(planes = 302, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
+                        d.Planeslist.SelectedIndex = d.Planeslist.Items.IndexOf("SQ")
+                        d.ErasePlane.PerformClick()
+                    End Sub)
+    End Sub
+
+    ''' <summary>J050: a 20 by 20 grid of 10 m cells from (0,0) over a flat topography at 100 and design at 101: each cell fills 100.</summary>
+    <Fact>
+    Public Sub GridApplyReportsEachCellsCutAndFill()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {100, 0, 100}, {100, 100, 100}, {0, 100, 100})
+                        ' The grid's report is an option of the earthworks (General earthworks' Options button).
+                        Session.Execute(500)
+                        Session.Answer(" Options", Sub(f)
+                                                       DirectCast(GetType(Options).GetField("pageOptionsEarthworks", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), OptionsEarthworks).VolumesGrid.Checked = True
+                                                       DirectCast(f, Options).cmd_ok.PerformClick()
+                                                   End Sub)
+                        Session.Click(Session.Panel(Of EwgenA)().Status)
+                        Session.Execute(504)
+                        Dim g As EwgridA = Session.Panel(Of EwgridA)()
+                        g.BFX.Text = "0" : g.BFY.Text = "0" : g.BSX.Text = "20" : g.BSY.Text = "0" : g.ECX.Text = "20" : g.ECY.Text = "20"
+                        g.Xsteps.Text = "10" : g.Ysteps.Text = "10"
+                        g.reportbutton.PerformClick()
+                        Dim r As List(Of String) = Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of String).ToList()
+                        Assert.Equal({100.0, 100.0, 100.0, 100.0}, r.Skip(7).Take(4).Select(Function(l) Val(l.Split("|"c)(4))))
+                        Assert.Equal({0.0, 400.0}, r.First(Function(l) l.Contains("|Total")).Split("|"c).Skip(3).Take(2).Select(Function(v) Val(v)))
+                    End Sub)
+    End Sub
+
+    ''' <summary>J051: z = 100 + x / 10 under a flat design at 101, every 0.5: the cut/fill depth is 1 - x / 10.</summary>
+    <Fact>
+    Public Sub ContoursDrawTheLinesOfEqualCutAndFill()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Session.Execute(505)
+                        Dim c As EcontoursA = Session.Panel(Of EcontoursA)()
+                        c.Intervals.Text = "0.5"
+                        c.Elevations.Checked = True
+                        c.reportbutton.PerformClick()
+                        Dim lines As List(Of Dictionary(Of String, String)) = Entities("EWcontours0", "LINE")
+                        Dim x As Func(Of Double, Double) = Function(depth) lines.Where(Function(l) Val(l("30")) = depth).Average(Function(l) Val(l("10")))
+                        ' Within a cell of the levels' grid (0.05).
+                        Assert.Equal(5.0, x(0.5), 0.1)
+                        Assert.Equal(10.0, x(0), 0.1)
+                        Assert.Equal(15.0, x(-0.5), 0.1)
+                        Assert.Contains("-0.50", Entities("EWcontoursH", "TEXT").Select(Function(l) l("1")))
+                    End Sub)
+    End Sub
 End Class
