@@ -144,4 +144,42 @@ Public Class RoadsTests
                         Assert.EndsWith(message, Session.Unanswered.Last())
                     End Sub)
     End Sub
+
+    ''' <summary>Grades +5% and -5% meeting at 200 with no curve: from 100 an eye 1.05 high sees an object 1.3 high 114 m ahead.</summary>
+    <Fact>
+    Public Sub VisibilityGivesTheSightDistanceOverACrest()
+        Session.Run(Sub()
+                        Dim road() As String = NewRoad()
+                        Session.Sql(".rod", "insert into longdes (road, st, elevation, tt, indexput) values ('" & road(0) & "', '0', '100', '0', 1), ('" & road(0) & "', '200', '110', '0', 2), ('" & road(0) & "', '400', '100', '0', 3)")
+                        Session.Execute(726)
+                        Dim v As RoadVisibility = Application.OpenForms.OfType(Of RoadVisibility)().Single()
+                        v.Roadselect.SelectedIndex = v.Roadselect.Items.IndexOf(road(1))
+                        v.OptBox(1).Text = "1.05"
+                        v.OptBox(3).Text = "1.3"
+                        v.Computebutton.PerformClick()
+                        Assert.Equal({"100", "114"}, {Val(v.ResultGrid.get_TextMatrix(6, 0)).ToString(), Val(v.ResultGrid.get_TextMatrix(6, 1)).ToString()})
+                        v.okbutton.PerformClick()
+                        Assert.Equal({1.05, 1.3}, Session.Rows(".rod", "select height, ObHeight from RoadsVisibility where ROADIND = '" & road(0) & "'").Single().Select(Function(h) Math.Round(Val(h), 2)))
+                        v.Close()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BridgesAndTunnelsAreStoredWithTheirStations()
+        Session.Run(Sub()
+                        Dim road() As String = NewRoad()
+                        Session.Execute(730)
+                        Dim b As RoadBridgesTonnelsA = Session.Panel(Of RoadBridgesTonnelsA)()
+                        b.Roadselect.SelectedIndex = b.Roadselect.Items.IndexOf(road(1))
+                        b.BridgesGrid.Rows = 4
+                        Dim rows()() As String = {New String() {"B1", "", "100", "150"}, New String() {"T1", "tunnel", "300", "400"}, New String() {"X", "Bridge", "", "9"}}
+                        For i As Integer = 0 To 2
+                            For k As Integer = 0 To 3
+                                b.BridgesGrid.set_TextMatrix(i + 1, k, rows(i)(k))
+                            Next
+                        Next
+                        b.okbutton.PerformClick()
+                        Assert.Equal({"B1 Bridge 100 150", "T1 Tunnel 300 400"}, Session.Rows(".rod", "select Name, type, Fromst, Tost from RoadBridges where road = '" & road(0) & "' order by INDEXPUT").Select(Function(r) String.Join(" ", r(0), r(1), Val(r(2)), Val(r(3)))))
+                    End Sub)
+    End Sub
 End Class

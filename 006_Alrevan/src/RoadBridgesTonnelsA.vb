@@ -38,7 +38,7 @@ L0:
         RoadBridges.nBridges = 0
         ReDim RoadBridges.BridgesR(BridgesGrid.Rows)
         For i As Integer = 1 To BridgesGrid.Rows - 1
-            If Not (IsNumeric(ConvertPoint(BridgesGrid.get_TextMatrix(i, 2))) And IsNumeric(ConvertPoint(BridgesGrid.get_TextMatrix(i, 3)))) Then Continue For
+            If Not (IsNumeric(BridgesGrid.get_TextMatrix(i, 2)) And IsNumeric(BridgesGrid.get_TextMatrix(i, 3))) Then Continue For
             RoadBridges.nBridges += 1
             With RoadBridges.BridgesR(RoadBridges.nBridges)
                 .Name = BridgesGrid.get_TextMatrix(i, 0)
