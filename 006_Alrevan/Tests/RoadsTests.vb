@@ -78,23 +78,33 @@ Public Class RoadsTests
     End Sub
 
     ''' <summary>
-    ''' Runs a horizontal alignment tool on the entities drawn first ("L x1 y1 x2 y2" lines, "A xc yc r a0 a1"
-    ''' arcs in degrees, split by "|") with the answers queued ("x,y" a pick, else typed text); gives what
-    ''' it left on layer HorzEdit: "LINE x1 y1 x2 y2", "ARC xc yc r a0 a1", "POLYLINE x0 y0 xn yn".
+    ''' Makes the CAD stand-in's drawing hold only the entities given ("L x1 y1 x2 y2 [layer]" lines,
+    ''' "A xc yc r a0 a1" arcs in degrees, "I x y" a point's block, split by "|") and queues the
+    ''' answers ("x,y" a pick, else typed text).
     ''' </summary>
-    Friend Shared Function Tool(ByVal id As Integer, ByVal entities As String, ByVal answers As String) As String
+    Private Shared Sub Draw(ByVal entities As String, ByVal answers As String)
         Dim doc As Object = acadapp.ActiveDocument, dxf As String = Path.Combine(AppPath, "tool.dxf")
         For Each e As Object In doc.ModelSpace
             e.Delete()
         Next
         Dim g As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
         For Each e As String() In entities.Split("|"c).Select(Function(t) t.Split(" "c))
-            g.AddRange(If(e(0) = "L", {"0", "LINE", "8", "0", "10", e(1), "20", e(2), "11", e(3), "21", e(4)}, {"0", "ARC", "8", "0", "10", e(1), "20", e(2), "40", e(3), "50", e(4), "51", e(5)}))
+            g.AddRange(If(e(0) = "L", {"0", "LINE", "8", If(e.Length > 5, e(5), "0"), "10", e(1), "20", e(2), "11", e(3), "21", e(4)},
+                       If(e(0) = "A", {"0", "ARC", "8", "0", "10", e(1), "20", e(2), "40", e(3), "50", e(4), "51", e(5)}, {"0", "INSERT", "8", "0", "2", "PT", "10", e(1), "20", e(2)})))
         Next
         File.WriteAllLines(dxf, g.Concat({"0", "ENDSEC", "0", "EOF"}))
         doc.Import(dxf, New Double(2) {}, 1.0)
         AcadStub.Input.Clear()
         AcadStub.Input.Add(answers.Split("|"c).Select(Function(a) If(a.Contains(","), CObj(a.Split(","c).Select(Function(v) Val(v)).Concat({0.0}).ToArray()), a)).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Runs a horizontal alignment tool on the entities drawn (see Draw) with the answers queued; gives
+    ''' what it left on layer HorzEdit: "LINE x1 y1 x2 y2", "ARC xc yc r a0 a1", "POLYLINE x0 y0 xn yn".
+    ''' </summary>
+    Private Shared Function Tool(ByVal id As Integer, ByVal entities As String, ByVal answers As String) As String
+        Dim doc As Object = acadapp.ActiveDocument
+        Draw(entities, answers)
         Session.Execute(id)
         Dim f As Func(Of Object, String) = Function(v) Math.Round(CDbl(v), 2).ToString(Globalization.CultureInfo.InvariantCulture)
         Dim drawn As New List(Of String)
@@ -123,7 +133,7 @@ Public Class RoadsTests
     <InlineData(721, "L 0 0 50 0|L 100 10 100 200", "25,0|100,100", "ARC 50 50 50 270 0; LINE 100 50 100 200")>
     <InlineData(722, "L 0 0 50 0", "25,0|100,50", "ARC 50 50 50 270 0")>
     <InlineData(723, "L 0 0 50 0", "25,0|80,60|40", "ARC 50 40 40 270 33.69")>
-    <InlineData(724, "A 0 0 100 0 120|A 30 0 50 0 360", "100,1|80,1|A", "ARC 0 0 100 0 299.05; POLYLINE 48.56 -87.42 -12.77 25.9; ARC 30 0 50 148.81 0")>
+    <InlineData(724, "A 0 0 100 200 300|A 30 0 50 0 360", "-50,-86.6|80,1|A", "ARC 0 0 100 200 299.05; POLYLINE 48.56 -87.42 -12.77 25.9; ARC 30 0 50 148.81 0")>
     <InlineData(732, "L 0 0 100 0|A 150 46 45 270 360", "50,0|195,46", "POLYLINE 0 0 133.6 0; POLYLINE 133.6 0 166.11 3.98; ARC 150 46 45 290.97 0")>
     <InlineData(733, "A 0 0 50 180 270|A 200 0 50 180 270", "-50,1|150,1", "ARC 0 150 200 270 323.13")>
     Public Sub ToolFitsTheHandComputedSegments(ByVal id As Integer, ByVal entities As String, ByVal answers As String, ByVal expected As String)
@@ -180,6 +190,107 @@ Public Class RoadsTests
                         Next
                         b.okbutton.PerformClick()
                         Assert.Equal({"B1 Bridge 100 150", "T1 Tunnel 300 400"}, Session.Rows(".rod", "select Name, type, Fromst, Tost from RoadBridges where road = '" & road(0) & "' order by INDEXPUT").Select(Function(r) String.Join(" ", r(0), r(1), Val(r(2)), Val(r(3)))))
+                    End Sub)
+    End Sub
+
+    ''' <summary>A new road, straight from (x1, y1) to (x2, y2); gives its id and name.</summary>
+    Private Shared Function Straight(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As String()
+        Dim road() As String = NewRoad()
+        Session.Sql(".rod", String.Format("insert into centerlines (road, ip, x, y, radius, INDEXPUT, clot, clotout) values ('{0}', 'A', '{1}', '{2}', '0', 1, '0', '0'), ('{0}', 'B', '{3}', '{4}', '0', 2, '0', '0')", road(0), x1, y1, x2, y2))
+        Return road
+    End Function
+
+    <Fact>
+    Public Sub JunctionsAreFoundWhereARoadStartsOnTheChosenOne()
+        Session.Run(Sub()
+                        Dim main() As String = Straight(1000, 0, 1200, 0), side() As String = Straight(1100, 0, 1100, 100)
+                        Session.Execute(761)
+                        Dim j As JunctionsList = Session.Panel(Of JunctionsList)()
+                        j.Roadselect.SelectedIndex = j.Roadselect.Items.IndexOf(main(1))
+                        j.Findbutton.PerformClick()
+                        Assert.Equal({"1100", "0", "80", "120", side(1), "1", "", "0", "0"}, Enumerable.Range(0, 9).Select(Function(k) If(k < 4, Val(j.JuncGrid.get_TextMatrix(1, k)).ToString(), j.JuncGrid.get_TextMatrix(1, k))))
+                        Assert.Equal("", j.JuncGrid.get_TextMatrix(2, 0))
+                        j.okbutton.PerformClick()
+                        Assert.Equal({"1100", "80", "120", side(0), "1"}, Session.Rows(".rod", "select X, Fromst, Tost, LeftRoad, Ldirection from RoadJunctions where road = '" & main(0) & "'").Single().Select(Function(v) If(IsNumeric(v), Val(v).ToString(), v)))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RotateBySingleLineTurnsThePickedBlocksAlongIt()
+        Session.Run(Sub()
+                        Draw("L 0 0 100 100|I 50 40", "20,20|50,40")
+                        Session.Execute(133)
+                        Assert.Equal(45.0, CDbl(Block().Rotation) * 180 / Math.PI, 6)
+                    End Sub)
+    End Sub
+
+    ''' <summary>The line on layer L1 runs at -135 degrees: the block is turned the readable way, 45, though the L2 line is nearer.</summary>
+    <Fact>
+    Public Sub RotateByLayerTurnsBlocksToTheNearestLineOfTheLayer()
+        Session.Run(Sub()
+                        Draw("L 100 100 0 0 L1|L 0 50 100 50 L2|I 50 45", "")
+                        Session.Execute(132)
+                        Dim u As RoadUtil = Application.OpenForms.OfType(Of RoadUtil)().Single()
+                        u.LayerList.SelectedIndex = u.LayerList.Items.IndexOf("L1")
+                        u.okbutton.PerformClick()
+                        Assert.Equal(45.0, CDbl(Block().Rotation) * 180 / Math.PI, 6)
+                    End Sub)
+    End Sub
+
+    Private Shared Function Block() As Object
+        For Each e As Object In acadapp.ActiveDocument.ModelSpace
+            If e.ObjectName = "AcDbBlockReference" Then Return e
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The Standard toolbar as ew_Load makes it, which the session skips: eleven buttons, then the road
+    ''' combo, the twelfth control that the program reads.
+    ''' </summary>
+    Private Shared Sub StandardBar()
+        Dim field As Reflection.FieldInfo = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim w As ew = Global.Alrevan.My.MyProject.Forms.ew
+        If field.GetValue(w) IsNot Nothing Then Return
+        Dim bar As XtremeCommandBars.CommandBar = w.CommandBarsMain.Add("Standard", XtremeCommandBars.XTPBarPosition.xtpBarTop)
+        For i As Integer = 1 To 11
+            bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlButton, 0, "")
+        Next
+        bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlComboBox, 128, "Roadlist")
+        field.SetValue(w, bar)
+    End Sub
+
+    <Fact>
+    Public Sub RoadComboAndExtractMakeTheChosenRoadCurrent()
+        Session.Run(Sub()
+                        StandardBar()
+                        Dim road() As String = NewRoad()
+                        Dim combo As Object = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Global.Alrevan.My.MyProject.Forms.ew).Controls(12)
+                        combo.Text = road(1)
+                        Session.Execute(128)
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Assert.Equal(road(1), p.currentroadname)
+                        Assert.Equal(CInt(Session.Rows(".rod", "select INDEXPUT from roadslist where road = '" & road(0) & "'").Single()(0)) - 1, CInt(p.CurrentRoad1))
+                        ROADS.Globalvalue = ""
+                        Session.Execute(127)
+                        Assert.Equal(road(0), ROADS.Globalvalue)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RoadsLotsDeletesTheSelectedLotAndSavesTheRestRenumbered()
+        Session.Run(Sub()
+                        Session.Sql(".rod", "delete from RoadLots")
+                        Session.Sql(".rod", "insert into RoadLots (LotId, pindex, Road1, Road2, X, Y, z) values (1, 1, 'r1', '', 0, 0, 0), (1, 2, 'r1', '', 10, 0, 0), (1, 3, 'r1', '', 0, 10, 0), " &
+                                    "(2, 1, 'r2', '', 50, 0, 0), (2, 2, 'r2', '', 60, 0, 0), (2, 3, 'r2', '', 50, 10, 0)")
+                        Session.Execute(731)
+                        Dim l As RoadsLots = Session.Panel(Of RoadsLots)()
+                        Assert.Equal({"1", "2"}, l.Planeslist.Items.Cast(Of String)())
+                        l.Planeslist.SelectedItem = "1"
+                        l.Deletebutton.PerformClick()
+                        l.okbutton.PerformClick()
+                        Assert.Equal({"1 r2 50", "1 r2 60", "1 r2 50"}, Session.Rows(".rod", "select LotId, Road1, X from RoadLots order by pindex").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
 End Class

@@ -53,7 +53,7 @@ L0:
         Dim road As String = ROADS.getroadid(Roadselect.Text), J As RoadJunctions.RoadJunc
         ReDim J.Jdata(JuncGrid.Rows)
         For i As Integer = 1 To JuncGrid.Rows - 1
-            If Not (IsNumeric(ConvertPoint(JuncGrid.get_TextMatrix(i, 2))) And IsNumeric(ConvertPoint(JuncGrid.get_TextMatrix(i, 3)))) Then Continue For
+            If Not (IsNumeric(JuncGrid.get_TextMatrix(i, 2)) And IsNumeric(JuncGrid.get_TextMatrix(i, 3))) Then Continue For
             J.JuncNum += 1
             With J.Jdata(J.JuncNum)
                 .X = ROADS.PortVal(JuncGrid.get_TextMatrix(i, 0)) : .Y = ROADS.PortVal(JuncGrid.get_TextMatrix(i, 1))
