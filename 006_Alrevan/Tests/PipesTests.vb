@@ -67,9 +67,10 @@ Public Class PipesTests
                         Dim id As String = NewPipeline(name, "Sewage")
                         Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
                         Assert.Equal({"M1 0 10 10", "M2 50 40 50", "M3 150 100 130"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
-                        ' The manholes layer file holds a manhole block at each.
+                        ' The sewage manholes layer file ends with a manhole block at each (the pipelines in id order).
                         Dim dxf As String = String.Join("|", File.ReadAllLines(project & ".l" & LayersName("Sewage_manholes")))
-                        Assert.Equal({"10,10", "40,50", "100,130"}, Regex.Matches(dxf, "MANHOLESBLOCK\|10\|([^|]+)\|20\|([^|]+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value & "," & m.Groups(2).Value))
+                        Dim blocks As List(Of String) = Regex.Matches(dxf, "MANHOLESBLOCK\|10\|([^|]+)\|20\|([^|]+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value & "," & m.Groups(2).Value).ToList()
+                        Assert.Equal({"10,10", "40,50", "100,130"}, blocks.Skip(blocks.Count - 3))
                         ' Export to IFC lists the pipeline under its type.
                         Dim listed As String = Nothing
                         Session.Answer("", Sub(f)
