@@ -105,4 +105,38 @@ Public Class PipesTests
                         Assert.Equal({"40", "97", "-1.6"}, Session.Rows(".pip", "select station, i_l, round(dh, 2) from crossings where pipes_id = " & id).Single())
                     End Sub)
     End Sub
+    ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
+    Private Shared Function Sections(ByRef id As String) As PipesSectionsAcad_frm
+        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+        id = NewPipeline(name, "Sewage")
+        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
+                        "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
+        Session.Execute(903)
+        Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
+        ' The form stays disabled until its timer finds its own CAD started.
+        Dim limit As Date = Now.AddSeconds(10)
+        Do Until s.Enabled Or Now > limit
+            Application.DoEvents()
+        Loop
+        s.cmbPipelineName.SelectedIndex = s.cmbPipelineName.Items.IndexOf(name)
+        Return s
+    End Function
+
+    <Fact>
+    Public Sub SectionsCarryTheSlopesDownToInvertsAndDepths()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Dim g As SDFGrid.SDFlexGrid = s.listmanholes
+                        For r As Integer = 2 To 3
+                            g.Row = r : g.Col = 7
+                            g.set_TextMatrix(r, 7, "-1")
+                        Next
+                        g.Col = 1
+                        Assert.Equal({100, 99.5, 99}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 4)), 3)))
+                        Assert.Equal({2.3, 2.3, 2}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 6)), 3)))
+                        s.btnOk.PerformClick()
+                        Assert.Equal({"100", "99.5", "99"}, Session.Rows(".pip", "select il_lt from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0)))
+                    End Sub)
+    End Sub
 End Class

@@ -222,6 +222,8 @@ Partial Friend Class PipesSectionsAcad_frm
             lasty = 0
 
             SmoothAll.CheckState = If(gen_param.PipesSmoothAll, CheckState.Checked, CheckState.Unchecked)
+            ' The stored scales, which Apply and hiding the form write back (Apply reads 0 as 1:100/1:1000).
+            txbScaleHeight.Text = CStr(gen_param.SchPip) : txbScaleLength.Text = CStr(gen_param.ScaPip)
 
             ' Layout example: with a 1200×800 form, a 300 px right panel and a 150 px bottom
             ' panel, the CAD view is 875×590. panelRight then sits at left 880, the progress panel

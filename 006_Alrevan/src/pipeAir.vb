@@ -128,7 +128,7 @@ Module pipeAir
 
     ''' <summary>Puts the default valve types and their block names in place when there are none.</summary>
     Public Sub FillTypeValve(ByVal db As DAO.Database)
-        SeedTable(db, "typeValve", {"inputind", "TypeN", "block"}, {"1|A|AIRVALVE", "2|KA|AIRVALVE2", "3|K|CHECKVALVE"})
+        SeedTable(db, "typeValve", {"indexput", "TypeN", "block"}, {"1|A|AIRVALVE", "2|KA|AIRVALVE2", "3|K|CHECKVALVE"})
     End Sub
 
     Private Sub SeedTable(ByVal db As DAO.Database, ByVal table As String, ByVal fields() As String, ByVal rows() As String)
