@@ -111,8 +111,10 @@ Public Class PipesTests
         id = NewPipeline(name, "Sewage")
         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
                         "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
-        Session.Execute(903)
         Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
+        ' The form reads the pipelines when it opens: one left open by a failed test is left by its Exit first.
+        If isPipesSectionsFormLoad Then s.btnExit.PerformClick()
+        Session.Execute(903)
         ' The form stays disabled until its timer finds its own CAD started.
         Dim limit As Date = Now.AddSeconds(10)
         Do Until s.Enabled Or Now > limit
@@ -137,6 +139,40 @@ Public Class PipesTests
                         Assert.Equal({2.3, 2.3, 2}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 6)), 3)))
                         s.btnOk.PerformClick()
                         Assert.Equal({"100", "99.5", "99"}, Session.Rows(".pip", "select il_lt from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub AutoDesignKeepsTheDepthAndTheSlopeOfItsRange()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        ' The range 0 to 100: depth 1.5, slope 0.5%.
+                        Session.Answer("Pipes stations", Sub(f)
+                                                             Dim r As Pipes_designRange = DirectCast(f, Pipes_designRange)
+                                                             r.Stlist.Rows = 3
+                                                             For Each c As String() In {New String() {"0", "0"}, New String() {"1", "1.5"}, New String() {"2", "100"}, New String() {"3", "0.5"}}
+                                                                 r.Stlist.set_TextMatrix(1, CInt(c(0)), c(1))
+                                                             Next
+                                                             r.okbutton.PerformClick()
+                                                         End Sub)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("D"))
+                        Assert.Equal({100.8, 100.3, 99.5}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(s.listmanholes.get_TextMatrix(r, 4)), 3)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub SectionsToolbarWritesTheLongSectionDxfAndPlotsIt()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Session.Answer(" Sections DXF output", Sub(f) DirectCast(f, PipesDXF).okbutton.PerformClick())
+                        Session.Execute(1233)
+                        Dim lines() As String = File.ReadAllLines(project & "_sections.dxf")
+                        Dim texts As List(Of String) = Enumerable.Range(0, lines.Length - 1).Where(Function(i) lines(i) = "1").Select(Function(i) lines(i + 1)).ToList()
+                        Assert.Equal("Datum 98.00|Ground|102.30|101.80|101.00|Invert|100.000|Depth|2.30|Slope (%)|Station|0.00|50.00|100.00|Name|M1|M2|M3", String.Join("|", texts))
+                        Session.Answer(" Print sections", Sub(f) DirectCast(f, PipesDXF).okbutton.PerformClick())
+                        Session.Execute(1232)
+                        Assert.Contains("_plot" & vbCr, CType(s.docPs.Commands, IEnumerable(Of String)))
+                        s.btnExit.PerformClick()
                     End Sub)
     End Sub
 End Class
