@@ -175,4 +175,20 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub PipeLengthsReportSumsThePipesOfEachDiameter()
+        Session.Run(Sub()
+                        Dim id As String = NewPipeline("D" & Guid.NewGuid().ToString("N").Substring(0, 5), "Drainage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, manholes_material) values " &
+                                        "(" & id & ", 'M1', 0, 300, 'PVC'), (" & id & ", 'M2', 50, 200, 'PVC'), (" & id & ", 'M3', 150, 200, 'PVC'), (" & id & ", 'M4', 170, null, 'PVC')")
+                        Session.Execute(904)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        r.cmbType.SelectedIndex = 1
+                        r.cmbReport.SelectedIndex = 2
+                        r.Reportbutton.PerformClick()
+                        Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".erp"))
+                        Assert.Equal("  PVC pipes", rows(1))
+                        Assert.Equal({"|1      |200.00           |120.00      |", "|2      |300.00           |50.00       |"}, rows.Where(Function(l) l.StartsWith("|1 ") Or l.StartsWith("|2 ")))
+                    End Sub)
+    End Sub
 End Class
