@@ -115,9 +115,9 @@ Public Class PipesTests
         ' The form reads the pipelines when it opens: one left open by a failed test is left by its Exit first.
         If isPipesSectionsFormLoad Then s.btnExit.PerformClick()
         Session.Execute(903)
-        ' The form stays disabled until its timer finds its own CAD started.
+        ' The form's timer waits for its own CAD, then enables the form and shows the pipeline it had.
         Dim limit As Date = Now.AddSeconds(10)
-        Do Until s.Enabled Or Now > limit
+        Do While s.AutocadLoadTimer.Enabled And Now < limit
             Application.DoEvents()
         Loop
         s.cmbPipelineName.SelectedIndex = s.cmbPipelineName.Items.IndexOf(name)
