@@ -67,9 +67,10 @@ Public Class PipesTests
                         Dim id As String = NewPipeline(name, "Sewage")
                         Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
                         Assert.Equal({"M1 0 10 10", "M2 50 40 50", "M3 150 100 130"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
-                        ' The manholes layer file holds a manhole block at each.
+                        ' The sewage manholes layer file ends with a manhole block at each (the pipelines in id order).
                         Dim dxf As String = String.Join("|", File.ReadAllLines(project & ".l" & LayersName("Sewage_manholes")))
-                        Assert.Equal({"10,10", "40,50", "100,130"}, Regex.Matches(dxf, "MANHOLESBLOCK\|10\|([^|]+)\|20\|([^|]+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value & "," & m.Groups(2).Value))
+                        Dim blocks As List(Of String) = Regex.Matches(dxf, "MANHOLESBLOCK\|10\|([^|]+)\|20\|([^|]+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value & "," & m.Groups(2).Value).ToList()
+                        Assert.Equal({"10,10", "40,50", "100,130"}, blocks.Skip(blocks.Count - 3))
                         ' Export to IFC lists the pipeline under its type.
                         Dim listed As String = Nothing
                         Session.Answer("", Sub(f)
@@ -102,6 +103,92 @@ Public Class PipesTests
                         Assert.Equal({"40.00", "97.000"}, {c.listcross.get_TextMatrix(1, 0), c.listcross.get_TextMatrix(1, 1)})
                         c.okbutton.PerformClick()
                         Assert.Equal({"40", "97", "-1.6"}, Session.Rows(".pip", "select station, i_l, round(dh, 2) from crossings where pipes_id = " & id).Single())
+                    End Sub)
+    End Sub
+    ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
+    Private Shared Function Sections(ByRef id As String) As PipesSectionsAcad_frm
+        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+        id = NewPipeline(name, "Sewage")
+        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
+                        "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
+        Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
+        ' The form reads the pipelines when it opens: one left open by a failed test is left by its Exit first.
+        If isPipesSectionsFormLoad Then s.btnExit.PerformClick()
+        Session.Execute(903)
+        ' The form's timer waits for its own CAD, then enables the form and shows the pipeline it had.
+        Dim limit As Date = Now.AddSeconds(10)
+        Do While s.AutocadLoadTimer.Enabled And Now < limit
+            Application.DoEvents()
+        Loop
+        s.cmbPipelineName.SelectedIndex = s.cmbPipelineName.Items.IndexOf(name)
+        Return s
+    End Function
+
+    <Fact>
+    Public Sub SectionsCarryTheSlopesDownToInvertsAndDepths()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Dim g As SDFGrid.SDFlexGrid = s.listmanholes
+                        For r As Integer = 2 To 3
+                            g.Row = r : g.Col = 7
+                            g.set_TextMatrix(r, 7, "-1")
+                        Next
+                        g.Col = 1
+                        Assert.Equal({100, 99.5, 99}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 4)), 3)))
+                        Assert.Equal({2.3, 2.3, 2}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 6)), 3)))
+                        s.btnOk.PerformClick()
+                        Assert.Equal({"100", "99.5", "99"}, Session.Rows(".pip", "select il_lt from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub AutoDesignKeepsTheDepthAndTheSlopeOfItsRange()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        ' The range 0 to 100: depth 1.5, slope 0.5%.
+                        Session.Answer("Pipes stations", Sub(f)
+                                                             Dim r As Pipes_designRange = DirectCast(f, Pipes_designRange)
+                                                             r.Stlist.Rows = 3
+                                                             For Each c As String() In {New String() {"0", "0"}, New String() {"1", "1.5"}, New String() {"2", "100"}, New String() {"3", "0.5"}}
+                                                                 r.Stlist.set_TextMatrix(1, CInt(c(0)), c(1))
+                                                             Next
+                                                             r.okbutton.PerformClick()
+                                                         End Sub)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("D"))
+                        Assert.Equal({100.8, 100.3, 99.5}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(s.listmanholes.get_TextMatrix(r, 4)), 3)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub SectionsToolbarWritesTheLongSectionDxfAndPlotsIt()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Session.Answer(" Sections DXF output", Sub(f) DirectCast(f, PipesDXF).okbutton.PerformClick())
+                        Session.Execute(1233)
+                        Dim lines() As String = File.ReadAllLines(project & "_sections.dxf")
+                        Dim texts As List(Of String) = Enumerable.Range(0, lines.Length - 1).Where(Function(i) lines(i) = "1").Select(Function(i) lines(i + 1)).ToList()
+                        Assert.Equal("Datum 98.00|Ground|102.30|101.80|101.00|Invert|100.000|Depth|2.30|Slope (%)|Station|0.00|50.00|100.00|Name|M1|M2|M3", String.Join("|", texts))
+                        Session.Answer(" Print sections", Sub(f) DirectCast(f, PipesDXF).okbutton.PerformClick())
+                        Session.Execute(1232)
+                        Assert.Contains("_plot" & vbCr, CType(s.docPs.Commands, IEnumerable(Of String)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub PipeLengthsReportSumsThePipesOfEachDiameter()
+        Session.Run(Sub()
+                        Dim id As String = NewPipeline("D" & Guid.NewGuid().ToString("N").Substring(0, 5), "Drainage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, manholes_material) values " &
+                                        "(" & id & ", 'M1', 0, 300, 'PVC'), (" & id & ", 'M2', 50, 200, 'PVC'), (" & id & ", 'M3', 150, 200, 'PVC'), (" & id & ", 'M4', 170, null, 'PVC')")
+                        Session.Execute(904)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        r.cmbType.SelectedIndex = 1
+                        r.cmbReport.SelectedIndex = 2
+                        r.Reportbutton.PerformClick()
+                        Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".erp"))
+                        Assert.Equal("  PVC pipes", rows(1))
+                        Assert.Equal({"|1      |200.00           |120.00      |", "|2      |300.00           |50.00       |"}, rows.Where(Function(l) l.StartsWith("|1 ") Or l.StartsWith("|2 ")))
                     End Sub)
     End Sub
 End Class
