@@ -79,8 +79,8 @@ Public Class RoadsTests
 
     ''' <summary>
     ''' Makes the CAD stand-in's drawing hold only the entities given ("L x1 y1 x2 y2 [layer]" lines,
-    ''' "A xc yc r a0 a1" arcs in degrees, "I x y" a point's block, split by "|") and queues the
-    ''' answers ("x,y" a pick, else typed text).
+    ''' "A xc yc r a0 a1" arcs in degrees, "I x y" a point's block, "P layer x1 y1 x2 y2 ..." a closed
+    ''' polyline, split by "|") and queues the answers ("x,y" a pick, else typed text).
     ''' </summary>
     Private Shared Sub Draw(ByVal entities As String, ByVal answers As String)
         Dim doc As Object = acadapp.ActiveDocument, dxf As String = Path.Combine(AppPath, "tool.dxf")
@@ -90,12 +90,14 @@ Public Class RoadsTests
         Dim g As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
         For Each e As String() In entities.Split("|"c).Select(Function(t) t.Split(" "c))
             g.AddRange(If(e(0) = "L", {"0", "LINE", "8", If(e.Length > 5, e(5), "0"), "10", e(1), "20", e(2), "11", e(3), "21", e(4)},
-                       If(e(0) = "A", {"0", "ARC", "8", "0", "10", e(1), "20", e(2), "40", e(3), "50", e(4), "51", e(5)}, {"0", "INSERT", "8", "0", "2", "PT", "10", e(1), "20", e(2)})))
+                       If(e(0) = "A", {"0", "ARC", "8", "0", "10", e(1), "20", e(2), "40", e(3), "50", e(4), "51", e(5)},
+                       If(e(0) = "I", {"0", "INSERT", "8", "0", "2", "PT", "10", e(1), "20", e(2)},
+                          {"0", "LWPOLYLINE", "8", e(1), "70", "1"}.Concat(e.Skip(2).SelectMany(Function(v, i) {If(i Mod 2 = 0, "10", "20"), v})).ToArray()))))
         Next
         File.WriteAllLines(dxf, g.Concat({"0", "ENDSEC", "0", "EOF"}))
         doc.Import(dxf, New Double(2) {}, 1.0)
         AcadStub.Input.Clear()
-        AcadStub.Input.Add(answers.Split("|"c).Select(Function(a) If(a.Contains(","), CObj(a.Split(","c).Select(Function(v) Val(v)).Concat({0.0}).ToArray()), a)).ToArray())
+        If answers <> "" Then AcadStub.Input.Add(answers.Split("|"c).Select(Function(a) If(a.Contains(","), CObj(a.Split(","c).Select(Function(v) Val(v)).Concat({0.0}).ToArray()), a)).ToArray())
     End Sub
 
     ''' <summary>
@@ -106,6 +108,7 @@ Public Class RoadsTests
         Dim doc As Object = acadapp.ActiveDocument
         Draw(entities, answers)
         Session.Execute(id)
+        AcadStub.Input.Clear()
         Dim f As Func(Of Object, String) = Function(v) Math.Round(CDbl(v), 2).ToString(Globalization.CultureInfo.InvariantCulture)
         Dim drawn As New List(Of String)
         For Each e As Object In doc.ModelSpace
@@ -279,7 +282,7 @@ Public Class RoadsTests
     End Sub
 
     <Fact>
-    Public Sub RoadsLotsDeletesTheSelectedLotAndSavesTheRestRenumbered()
+    Public Sub RoadsLotsAddFilteredPolylinesAfterTheLotsKept()
         Session.Run(Sub()
                         Session.Sql(".rod", "delete from RoadLots")
                         Session.Sql(".rod", "insert into RoadLots (LotId, pindex, Road1, Road2, X, Y, z) values (1, 1, 'r1', '', 0, 0, 0), (1, 2, 'r1', '', 10, 0, 0), (1, 3, 'r1', '', 0, 10, 0), " &
@@ -289,8 +292,16 @@ Public Class RoadsTests
                         Assert.Equal({"1", "2"}, l.Planeslist.Items.Cast(Of String)())
                         l.Planeslist.SelectedItem = "1"
                         l.Deletebutton.PerformClick()
+                        ' Filter adds the closed polylines of layer LOTS as lots after those listed.
+                        Draw("P LOTS 100 0 130 0 130 40", "")
+                        l.Filterbutton.PerformClick()
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.No)
+                        Dim filt As EditFiltA = Session.Panel(Of EditFiltA)()
+                        filt.LayesList.SelectedItem = "LOTS"
+                        filt.type1.SelectedItem = "LWPolyline"
+                        filt.Allbutton.PerformClick()
                         l.okbutton.PerformClick()
-                        Assert.Equal({"1 r2 50", "1 r2 60", "1 r2 50"}, Session.Rows(".rod", "select LotId, Road1, X from RoadLots order by pindex").Select(Function(r) String.Join(" ", r)))
+                        Assert.Equal({"1 r2 50 0", "1 r2 60 0", "1 r2 50 10", "2  100 0", "2  130 40", "2  130 0", "2  100 0"}, Session.Rows(".rod", "select LotId, Road1, X, Y from RoadLots order by LotId, pindex").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
 End Class

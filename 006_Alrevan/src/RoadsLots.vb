@@ -22,18 +22,18 @@ Partial Friend Class RoadsLots
         Next
     End Sub
 
-    ''' <summary>Takes the lots last filtered (FilteredLots) into the pane's lots, a lot of the same number replaced.</summary>
+    ''' <summary>
+    ''' Takes the lots last filtered (FilteredLots) into the pane's lots: the lots become those the list
+    ''' now shows (a filter that overwrites empties it, one that adds numbers its lots after it), a
+    ''' filtered lot taking the place of a lot of the same number.
+    ''' </summary>
     Private Sub TakeFiltered()
         If FilteredLots Is Nothing Then Exit Sub
-        For k As Integer = 1 To UBound(FilteredLots)
-            If FilteredLots(k).numP < 3 Then Continue For
-            Dim at As Integer = 0
-            For i As Integer = 1 To numL
-                If Lots(i).LotId = FilteredLots(k).LotId Then at = i
-            Next
-            If at = 0 Then numL += 1 : ReDim Preserve Lots(numL) : at = numL
-            Lots(at) = FilteredLots(k)
+        Dim all As New List(Of ROADS.RoadLots)(New ROADS.RoadLots() {Nothing})
+        For Each s As Object In Planeslist.Items
+            all.AddRange(FilteredLots.Skip(1).Concat(Lots.Skip(1).Take(numL)).Where(Function(t) CStr(t.LotId) = CStr(s) And t.numP > 2).Take(1))
         Next
+        Lots = all.ToArray() : numL = all.Count - 1
         FilteredLots = Nothing
     End Sub
 
@@ -78,6 +78,10 @@ Partial Friend Class RoadsLots
                 End If
             Next
             Planeslist.Items.Remove(s)
+        Next
+        ' The lots stay numbered by their place, as the filter numbers the lots it adds.
+        For i As Integer = 1 To numL
+            Lots(i).LotId = i : Planeslist.Items(i - 1) = CStr(i)
         Next
     End Sub
 
