@@ -59,6 +59,10 @@ Module Session
         Dim failure As Exception = Nothing
         Dim done As IAsyncResult = ui.BeginInvoke(New MethodInvoker(Sub()
                                                                         Try
+                                                                            ' A report window an earlier test left open would keep its report (it reads it on Load).
+                                                                            For Each f As Form In Application.OpenForms.OfType(Of greport)().ToArray()
+                                                                                f.Close()
+                                                                            Next
                                                                             work()
                                                                         Catch ex As Exception
                                                                             failure = ex

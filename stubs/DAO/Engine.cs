@@ -60,32 +60,23 @@ namespace DAO
 
     public class Workspace
     {
-        readonly List<Database> open = new List<Database>();
-
         public Database OpenDatabase(string Name, object Options = null, object ReadOnly = null, object Connect = null)
         {
             string path = Database.Resolve(Name);
             if (!File.Exists(path)) throw DaoErr.E(3024, "Could not find file '" + Name + "'.");
-            var db = new Database(path);
-            open.Add(db);
-            return db;
+            return new Database(path);
         }
 
         public Database CreateDatabase(string Name, string Connect, object Option = null)
         {
             string path = Database.Resolve(Name);
             if (File.Exists(path)) throw DaoErr.E(3204, "Database already exists.");
-            var db = new Database(path);
-            open.Add(db);
-            return db;
+            return new Database(path);
         }
 
-        // Closing a workspace closes every database opened through it, as the engine does.
-        public void Close()
-        {
-            foreach (var db in open) db.Close();
-            open.Clear();
-        }
+        // The one workspace is the engine's default (Workspaces(0)), and the engine ignores closing
+        // it: the databases opened through it stay open until they are closed themselves.
+        public void Close() { }
     }
 
     public class Database
