@@ -131,6 +131,8 @@ Public Class TopoTests
     Public Sub CoordinatesReportListsThePointsInTheReportWindow()
         Session.Run(Sub()
                         TopoPoints({10, 20, 30})
+                        ' The report window of an earlier report is closed, as the user does.
+                        Global.Alrevan.My.MyProject.Forms.greport.Close()
                         Toolbar("Report")
                         Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".rptn"))
                         Assert.Equal("COORDINATES", rows(1).Trim())
@@ -298,6 +300,25 @@ Public Class TopoTests
                             c.shrink.Checked = False
                             c.layer.PerformClick()
                         End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LocateModeTakesTheNearestPointsIntoTheBorder()
+        Session.Run(Sub()
+                        TopoPoints({20, 20, 100}, {80, 20, 106})
+                        Session.Execute(301)
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        c.Clearall.PerformClick()
+                        AcadStub.Input.Add(New Double() {20.3, 20, 0}, New Double() {80, 19.8, 0})
+                        c.Modebox.SelectedIndex = 1
+                        WaitCad()
+                        c.Modebox.SelectedIndex = 0
+                        Dim names() As String = c.Coorlist.Items.Cast(Of Object).Select(Function(i) Trim(CStr(i))).ToArray()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        c.Clearall.PerformClick()
+                        Assert.Equal({"P1", "P2"}, names)
                     End Sub)
     End Sub
 End Class

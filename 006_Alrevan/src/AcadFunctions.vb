@@ -310,8 +310,8 @@ Module AcadFunctions
 
     ''' <summary>
     ''' The project point nearest to pn (topography points, or design points when Design), within
-    ''' 1 % of the drawing's view or 1 unit. pn receives its coordinates and height, Pname its row
-    ''' text, RowIndex its row.
+    ''' 1 % of the drawing's view or 1 unit. pn and p (x, y, height) receive its coordinates and
+    ''' height, Pname its row text, RowIndex its row.
     ''' </summary>
     Public Function FindPointInPontsList(ByRef pn() As Double, ByRef p As Object, ByRef Pname As String, ByVal Design As Boolean, ByRef RowIndex As Integer) As Boolean
         Try
@@ -325,9 +325,10 @@ Module AcadFunctions
             If bi < 0 OrElse best > 1 Then Return False
             p = lst.Item(bi)
             pn(0) = Extensions.ToDouble(CStr(p.x)) : pn(1) = Extensions.ToDouble(CStr(p.y))
-            Dim hText As String = CStr(p.h)
+            Dim hText As String = CStr(p.z)
             pn(2) = If(Trim(hText) = "", NoHeight, Extensions.ToDouble(hText))
             Pname = CStr(p.name)
+            p = New Double() {pn(0), pn(1), pn(2)}
             RowIndex = bi
             Return True
         Catch ex As Exception
