@@ -147,7 +147,7 @@ Erro:
 			RoadSection.SdFlexGrid1.Rows = 1
 			RoadSection.SdFlexGrid1.Rows = 9
 			RoadSection.SdFlexGrid1.Refresh()
-			For i = 1 To 9
+			For i = 1 To 8
 				RoadSection.SdFlexGrid1.set_TextMatrix(i, 0, "1:")
 			Next i
 		End If

@@ -188,7 +188,8 @@ Partial Module RoadSect
                     End If
                 Next
             Next
-            For Each e In {New Double() {xL, yL, 0}, New Double() {xR, yR, len}}
+            ' The ends and the centre (offset 0, slot 40: the right side's points follow it from 41).
+            For Each e In {New Double() {xL, yL, 0}, New Double() {xR, yR, len}, New Double() {xL - (xR - xL) * leftOff / len, yL - (yR - yL) * leftOff / len, -leftOff}}
                 Dim z As Single = RoadLongt.Level3(e(0), e(1), px, py, pz, t1, t2, t3)
                 If z <> -5000 Then pts(Math.Round(e(2), 4)) = z
             Next
@@ -546,7 +547,7 @@ done:
                 For j As Integer = 0 To 80
                     If sects(s).offset(j) = 0 And sects(s).Elev(j) = 0 Then Continue For
                     rs.AddNew()
-                    rs.Fields("st").Value = makestring(sects(s).st, False)
+                    rs.Fields("st").Value = CStr(CSng(sects(s).st)) ' as station2 and the readers have it ("50")
                     rs.Fields("offset").Value = makestring(sects(s).offset(j), False)
                     rs.Fields("elevation").Value = makeC(sects(s).Elev(j))
                     rs.Fields("indexput").Value = j + 1

@@ -62,7 +62,7 @@ Partial Friend Class RoadSectConfig
             For Each s As Double In st
                 If have.ContainsKey(CSng(s)) Then Continue For
                 rs.AddNew()
-                rs.Fields("st").Value = makestring(s, False)
+                rs.Fields("st").Value = CStr(CSng(s)) ' as the section tables write and find it (trim(st) = "50")
                 rs.Fields("name").Value = makestring(s, False)
                 rs.Fields("indexput").Value = 0
                 rs.Fields("UpdateSect").Value = True

@@ -74,8 +74,8 @@ Partial Friend Class RoadSend
         For i As Integer = 1 To k
             For Each t As String In {"names", "exist1", "basin1", "structure1", "DITCHL1", "DITCHR1", "Super", "Berma", "Utilities", "land", "Beside", "SideSlope", "sectLayers", "slopeLayer"}
                 Try
-                    Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Text; delete * from [" & Globalvalue & t & "] where trim(st)=[pSt]")
-                    q.Parameters(0).Value = makestring(ROWS8(i), False) : q.Execute()
+                    Dim q As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Double; delete * from [" & Globalvalue & t & "] where val(st)=[pSt]")
+                    q.Parameters(0).Value = Val(makestring(ROWS8(i), False)) : q.Execute() ' by value: names keeps "50.00", exist1 "50"
                 Catch
                 End Try
             Next

@@ -1,0 +1,97 @@
+Imports Alrevan
+
+''' <summary>Roads cross sections and road earthworks on the road and profile of ProfileTests.</summary>
+Public Class SectionsTests
+
+    ''' <summary>
+    ''' The profile of ProfileTests.Profile (with a flat design surface at 101 when asked), its cross
+    ''' sections defined from 0 to last every 50 m and their ground taken from the surface (Get all).
+    ''' </summary>
+    Private Shared Function Sections(ByVal last As String, ByVal design As Boolean) As RoadSection
+        ProfileTests.Profile()
+        If design Then
+            Session.Execute(400)
+            Session.Execute(400)
+            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+            Session.Click(surfaceFrm.ToolbarTopo.Items("Clearall"))
+            For Each p() As Double In {New Double() {0, -100}, New Double() {300, -100}, New Double() {300, 200}, New Double() {0, 200}}
+                surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), 101)
+            Next
+            Session.Execute(401)
+            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+            Session.Panel(Of DcontoursA)().btnApply.PerformClick()
+        End If
+        Session.Execute(704)
+        Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
+        s.Roadselect.SelectedIndex = s.Roadselect.Items.Count - 1
+        ' The dialogs' buttons are pressed once they are shown (what they open in turn is then answered too).
+        Session.Answer("Define sections", Sub(f)
+                                              Dim c As RoadSectConfig = CType(f, RoadSectConfig)
+                                              c.FromText.Text = "0" : c.ToText.Text = last : c.StepText.Text = "50"
+                                              f.BeginInvoke(New MethodInvoker(AddressOf c.okbutton.PerformClick))
+                                          End Sub)
+        Session.Click(s.Toolbar5.Items("News"))
+        Session.Answer("Select table", Sub(f) f.BeginInvoke(New MethodInvoker(AddressOf CType(f, RoadWich).okbutton.PerformClick)))
+        Session.Click(s.Toolbar6.Items("GetAll"))
+        Return s
+    End Function
+
+    Private Shared Function Levels(ByVal table As String, ByVal st As String) As String()
+        Return Session.Rows(".rod", "select elevation from " & Globalvalue & table & " where st = '" & st & "' order by indexput").Select(Function(r) r(0)).ToArray()
+    End Function
+
+    ''' <summary>Sections every 50 m carry the profile's design level; Get all cuts the ground z = 100 + x / 10 across them.</summary>
+    <Fact>
+    Public Sub DefinedSectionsShowTheDesignLevelAndGetTheGroundAcross()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("150", False)
+                        Assert.Equal({"0", "50", "100", "150"}, Session.Rows(".rod", "select st from " & Globalvalue & "names order by indexput").Select(Function(r) r(0)))
+                        Assert.Equal({"100.000", "101.000", "101.500", "101.000"}, Enumerable.Range(1, 4).Select(Function(r) s.SectionsList.get_TextMatrix(r, 3)))
+                        ' Station 150 runs north along x = 100: offset -20 lies at x = 80, +20 at x = 120.
+                        Assert.Equal({"108.000", "110.000", "112.000"}, Levels("exist1", "150"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteSectionsRemovesTheChosenStationsFromTheTables()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("100", False)
+                        Session.Answer("Delete Sections", Sub(f)
+                                                              Dim d As RoadSend = CType(f, RoadSend)
+                                                              d.SectList.SetItemChecked(1, True)
+                                                              f.BeginInvoke(New MethodInvoker(AddressOf d.okbutton.PerformClick))
+                                                          End Sub)
+                        Session.Click(s.Toolbar5.Items("TopoClear1"))
+                        Assert.Equal({"0", "100"}, Session.Rows(".rod", "select st from " & Globalvalue & "names order by indexput").Select(Function(r) r(0)))
+                        Assert.Empty(Levels("exist1", "50"))
+                        Assert.Equal(3, Levels("exist1", "100").Length)
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Design 101 on ground 100 at station 0 and 105 at 50, over the 40 m both sections cover:
+    ''' fill 40 m2 then cut 160 m2, 50 m apart: fill 1000 m3, cut 4000 m3.
+    ''' </summary>
+    <Fact>
+    Public Sub RoadEarthworksReportTheSectionAreasAndTheVolumesBetween()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", True)
+                        Session.Answer("Select table", Sub(f)
+                                                           Dim w As RoadWich = CType(f, RoadWich)
+                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
+                                                           f.BeginInvoke(New MethodInvoker(AddressOf w.okbutton.PerformClick))
+                                                       End Sub)
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        Assert.Equal({"101.000", "101.000", "101.000"}, Levels("basin1", "50").Skip(1).Take(3))
+                        Session.Execute(705)
+                        Dim e As RoadEarthworks_frm = Session.Panel(Of RoadEarthworks_frm)()
+                        e.Roadselect.SelectedIndex = e.Roadselect.Items.Count - 1
+                        e.okbutton.PerformClick()
+                        Dim rows As String()() = File.ReadAllLines(project & ".rd3").Where(Function(l) l.StartsWith("|")).Skip(1).Select(Function(l) l.Split("|"c).Select(Function(v) v.Trim()).Where(Function(v) v <> "").ToArray()).ToArray()
+                        Assert.Equal({"0.00", "0.00", "40.00", "0.00", "0.00", "0.00", "0.00"}, rows(0))
+                        Assert.Equal({"50.00", "50.00", "0.00", "160.00", "50.00", "1000.00", "4000.00"}, rows(1))
+                        Assert.Equal({"Total", "1000.00", "4000.00"}, rows(2))
+                    End Sub)
+    End Sub
+End Class
