@@ -116,4 +116,17 @@ Public Class ProfileTests
         RoadLongt.OnLong2(New Double() {0, 0, 100, 200}, New Double() {0, 100, 102, 100}, New Double() {0, 0, 100, 0}, 3, station, y)
         Assert.Equal(level, CDbl(y), 6)
     End Sub
+
+    <Fact>
+    Public Sub GetTopoDataFillsTheGroundFromTheSurface()
+        Session.Run(Sub()
+                        Profile()
+                        Dim t As SDFGrid.SDFlexGrid = Longtdu.Topo
+                        t.Rows = 1 : t.Rows = 2
+                        Session.Answer("Select table", Sub(f) f.BeginInvoke(New MethodInvoker(AddressOf CType(f, RoadWich).okbutton.PerformClick)))
+                        Session.Click(Longtdu.Toolbar1.Items("Get1"))
+                        Dim level As Func(Of Double, Double) = Function(st) Val(t.get_TextMatrix(Enumerable.Range(1, t.Rows - 1).First(Function(r) t.get_TextMatrix(r, 1) <> "" AndAlso Val(t.get_TextMatrix(r, 1)) = st), 2))
+                        Assert.Equal({102.5, 105.0}, {level(25), level(50)})
+                    End Sub)
+    End Sub
 End Class

@@ -94,4 +94,38 @@ Public Class SectionsTests
                         Assert.Equal({"Total", "1000.00", "4000.00"}, rows(2))
                     End Sub)
     End Sub
+
+    ''' <summary>A design layer added in Section layers is stored with the road and offered when a table is chosen.</summary>
+    <Fact>
+    Public Sub SectionLayersAddsALayerToTheRoad()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Session.Answer("Section layers", Sub(f)
+                                                             Dim m As LayersManager = CType(f, LayersManager)
+                                                             m.LayersGrid.Rows.Add("L1", "Design", True)
+                                                             f.BeginInvoke(New MethodInvoker(AddressOf m.okbutton.PerformClick))
+                                                         End Sub)
+                        Session.Click(s.ToolStrip1.Items("Layersb"))
+                        Assert.Equal({"L1", "1", "1"}, Session.Rows(".rod", "select nameL, typeL, numLayer from " & Globalvalue & "layers where nameL = 'L1'").Single())
+                        Assert.Equal({"Existing G.L.", "Designed G.L.", "L1"}, New RoadWich().Which.Items.Cast(Of String)().Take(3))
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Design (-5, 99) to (5, 101) across ground 100: it crosses at 0, 2.5 m2 of cut and of fill;
+    ''' stripping takes its depth off the 5 m of cut and adds it under the 5 m of fill.
+    ''' </summary>
+    <Theory>
+    <InlineData(0, 0, 2.5, 2.5)>
+    <InlineData(0.2, 0, 1.5, 2.5)>
+    <InlineData(0, 0.2, 2.5, 3.5)>
+    Public Sub SectionAreasSplitWhereTheDesignCrossesTheGroundAndTakeTheStripping(ByVal sCut As Single, ByVal sFill As Single, ByVal cut As Double, ByVal fill As Double)
+        Dim xg(80), g(80), xh(80), h(80) As Single, cover(80) As Short
+        xg(39) = -10 : g(39) = 100 : xg(41) = 10 : g(41) = 100
+        xh(39) = -5 : h(39) = 99 : xh(41) = 5 : h(41) = 101
+        Dim u As RoadSect.Utilit, c, f, s, w As Object
+        u.Initialize()
+        RoadSect.SectArea2(0, sCut, sFill, 2, xg, g, xh, h, cover, u, c, f, s, w)
+        Assert.Equal({cut, fill, 10.0}, {Math.Round(CDbl(c), 4), Math.Round(CDbl(f), 4), CDbl(w)})
+    End Sub
 End Class
