@@ -129,4 +129,26 @@ Public Class ProfileTests
                         Assert.Equal({102.5, 105.0}, {level(25), level(50)})
                     End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SaveAsAndLoadFromCarryTheDesignThroughASectionFile()
+        Session.Run(Sub()
+                        Dim d As SDFGrid.SDFlexGrid = Profile()
+                        Dim file As String = Path.Combine(AppPath, "profile.sel")
+                        Dim designed As Action(Of Form) = Sub(f)
+                                                              CType(f, RoadWich).WhichLong.SelectedIndex = 1
+                                                              f.BeginInvoke(New MethodInvoker(AddressOf CType(f, RoadWich).okbutton.PerformClick))
+                                                          End Sub
+                        Session.Answer("Select table", designed)
+                        Session.Answer("Save table as section", Sub(f) Session.ChooseFile(f, file))
+                        Session.Click(RoadsVAList.Toolbar1.Items("Saveas_button"))
+                        d.Rows = 1 : d.Rows = 2
+                        Session.Answer("Import Section", Sub(f) Session.ChooseFile(f, file))
+                        Session.Answer("Warnning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Answer("Select table", designed)
+                        Session.Click(RoadsVAList.Toolbar1.Items("Loadfrom_button"))
+                        Assert.Equal({"0", "100", "178.54"}, Enumerable.Range(1, 3).Select(Function(r) Val(d.get_TextMatrix(r, 1)).ToString()))
+                        Assert.Equal(100, Val(d.get_TextMatrix(2, 4)))
+                    End Sub)
+    End Sub
 End Class
