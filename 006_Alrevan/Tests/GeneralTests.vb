@@ -3,6 +3,7 @@ Imports Alrevan
 ''' <summary>The General menu: caption, coordinates frame, frames, reservoirs, project parameters, filtering.</summary>
 Public Class GeneralTests
 
+    ''' <summary>J052: the eight caption lines typed, OK: the project's .cap holds them.</summary>
     <Fact>
     Public Sub CaptionOkWritesItsLinesToTheProjectsCap()
         Session.Run(Sub()
@@ -79,6 +80,32 @@ Public Class GeneralTests
                         Dim v As List(Of String) = Session.Panel(Of PparamA)().Values.Items.Cast(Of String).ToList()
                         Assert.Contains("Grid nodes X    401", v)
                         Assert.Contains("Base level      350", v)
+                    End Sub)
+    End Sub
+
+    ''' <summary>J057: the vertices of a polyline on the chosen layer become topography points; with the options' minimum distance 30, (30,40) goes (28.3 from the first point).</summary>
+    <Theory>
+    <InlineData("", "10,20 30,40 50,60")>
+    <InlineData("30", "10,20 50,60")>
+    Public Sub FilteringTakesTheDrawnPolylinesVerticesAsTopographyPoints(ByVal minDistance As String, ByVal points As String)
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, 0, 100})
+                        acadapp.ActiveDocument.Layers.Add("SURV" & minDistance)
+                        Dim pl As Object = acadapp.ActiveDocument.ModelSpace.AddLightWeightPolyline(New Double() {10, 20, 30, 40, 50, 60})
+                        pl.Layer = "SURV" & minDistance
+                        Session.Execute(605)
+                        Dim f As EditFiltA = Session.Panel(Of EditFiltA)()
+                        f.Optionsbutton.PerformClick()
+                        Dim o As EditFiltOptionsA = Session.Panel(Of EditFiltOptionsA)()
+                        o.chk_ReducePolyPoints.Checked = minDistance <> ""
+                        o.txtPolyMinDistance.Text = minDistance
+                        o.okbutton.PerformClick()
+                        f.LayesList.SetSelected(f.LayesList.Items.IndexOf("SURV" & minDistance), True)
+                        f.type1.SetSelected(3, True)
+                        f.Op1.Checked = True
+                        f.Allbutton.PerformClick()
+                        pl.Delete()
+                        Assert.Equal(points, String.Join(" ", Tpontslist.Skip(2).Select(Function(p) Val(p.x) & "," & Val(p.y))))
                     End Sub)
     End Sub
 End Class
