@@ -185,4 +185,23 @@ Public Class EarthworksTests
                         Assert.Contains("General earthworks", Entities("EWtable", "TEXT").Select(Function(t) t("1").Trim()))
                     End Sub)
     End Sub
+
+    ''' <summary>The grid's input rules: no steps, or more than 32757 cells, stop Apply with a message.</summary>
+    <Theory>
+    <InlineData("", "20", "Grid's steps is not specified")>
+    <InlineData("10", "2000", "Error in Grid. Please check coordinates")>
+    Public Sub GridRefusesMissingStepsAndTooManyCells(ByVal steps As String, ByVal side As String, ByVal message As String)
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, 0, 100}, {20, 0, 100}, {0, 20, 100})
+                        Session.Execute(301)
+                        Session.Panel(Of TcontoursA)().layer.PerformClick()
+                        Session.Execute(504)
+                        Dim g As EwgridA = Session.Panel(Of EwgridA)()
+                        g.BFX.Text = "0" : g.BFY.Text = "0" : g.BSX.Text = side : g.BSY.Text = "0" : g.ECX.Text = side : g.ECY.Text = side
+                        g.Xsteps.Text = steps : g.Ysteps.Text = steps
+                        Dim n As Integer = Session.Unanswered.Count
+                        g.reportbutton.PerformClick()
+                        Assert.Equal({"Error message: " & message}, Session.Unanswered.Skip(n))
+                    End Sub)
+    End Sub
 End Class
