@@ -191,4 +191,51 @@ Public Class PipesTests
                         Assert.Equal({"|1      |200.00           |120.00      |", "|2      |300.00           |50.00       |"}, rows.Where(Function(l) l.StartsWith("|1 ") Or l.StartsWith("|2 ")))
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub UnitsControlKeepsTheUnitOfEachTypesSizes()
+        Session.Run(Sub()
+                        Session.Execute(900)
+                        ' Cables, wall thickness: the last row.
+                        Session.Answer(" Units control", Sub(f)
+                                                             Dim u As PipesListUnitsControl = DirectCast(f, PipesListUnitsControl)
+                                                             u.listUnits.set_TextMatrix(u.listUnits.Rows - 1, 2, "Inches")
+                                                             u.okbutton.PerformClick()
+                                                         End Sub)
+                        Session.Click(Session.Panel(Of PipesList_frm)().ToolPipes_list.Items("UnitsControl"))
+                        Assert.Equal("Inches", Session.Rows(".pip", "select unit from Units where pipelinesType = 'Cables' and unitType = 'WallThickness'").Single()(0))
+                        Assert.Equal("Inches", pipes.GetDiamUnitByPipeType(3, GlobalEnums.UnitType.WallThickness))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub SleevesAddedInSectionsAreTotalledInTheQuantitiesReport()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Dim name As String = s.cmbPipelineName.Text
+                        ' One sleeve from 10 to 30, diameter 400, steel.
+                        Session.Answer(" Sleeves - " & name, Sub(f)
+                                                                  Dim v As PipesSectionsSleeves = DirectCast(f, PipesSectionsSleeves)
+                                                                  For Each c As String() In {New String() {"0", "10"}, New String() {"1", "30"}, New String() {"2", "400"}, New String() {"3", "10"}, New String() {"4", "Steel"}}
+                                                                      v.listSleeves.set_TextMatrix(1, CInt(c(0)), c(1))
+                                                                  Next
+                                                                  v.okbutton.PerformClick()
+                                                              End Sub)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("btnSleeves"))
+                        s.btnExit.PerformClick()
+                        ' Pipes of 200 in PVC, set after the form (leaving it writes its grid back).
+                        Session.Sql(".pip", "update manholes set diameter = 200, manholes_material = 'PVC' where pipes_id = " & id)
+                        Session.Execute(904)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        For i As Integer = 0 To r.listPipes.Items.Count - 1
+                            r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
+                        Next
+                        r.cmbReport.SelectedIndex = 1
+                        r.txtDepths.Text = "2;3"
+                        r.Reportbutton.PerformClick()
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim Fields = Function(i As Integer) rows(i).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                        Assert.Equal({"200", "100.00"}, Fields(rows.IndexOf("  Material: PVC") + 2).Take(2))
+                        Assert.Equal({"400", "20.00"}, Fields(rows.IndexOf("  Sleeves by diameter") + 1))
+                    End Sub)
+    End Sub
 End Class

@@ -390,15 +390,16 @@ ERR1:
                             EDGE = inlet1(n1 + 1) - inlet1(n1)
                             Lpipe(idx, 0) = Lpipe(idx, 0) + EDGE
                             'need to define if slope + or - and the real depth
-                            If CSng(MET1(n1 + 1)) > 0 Then
+                            ' A manhole without a drop holds "" (read as 0 here, as the drops count above skips it).
+                            If Val(MET1(n1 + 1)) > 0 Then
                                 EndDrop = 0
                             Else
-                                EndDrop = Math.Abs(CSng(MET1(n1 + 1)))
+                                EndDrop = Math.Abs(Val(MET1(n1 + 1)))
                             End If
-                            If CSng(MET1(n1)) < 0 Then
+                            If Val(MET1(n1)) < 0 Then
                                 BegDrop = 0
                             Else
-                                BegDrop = MET1(n1)
+                                BegDrop = Val(MET1(n1))
                             End If
                             ' The depth at each end is LaPipe minus the drop at that end minus
                             ' Tabs/100, and Rdepth is the average of the two ends. For example,
