@@ -101,8 +101,17 @@ Public Class PipesTests
                         EditFilt.Allbutton.PerformClick()
                         line.Delete()
                         Assert.Equal({"40.00", "97.000"}, {c.listcross.get_TextMatrix(1, 0), c.listcross.get_TextMatrix(1, 1)})
+                        ' A water line: the crossing types give its minimum clearance.
+                        Session.Answer(" Options", Sub(f)
+                                                       Dim t As Crossings_status = DirectCast(f, Crossings_status)
+                                                       t.CrossType.Rows = 3
+                                                       t.CrossType.set_TextMatrix(1, 0, "W") : t.CrossType.set_TextMatrix(1, 1, "Water") : t.CrossType.set_TextMatrix(1, 2, "0.5")
+                                                       t.okbutton.PerformClick()
+                                                   End Sub)
+                        c.Typesbutton.PerformClick()
+                        c.listcross.set_TextMatrix(1, 3, "W")
                         c.okbutton.PerformClick()
-                        Assert.Equal({"40", "97", "-1.6"}, Session.Rows(".pip", "select station, i_l, round(dh, 2) from crossings where pipes_id = " & id).Single())
+                        Assert.Equal({"40", "97", "-1.6", "W", "0.5"}, Session.Rows(".pip", "select station, i_l, round(dh, 2), type, cross_min from crossings where pipes_id = " & id).Single())
                     End Sub)
     End Sub
     ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
