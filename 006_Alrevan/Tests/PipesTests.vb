@@ -247,4 +247,17 @@ Public Class PipesTests
                         Assert.Equal({"400", "20.00"}, Fields(rows.IndexOf("  Sleeves by diameter") + 1))
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
+                        Session.Click(h.ToolPipes_Horizontal.Items("reverse"))
+                        ' The manholes keep their names; the line runs from the last one, stations measured from it.
+                        h.okbutton.PerformClick()
+                        Assert.Equal({"M1 0 100 130", "M2 100 40 50", "M3 150 10 10"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
 End Class
