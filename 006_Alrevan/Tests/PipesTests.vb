@@ -115,9 +115,9 @@ Public Class PipesTests
                     End Sub)
     End Sub
     ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
-    Private Shared Function Sections(ByRef id As String) As PipesSectionsAcad_frm
+    Private Shared Function Sections(ByRef id As String, Optional ByVal type As String = "Sewage") As PipesSectionsAcad_frm
         Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
-        id = NewPipeline(name, "Sewage")
+        id = NewPipeline(name, type)
         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
                         "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
         Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
@@ -258,6 +258,21 @@ Public Class PipesTests
                         ' The manholes keep their names; the line runs from the last one, stations measured from it.
                         h.okbutton.PerformClick()
                         Assert.Equal({"M1 0 100 130", "M2 100 40 50", "M3 150 10 10"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub DivisionPutsDesignPointsAtTheLinesPointsAndEveryDistance()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Water Supply")
+                        Session.Answer(" Pipe's division", Sub(f)
+                                                               Dim d As PipesDivisionDlg = DirectCast(f, PipesDivisionDlg)
+                                                               d.chkEveryIp.Checked = True : d.chkEveryDistance.Checked = True : d.txtDistance.Text = "40"
+                                                               d.okbutton.PerformClick()
+                                                           End Sub)
+                        Session.Click(s.Tool_VerticalLeft.Items("btnPipeDivision"))
+                        ' The line's points at 0, 50, 100 and every 40 m from its start.
+                        Assert.Equal({"0.00", "40.00", "50.00", "80.00", "100.00"}, Enumerable.Range(1, s.listdesign.Rows - 1).Select(Function(r) s.listdesign.get_TextMatrix(r, 1)).Where(Function(t) t <> ""))
+                        s.btnExit.PerformClick()
                     End Sub)
     End Sub
 End Class
