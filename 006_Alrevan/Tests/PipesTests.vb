@@ -275,4 +275,29 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub AddDhRaisesTheChosenManholesInvert()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("DhBottom"))
+                        Dim d As pipes_dh = Global.Alrevan.My.MyProject.Forms.pipes_dh
+                        ' M1 (invert 100) chosen, dH 0.5 typed.
+                        d.listman.Items(0).Selected = True
+                        Session.Answer("Add dH to manholes", Sub(f)
+                                                                 Dim all As New List(Of Control)
+                                                                 Dim walk As Action(Of Control) = Sub(c As Control)
+                                                                                                      all.Add(c)
+                                                                                                      For Each k As Control In c.Controls
+                                                                                                          walk(k)
+                                                                                                      Next
+                                                                                                  End Sub
+                                                                 walk(f)
+                                                                 all.OfType(Of TextBox).First().Text = "0.5"
+                                                                 all.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                                             End Sub)
+                        d.okbutton.PerformClick()
+                        Assert.Equal({"100.500", "", ""}, Enumerable.Range(1, 3).Select(Function(r) s.listmanholes.get_TextMatrix(r, 4)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
 End Class
