@@ -300,4 +300,22 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub ErasedPipelineGoesWithItsManholesOnOK()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
+                        Session.Execute(900)
+                        Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
+                        Dim kept As Integer = list.listpipes.Rows - 3
+                        list.listpipes.Row = Enumerable.Range(1, list.listpipes.Rows - 1).First(Function(r) list.listpipes.TextMatrix(r, 0) = name)
+                        Session.Answer("", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(list.ToolPipes_list.Items("Delete"))
+                        list.btnOk.PerformClick()
+                        Assert.Empty(Session.Rows(".pip", "select pipes_id from pipes_list where pipes_name = '" & name & "'"))
+                        Assert.Empty(Session.Rows(".pip", "select manholes_name from manholes where pipes_id = " & id))
+                        Assert.Equal(kept, Session.Rows(".pip", "select pipes_id from pipes_list").Count)
+                    End Sub)
+    End Sub
 End Class
