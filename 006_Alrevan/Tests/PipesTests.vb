@@ -134,7 +134,7 @@ Public Class PipesTests
     End Function
 
     <Fact>
-    Public Sub SectionsCarryTheSlopesDownToInvertsAndDepths()
+    Public Sub SectionsCarryTheSlopesDownToInvertsDepthsAndSizes()
         Session.Run(Sub()
                         Dim id As String = Nothing
                         Dim s As PipesSectionsAcad_frm = Sections(id)
@@ -146,8 +146,10 @@ Public Class PipesTests
                         g.Col = 1
                         Assert.Equal({100, 99.5, 99}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 4)), 3)))
                         Assert.Equal({2.3, 2.3, 2}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 6)), 3)))
+                        ' Size: the round manhole of each depth (to 2 m 100, to 3 m 125).
+                        Session.Click(s.Toolbar_Vertical_Right.Items("S"))
                         s.btnOk.PerformClick()
-                        Assert.Equal({"100", "99.5", "99"}, Session.Rows(".pip", "select il_lt from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0)))
+                        Assert.Equal({"100 *125", "99.5 *125", "99 *100"}, Session.Rows(".pip", "select il_lt, size from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
