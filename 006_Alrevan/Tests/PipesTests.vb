@@ -101,14 +101,23 @@ Public Class PipesTests
                         EditFilt.Allbutton.PerformClick()
                         line.Delete()
                         Assert.Equal({"40.00", "97.000"}, {c.listcross.get_TextMatrix(1, 0), c.listcross.get_TextMatrix(1, 1)})
+                        ' A water line: the crossing types give its minimum clearance.
+                        Session.Answer(" Options", Sub(f)
+                                                       Dim t As Crossings_status = DirectCast(f, Crossings_status)
+                                                       t.CrossType.Rows = 3
+                                                       t.CrossType.set_TextMatrix(1, 0, "W") : t.CrossType.set_TextMatrix(1, 1, "Water") : t.CrossType.set_TextMatrix(1, 2, "0.5")
+                                                       t.okbutton.PerformClick()
+                                                   End Sub)
+                        c.Typesbutton.PerformClick()
+                        c.listcross.set_TextMatrix(1, 3, "W")
                         c.okbutton.PerformClick()
-                        Assert.Equal({"40", "97", "-1.6"}, Session.Rows(".pip", "select station, i_l, round(dh, 2) from crossings where pipes_id = " & id).Single())
+                        Assert.Equal({"40", "97", "-1.6", "W", "0.5"}, Session.Rows(".pip", "select station, i_l, round(dh, 2), type, cross_min from crossings where pipes_id = " & id).Single())
                     End Sub)
     End Sub
     ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
-    Private Shared Function Sections(ByRef id As String) As PipesSectionsAcad_frm
+    Private Shared Function Sections(ByRef id As String, Optional ByVal type As String = "Sewage") As PipesSectionsAcad_frm
         Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
-        id = NewPipeline(name, "Sewage")
+        id = NewPipeline(name, type)
         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
                         "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
         Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
@@ -125,7 +134,7 @@ Public Class PipesTests
     End Function
 
     <Fact>
-    Public Sub SectionsCarryTheSlopesDownToInvertsAndDepths()
+    Public Sub SectionsCarryTheSlopesDownToInvertsDepthsAndSizes()
         Session.Run(Sub()
                         Dim id As String = Nothing
                         Dim s As PipesSectionsAcad_frm = Sections(id)
@@ -137,8 +146,10 @@ Public Class PipesTests
                         g.Col = 1
                         Assert.Equal({100, 99.5, 99}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 4)), 3)))
                         Assert.Equal({2.3, 2.3, 2}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 6)), 3)))
+                        ' Size: the round manhole of each depth (to 2 m 100, to 3 m 125).
+                        Session.Click(s.Toolbar_Vertical_Right.Items("S"))
                         s.btnOk.PerformClick()
-                        Assert.Equal({"100", "99.5", "99"}, Session.Rows(".pip", "select il_lt from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0)))
+                        Assert.Equal({"100 *125", "99.5 *125", "99 *100"}, Session.Rows(".pip", "select il_lt, size from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
@@ -189,6 +200,124 @@ Public Class PipesTests
                         Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".erp"))
                         Assert.Equal("  PVC pipes", rows(1))
                         Assert.Equal({"|1      |200.00           |120.00      |", "|2      |300.00           |50.00       |"}, rows.Where(Function(l) l.StartsWith("|1 ") Or l.StartsWith("|2 ")))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub UnitsControlKeepsTheUnitOfEachTypesSizes()
+        Session.Run(Sub()
+                        Session.Execute(900)
+                        ' Cables, wall thickness: the last row.
+                        Session.Answer(" Units control", Sub(f)
+                                                             Dim u As PipesListUnitsControl = DirectCast(f, PipesListUnitsControl)
+                                                             u.listUnits.set_TextMatrix(u.listUnits.Rows - 1, 2, "Inches")
+                                                             u.okbutton.PerformClick()
+                                                         End Sub)
+                        Session.Click(Session.Panel(Of PipesList_frm)().ToolPipes_list.Items("UnitsControl"))
+                        Assert.Equal("Inches", Session.Rows(".pip", "select unit from Units where pipelinesType = 'Cables' and unitType = 'WallThickness'").Single()(0))
+                        Assert.Equal("Inches", pipes.GetDiamUnitByPipeType(3, GlobalEnums.UnitType.WallThickness))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub SleevesAddedInSectionsAreTotalledInTheQuantitiesReport()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Dim name As String = s.cmbPipelineName.Text
+                        ' One sleeve from 10 to 30, diameter 400, steel.
+                        Session.Answer(" Sleeves - " & name, Sub(f)
+                                                                  Dim v As PipesSectionsSleeves = DirectCast(f, PipesSectionsSleeves)
+                                                                  For Each c As String() In {New String() {"0", "10"}, New String() {"1", "30"}, New String() {"2", "400"}, New String() {"3", "10"}, New String() {"4", "Steel"}}
+                                                                      v.listSleeves.set_TextMatrix(1, CInt(c(0)), c(1))
+                                                                  Next
+                                                                  v.okbutton.PerformClick()
+                                                              End Sub)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("btnSleeves"))
+                        s.btnExit.PerformClick()
+                        ' Pipes of 200 in PVC, set after the form (leaving it writes its grid back).
+                        Session.Sql(".pip", "update manholes set diameter = 200, manholes_material = 'PVC' where pipes_id = " & id)
+                        Session.Execute(904)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        For i As Integer = 0 To r.listPipes.Items.Count - 1
+                            r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
+                        Next
+                        r.cmbReport.SelectedIndex = 1
+                        r.txtDepths.Text = "2;3"
+                        r.Reportbutton.PerformClick()
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim Fields = Function(i As Integer) rows(i).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                        Assert.Equal({"200", "100.00"}, Fields(rows.IndexOf("  Material: PVC") + 2).Take(2))
+                        Assert.Equal({"400", "20.00"}, Fields(rows.IndexOf("  Sleeves by diameter") + 1))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
+                        Session.Click(h.ToolPipes_Horizontal.Items("reverse"))
+                        ' The manholes keep their names; the line runs from the last one, stations measured from it.
+                        h.okbutton.PerformClick()
+                        Assert.Equal({"M1 0 100 130", "M2 100 40 50", "M3 150 10 10"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub DivisionPutsDesignPointsAtTheLinesPointsAndEveryDistance()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Water Supply")
+                        Session.Answer(" Pipe's division", Sub(f)
+                                                               Dim d As PipesDivisionDlg = DirectCast(f, PipesDivisionDlg)
+                                                               d.chkEveryIp.Checked = True : d.chkEveryDistance.Checked = True : d.txtDistance.Text = "40"
+                                                               d.okbutton.PerformClick()
+                                                           End Sub)
+                        Session.Click(s.Tool_VerticalLeft.Items("btnPipeDivision"))
+                        ' The line's points at 0, 50, 100 and every 40 m from its start.
+                        Assert.Equal({"0.00", "40.00", "50.00", "80.00", "100.00"}, Enumerable.Range(1, s.listdesign.Rows - 1).Select(Function(r) s.listdesign.get_TextMatrix(r, 1)).Where(Function(t) t <> ""))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub AddDhRaisesTheChosenManholesInvert()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("DhBottom"))
+                        Dim d As pipes_dh = Global.Alrevan.My.MyProject.Forms.pipes_dh
+                        ' M1 (invert 100) chosen, dH 0.5 typed.
+                        d.listman.Items(0).Selected = True
+                        Session.Answer("Add dH to manholes", Sub(f)
+                                                                 Dim all As New List(Of Control)
+                                                                 Dim walk As Action(Of Control) = Sub(c As Control)
+                                                                                                      all.Add(c)
+                                                                                                      For Each k As Control In c.Controls
+                                                                                                          walk(k)
+                                                                                                      Next
+                                                                                                  End Sub
+                                                                 walk(f)
+                                                                 all.OfType(Of TextBox).First().Text = "0.5"
+                                                                 all.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                                             End Sub)
+                        d.okbutton.PerformClick()
+                        Assert.Equal({"100.500", "", ""}, Enumerable.Range(1, 3).Select(Function(r) s.listmanholes.get_TextMatrix(r, 4)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub ErasedPipelineGoesWithItsManholesOnOK()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
+                        Session.Execute(900)
+                        Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
+                        Dim kept As Integer = list.listpipes.Rows - 3
+                        list.listpipes.Row = Enumerable.Range(1, list.listpipes.Rows - 1).First(Function(r) list.listpipes.TextMatrix(r, 0) = name)
+                        Session.Answer("", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(list.ToolPipes_list.Items("Delete"))
+                        list.btnOk.PerformClick()
+                        Assert.Empty(Session.Rows(".pip", "select pipes_id from pipes_list where pipes_name = '" & name & "'"))
+                        Assert.Empty(Session.Rows(".pip", "select manholes_name from manholes where pipes_id = " & id))
+                        Assert.Equal(kept, Session.Rows(".pip", "select pipes_id from pipes_list").Count)
                     End Sub)
     End Sub
 End Class
