@@ -3,12 +3,53 @@ Imports Alrevan
 ''' <summary>The File menu: projects, layers control, configuration.</summary>
 Public Class FileTests
 
+    ''' <summary>A new project made by File › New (the save question answered No); its name without extension.</summary>
+    Friend Shared Function NewProject() As String
+        Dim name As String = Path.Combine(AppPath, "site" & Guid.NewGuid().ToString("N").Substring(0, 6))
+        Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
+        ChooseFile("New project", name & ".prj")
+        Session.Execute(100)
+        Return name
+    End Function
+
+    ''' <summary>
+    ''' Answers the file dialog captioned caption with file. The dialogs start in the projects folder of
+    ''' the settings, set here to the data folder; type is the number of the file type chosen, from 0 (else Mono's dialog starts in a folder not there).
+    ''' </summary>
+    Friend Shared Sub ChooseFile(ByVal caption As String, ByVal file As String, Optional ByVal type As Integer = 0)
+        Dim p As GeneralParameters.Parameters
+        GlobalParams.generalParam.readparameters(p)
+        p.projects = AppPath
+        GlobalParams.generalParam.writeparameters(p)
+        ' Mono shows a file dialog in the same window each time; the session answers a window once.
+        DirectCast(GetType(Session).GetField("seen", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing), List(Of Form)).RemoveAll(Function(w) Not w.Visible)
+        Session.Answer(caption, Sub(f)
+                                    ' Mono's file dialog: the file types, then the file name, then its Save or Open button.
+                                    Dim boxes As ComboBox() = Controls(f).OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
+                                    If boxes.Length < 2 Then Session.Unanswered.Add(f.Text) : f.Close() : Return
+                                    boxes(0).SelectedIndex = type
+                                    boxes(1).Text = file
+                                    Controls(f).OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                End Sub)
+    End Sub
+
+    ''' <summary>Opens the project by File › Open (the save question answered No).</summary>
+    Friend Shared Sub OpenProject(ByVal name As String)
+        Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
+        ChooseFile("Open project", name & ".prj")
+        Session.Execute(101)
+    End Sub
+
+    ''' <summary>The form and every control in it.</summary>
+    Friend Shared Function Controls(ByVal c As Control) As IEnumerable(Of Control)
+        Return {c}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) Controls(k)))
+    End Function
+
+
     <Fact>
     Public Sub NewProjectIsMadeFromThePrototypeFiles()
         Session.Run(Sub()
-                        Dim name As String = Path.Combine(AppPath, "site" & Guid.NewGuid().ToString("N").Substring(0, 6))
-                        Session.Answer("New project", Sub(f) Session.ChooseFile(f, name & ".prj"))
-                        Session.Execute(100)
+                        Dim name As String = NewProject()
                         Assert.Equal(name, trueproject.Replace("\", "/"))
                         For Each ext As String In {".prj", ".cap", ".par", ".pr1", ".pip", ".bor", ".scl", ".dpl", ".rod"}
                             Assert.Equal(File.ReadAllBytes(Path.Combine(AppPath, "prototype" & ext)), File.ReadAllBytes(name & ext))
@@ -46,6 +87,131 @@ Public Class FileTests
                         Assert.Equal(58, CInt(globalcounter))
                         Assert.Equal("58", Trim(p.fromc))
                         Assert.Equal(0, CInt(globalauto))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveArchivesTheWorkingFilesAndTheDrawingThatOpenBringsBack()
+        Session.Run(Sub()
+                        Dim name As String = NewProject()
+                        File.WriteAllText(Session.ProjectFile(".cap"), "saved caption" & vbCrLf)
+                        Session.Execute(102)
+                        Assert.True(File.Exists(name & ".dwg"))
+                        Assert.False(File.Exists(name & ".cap"))
+                        Assert.Contains("saved caption", File.ReadAllText(name & ".car"))
+                        NewProject()
+                        OpenProject(name)
+                        Assert.Equal(name, trueproject.Replace("\", "/"))
+                        Assert.Equal("saved caption", File.ReadAllLines(Session.ProjectFile(".cap"))(0))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsInThe2016FormatAsksTheDrawingFormat()
+        Session.Run(Sub()
+                        NewProject()
+                        Dim name As String = Path.Combine(AppPath, "copy" & Guid.NewGuid().ToString("N").Substring(0, 6))
+                        ChooseFile("Save as project", name & ".prj", 1)
+                        Session.Answer("", Sub(f)
+                                               DirectCast(f, MessageForm).opt3.Checked = True
+                                               DirectCast(f, MessageForm).cmdYes.PerformClick()
+                                           End Sub)
+                        Session.Execute(103)
+                        Assert.Equal(CInt(GlobalEnums.AcadVersionSaveAs.Acad2013), CInt(gMessageFormAcadSaveAsFormat))
+                        Assert.Equal(name, trueproject.Replace("\", "/"))
+                        Assert.True(File.Exists(name & ".dwg"))
+                        Assert.True(File.Exists(name & ".prj"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenPrototypeMakesThePrototypeTheProject()
+        Session.Run(Sub()
+                        Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
+                        Session.Execute(106)
+                        Assert.Equal(AppPath & "\prototype", trueproject)
+                        NewProject()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecentProjectsReopenTheProjectBefore()
+        Session.Run(Sub()
+                        Dim first As String = NewProject()
+                        Dim second As String = NewProject()
+                        OpenProject(first)
+                        OpenProject(second)
+                        Assert.Equal("&2 " & first, ControlRecent(1).Caption)
+                        Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
+                        Session.Execute(2)
+                        Assert.Equal(first, trueproject)
+                        Assert.Equal("&1 " & first, ControlRecent(0).Caption)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteErasesTheChosenProjectsFiles()
+        Session.Run(Sub()
+                        Dim old As String = NewProject()
+                        Dim current As String = NewProject()
+                        ChooseFile("Delete project", old & ".prj")
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Execute(104)
+                        Assert.False(File.Exists(old & ".prj"))
+                        Assert.False(File.Exists(old & ".rod"))
+                        Assert.False(File.Exists(old & ".pip"))
+                        Assert.True(File.Exists(current & ".prj"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddToZipPacksTheProjectThatExtractFromZipOpens()
+        Session.Run(Sub()
+                        Dim name As String = NewProject()
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Execute(105)
+                        Dim other As String = Path.Combine(AppPath, "unzip")
+                        Directory.CreateDirectory(other)
+                        File.Move(name & ".zip", Path.Combine(other, Path.GetFileName(name) & ".zip"))
+                        ChooseFile("Extract from zip", Path.Combine(other, Path.GetFileName(name) & ".zip"))
+                        Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
+                        Session.Execute(108)
+                        Assert.True(File.Exists(Path.Combine(other, Path.GetFileName(name) & ".prj")))
+                        Assert.Equal(Path.Combine(other, Path.GetFileName(name)), trueproject)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PickHeightShowsTheSurfaceHeightAtThePickedPoint()
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
+                        Session.Execute(301)
+                        Session.Panel(Of TcontoursA)().layer.PerformClick()
+                        AcadStub.Input.Add(New Double() {25, 60, 0})
+                        Session.Execute(119)
+                        Assert.Equal("Height_T: 102.50", Global.Alrevan.My.MyProject.Forms.ew.sbStatusBar.Items(1).Text)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RefreshAllWritesTheTopographyPointsThatExportToLandXmlAndIfc()
+        Session.Run(Sub()
+                        NewProject()
+                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
+                        Session.Execute(301)
+                        Session.Panel(Of TcontoursA)().layer.PerformClick()
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
+                        Session.Execute(117)
+                        Assert.Equal(5, File.ReadAllLines(Session.ProjectFile(".tco")).Count(Function(l) l.Trim() <> ""))
+                        Dim xml As String = Path.Combine(AppPath, "surface.xml")
+                        ChooseFile("", xml)
+                        Session.Execute(136)
+                        Assert.Contains("<Faces", File.ReadAllText(xml))
+                        Session.Execute(135)
+                        Dim ifc As String = Path.Combine(AppPath, "project.ifc")
+                        ChooseFile("", ifc)
+                        Session.Panel(Of ExportToIfc_frm)().cmdExport.PerformClick()
+                        Assert.StartsWith("ISO-10303-21", File.ReadAllText(ifc))
                     End Sub)
     End Sub
 End Class

@@ -129,9 +129,9 @@ Partial Class ew
 
         ans = False
 
-        trueproject = LCase(trueproject)
-        pos = InStrRev(trueproject, "\")
-        ' trueproject must hold at least one backslash. If it has none, pos is 0, Left gets a
+        ' The project's name keeps its case: a case-sensitive file system finds its files only so.
+        pos = Math.Max(InStrRev(trueproject, "\"), InStrRev(trueproject, "/"))
+        ' trueproject must hold at least one backslash or slash. If it has none, pos is 0, Left gets a
         ' length of -1, and the error is skipped, leaving projPath empty.
         projPath = Strings.Left(trueproject, pos - 1)
         bak = Mid(trueproject, pos + 1)
@@ -256,7 +256,7 @@ SelectZip:
         End With
 
         file1 = TSECT1.cut_point(OpenFileDialog1.FileName)
-        pos = InStrRev(file1, "\")
+        pos = Math.Max(InStrRev(file1, "\"), InStrRev(file1, "/"))
         destpath = Strings.Left(file1, pos - 1)
 
         ' The dialog reopens until an existing archive is chosen or the user cancels.

@@ -1,0 +1,43 @@
+Imports Alrevan
+Imports Microsoft.Win32
+
+''' <summary>The Help menu and the licence settings.</summary>
+Public Class HelpTests
+
+    <Fact>
+    Public Sub AboutShowsTheEditionAndTheVersion()
+        Session.Run(Sub()
+                        Dim title As String = Nothing, version As String = Nothing
+                        Session.Answer("", Sub(f)
+                                               If TypeOf f Is frmAbout Then title = DirectCast(f, frmAbout).lbl_Title.Text : version = DirectCast(f, frmAbout).lbl_Sub_Version.Text
+                                               f.Close()
+                                           End Sub)
+                        Session.Execute(1102)
+                        Assert.Equal("AlreVan 10.4\Standard", title)
+                        ' Major.Minor.build date of the program that runs (under the tests, the test runner).
+                        Assert.Matches("^Version \d+\.\d+\.\d{8}$", version)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LicenseSettingsStoreTheNetworkLicenceAndShowItAgain()
+        Session.Run(Sub()
+                        Dim lic As String = Path.Combine(AppPath, "server.lic")
+                        Session.Answer("License settings", Sub(f)
+                                                               DirectCast(f, LicenseSettings).Network.PerformClick()
+                                                               DirectCast(f, LicenseSettings).NetPath.Text = lic
+                                                               DirectCast(f, LicenseSettings).okbutton.PerformClick()
+                                                           End Sub)
+                        Session.Execute(1600)
+                        Assert.Equal("True", Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\AlreVan\License\Network", "Network", Nothing))
+                        Assert.Equal(lic, Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\AlreVan\License\Network Path", "Network Path", Nothing))
+                        Dim shown As String = Nothing
+                        Session.Answer("License settings", Sub(f)
+                                                               shown = If(DirectCast(f, LicenseSettings).Network.Checked, DirectCast(f, LicenseSettings).NetPath.Text, "")
+                                                               DirectCast(f, LicenseSettings).Exitbutton.PerformClick()
+                                                           End Sub)
+                        Session.Execute(1600)
+                        Assert.Equal(lic, shown)
+                    End Sub)
+    End Sub
+End Class
