@@ -214,4 +214,18 @@ Public Class FileTests
                         Assert.StartsWith("ISO-10303-21", File.ReadAllText(ifc))
                     End Sub)
     End Sub
+
+    <Fact>
+    Public Sub RestoreOpensTheProjectBesideTheArchive()
+        Session.Run(Sub()
+                        ' The archiver (powerarc.exe) is not here: the archive's project is already beside it.
+                        Dim name As String = NewProject()
+                        NewProject()
+                        File.WriteAllText(name & ".lha", "")
+                        ChooseFile("Restore project", name & ".lha")
+                        Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
+                        Session.Execute(134)
+                        Assert.Equal(name, trueproject)
+                    End Sub)
+    End Sub
 End Class
