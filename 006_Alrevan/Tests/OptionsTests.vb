@@ -32,4 +32,23 @@ Public Class OptionsTests
                         Assert.Equal("10", shown)
                     End Sub)
     End Sub
+
+    <Theory>
+    <InlineData("40", 40.0F)>
+    <InlineData("", 35.0F)>
+    Public Sub WallsMaximumDistanceFromTheRoadIsStoredAndBlankIs35(ByVal typed As String, ByVal stored As Single)
+        Session.Run(Sub()
+                        Session.Execute(301)
+                        Session.Answer(" Options", Sub(f)
+                                                       DirectCast(f, Options).TabStrip1.Item(5).Selected = True
+                                                       If Box(f, "Maximum distance from the road:") Is Nothing Then f.Close() : Return
+                                                       Box(f, "Maximum distance from the road:").Text = typed
+                                                       DirectCast(f, Options).cmd_ok.PerformClick()
+                                                   End Sub)
+                        Session.Click(Session.Panel(Of TcontoursA)().Status)
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Assert.Equal(stored, p.MaxRoadWallDist)
+                    End Sub)
+    End Sub
 End Class
