@@ -228,4 +228,39 @@ Public Class FileTests
                         Assert.Equal(name, trueproject)
                     End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
+        Session.Run(Sub()
+                        ' The session's window has its menu bar only: the Standard bar as the window's Load adds it first.
+                        Dim main As AxXtremeCommandBars.AxCommandBars = Global.Alrevan.My.MyProject.Forms.ew.CommandBarsMain
+                        Dim bar As XtremeCommandBars.CommandBar = main.Add("Standard", XtremeCommandBars.XTPBarPosition.xtpBarTop)
+                        Session.Execute(200)
+                        Assert.False(bar.Visible)
+                        Session.Execute(200)
+                        Assert.True(bar.Visible)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveKeepsTheGivenNumberOfBackupVersions()
+        Session.Run(Sub()
+                        Dim name As String = Path.GetFileName(NewProject())
+                        Dim backup As String = Path.Combine(AppPath, "backup" & name)
+                        Directory.CreateDirectory(backup)
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        p.SaveBackupProject = True
+                        p.SaveBackupPath = backup
+                        p.SaveBackupVerNum = 2
+                        GlobalParams.generalParam.writeparameters(p)
+                        Session.Execute(102)
+                        Assert.Equal({"1_" & name & ".zip"}, Directory.GetFiles(backup).Select(Function(f) Path.GetFileName(f)).ToArray())
+                        Session.Execute(102)
+                        Session.Execute(102)
+                        Assert.Equal({"1_" & name & ".zip", "2_" & name & ".zip"}, Directory.GetFiles(backup).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+                        p.SaveBackupProject = False
+                        GlobalParams.generalParam.writeparameters(p)
+                    End Sub)
+    End Sub
 End Class

@@ -387,7 +387,7 @@ Excep:
         GlobalParams.generalParam.readparameters(param)
         BackupPath = param.SaveBackupPath
         If BackupPath = "" Then Exit Sub
-        trueproj = Split(trueproject, "\")
+        trueproj = Split(Replace(trueproject, "/", "\"), "\")
         trueproj1 = trueproj(UBound(trueproj)) 'project name
         ' Picks the smallest free slot from 1 to SaveBackupVerNum, so a gap is filled before
         ' anything is dropped. With 3 versions where 1 and 3 exist, the new zip becomes
