@@ -1,6 +1,6 @@
 Imports Alrevan
 
-''' <summary>The File menu: projects, layers control, configuration.</summary>
+''' <summary>The File and View menus and the Standard toolbar: projects, layers control, configuration, export, pick height.</summary>
 Public Class FileTests
 
     ''' <summary>A new project made by File › New (the save question answered No); its name without extension.</summary>
@@ -13,8 +13,9 @@ Public Class FileTests
     End Function
 
     ''' <summary>
-    ''' Answers the file dialog captioned caption with file. The dialogs start in the projects folder of
-    ''' the settings, set here to the data folder; type is the number of the file type chosen, from 0 (else Mono's dialog starts in a folder not there).
+    ''' Answers the file dialog captioned caption with file, of file type number type (from 0). The
+    ''' dialogs start in the settings' projects folder, set here to the data folder (else Mono's
+    ''' dialog starts in a folder that is not there and refuses every name).
     ''' </summary>
     Friend Shared Sub ChooseFile(ByVal caption As String, ByVal file As String, Optional ByVal type As Integer = 0)
         Dim p As GeneralParameters.Parameters
