@@ -123,7 +123,7 @@ Public Class ProfileTests
                         Profile()
                         Dim t As SDFGrid.SDFlexGrid = Longtdu.Topo
                         t.Rows = 1 : t.Rows = 2
-                        Session.Answer("Select table", Sub(f) f.BeginInvoke(New MethodInvoker(AddressOf CType(f, RoadWich).okbutton.PerformClick)))
+                        Session.Answer("Select table", Sub(f) Session.Press(f, CType(f, RoadWich).okbutton))
                         Session.Click(Longtdu.Toolbar1.Items("Get1"))
                         Dim level As Func(Of Double, Double) = Function(st) Val(t.get_TextMatrix(Enumerable.Range(1, t.Rows - 1).First(Function(r) t.get_TextMatrix(r, 1) <> "" AndAlso Val(t.get_TextMatrix(r, 1)) = st), 2))
                         Assert.Equal({102.5, 105.0}, {level(25), level(50)})
@@ -137,7 +137,7 @@ Public Class ProfileTests
                         Dim file As String = Path.Combine(AppPath, "profile.sel")
                         Dim designed As Action(Of Form) = Sub(f)
                                                               CType(f, RoadWich).WhichLong.SelectedIndex = 1
-                                                              f.BeginInvoke(New MethodInvoker(AddressOf CType(f, RoadWich).okbutton.PerformClick))
+                                                              Session.Press(f, CType(f, RoadWich).okbutton)
                                                           End Sub
                         Session.Answer("Select table", designed)
                         Session.Answer("Save table as section", Sub(f) Session.ChooseFile(f, file))

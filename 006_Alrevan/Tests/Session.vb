@@ -206,7 +206,15 @@ Module Session
                                          End Sub
         walk(dialog)
         all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).Text = name
-        all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+        Press(dialog, all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
+    End Sub
+
+    ''' <summary>
+    ''' Presses a dialog's button once the answer has returned, so that a box the press opens (a
+    ''' message box, another dialog) is answered too.
+    ''' </summary>
+    Sub Press(ByVal dialog As Form, ByVal button As Button)
+        dialog.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
     End Sub
 
     ''' <summary>Lets the program handle its messages until the CAD worker is idle (at most 20 s).</summary>
@@ -270,6 +278,8 @@ Module Session
     End Sub
 
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        ' A dialog closed by ShowDialog is hidden, not gone: shown again, it is a new question.
+        seen.RemoveAll(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If Not f.Modal OrElse seen.Contains(f) Then Continue For
             seen.Add(f)

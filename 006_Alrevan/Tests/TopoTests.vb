@@ -207,7 +207,7 @@ Public Class TopoTests
     End Sub
 
     <Fact>
-    Public Sub PlaneReportsItsAreaAndPerimeter()
+    Public Sub PlaneReportsItsArea()
         Session.Run(Sub()
                         Session.Execute(302)
                         Dim t As TplanesA = Session.Panel(Of TplanesA)()
