@@ -22,16 +22,7 @@ Public Class FileTests
         GlobalParams.generalParam.readparameters(p)
         p.projects = AppPath
         GlobalParams.generalParam.writeparameters(p)
-        ' Mono shows a file dialog in the same window each time; the session answers a window once.
-        DirectCast(GetType(Session).GetField("seen", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing), List(Of Form)).RemoveAll(Function(w) Not w.Visible)
-        Session.Answer(caption, Sub(f)
-                                    ' Mono's file dialog: the file types, then the file name, then its Save or Open button.
-                                    Dim boxes As ComboBox() = Controls(f).OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
-                                    If boxes.Length < 2 Then Session.Unanswered.Add(f.Text) : f.Close() : Return
-                                    boxes(0).SelectedIndex = type
-                                    boxes(1).Text = file
-                                    Controls(f).OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-                                End Sub)
+        Session.Answer(caption, Sub(f) Session.ChooseFile(f, file, type))
     End Sub
 
     ''' <summary>Opens the project by File › Open (the save question answered No).</summary>

@@ -195,8 +195,8 @@ Module Session
         GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(item.Owner, New Object() {New ToolStripItemClickedEventArgs(item)})
     End Sub
 
-    ''' <summary>Types the file name into an open or save dialog (Mono's) and presses its Open or Save button.</summary>
-    Sub ChooseFile(ByVal dialog As Form, ByVal name As String)
+    ''' <summary>Chooses the file type (by its place) and types the file name into an open or save dialog (Mono's), then presses its Open or Save button.</summary>
+    Sub ChooseFile(ByVal dialog As Form, ByVal name As String, Optional ByVal type As Integer = 0)
         Dim all As New List(Of Control)
         Dim walk As Action(Of Control) = Sub(c As Control)
                                              all.Add(c)
@@ -205,7 +205,10 @@ Module Session
                                              Next
                                          End Sub
         walk(dialog)
-        all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).Text = name
+        ' The file types, then the file name.
+        Dim boxes() As ComboBox = all.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
+        boxes(0).SelectedIndex = type
+        boxes(1).Text = name
         Press(dialog, all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
     End Sub
 
