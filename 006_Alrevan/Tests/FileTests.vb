@@ -224,9 +224,8 @@ Public Class FileTests
     <Fact>
     Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
         Session.Run(Sub()
-                        ' The session's window has its menu bar only: the Standard bar as the window's Load adds it first.
-                        Dim main As AxXtremeCommandBars.AxCommandBars = Global.Alrevan.My.MyProject.Forms.ew.CommandBarsMain
-                        Dim bar As XtremeCommandBars.CommandBar = main.Add("Standard", XtremeCommandBars.XTPBarPosition.xtpBarTop)
+                        Session.StandardBar()
+                        Dim bar As XtremeCommandBars.CommandBar = Global.Alrevan.My.MyProject.Forms.ew.CommandBarsMain(2)
                         Session.Execute(200)
                         Assert.False(bar.Visible)
                         Session.Execute(200)

@@ -247,26 +247,10 @@ Public Class RoadsTests
         Return Nothing
     End Function
 
-    ''' <summary>
-    ''' The Standard toolbar as ew_Load makes it, which the session skips: eleven buttons, then the road
-    ''' combo, the twelfth control that the program reads.
-    ''' </summary>
-    Private Shared Sub StandardBar()
-        Dim field As Reflection.FieldInfo = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        Dim w As ew = Global.Alrevan.My.MyProject.Forms.ew
-        If field.GetValue(w) IsNot Nothing Then Return
-        Dim bar As XtremeCommandBars.CommandBar = w.CommandBarsMain.Add("Standard", XtremeCommandBars.XTPBarPosition.xtpBarTop)
-        For i As Integer = 1 To 11
-            bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlButton, 0, "")
-        Next
-        bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlComboBox, 128, "Roadlist")
-        field.SetValue(w, bar)
-    End Sub
-
     <Fact>
     Public Sub RoadComboAndExtractMakeTheChosenRoadCurrent()
         Session.Run(Sub()
-                        StandardBar()
+                        Session.StandardBar()
                         Dim road() As String = NewRoad()
                         Dim combo As Object = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Global.Alrevan.My.MyProject.Forms.ew).Controls(12)
                         combo.Text = road(1)

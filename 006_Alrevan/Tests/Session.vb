@@ -189,6 +189,22 @@ Module Session
         answers.Add(New KeyValuePair(Of String, Action(Of Form))(title, answer))
     End Sub
 
+    ''' <summary>
+    ''' The Standard toolbar as ew_Load makes it, which the session skips: eleven buttons, then the road
+    ''' combo, the twelfth control that the program reads.
+    ''' </summary>
+    Sub StandardBar()
+        Dim field As Reflection.FieldInfo = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim w As ew = Global.Alrevan.My.MyProject.Forms.ew
+        If field.GetValue(w) IsNot Nothing Then Return
+        Dim bar As XtremeCommandBars.CommandBar = w.CommandBarsMain.Add("Standard", XtremeCommandBars.XTPBarPosition.xtpBarTop)
+        For i As Integer = 1 To 11
+            bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlButton, 0, "")
+        Next
+        bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlComboBox, 128, "Roadlist")
+        field.SetValue(w, bar)
+    End Sub
+
     ''' <summary>Clicks a toolbar button as the user does: its Click and its toolbar's ItemClicked (Mono's PerformClick raises only the first).</summary>
     Sub Click(ByVal item As ToolStripItem)
         item.PerformClick()
