@@ -224,12 +224,12 @@ Public Class FileTests
     <Fact>
     Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
         Session.Run(Sub()
-                        Session.StandardBar()
                         Dim bar As XtremeCommandBars.CommandBar = Global.Alrevan.My.MyProject.Forms.ew.CommandBarsMain(2)
+                        Dim shown As Boolean = bar.Visible
                         Session.Execute(200)
-                        Assert.False(bar.Visible)
+                        Assert.Equal(Not shown, bar.Visible)
                         Session.Execute(200)
-                        Assert.True(bar.Visible)
+                        Assert.Equal(shown, bar.Visible)
                     End Sub)
     End Sub
 

@@ -250,7 +250,6 @@ Public Class RoadsTests
     <Fact>
     Public Sub RoadComboAndExtractMakeTheChosenRoadCurrent()
         Session.Run(Sub()
-                        Session.StandardBar()
                         Dim road() As String = NewRoad()
                         Dim combo As Object = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Global.Alrevan.My.MyProject.Forms.ew).Controls(12)
                         combo.Text = road(1)

@@ -136,6 +136,7 @@ Module Session
             ControlRecent(i) = ControlFile.CommandBar.Controls.Add(XTPControlType.xtpControlButton, i + 1, "")
             ControlRecent(i).Visible = False
         Next
+        StandardBar()
         surfaceFrm = New TopographySurface_frm()
         surfaceFrm.InitFormData(GlobalEnums.SurfacesType.Topography, False)
         GlobalPanesHandleBottom = surfaceFrm.Handle.ToInt32()
@@ -193,10 +194,9 @@ Module Session
     ''' The Standard toolbar as ew_Load makes it, which the session skips: eleven buttons, then the road
     ''' combo, the twelfth control that the program reads.
     ''' </summary>
-    Sub StandardBar()
+    Private Sub StandardBar()
         Dim field As Reflection.FieldInfo = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         Dim w As ew = Global.Alrevan.My.MyProject.Forms.ew
-        If field.GetValue(w) IsNot Nothing Then Return
         Dim bar As XtremeCommandBars.CommandBar = w.CommandBarsMain.Add("Standard", XtremeCommandBars.XTPBarPosition.xtpBarTop)
         For i As Integer = 1 To 11
             bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlButton, 0, "")

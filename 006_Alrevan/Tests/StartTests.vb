@@ -37,4 +37,40 @@ Public Class StartTests
                         Assert.True(MODULE11.CADFound)
                     End Sub)
     End Sub
+
+    <Fact>
+    Public Sub AutoSaveSavesTheProjectEveryIntervalWhileItIsOn()
+        Session.Run(Sub()
+                        Dim name As String = FileTests.NewProject()
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        p.autosave = True : p.autosaveinterval = 2
+                        GlobalParams.generalParam.writeparameters(p)
+                        Dim w As ew = Global.Alrevan.My.MyProject.Forms.ew
+                        Dim tick As Action = Sub() GetType(ew).GetMethod("TimerAutoSave_Tick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(w, {w.TimerAutoSave, EventArgs.Empty})
+                        w.TimerAutoSave.Enabled = True
+                        w.TimerAutoSave.Tag = 0
+                        tick()
+                        Assert.False(File.Exists(name & ".dwg"))
+                        tick()
+                        Assert.True(File.Exists(name & ".dwg"))
+                        p.autosave = False
+                        GlobalParams.generalParam.writeparameters(p)
+                        tick()
+                        tick()
+                        Assert.False(w.TimerAutoSave.Enabled)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowClosesTheVerticalAlignmentInstead()
+        Session.Run(Sub()
+                        RoadsTests.Alignment("").okbutton.PerformClick()
+                        Session.Execute(703)
+                        ROADS.VertApply = 0 ' no Apply left pending (the editor would ask first)
+                        Global.Alrevan.My.MyProject.Forms.ew.Close()
+                        Assert.True(Global.Alrevan.My.MyProject.Forms.ew.Visible, "the window closed")
+                        Assert.True(DosntLoad("VerticalAlignmentListA"), "the vertical alignment stayed")
+                    End Sub)
+    End Sub
 End Class
