@@ -133,17 +133,22 @@ Public Class PipesTests
         Return s
     End Function
 
+    ''' <summary>Types the slope -1% into M2 and M3 of the Sections grid, as a user does: cell by cell, then leaving the column.</summary>
+    Private Shared Sub SlopesDown(ByVal g As SDFGrid.SDFlexGrid)
+        For r As Integer = 2 To 3
+            g.Row = r : g.Col = 7
+            g.set_TextMatrix(r, 7, "-1")
+        Next
+        g.Col = 1
+    End Sub
+
     <Fact>
     Public Sub SectionsCarryTheSlopesDownToInvertsDepthsAndSizes()
         Session.Run(Sub()
                         Dim id As String = Nothing
                         Dim s As PipesSectionsAcad_frm = Sections(id)
                         Dim g As SDFGrid.SDFlexGrid = s.listmanholes
-                        For r As Integer = 2 To 3
-                            g.Row = r : g.Col = 7
-                            g.set_TextMatrix(r, 7, "-1")
-                        Next
-                        g.Col = 1
+                        SlopesDown(g)
                         Assert.Equal({100, 99.5, 99}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 4)), 3)))
                         Assert.Equal({2.3, 2.3, 2}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 6)), 3)))
                         ' Size: the round manhole of each depth (to 2 m 100, to 3 m 125).
@@ -318,6 +323,139 @@ Public Class PipesTests
                         Assert.Empty(Session.Rows(".pip", "select pipes_id from pipes_list where pipes_name = '" & name & "'"))
                         Assert.Empty(Session.Rows(".pip", "select manholes_name from manholes where pipes_id = " & id))
                         Assert.Equal(kept, Session.Rows(".pip", "select pipes_id from pipes_list").Count)
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub LayoutDeleteRowAndClearAllLeaveTheirManholes()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Dim Manholes = Function() Session.Rows(".pip", "select manholes_name from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0))
+                        h.listmanholes.Row = 2
+                        Session.Click(h.ToolPipes_Horizontal.Items("Delete"))
+                        h.okbutton.PerformClick()
+                        Assert.Equal({"M1", "M3"}, Manholes())
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(h.ToolPipes_Horizontal.Items("Erasee"))
+                        h.okbutton.PerformClick()
+                        Assert.Empty(Manholes())
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub LayoutShowsThePipelineAndGivesThePickedStation()
+        Session.Run(Sub()
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        NewPipeline(name, "Sewage")
+                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Session.Click(h.ToolPipes_Horizontal.Items("Showe"))
+                        Dim shown As Object = CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object).Last()
+                        Assert.Equal({10.0, 10, 40, 50, 100, 130}, CType(shown.Coordinates, Double()))
+                        shown.Delete()
+                        ' (25, 30) lies halfway from M1 to M2; Esc ends the picking.
+                        AcadStub.Input.Clear()
+                        AcadStub.Input.Add(New Double() {25, 30, 0})
+                        Session.Click(h.ToolPipes_Horizontal.Items("pick"))
+                        Assert.Equal("Station: 25/Click the next station on the pipeline/(Esc)nd:", AcadStub.Input.Prompts(1))
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub KeepSlopesPutsTheDropOfEachManholeAndDeleteAllClearsTheDesign()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Dim g As SDFGrid.SDFlexGrid = s.listmanholes
+                        SlopesDown(g)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("S"))
+                        ' M2 (size 125): the slope -1% over the 1.25 m gives the drop -0.0125.
+                        Session.Click(s.Toolbar_Vertical_Right.Items("KeepSlopeMH"))
+                        Assert.Equal({"", "-0.0125", ""}, Enumerable.Range(1, 3).Select(Function(r) g.get_TextMatrix(r, 5)))
+                        ' Inverts not shifted (the setting's default): M3 keeps 99, its slope from 99.5 - 0.0125 over 50 m.
+                        Assert.Equal({"99", "-0.975"}, {g.get_TextMatrix(3, 4), g.get_TextMatrix(3, 7)})
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("EraseRight"))
+                        Assert.Equal({"0.00", "50.00", "100.00", "", "", ""}, Enumerable.Range(1, 3).Select(Function(r) g.get_TextMatrix(r, 2)).Concat(Enumerable.Range(1, 3).Select(Function(r) g.get_TextMatrix(r, 4) & g.get_TextMatrix(r, 7))))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub PipelinesListFindsAPipelineAndClearAllErasesEveryOne()
+        Session.Run(Sub()
+                        Dim kept As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(kept)
+                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
+                        Session.Execute(900)
+                        Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
+                        list.listpipes.Row = 1
+                        Session.Answer("Search pipeline", Sub(f)
+                                                              DirectCast(f, PipesListFind).txtFindText.Text = name
+                                                              Session.Press(f, DirectCast(f, PipesListFind).cmdFind)
+                                                          End Sub)
+                        Session.Click(list.ToolPipes_list.Items("Find"))
+                        Assert.Equal(name, list.listpipes.TextMatrix(list.listpipes.Row, 0))
+                        Session.Answer("", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(list.ToolPipes_list.Items("Erasee"))
+                        list.btnOk.PerformClick()
+                        Assert.Empty(Session.Rows(".pip", "select pipes_id from pipes_list"))
+                        Assert.Empty(Session.Rows(".pip", "select pipes_id from manholes"))
+                        GlobalParams.generalParam.writeparameters(kept)
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub SelectedPolylineBecomesTheDesignLine()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Dim Design = Function() CType(s.docPs.ModelSpace, IEnumerable).Cast(Of Object).Where(Function(e) UCase(e.Layer) = "VEREDIT").ToList()
+                        ' Slopes -1%, then Apply draws the design line from the grid.
+                        SlopesDown(s.listmanholes)
+                        s.btnOk.PerformClick()
+                        Assert.Single(Design())
+                        ' A polyline drawn by the user, then chosen in the drawing: it alone is the design line.
+                        Dim pl As Object = s.docPs.ModelSpace.AddLightWeightPolyline(New Double() {0, 0, 50, 10, 100, 0})
+                        AcadStub.Input.Clear()
+                        AcadStub.Input.Add(pl)
+                        Session.Click(s.Tool_VerticalLeft.Items("polyline"))
+                        Global.Alrevan.My.MyProject.Forms.PipesSectionsSelectLine.Selectbutton.PerformClick()
+                        Assert.Same(pl, Design().Single())
+                        Assert.False(s.FlagVerChanged)
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub SectionsSaveWritesTheNamedProject()
+        Session.Run(Sub()
+                        FileTests.NewProject()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        s.listmanholes.Row = 2 : s.listmanholes.Col = 7
+                        s.listmanholes.set_TextMatrix(2, 7, "-1")
+                        s.listmanholes.Col = 1
+                        Session.Execute(1231)
+                        s.btnExit.PerformClick()
+                        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & trueproject & ".pip"), q As New Mono.Data.Sqlite.SqliteCommand("select il_lt from manholes where pipes_id = " & id & " and manholes_name = 'M2'", c)
+                            c.Open()
+                            Assert.Equal(99.5, Math.Round(Val(q.ExecuteScalar()), 3))
+                        End Using
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub LeftBarReadsTheGroundAndTheDesignAlongThePipelineAndClearsThem()
+        Session.Run(Sub()
+                        ' Ground z = 100 + x / 10, design flat 101; the manholes lie at x = 10, 60, 110.
+                        EarthworksTests.Surfaces(101, {0, -50, 100}, {200, -50, 120}, {200, 50, 120}, {0, 50, 100})
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Session.Click(s.toolbarVerticalLeft.Items("GetT"))
+                        ' Every 10 m: station st at 101 + st / 10; the manholes take their ground.
+                        Assert.Equal(Enumerable.Range(0, 11).Select(Function(k) 101.0 + k), Enumerable.Range(1, 11).Select(Function(r) Math.Round(Val(s.listtopo.get_TextMatrix(r, 2)), 2)))
+                        Assert.Equal({101.0, 106, 111}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(s.listmanholes.get_TextMatrix(r, 15)), 2)))
+                        Session.Click(s.toolbarVerticalLeft.Items("GetD"))
+                        Assert.Equal("11", Session.Rows(".pip", "select count(*) from designed_ground where pipes_id = " & id & " and elevation = 101").Single()(0))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.Yes)
+                        Session.Click(s.toolbarVerticalLeft.Items("EraseLeft"))
+                        Assert.Equal("2 rows, level ", s.listtopo.Rows & " rows, level " & s.listtopo.get_TextMatrix(1, 2))
+                        s.btnExit.PerformClick()
                     End Sub)
     End Sub
 End Class
