@@ -321,4 +321,70 @@ Public Class TopoTests
                         Assert.Equal({"P1", "P2"}, names)
                     End Sub)
     End Sub
+    ''' <summary>The plane z = 100 + x / 10 + y / 20 on a 10 m grid over 0..40, with the given extra points, as the surface.</summary>
+    Private Shared Sub GridPlane(ByVal ParamArray extra()() As Double)
+        Dim p As New List(Of Double())
+        For x As Integer = 0 To 40 Step 10
+            For y As Integer = 0 To 40 Step 10
+                p.Add(New Double() {x, y, 100 + x / 10 + y / 20})
+            Next
+        Next
+        TopoPoints(p.Concat(extra).ToArray())
+        Session.Execute(301)
+        Session.Panel(Of TcontoursA)().layer.PerformClick()
+    End Sub
+
+    ''' <summary>A new line of the lines panel (menu id 303 topography, 403 design) from picks of the given points; the panel is left open.</summary>
+    Private Shared Function PickLine(ByVal id As Integer, ByVal ParamArray xy()() As Double) As TbreaklineA
+        Session.Execute(id)
+        Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
+        Session.Click(b.ToolTBreakBottom.Items("NewL"))
+        For Each p() As Double In xy
+            AcadStub.Input.Add(New Double() {p(0), p(1), 0})
+        Next
+        b.modebox.SelectedIndex = 1
+        WaitCad()
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub PickedBreakLineCarriesTheSurface()
+        Session.Run(Sub()
+                        ' A point at x = 0 counts as none in the line's grid, so the line starts at x = 10.
+                        GridPlane({10, 15, 110}, {40, 15, 110})
+                        Try
+                            PickLine(303, {10, 15}, {40, 15}).Exitbutton.PerformClick()
+                            Session.Execute(301)
+                            Session.Panel(Of TcontoursA)().layer.PerformClick()
+                            Assert.Equal(110.0F, GetHeightDll3(ObjptrTopo, 20, 15, 0, 0, 10) / 100 + lh, 3)
+                        Finally
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DesignLinesReportGivesTheLength()
+        Session.Run(Sub()
+                        Session.Execute(400)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Toolbar("Clearall")
+                        surfaceFrm.AddRowToList("R1", 1, 1, 100)
+                        surfaceFrm.AddRowToList("R2", 4, 5, 100)
+                        Try
+                            Dim b As TbreaklineA = PickLine(403, {1, 1}, {4, 5})
+                            Session.Click(b.ToolTBreakBottom.Items("Report"))
+                            b.Exitbutton.PerformClick()
+                            Assert.Contains(File.ReadAllLines(Session.ProjectFile(".rptn")), Function(r) r.Contains("points: 2") AndAlso r.EndsWith("length: 5.00"))
+                        Finally
+                            File.Delete(Session.ProjectFile(".Dbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                            Global.Alrevan.My.MyProject.Forms.greport.Close()
+                            Session.Execute(400)
+                            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                            Toolbar("Clearall")
+                        End Try
+                    End Sub)
+    End Sub
 End Class

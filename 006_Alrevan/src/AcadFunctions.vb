@@ -210,10 +210,12 @@ Module AcadFunctions
         While GetPoint(If(first, prompt1, prompt2), px, py, Not first, lastx, lasty)
             Dim pn(2) As Double, p As Object = Nothing, pname As String = "", row As Integer
             pn(0) = px : pn(1) = py
-            If FindPointInPontsList(pn, p, pname, userFlag = 1, row) Then
+            If FindPointInPontsList(pn, p, pname, userFlag <> 0, row) Then
                 lastx = pn(0) : lasty = pn(1)
                 Dim r As New AcadWorkerReturnArgument
                 r.parentControl = parentControl : r.operationType = AcadOperationType.a14locatemodeGridBreak
+                ' Each picked point goes in after the one before it (-1 on an empty line: the first goes to row 1).
+                selectedIndex += 1
                 r.pointName = pname : r.selectedIndex = selectedIndex : r.pn = pn
                 Report(r)
                 first = False
