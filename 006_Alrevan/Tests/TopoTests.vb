@@ -387,4 +387,20 @@ Public Class TopoTests
                         End Try
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub LocateTableDrawsTheReportAtThePickedPoint()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Toolbar("Report")
+                        Global.Alrevan.My.MyProject.Forms.greport.Close()
+                        AcadStub.Input.Add(New Double() {100, 200, 0})
+                        Toolbar("Locatetable")
+                        Dim l() As String = File.ReadAllLines(project & ".l" & LayersName("TopoTable"))
+                        ' The table's frame starts at the picked point.
+                        Dim e As Integer = Array.IndexOf(l, "ENTITIES")
+                        Assert.Equal({"LINE", "100", "200"}, {l(e + 2), l(e + 6).Trim(), l(e + 8).Trim()})
+                        Assert.Contains(l, Function(r) r.StartsWith("|   REFERENCE"))
+                        Assert.Contains(l, Function(r) r.StartsWith("|P1") AndAlso r.Contains("10.000"))
+                    End Sub)
+    End Sub
 End Class

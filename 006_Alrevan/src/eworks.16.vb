@@ -82,7 +82,8 @@ EndLine:
                 o = scale_c(layersScaleIndex(LayersName("TopoTable")))
             End If
 
-            tabl = System.IO.File.ReadAllLines(project + ".rptn")
+            ' The report's lines go from index 1, as the rows below count them (line 2 the title, 4 the header).
+            tabl = {""}.Concat(System.IO.File.ReadAllLines(project + ".rptn")).ToArray()
             tablc = tabl.Length - 1
 
             ' Example: o=500 gives d=2 and a row pitch d1=3.
