@@ -224,6 +224,27 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub DesignPlaneIsDrawnWithItsNameAtItsCentre()
+        Session.Run(Sub()
+                        Session.Execute(402)
+                        Dim d As DplanesA = Session.Panel(Of DplanesA)()
+                        d.PlaneName.Text = "D1"
+                        d.NewPlane.PerformClick()
+                        Try
+                            d.Coordeal.Text = "5 5,15 5,15 15,5 15"
+                            Press(d.Coordeal, Keys.Enter)
+                            d.Apply.PerformClick()
+                            Assert.Equal(4, EarthworksTests.Entities("Designplanes", "VERTEX").Count)
+                            Dim t As Dictionary(Of String, String) = EarthworksTests.Entities("DesignData", "TEXT").Single(Function(x) x("1") = "D1")
+                            Assert.Equal({10.0, 10.0}, {Val(t("10")), Val(t("20"))})
+                        Finally
+                            d.ErasePlane.PerformClick()
+                            d.Apply.PerformClick()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CodesAreSavedToTheLabelSet()
         Session.Run(Sub()
                         Session.Execute(304)
