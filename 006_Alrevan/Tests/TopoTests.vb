@@ -301,6 +301,20 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub WatershedRunsAlongTheRidge()
+        Session.Run(Sub()
+                        ' A roof: the ridge x = 50 at 110 falls to 100 at x = 0 and x = 100.
+                        TopoPoints({0, 0, 100}, {0, 100, 100}, {50, 0, 110}, {50, 100, 110}, {100, 0, 100}, {100, 100, 100})
+                        Session.Execute(301)
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        c.layer.PerformClick()
+                        Session.Click(c.ToolTcontours2.Items("Water"))
+                        Dim l As Dictionary(Of String, String) = EarthworksTests.Entities("WaterShed", "LINE").Single()
+                        Assert.Equal({50.0, 50.0, 100.0}, {Val(l("10")), Val(l("11")), Math.Abs(Val(l("21")) - Val(l("20")))})
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BorderLeavesTheOutsideOffTheSurface()
         Session.Run(Sub()
                         TopoPlane()
