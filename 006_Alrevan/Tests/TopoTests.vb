@@ -128,6 +128,30 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub BlockRotationComesBackFromTheDrawing()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Dim blocks As Boolean = p.Topo_Blocks_Mode
+                        p.Topo_Blocks_Mode = True
+                        GlobalParams.generalParam.writeparameters(p)
+                        ' A point's block on the points layer, turned 45 degrees in the drawing.
+                        Dim f As String = Path.Combine(AppPath, "block.dxf")
+                        File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES", "0", "INSERT", "8", "CIVIL", "2", "P", "10", "10", "20", "20", "30", "0", "50", "45", "0", "ENDSEC", "0", "EOF"})
+                        acadapp.ActiveDocument.Import(f, New Double() {0, 0, 0}, 1)
+                        Try
+                            Toolbar("Update")
+                            Assert.Equal("45", surfaceFrm.CoorListTopo.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "P1").SubItems(5).Text)
+                        Finally
+                            acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
+                            p.Topo_Blocks_Mode = blocks
+                            GlobalParams.generalParam.writeparameters(p)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CoordinatesReportListsThePointsInTheReportWindow()
         Session.Run(Sub()
                         TopoPoints({10, 20, 30})
