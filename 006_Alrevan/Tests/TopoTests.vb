@@ -152,6 +152,27 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub ScanOfNamesFindsThePointsNameText()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        ' The name P1 drawn beside its point on the names layer, turned 90 degrees.
+                        Dim f As String = Path.Combine(AppPath, "name.dxf")
+                        File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES", "0", "TEXT", "8", layersNamesGlobal(LayersName("Topopointsnames")), "10", "11", "20", "21", "30", "0", "40", "1", "1", "P1", "50", "90", "0", "ENDSEC", "0", "EOF"})
+                        acadapp.ActiveDocument.Import(f, New Double() {0, 0, 0}, 1)
+                        Try
+                            Toolbar("FilterNames")
+                            Dim row As String = File.ReadAllLines(Session.ProjectFile(".tco2")).Single()
+                            ' From column 60: the name's X, Y and rotation.
+                            Assert.Equal({"|", "11", "21", "90"}, row.Substring(59).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Take(4))
+                        Finally
+                            acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
+                            ' The scan leaves the file's lines in the list in place of the points' rows.
+                            TopoPoints()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CoordinatesReportListsThePointsInTheReportWindow()
         Session.Run(Sub()
                         TopoPoints({10, 20, 30})
