@@ -128,6 +128,51 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub BlockRotationComesBackFromTheDrawing()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Dim blocks As Boolean = p.Topo_Blocks_Mode
+                        p.Topo_Blocks_Mode = True
+                        GlobalParams.generalParam.writeparameters(p)
+                        ' A point's block on the points layer, turned 45 degrees in the drawing.
+                        Dim f As String = Path.Combine(AppPath, "block.dxf")
+                        File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES", "0", "INSERT", "8", "CIVIL", "2", "P", "10", "10", "20", "20", "30", "0", "50", "45", "0", "ENDSEC", "0", "EOF"})
+                        acadapp.ActiveDocument.Import(f, New Double() {0, 0, 0}, 1)
+                        Try
+                            Toolbar("Update")
+                            Assert.Equal("45", surfaceFrm.CoorListTopo.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "P1").SubItems(5).Text)
+                        Finally
+                            acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
+                            p.Topo_Blocks_Mode = blocks
+                            GlobalParams.generalParam.writeparameters(p)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ScanOfNamesFindsThePointsNameText()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        ' The name P1 drawn beside its point on the names layer, turned 90 degrees.
+                        Dim f As String = Path.Combine(AppPath, "name.dxf")
+                        File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES", "0", "TEXT", "8", layersNamesGlobal(LayersName("Topopointsnames")), "10", "11", "20", "21", "30", "0", "40", "1", "1", "P1", "50", "90", "0", "ENDSEC", "0", "EOF"})
+                        acadapp.ActiveDocument.Import(f, New Double() {0, 0, 0}, 1)
+                        Try
+                            Toolbar("FilterNames")
+                            Dim row As String = File.ReadAllLines(Session.ProjectFile(".tco2")).Single()
+                            ' From column 60: the name's X, Y and rotation.
+                            Assert.Equal({"|", "11", "21", "90"}, row.Substring(59).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Take(4))
+                        Finally
+                            acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
+                            ' The scan leaves the file's lines in the list in place of the points' rows.
+                            TopoPoints()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CoordinatesReportListsThePointsInTheReportWindow()
         Session.Run(Sub()
                         TopoPoints({10, 20, 30})
@@ -224,6 +269,27 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub DesignPlaneIsDrawnWithItsNameAtItsCentre()
+        Session.Run(Sub()
+                        Session.Execute(402)
+                        Dim d As DplanesA = Session.Panel(Of DplanesA)()
+                        d.PlaneName.Text = "D1"
+                        d.NewPlane.PerformClick()
+                        Try
+                            d.Coordeal.Text = "5 5,15 5,15 15,5 15"
+                            Press(d.Coordeal, Keys.Enter)
+                            d.Apply.PerformClick()
+                            Assert.Equal(4, EarthworksTests.Entities("Designplanes", "VERTEX").Count)
+                            Dim t As Dictionary(Of String, String) = EarthworksTests.Entities("DesignData", "TEXT").Single(Function(x) x("1") = "D1")
+                            Assert.Equal({10.0, 10.0}, {Val(t("10")), Val(t("20"))})
+                        Finally
+                            d.ErasePlane.PerformClick()
+                            d.Apply.PerformClick()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CodesAreSavedToTheLabelSet()
         Session.Run(Sub()
                         Session.Execute(304)
@@ -280,6 +346,20 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub WatershedRunsAlongTheRidge()
+        Session.Run(Sub()
+                        ' A roof: the ridge x = 50 at 110 falls to 100 at x = 0 and x = 100.
+                        TopoPoints({0, 0, 100}, {0, 100, 100}, {50, 0, 110}, {50, 100, 110}, {100, 0, 100}, {100, 100, 100})
+                        Session.Execute(301)
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        c.layer.PerformClick()
+                        Session.Click(c.ToolTcontours2.Items("Water"))
+                        Dim l As Dictionary(Of String, String) = EarthworksTests.Entities("WaterShed", "LINE").Single()
+                        Assert.Equal({50.0, 50.0, 100.0}, {Val(l("10")), Val(l("11")), Math.Abs(Val(l("21")) - Val(l("20")))})
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BorderLeavesTheOutsideOffTheSurface()
         Session.Run(Sub()
                         TopoPlane()
@@ -319,6 +399,88 @@ Public Class TopoTests
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         c.Clearall.PerformClick()
                         Assert.Equal({"P1", "P2"}, names)
+                    End Sub)
+    End Sub
+    ''' <summary>The plane z = 100 + x / 10 + y / 20 on a 10 m grid over 0..40, with the given extra points, as the surface.</summary>
+    Private Shared Sub GridPlane(ByVal ParamArray extra()() As Double)
+        Dim p As New List(Of Double())
+        For x As Integer = 0 To 40 Step 10
+            For y As Integer = 0 To 40 Step 10
+                p.Add(New Double() {x, y, 100 + x / 10 + y / 20})
+            Next
+        Next
+        TopoPoints(p.Concat(extra).ToArray())
+        Session.Execute(301)
+        Session.Panel(Of TcontoursA)().layer.PerformClick()
+    End Sub
+
+    ''' <summary>A new line of the lines panel (menu id 303 topography, 403 design) from picks of the given points; the panel is left open.</summary>
+    Private Shared Function PickLine(ByVal id As Integer, ByVal ParamArray xy()() As Double) As TbreaklineA
+        Session.Execute(id)
+        Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
+        Session.Click(b.ToolTBreakBottom.Items("NewL"))
+        For Each p() As Double In xy
+            AcadStub.Input.Add(New Double() {p(0), p(1), 0})
+        Next
+        b.modebox.SelectedIndex = 1
+        WaitCad()
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub PickedBreakLineCarriesTheSurface()
+        Session.Run(Sub()
+                        ' A point at x = 0 counts as none in the line's grid, so the line starts at x = 10.
+                        GridPlane({10, 15, 110}, {40, 15, 110})
+                        Try
+                            PickLine(303, {10, 15}, {40, 15}).Exitbutton.PerformClick()
+                            Session.Execute(301)
+                            Session.Panel(Of TcontoursA)().layer.PerformClick()
+                            Assert.Equal(110.0F, GetHeightDll3(ObjptrTopo, 20, 15, 0, 0, 10) / 100 + lh, 3)
+                        Finally
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DesignLinesReportGivesTheLength()
+        Session.Run(Sub()
+                        Session.Execute(400)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Toolbar("Clearall")
+                        surfaceFrm.AddRowToList("R1", 1, 1, 100)
+                        surfaceFrm.AddRowToList("R2", 4, 5, 100)
+                        Try
+                            Dim b As TbreaklineA = PickLine(403, {1, 1}, {4, 5})
+                            Session.Click(b.ToolTBreakBottom.Items("Report"))
+                            b.Exitbutton.PerformClick()
+                            Assert.Contains(File.ReadAllLines(Session.ProjectFile(".rptn")), Function(r) r.Contains("points: 2") AndAlso r.EndsWith("length: 5.00"))
+                        Finally
+                            File.Delete(Session.ProjectFile(".Dbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                            Global.Alrevan.My.MyProject.Forms.greport.Close()
+                            Session.Execute(400)
+                            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                            Toolbar("Clearall")
+                        End Try
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub LocateTableDrawsTheReportAtThePickedPoint()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30})
+                        Toolbar("Report")
+                        Global.Alrevan.My.MyProject.Forms.greport.Close()
+                        AcadStub.Input.Add(New Double() {100, 200, 0})
+                        Toolbar("Locatetable")
+                        Dim l() As String = File.ReadAllLines(project & ".l" & LayersName("TopoTable"))
+                        ' The table's frame starts at the picked point.
+                        Dim e As Integer = Array.IndexOf(l, "ENTITIES")
+                        Assert.Equal({"LINE", "100", "200"}, {l(e + 2), l(e + 6).Trim(), l(e + 8).Trim()})
+                        Assert.Contains(l, Function(r) r.StartsWith("|   REFERENCE"))
+                        Assert.Contains(l, Function(r) r.StartsWith("|P1") AndAlso r.Contains("10.000"))
                     End Sub)
     End Sub
 End Class
