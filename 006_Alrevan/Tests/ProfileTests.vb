@@ -151,4 +151,108 @@ Public Class ProfileTests
                         Assert.Equal(100, Val(d.get_TextMatrix(2, 4)))
                     End Sub)
     End Sub
+    ''' <summary>Offsets 10 m left and right on the ground z = 100 + y / 10: the road runs east from (0, 0), so its left side is north (station 25 at 101) and its right south (99).</summary>
+    <Fact>
+    Public Sub OffsetsSampleTheGroundBesideTheCentreLine()
+        Session.Run(Sub()
+                        TopoTests.TopoPoints({0, -100, 90}, {300, -100, 90}, {300, 200, 120}, {0, 200, 120})
+                        Session.Execute(301)
+                        Session.Panel(Of TcontoursA)().layer.PerformClick()
+                        RoadsTests.Alignment("").okbutton.PerformClick()
+                        Session.Execute(703)
+                        RoadsVAList.Lef1.Text = "10" : RoadsVAList.Ret1.Text = "10"
+                        Session.Click(RoadsVAList.Toolbar1.Items("GOffset"))
+                        Dim at25 As Func(Of String, Double) = Function(t) Val(Session.Rows(".rod", "select elevation, offset from " & t & " where road = '" & Globalvalue & "' and st = 25").Single()(0))
+                        Assert.Equal(101.0, at25("LongOffsetL"), 3)
+                        Assert.Equal(99.0, at25("LongOffsetR"), 3)
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A new alternative "A1" with the centre line's PVIs copied and pasted into it keeps them (index 1); the
+    ''' automatic one (index 2) thins the ground profile to PVIs from (0, 100) to the road's end (178.54, 110).
+    ''' </summary>
+    <Fact>
+    Public Sub AlternativesKeepThePastedDesignAndAutoDesignFollowsTheGround()
+        Session.Run(Sub()
+                        Profile()
+                        Session.Answer("Name of centerline alterntive", Sub(f)
+                                                                            f.Controls.OfType(Of TextBox)().First().Text = "A1"
+                                                                            f.DialogResult = DialogResult.OK
+                                                                        End Sub)
+                        Session.Click(RoadsVAList.ToolAlt.Items("newbutton"))
+                        RoadsVAList.Sel3.SelectedIndex = 0
+                        Session.Click(RoadsVAList.ToolAlt.Items("copybutton"))
+                        RoadsVAList.Sel3.SelectedIndex = 4
+                        Session.Click(RoadsVAList.ToolAlt.Items("pastebutton"))
+                        Session.Click(RoadsVAList.ToolAlt.Items("Autobutton"))
+                        Dim rows As IEnumerable(Of String) = Session.Rows(".rod", "select namea, indexalt, st, elevation from " & Globalvalue & "VerticalAlternatives order by indexalt, indexput").Select(Function(r) r(0) & " " & r(1) & " " & Val(r(2)) & " " & Math.Round(Val(r(3)), 3))
+                        Assert.Equal({"A1 1 0 100", "A1 1 100 102", "A1 1 178.54 100.429", "AutoDesign 2 0 100"}, rows.Take(4))
+                        Assert.Equal("AutoDesign 2 178.54 110", rows.Last())
+                        Assert.Equal("AutoDesign", RoadsVAList.Sel3.Text)
+                    End Sub)
+    End Sub
+
+    ''' <summary>Utilities: a line of the chosen layer across the road at x = 30.5 (level 97) becomes a utility at station 30.50.</summary>
+    <Fact>
+    Public Sub UtilitiesTakeTheLayersLinesCrossingTheRoad()
+        Session.Run(Sub()
+                        Profile()
+                        acadapp.ActiveDocument.Layers.Add("UTILV")
+                        Dim line As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {30.5, -10, 97}, New Double() {30.5, 10, 97})
+                        line.Layer = "UTILV"
+                        Session.Click(RoadsVAList.Toolbar1.Items("Util"))
+                        Dim u As RoadUtil = Application.OpenForms.OfType(Of RoadUtil)().First()
+                        u.LayerList.SelectedIndex = u.LayerList.Items.IndexOf("UTILV")
+                        u.okbutton.PerformClick()
+                        line.Delete()
+                        Assert.Equal({"30.50", "UTILV", "97.000"}, Session.Rows(".rod", "select st, name1, elev from " & Globalvalue & "LongUtil").Single())
+                        Assert.Equal("30.50", Longtdu.Utilities.get_TextMatrix(1, 1))
+                    End Sub)
+    End Sub
+
+    ''' <summary>Wall init from 0 to 20 every 10, top 3 above and base 1 under the ground (0, 100)-(20, 102): the wall data saved.</summary>
+    <Fact>
+    Public Sub WallInitSetsTheWallAboveAndUnderTheGround()
+        Session.Run(Sub()
+                        Dim w() As String = WallsTests.NewWall()
+                        Session.Execute(802)
+                        RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
+                        Dim g As SDFGrid.SDFlexGrid = Longtdu.sdflexExist
+                        g.Rows = 4
+                        g.set_TextMatrix(1, 1, "0") : g.set_TextMatrix(1, 2, "100") : g.set_TextMatrix(2, 1, "20") : g.set_TextMatrix(2, 2, "102")
+                        Session.Answer(" Wall init", Sub(f)
+                                                         Dim d As Wallinit = CType(f, Wallinit)
+                                                         d.txtFrom.Text = "0" : d.txtTo.Text = "20" : d.txtInterval.Text = "10" : d.txtHeight.Text = "3" : d.txtDepth.Text = "1"
+                                                         Session.Press(f, d.okbutton)
+                                                     End Sub)
+                        Session.Click(RoadsVAList.toolbarWallVert.Items("Init"))
+                        Assert.Equal({"0 103 99", "10 104 100", "20 105 101"}, Session.Rows(".rod", "select st, walltop, wallbase from walldata where road = '" & w(0) & "' order by indexput").Select(Function(r) String.Join(" ", r.Select(Function(v) Val(v)))))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EraseWallDataRemovesTheWallsLevels()
+        Session.Run(Sub()
+                        Dim w() As String = WallsTests.WallLevels()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(Longtdu.toolbarWallData.Items("EraseWallData"))
+                        Assert.Empty(Session.Rows(".rod", "select st from walldata where road = '" & w(0) & "'"))
+                        Assert.Equal(2, Longtdu.sdflexWallData.Rows)
+                    End Sub)
+    End Sub
+
+    ''' <summary>Save project (Road_Vertical bar) of a named project copies the working database with the profile to the project's own .rod.</summary>
+    <Fact>
+    Public Sub SaveProjectCopiesTheProfileIntoTheProject()
+        Session.Run(Sub()
+                        Dim name As String = FileTests.NewProject()
+                        Profile()
+                        Session.Execute(1201)
+                        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & name & ".rod"), q As New Mono.Data.Sqlite.SqliteCommand("select count(*) from longdes where road = '" & Globalvalue & "'", c)
+                            c.Open()
+                            Assert.Equal(3L, CLng(q.ExecuteScalar()))
+                        End Using
+                    End Sub)
+    End Sub
 End Class

@@ -4,14 +4,14 @@ Imports Alrevan
 Public Class WallsTests
 
     ''' <summary>Adds a wall through the Walls List pane; gives its id and name.</summary>
-    Private Shared Function NewWall() As String()
+    Friend Shared Function NewWall() As String()
         Session.Execute(800)
         Session.Panel(Of WallsListA)().Newbutton.PerformClick()
         Return Session.Rows(".rod", "select name, wallname from wallslist order by rowid").Last()
     End Function
 
     ''' <summary>A new wall in the walls vertical alignment with the levels top 105, base 100 at stations 0 and 10, typed in its wall data grid and left.</summary>
-    Private Shared Function WallLevels() As String()
+    Friend Shared Function WallLevels() As String()
         Dim w() As String = NewWall()
         Session.Execute(802)
         RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
