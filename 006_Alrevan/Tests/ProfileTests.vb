@@ -231,6 +231,34 @@ Public Class ProfileTests
                     End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Update wall: a wall on the road's left from (45, 5) to (55, 5), 5 m high (WallsTests.WallLevels), spans the
+    ''' road's section at 50 only, which gets the height on the left (w11 = wa(-7)) of the road's WallTab.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateWallGivesItsHeightToTheRoadSectionsItSpans()
+        Session.Run(Sub()
+                        SectionsTests.Sections("100", False)
+                        Dim road As String = Globalvalue
+                        Dim w() As String = WallsTests.WallLevels()
+                        Session.Execute(800)
+                        Dim l As SDFGrid.SDFlexGrid = Session.Panel(Of WallsListA)().WallsGrid
+                        l.set_TextMatrix(Enumerable.Range(1, l.Rows - 1).First(Function(k) l.get_TextMatrix(k, 1) = w(0)), 3, RoadUserName(road))
+                        Session.Panel(Of WallsListA)().okbutton.PerformClick()
+                        Session.Execute(801)
+                        Dim h As WallHorzA = Session.Panel(Of WallHorzA)()
+                        h.Wallselect.SelectedIndex = h.Wallselect.Items.IndexOf(w(1))
+                        h.IPGrid.Rows = 3
+                        h.IPGrid.set_TextMatrix(1, 1, "45") : h.IPGrid.set_TextMatrix(1, 2, "5") : h.IPGrid.set_TextMatrix(2, 1, "55") : h.IPGrid.set_TextMatrix(2, 2, "5")
+                        h.okbutton.PerformClick()
+                        Session.Execute(802)
+                        RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(RoadsVAList.toolbarWallVert.Items("Update1"))
+                        Assert.Equal({"0 ", "50 5", "100 "}, Session.Rows(".rod", "select st, w11 from " & road & "WallTab order by indexput").Select(Function(r) Val(r(0)) & " " & If(r(1) = "", "", Val(r(1)).ToString())))
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub EraseWallDataRemovesTheWallsLevels()
         Session.Run(Sub()

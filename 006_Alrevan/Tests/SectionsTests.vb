@@ -7,7 +7,7 @@ Public Class SectionsTests
     ''' The profile of ProfileTests.Profile (with a flat design surface at 101 when asked), its cross
     ''' sections defined from 0 to last every 50 m and their ground taken from the surface (Get all).
     ''' </summary>
-    Private Shared Function Sections(ByVal last As String, ByVal design As Boolean) As RoadSection
+    Friend Shared Function Sections(ByVal last As String, ByVal design As Boolean) As RoadSection
         ProfileTests.Profile()
         If design Then
             Session.Execute(400)

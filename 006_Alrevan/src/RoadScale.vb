@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>
 ''' The scale dialog of the drawings to scale (DXF files, also the "print to scale" ones): the
-''' wall profile or wall section (WallSect1 = 1), the road's long section (LongOrCross) or the
+''' wall profile or wall section (WallSect1 = 1, which its callers leave set), the road's long section (LongOrCross, before it) or the
 ''' road's cross sections (otherwise, by CrossDxfMany, which asks for the file itself). The
 ''' scales are length 1: and height 1:.
 ''' </summary>
@@ -39,7 +39,7 @@ Friend Class RoadScale
     Private Sub RoadScale_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim p As GeneralParameters.Parameters
         GlobalParams.generalParam.readparameters(p)
-        If WallSect1 = 1 Then
+        If WallSect1 = 1 And Not LongOrCross Then
             Text = " Wall DXF"
             txtLength.Text = If(p.WallVerticalLength > 0, p.WallVerticalLength, 100)
             txtHeight.Text = If(p.WallVerticalHeight > 0, p.WallVerticalHeight, 100)
@@ -92,7 +92,7 @@ Friend Class RoadScale
         GlobalParams.generalParam.readparameters(p)
         Try
             Cursor.Current = Cursors.WaitCursor
-            If WallSect1 = 1 Then
+            If WallSect1 = 1 And Not LongOrCross Then
                 If WallProfileShown() Then
                     Walls.WallDxf(txtFile.Text, sca, sch)
                 Else

@@ -170,8 +170,9 @@ Public Module Walls2
         NewTable(id & "WallTab", c.ToArray())
     End Sub
 
-    ''' <summary>Reads the per section wall values of road/wall id into d(1..n).</summary>
+    ''' <summary>Reads the per section wall values of road/wall id into d(1..n); n comes in as the road's section count (the callers pass SectArray's) and keeps at least that.</summary>
     Public Sub GetWaAttach(ByRef d() As Walls.RWALL_1, ByRef n As Object, ByVal id As String)
+        Dim given As Integer = Val(n & "")
         n = 0
         ReDim d(0)
         Try
@@ -188,6 +189,8 @@ Public Module Walls2
             Loop
             rs.Close()
         Catch
+        Finally
+            If given > n Then n = given : ReDim Preserve d(n)
         End Try
     End Sub
 
