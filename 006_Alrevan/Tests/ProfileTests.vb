@@ -160,8 +160,10 @@ Public Class ProfileTests
                         Session.Panel(Of TcontoursA)().layer.PerformClick()
                         RoadsTests.Alignment("").okbutton.PerformClick()
                         Session.Execute(703)
+                        Dim kept() As String = {RoadsVAList.Lef1.Text, RoadsVAList.Ret1.Text}
                         RoadsVAList.Lef1.Text = "10" : RoadsVAList.Ret1.Text = "10"
                         Session.Click(RoadsVAList.Toolbar1.Items("GOffset"))
+                        RoadsVAList.Lef1.Text = kept(0) : RoadsVAList.Ret1.Text = kept(1)
                         Dim at25 As Func(Of String, Double) = Function(t) Val(Session.Rows(".rod", "select elevation, offset from " & t & " where road = '" & Globalvalue & "' and st = 25").Single()(0))
                         Assert.Equal(101.0, at25("LongOffsetL"), 3)
                         Assert.Equal(99.0, at25("LongOffsetR"), 3)
@@ -276,7 +278,10 @@ Public Class ProfileTests
         Session.Run(Sub()
                         Dim name As String = FileTests.NewProject()
                         Profile()
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
                         Session.Execute(1201)
+                        GlobalParams.generalParam.writeparameters(p)
                         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & name & ".rod"), q As New Mono.Data.Sqlite.SqliteCommand("select count(*) from longdes where road = '" & Globalvalue & "'", c)
                             c.Open()
                             Assert.Equal(3L, CLng(q.ExecuteScalar()))
