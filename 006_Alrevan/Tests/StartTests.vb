@@ -67,10 +67,11 @@ Public Class StartTests
         Session.Run(Sub()
                         RoadsTests.Alignment("").okbutton.PerformClick()
                         Session.Execute(703)
+                        Dim editor As Form = RoadsVAList
                         ROADS.VertApply = 0 ' no Apply left pending (the editor would ask first)
                         Global.Alrevan.My.MyProject.Forms.ew.Close()
                         Assert.True(Global.Alrevan.My.MyProject.Forms.ew.Visible, "the window closed")
-                        Assert.True(DosntLoad("VerticalAlignmentListA"), "the vertical alignment stayed")
+                        Assert.DoesNotContain(editor, Application.OpenForms.Cast(Of Form))
                     End Sub)
     End Sub
 End Class
