@@ -254,4 +254,20 @@ Public Class FileTests
                         GlobalParams.generalParam.writeparameters(p)
                     End Sub)
     End Sub
+    ''' <summary>Refresh redraws only the layers marked as changed: the topography points' file is rewritten once its layer is marked.</summary>
+    <Fact>
+    Public Sub RefreshRewritesTheLayersMarkedAsChanged()
+        Session.Run(Sub()
+                        NewProject()
+                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
+                        Dim tco As String = project & ".tco"
+                        File.Delete(tco)
+                        cil(LayersName("Topopointsnames")) = False
+                        Session.Execute(118)
+                        Assert.False(File.Exists(tco))
+                        cil(LayersName("Topopointsnames")) = True
+                        Session.Execute(118)
+                        Assert.Equal(5, File.ReadAllLines(tco).Count(Function(l) l.Trim() <> ""))
+                    End Sub)
+    End Sub
 End Class

@@ -285,6 +285,41 @@ Public Class RoadsTests
                         filt.Allbutton.PerformClick()
                         l.okbutton.PerformClick()
                         Assert.Equal({"1 r2 50 0", "1 r2 60 0", "1 r2 50 10", "2  100 0", "2  130 40", "2  130 0", "2  100 0"}, Session.Rows(".rod", "select LotId, Road1, X, Y from RoadLots order by LotId, pindex").Select(Function(r) String.Join(" ", r)))
+                        l.Exitbutton.PerformClick()
+                    End Sub)
+    End Sub
+    ''' <summary>
+    ''' A lot at 105 between two roads of SectionsTests (edges at 20 m), the second moved 60 m south:
+    ''' the lot (10..42, -18..-42) is cut every 5 m from x = 10 to 40 and at its closing side x = 42,
+    ''' across the 20 m between the road edges, on ground 100 + x / 10: fill 80, 70 .. 20, 16 m2,
+    ''' summing 366; by end areas a step (5 m) apart 1500 + (20 + 16) / 2 * 5 = 1590 m3.
+    ''' </summary>
+    <Fact>
+    Public Sub RoadsLotsReportTheLotsCutAndFillBetweenTheRoadSections()
+        Session.Run(Sub()
+                        For k As Integer = 1 To 2
+                            Dim s As RoadSection = SectionsTests.Sections("50", True)
+                            Session.Answer("Select table", Sub(f)
+                                                               Dim w As RoadWich = CType(f, RoadWich)
+                                                               w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
+                                                               Session.Press(f, w.okbutton)
+                                                           End Sub)
+                            Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                            Session.Click(s.Toolbar6.Items("GetDall"))
+                        Next
+                        Dim r()() As String = Session.Rows(".rod", "select road, RoadName from roadslist order by indexput").ToArray()
+                        Session.Sql(".rod", "update centerlines set y = y - 60 where road = '" & r.Last()(0) & "'")
+                        Session.Sql(".rod", "delete from RoadLots")
+                        For Each p() As Integer In {New Integer() {1, 10, -18}, New Integer() {2, 42, -18}, New Integer() {3, 42, -42}, New Integer() {4, 10, -42}, New Integer() {5, 10, -18}}
+                            Session.Sql(".rod", "insert into RoadLots (LotId, pindex, Road1, Road2, X, Y, z) values (1, " & p(0) & ", '" & r(r.Length - 2)(1) & "', '" & r.Last()(1) & "', " & p(1) & ", " & p(2) & ", 105)")
+                        Next
+                        Session.Execute(731)
+                        Session.Answer("Roads lots report", Sub(f) f.Close())
+                        Dim l As RoadsLots = Session.Panel(Of RoadsLots)()
+                        l.reportbutton.PerformClick()
+                        l.Exitbutton.PerformClick()
+                        Dim row As String() = File.ReadAllLines(project & ".rlot").First(Function(t) t.StartsWith("|   1 ")).Split("|"c).Select(Function(v) v.Trim()).Where(Function(v) v <> "").ToArray()
+                        Assert.Equal({"1", "0.00", "0.00", "366.00", "1590.00"}, row)
                     End Sub)
     End Sub
 End Class

@@ -186,6 +186,9 @@ Partial Module ROADS
                 EndStartDesA = PlateiaMax
             End If
         Loop
+        ' The last section is the lot's closing side, between the last vertices of the two groups.
+        EndStartExistA = ExistBorderCoord(numExisthalfRoadlines).X : EndStartExistBgg = ExistBorderCoord(numExisthalfRoadlines).Y
+        EndStartDesAMAx = BoundaryBorderCoord(numExreshalfRoadlines).X : EndStartDesBMax = BoundaryBorderCoord(numExreshalfRoadlines).Y
         SectorNum += 1
         ReDim Preserve PolySect(SectorNum)
         PolySect(SectorNum).point1.X = EndStartExistA

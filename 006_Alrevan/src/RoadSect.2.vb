@@ -6,9 +6,9 @@ Partial Module RoadSect
     ''' <summary>
     ''' The road's lines in plan, one per section slot 0 to 80 (Lines(k + 1) is slot k, left to right,
     ''' 41 the centre line), each through that slot's point at every section where the slot is used, Z
-    ''' its elevation: mode 2 the structure points, otherwise the design points. Mode 0 keeps all 81
-    ''' lines (slot = index - 1); modes 1 and 2 keep only lines of 2 points or more. Failed is True
-    ''' when reading fails.
+    ''' its elevation: mode 2 the structure points, otherwise the design points. Only lines of 2 points
+    ''' or more are kept, left to right (the callers take Lines(1) and Lines(num) as the road's edges).
+    ''' Failed is True when reading fails.
     ''' </summary>
     Public Sub RampSLines(ByVal Road As String, ByVal mode As Short, ByRef Lines() As RoadEXTRAC.Rline, ByRef num As Short, ByRef Failed As Boolean)
         Dim ip() As String, X() As Double, Y() As Double, clo() As Single, r() As Single, clout() As Single, nIP As Short
@@ -38,8 +38,6 @@ Partial Module RoadSect
                 End With
             Next
         Next
-        num = 81
-        If mode = 0 Then Exit Sub
         num = 0
         For k = 1 To 81
             If Lines(k).num > 1 Then num += 1S : Lines(num) = Lines(k)
