@@ -186,7 +186,8 @@ Partial Module ROADS
                 EndStartDesA = PlateiaMax
             End If
         Loop
-        ' The last section is the lot's closing side, between the last vertices of the two groups.
+        ' The last section is the lot's closing side, between the last vertices of the two groups
+        ' (GetLotVolumes takes it a step after the one before, as it takes every section).
         EndStartExistA = ExistBorderCoord(numExisthalfRoadlines).X : EndStartExistBgg = ExistBorderCoord(numExisthalfRoadlines).Y
         EndStartDesAMAx = BoundaryBorderCoord(numExreshalfRoadlines).X : EndStartDesBMax = BoundaryBorderCoord(numExreshalfRoadlines).Y
         SectorNum += 1
