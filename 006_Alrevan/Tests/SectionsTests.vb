@@ -128,4 +128,112 @@ Public Class SectionsTests
         RoadSect.SectArea2(0, sCut, sFill, 2, xg, g, xh, h, cover, u, c, f, s, w)
         Assert.Equal({cut, fill, 10.0}, {Math.Round(CDbl(c), 4), Math.Round(CDbl(f), 4), CDbl(w)})
     End Sub
+    ''' <summary>
+    ''' Erase empties the ground of station 50; Interpolate fills it halfway between station 0 (100 across)
+    ''' and station 100, on the curve of centre (50, 50): offsets -20/+20 lie at radius 30/70, x = 50 + r sin 1, ground
+    ''' 107.524/110.890, the centre takes the ground profile's 109.21; station 50 gets 103.762/104.605/105.445.
+    ''' </summary>
+    <Fact>
+    Public Sub EraseEmptiesASectionAndInterpolateFillsItFromItsNeighbours()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("100", False)
+                        s.SectionsList.row = 2
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar5.Items("Erase_button"))
+                        Assert.Empty(Levels("exist1", "50"))
+                        Session.Answer("Select table", Sub(f)
+                                                           Dim w As RoadWich = CType(f, RoadWich)
+                                                           w.WhichInter.SelectedIndex = w.WhichInter.Items.IndexOf("Existing G.L.")
+                                                           Session.Press(f, w.okbutton)
+                                                       End Sub)
+                        Session.Click(s.ToolStrip1.Items("InterP"))
+                        Assert.Equal({"103.762", "104.605", "105.445"}, Levels("exist1", "50"))
+                    End Sub)
+    End Sub
+
+    ''' <summary>Add dH 0.5 to the ground of station 0 only: 100 across becomes 100.500, station 50 stays at 105.</summary>
+    <Fact>
+    Public Sub AddDhRaisesTheChosenSectionsOfTheChosenTable()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Session.Answer("Add dH", Sub(f)
+                                                     f.Controls.OfType(Of TextBox)().First().Text = "0.5"
+                                                     Session.Press(f, f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK"))
+                                                 End Sub)
+                        Session.Answer("Select table", Sub(f)
+                                                           Dim w As RoadWich = CType(f, RoadWich)
+                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Existing G.L.")
+                                                           Session.Press(f, w.okbutton)
+                                                       End Sub)
+                        Session.Answer("Select sections for dH", Sub(f)
+                                                                     Dim d As RoadSend = CType(f, RoadSend)
+                                                                     d.SectList.SetItemChecked(0, True)
+                                                                     Session.Press(f, d.okbutton)
+                                                                 End Sub)
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar6.Items("DhCMD"))
+                        Assert.Equal({"100.500", "100.500", "100.500"}, Levels("exist1", "0"))
+                        Assert.Equal({"105.000", "105.000", "105.000"}, Levels("exist1", "50"))
+                    End Sub)
+    End Sub
+
+    ''' <summary>Default guard rails saved to a text file, erased, and opened again come back: working width row 3 is offset 1.3, dH -0.052, slope -4.</summary>
+    <Fact>
+    Public Sub GuardRailsSavedToATextFileComeBackAfterErase()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Dim name As String = Path.Combine(Path.GetTempPath(), "rails" & Guid.NewGuid().ToString("N"))
+                        Dim row3 As Func(Of String()) = Function() Enumerable.Range(1, 3).Select(Function(c) s.Wwidth.get_TextMatrix(3, c)).ToArray()
+                        Session.Click(s.ToolbarGuardrails.Items("Defaultg"))
+                        Dim rails As String() = row3()
+                        Session.Answer("Save as text file", Sub(f) Session.ChooseFile(f, name))
+                        Session.Click(s.ToolbarGuardrails.Items("Saveg"))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.ToolbarGuardrails.Items("Eraseg"))
+                        Assert.Equal({"", "", ""}, row3())
+                        Session.Answer("Open", Sub(f) Session.ChooseFile(f, Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(name) & "*").Single()))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.ToolbarGuardrails.Items("Openg"))
+                        Assert.Equal({"1.30", "-0.05", "-4.00"}, rails)
+                        Assert.Equal(rails, row3())
+                    End Sub)
+    End Sub
+    ''' <summary>Apply on a typical section gives it a code and stores its design template (offset 5, dH -0.1) and its span, 0 to the road's end
+    ''' (50 + 25 pi + 50 = 178.5398, cut to the cm: 178.53), under that code.</summary>
+    <Fact>
+    Public Sub TypicalSectionApplyStoresTheTemplateUnderItsCode()
+        Session.Run(Sub()
+                        ProfileTests.Profile()
+                        Session.Execute(706)
+                        Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
+                        s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
+                        s.TpDes.set_TextMatrix(46, 1, "5") : s.TpDes.set_TextMatrix(46, 2, "-0.1")
+                        s.Okbutton1.PerformClick()
+                        Dim code As String = s.TypicalList.get_TextMatrix(1, 11)
+                        Assert.StartsWith("r", code)
+                        Assert.Equal({"0", "178.53", code}, Session.Rows(".rod", "select * from " & Globalvalue & "Tnames").Select(Function(r) {r(0), r(1), r(11)}).Single())
+                        Assert.Equal({"5", "-0.1"}, Session.Rows(".rod", "select * from " & Globalvalue & "Tbasin1 where st = '" & code & "'").Select(Function(r) {r(1), r(2)}).Single())
+                    End Sub)
+    End Sub
+    ''' <summary>
+    ''' Create layout places each section's design points on the plan (x, y, level), left to right: station 0 heads east,
+    ''' its 1 m of fill on ground 100 meets the ground 1.5 m past the edges (slope 1:1.5); station 50 is in cut.
+    ''' </summary>
+    <Fact>
+    Public Sub CreateLayoutStoresTheDesignPointsOnThePlan()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", True)
+                        Session.Answer("Select table", Sub(f)
+                                                           Dim w As RoadWich = CType(f, RoadWich)
+                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
+                                                           Session.Press(f, w.okbutton)
+                                                       End Sub)
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        Session.Answer(" Layout", Sub(f) Session.Press(f, CType(f, RoadLayout_frm).okbutton))
+                        Session.Click(s.Toolbar5.Items("layout"))
+                        Assert.Equal({"0,21.5,100", "0,20,101", "0,0,101", "0,-20,101", "0,-21.5,100", "50,20,101", "50,0,101", "50,-20,101"},
+                                     File.ReadAllLines(project & ".rco" & Mid(Globalvalue, 2)).Select(Function(l) String.Join(",", l.Split(","c).Skip(1).Take(3))))
+                    End Sub)
+    End Sub
 End Class

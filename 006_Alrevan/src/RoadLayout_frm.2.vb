@@ -28,7 +28,7 @@ Partial Friend Class RoadLayout_frm
         rlSec.Clear() : SectType = 0
         ReDim dl(0), aplus(0), dw(0), azim2(0), SlopeHash(0), sectorslope(0)
         If Not GEtRoadData(ip, X, Y, clo, r, clo2, ipark, Road) Or metuch5 Is Nothing Then Exit Sub
-        For ni As Integer = 1 To UBound(metuch5)
+        For ni As Integer = 0 To UBound(metuch5)
             Dim pts As New List(Of Double())
             Dim cx, cy, lx, ly, tot As Object
             For j As Integer = 0 To 80

@@ -5,7 +5,7 @@ Option Explicit On
 ''' Asks which table (and layer) a sections or profile command works on. Each caller brings to
 ''' the front the list it needs; OK sets that list's global: Which - W19 (0 existing, 1 design,
 ''' 2 structure, 3 left ditch, 4 right ditch) and W191 (the layer: 0 the main one, 100 an added
-''' "All levels"), WhichInter - W20, WhichRamps - Which1, Longs - W22, WhichLong - W23,
+''' "All levels"), WhichInter - W20 (as interpolate8 reads it: 2 all tables, 3 existing, 0 design, 1 structure), WhichRamps - Which1, Longs - W22, WhichLong - W23,
 ''' WhichWall2 / cmbWallScan - W25. Cancel sets it to -55.
 ''' </summary>
 Partial Friend Class RoadWich
@@ -72,7 +72,7 @@ Partial Friend Class RoadWich
                 Else
                     W19 = WhichKind(i) : W191 = WhichSlot(i)
                 End If
-            Case "WhichInter" : W20 = i : W19 = If(ok, CShort(Math.Max(i - 1, 0)), -55S)
+            Case "WhichInter" : W20 = If(i < 0, i, CShort({2, 3, 0, 1}(i))) : W19 = If(ok, CShort(Math.Max(i - 1, 0)), -55S)
             Case "WhichRamps" : Which1 = i : W19 = If(ok, 0S, -55S)
             Case "Longs" : W22 = i
             Case "WhichLong" : W23 = i

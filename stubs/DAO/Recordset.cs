@@ -12,7 +12,7 @@ using Mono.Data.Sqlite;
 
 namespace DAO
 {
-    public class Recordset
+    public class Recordset : System.Dynamic.DynamicObject
     {
         internal class Col { public string Name, Default; public DataTypeEnum? Type; public int Size; public bool Base; }
 
@@ -75,6 +75,13 @@ namespace DAO
         static Exception NoCurrent() => DaoErr.E(3021, "No current record.");
 
         public object this[object Item] { get => Fields[Item]; set => Fields[Item].Value = value; }
+
+        // A field by name as a member (rs.Elevation), as late-bound callers use it.
+        public override bool TryGetMember(System.Dynamic.GetMemberBinder binder, out object result)
+        {
+            result = Cols.Any(c => string.Equals(c.Name, binder.Name, StringComparison.OrdinalIgnoreCase)) ? Fields[binder.Name] : null;
+            return result != null;
+        }
 
         public int RecordCount { get { Check(); return rows.Count(r => r != null); } }
         public bool EOF { get { Check(); return pos >= rows.Count || RecordCount == 0; } }
