@@ -236,4 +236,19 @@ Public Class SectionsTests
                                      File.ReadAllLines(project & ".rco" & Mid(Globalvalue, 2)).Select(Function(l) String.Join(",", l.Split(","c).Skip(1).Take(3))))
                     End Sub)
     End Sub
+    ''' <summary>Clear empties the ground of the shown section (station 50); Get topo cuts it again from the surface: x = 50 across, 105.</summary>
+    <Fact>
+    Public Sub ClearAndGetTopoRedoTheGroundOfOneSection()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        s.SectionsList.row = 2
+                        s.SectionsList_ClickEvent(s.SectionsList, EventArgs.Empty)
+                        Session.Answer("warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar1.Items("TopoClear"))
+                        Assert.Empty(Levels("exist1", "50"))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar1.Items("Get1"))
+                        Assert.Equal({"105.000", "105.000", "105.000"}, Levels("exist1", "50"))
+                    End Sub)
+    End Sub
 End Class
