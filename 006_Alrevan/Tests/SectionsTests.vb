@@ -251,4 +251,30 @@ Public Class SectionsTests
                         Assert.Equal({"105.000", "105.000", "105.000"}, Levels("exist1", "50"))
                     End Sub)
     End Sub
+    ''' <summary>
+    ''' Extract takes a structure point's offset from the plan: the typical's point at slot 46 (right) on layer EDGE,
+    ''' a line 5 m right of the road (y = -5) along stations 0 to 50, gives offset 5 at the profile's level (100, 101).
+    ''' </summary>
+    <Fact>
+    Public Sub ExtractTakesTheOffsetsFromTheLinesOfTheTypicalsLayers()
+        Session.Run(Sub()
+                        Sections("50", False)
+                        Dim edge As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {-10, -5, 0}, New Double() {60, -5, 0})
+                        edge.Layer = "EDGE"
+                        Session.Execute(706)
+                        Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
+                        s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
+                        s.TpStruc.set_TextMatrix(46, 1, "4") : s.TpStruc.set_TextMatrix(46, 8, "EDGE")
+                        s.Okbutton1.PerformClick()
+                        Session.Answer("Select sections to change", Sub(f)
+                                                                        Dim d As RoadSend = CType(f, RoadSend)
+                                                                        Session.Press(f, d.AllButton) : Session.Press(f, d.okbutton)
+                                                                    End Sub)
+                        Session.Answer("Warning!", Sub(f) Session.Press(f, CType(f, RoadDia).okbutton))
+                        Session.Answer(" Layout", Sub(f) Session.Press(f, CType(f, RoadLayout_frm).Exitbutton)) ' no layout drawn after
+                        Session.Click(s.ToolStrip3.Items("Extractb"))
+                        edge.Delete()
+                        Assert.Equal({"0 5.00 100.000 46", "50 5.00 101.000 46"}, Session.Rows(".rod", "select st, offset, elevation, indexput from " & Globalvalue & "structure1 order by st, indexput").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
 End Class

@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>
 ''' Chooses cross sections of the current road (the rows of the sections list). OK gives
-''' NoCancel = True, ROWS3/ROWS4 per list row (station; 2 when chosen), ROWS8/ROWS2 the chosen
+''' NoCancel = True (and flagsendto; flagexall when every section is chosen), ROWS3/ROWS4 per list row (station; 2 when chosen), ROWS8/ROWS2 the chosen
 ''' stations and names (1-based); when a send was prepared (Tab1 set by SendForAll or a closure
 ''' box), the value is copied from the shown section to the chosen ones: the column colL (value
 ''' vall, or the shown section's own when none), or all the rows of Tab1 at the station when the
@@ -21,7 +21,8 @@ Partial Friend Class RoadSend
         NoCancel = False
         SectList.Items.Clear()
         With RoadSection.SectionsList
-            For r As Integer = 1 To .Rows - 2
+            For r As Integer = 1 To .Rows - 1
+                If .get_TextMatrix(r, 2) = "" Then Exit For ' the list's empty last row (Extract's list has none)
                 SectList.Items.Add(.get_TextMatrix(r, 1) & "  " & .get_TextMatrix(r, 2))
             Next
         End With
@@ -54,7 +55,7 @@ Partial Friend Class RoadSend
                 End If
             Next
         End With
-        NoCancel = True
+        NoCancel = True : flagsendto = True : flagexall = (k = n)
         If Text = "Delete Sections" Then
             DeleteSections(k)
         ElseIf Tab1 <> "" Then
@@ -65,7 +66,7 @@ Partial Friend Class RoadSend
     End Sub
 
     Private Sub Exitbutton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Exitbutton.Click
-        NoCancel = False
+        NoCancel = False : flagsendto = False
         Close()
     End Sub
 
