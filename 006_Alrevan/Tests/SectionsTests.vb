@@ -183,6 +183,7 @@ Public Class SectionsTests
         Session.Run(Sub()
                         Dim s As RoadSection = Sections("50", False)
                         Dim name As String = Path.Combine(Path.GetTempPath(), "rails" & Guid.NewGuid().ToString("N"))
+                        Dim last() As String = {eworks.lastFileName, eworks.lastDirect} ' the file dialogs' folder, set back for the others
                         Dim row3 As Func(Of String()) = Function() Enumerable.Range(1, 3).Select(Function(c) s.Wwidth.get_TextMatrix(3, c)).ToArray()
                         Session.Click(s.ToolbarGuardrails.Items("Defaultg"))
                         Dim rails As String() = row3()
@@ -194,6 +195,7 @@ Public Class SectionsTests
                         Session.Answer("Open", Sub(f) Session.ChooseFile(f, Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(name) & "*").Single()))
                         Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Click(s.ToolbarGuardrails.Items("Openg"))
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
                         Assert.Equal({"1.30", "-0.05", "-4.00"}, rails)
                         Assert.Equal(rails, row3())
                     End Sub)
