@@ -298,14 +298,7 @@ Public Class RoadsTests
     Public Sub RoadsLotsReportTheLotsCutAndFillBetweenTheRoadSections()
         Session.Run(Sub()
                         For k As Integer = 1 To 2
-                            Dim s As RoadSection = SectionsTests.Sections("50", True)
-                            Session.Answer("Select table", Sub(f)
-                                                               Dim w As RoadWich = CType(f, RoadWich)
-                                                               w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
-                                                               Session.Press(f, w.okbutton)
-                                                           End Sub)
-                            Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
-                            Session.Click(s.Toolbar6.Items("GetDall"))
+                            SectionsTests.DesignedSections()
                         Next
                         Dim r()() As String = Session.Rows(".rod", "select road, RoadName from roadslist order by indexput").ToArray()
                         Session.Sql(".rod", "update centerlines set y = y - 60 where road = '" & r.Last()(0) & "'")

@@ -3,6 +3,19 @@ Imports Alrevan
 ''' <summary>Roads cross sections and road earthworks on the road and profile of ProfileTests.</summary>
 Public Class SectionsTests
 
+    ''' <summary>The sections of Sections("50", True) with the design surface taken across each (Designed G.L., Get design all).</summary>
+    Friend Shared Function DesignedSections() As RoadSection
+        Dim s As RoadSection = Sections("50", True)
+        Session.Answer("Select table", Sub(f)
+                                           Dim w As RoadWich = CType(f, RoadWich)
+                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
+                                           Session.Press(f, w.okbutton)
+                                       End Sub)
+        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+        Session.Click(s.Toolbar6.Items("GetDall"))
+        Return s
+    End Function
+
     ''' <summary>
     ''' The profile of ProfileTests.Profile (with a flat design surface at 101 when asked), its cross
     ''' sections defined from 0 to last every 50 m and their ground taken from the surface (Get all).
@@ -75,14 +88,7 @@ Public Class SectionsTests
     <Fact>
     Public Sub RoadEarthworksReportTheSectionAreasAndTheVolumesBetween()
         Session.Run(Sub()
-                        Dim s As RoadSection = Sections("50", True)
-                        Session.Answer("Select table", Sub(f)
-                                                           Dim w As RoadWich = CType(f, RoadWich)
-                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
-                                                           Session.Press(f, w.okbutton)
-                                                       End Sub)
-                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        Dim s As RoadSection = DesignedSections()
                         Assert.Equal({"101.000", "101.000", "101.000"}, Levels("basin1", "50").Skip(1).Take(3))
                         Session.Execute(705)
                         Dim e As RoadEarthworks_frm = Session.Panel(Of RoadEarthworks_frm)()
@@ -224,14 +230,7 @@ Public Class SectionsTests
     <Fact>
     Public Sub CreateLayoutStoresTheDesignPointsOnThePlan()
         Session.Run(Sub()
-                        Dim s As RoadSection = Sections("50", True)
-                        Session.Answer("Select table", Sub(f)
-                                                           Dim w As RoadWich = CType(f, RoadWich)
-                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
-                                                           Session.Press(f, w.okbutton)
-                                                       End Sub)
-                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        Dim s As RoadSection = DesignedSections()
                         Session.Answer(" Layout", Sub(f) Session.Press(f, CType(f, RoadLayout_frm).okbutton))
                         Session.Click(s.Toolbar5.Items("layout"))
                         Assert.Equal({"0,21.5,100", "0,20,101", "0,0,101", "0,-20,101", "0,-21.5,100", "50,20,101", "50,0,101", "50,-20,101"},
