@@ -6,6 +6,8 @@ Imports Alrevan
 Imports XtremeCommandBars
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("Alrevan.Tests.ByName", "Alrevan.Tests")>
+<Assembly: TestCaseOrderer("Alrevan.Tests.ByName", "Alrevan.Tests")>
 
 ''' <summary>
 ''' Begins behind the licence check. Start prepares what Main1 prepares before the check (a data
@@ -315,3 +317,19 @@ Module Session
         Next
     End Sub
 End Module
+
+''' <summary>
+''' Runs the test classes, and the tests of each, in the order of their names: the tests share one
+''' program session, and xunit's own order changes from run to run.
+''' </summary>
+Public Class ByName
+    Implements Xunit.ITestCollectionOrderer, Xunit.Sdk.ITestCaseOrderer
+
+    Public Function OrderTestCollections(ByVal testCollections As IEnumerable(Of Xunit.Abstractions.ITestCollection)) As IEnumerable(Of Xunit.Abstractions.ITestCollection) Implements Xunit.ITestCollectionOrderer.OrderTestCollections
+        Return testCollections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+    End Function
+
+    Public Function OrderTestCases(Of TTestCase As Xunit.Abstractions.ITestCase)(ByVal testCases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements Xunit.Sdk.ITestCaseOrderer.OrderTestCases
+        Return testCases.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+    End Function
+End Class
