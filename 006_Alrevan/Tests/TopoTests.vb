@@ -445,6 +445,30 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub TypedNamesGoIntoTheBreakLine()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 100}, {40, 60, 105}, {70, 20, 102})
+                        Session.Execute(303)
+                        Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
+                        Try
+                            Session.Click(b.ToolTBreakBottom.Items("NewL"))
+                            ' "P*", typed above the blank last row, names every point and is committed at once.
+                            b.CoorGrid.AddItem("P*", 1)
+                            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(b.CoorGrid, {New KeyPressEventArgs(ChrW(13))})
+                            With tbreak(tbreaknum)
+                                Assert.Equal({"P1", "P2", "P3"}, { .CoorName(1), .CoorName(2), .CoorName(3)})
+                                Assert.Equal({10.0, 40, 70, 20, 60, 20}, { .Coorx(1), .Coorx(2), .Coorx(3), .Coory(1), .Coory(2), .Coory(3)})
+                                Assert.Equal(105.0F, .CoorH(2))
+                            End With
+                        Finally
+                            b.Exitbutton.PerformClick()
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DesignLinesReportGivesTheLength()
         Session.Run(Sub()
                         Session.Execute(400)

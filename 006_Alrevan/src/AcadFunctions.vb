@@ -375,22 +375,48 @@ Module AcadFunctions
     End Sub
 
     ''' <summary>
-    ''' Keyboard entry on a breakline grid while picking: picks points into the grid's arrays
-    ''' until Esc. Changed reports whether any point was added.
+    ''' Enter on a breakline grid: the entry typed in the current row (a name, a range "10-25", a
+    ''' name with "*" or "C:code", looked up in Mlist) is replaced by the points it names, inserted
+    ''' from that row on into the grid and the arrays, each drawn from the point before it. An entry
+    ''' naming no point is cleared on row 1 and removed on any other row. Changed is set for "*"
+    ''' and code entries, which the caller commits at once.
     ''' </summary>
     Public Sub a14keydown_press_grid(ByVal Grid As Object, ByRef Coorx() As Double, ByRef Coory() As Double, ByRef CoorH() As Single, ByRef CoorName() As String, ByRef lastx As Double, ByRef lasty As Double, ByVal Mlist As Object, ByRef Changed As Boolean)
-        Dim px, py As Double
-        Changed = False
-        While GetPoint("Pick point:", px, py, lastx <> 0 Or lasty <> 0, lastx, lasty)
-            Dim pn(2) As Double, p As Object = Nothing, pname As String = "", row As Integer
-            pn(0) = px : pn(1) = py : pn(2) = NoHeight
-            FindPointInPontsList(pn, p, pname, False, row)
-            Dim n As Integer = If(Coorx Is Nothing, 1, UBound(Coorx) + 1)
-            ReDim Preserve Coorx(n) : ReDim Preserve Coory(n) : ReDim Preserve CoorH(n) : ReDim Preserve CoorName(n)
-            Coorx(n) = pn(0) : Coory(n) = pn(1) : CoorH(n) = CSng(pn(2)) : CoorName(n) = pname
-            lastx = pn(0) : lasty = pn(1)
-            Changed = True
-        End While
+        Dim B As String = Trim(Grid.get_TextMatrix(Grid.row, 0)), found As Ebordertype
+        If Left(B, 1) = "*" Or Right(B, 1) = "*" Then
+            analyzeSTAR(B, found, Mlist) : Changed = True
+        ElseIf UCase(Left(B, 2)) = "C:" Then
+            analyzeCODE(B, found, Mlist) : Changed = True
+        Else
+            analyzeFROMTO(B, found, Mlist) : Changed = False
+        End If
+        CellEmpty = False
+        If found.num = 0 Then
+            If Grid.row = 1 Then Grid.set_TextMatrix(1, 0, "") Else Grid.RemoveItem(CInt(Grid.row))
+            Changed = False
+            Exit Sub
+        End If
+        ' The new points start from the point before the current row; on row 1 there is none.
+        Dim pos As Integer = Grid.row
+        If pos = 1 Then lastx = -5000.55 : lasty = -5000.55 Else lastx = Coorx(pos - 1) : lasty = Coory(pos - 1)
+        For i As Integer = 1 To found.num
+            ' The entries from pos on move up by one to free that slot for the new point.
+            Dim n As Integer = Grid.Rows - 2
+            If Coorx Is Nothing OrElse UBound(Coorx) < n Then ReDim Preserve Coorx(n + 50) : ReDim Preserve Coory(n + 50) : ReDim Preserve CoorH(n + 50) : ReDim Preserve CoorName(n + 50)
+            For k As Integer = n - 1 To pos Step -1
+                Coorx(k + 1) = Coorx(k) : Coory(k + 1) = Coory(k) : CoorH(k + 1) = CoorH(k) : CoorName(k + 1) = CoorName(k)
+            Next
+            With found.points(i)
+                Grid.AddItem(Trim(.Name), pos)
+                Coorx(pos) = .X : Coory(pos) = .Y : CoorH(pos) = .h : CoorName(pos) = Trim(.Name)
+                If lastx <> -5000.55 And lasty <> -5000.55 Then CurrentPolyline(lastx, lasty, .X, .Y)
+                lastx = .X : lasty = .Y
+            End With
+            pos += 1
+        Next
+        ' The inserts have pushed the typed entry down to row pos.
+        Grid.RemoveItem(pos)
+        Grid.row = Grid.Rows - 2
     End Sub
     ''' <summary>
     ''' True when (X, Y) lies inside the polygon given as x, y, z triplets (the form of a CAD
