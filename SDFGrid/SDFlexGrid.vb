@@ -92,8 +92,9 @@ Public Class SDFlexGrid
     Public Event mnuDeleteRowEvent As EventHandler
     Public Event mnuSendto As EventHandler
 
+    ''' <summary>Typing into the blank last row appends a new blank row below it.</summary>
+    Public Property AddRow As Boolean
     ' Kept for the designers; the grid itself does not read these.
-    Public Property AddRow As Boolean = True
     Public Property isDelete As Boolean
     Public Property DeleteFormat As String = ""
     Public Property PopupMenuNew As Boolean
@@ -579,6 +580,7 @@ Public Class SDFlexGrid
             Text = t.Substring(0, t.Length - 1)
         ElseIf a.KeyAscii >= 32 Then
             Text = t & ChrW(a.KeyAscii)
+            If AddRow AndAlso t = "" AndAlso mRow = Rows - 1 Then AddItem("")
         Else
             Return
         End If

@@ -452,9 +452,10 @@ Public Class TopoTests
                         Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
                         Try
                             Session.Click(b.ToolTBreakBottom.Items("NewL"))
-                            ' "P*", typed above the blank last row, names every point and is committed at once.
-                            b.CoorGrid.AddItem("P*", 1)
-                            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(b.CoorGrid, {New KeyPressEventArgs(ChrW(13))})
+                            ' "P*", typed into the blank last row, names every point and is committed at once.
+                            For Each c As Char In "P*" & vbCr
+                                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(b.CoorGrid, {New KeyPressEventArgs(c)})
+                            Next
                             With tbreak(tbreaknum)
                                 Assert.Equal({"P1", "P2", "P3"}, { .CoorName(1), .CoorName(2), .CoorName(3)})
                                 Assert.Equal({10.0, 40, 70, 20, 60, 20}, { .Coorx(1), .Coorx(2), .Coorx(3), .Coory(1), .Coory(2), .Coory(3)})
