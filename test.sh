@@ -5,6 +5,8 @@ cd "$(dirname "$0")"
 dotnet build Alrevan.sln -c Release -nologo -v q
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 export MONO_IOMAP=all
+# A large nursery: few collections, so few finalizers, run while a test is drawing (see Session.Run).
+export MONO_GC_PARAMS=nursery-size=256m
 # A home of their own, as on a new machine: no folder remembered by an earlier run's file dialogs, an empty registry.
 export HOME="$(mktemp -d)"
 passed=0; failed=0; rc=0

@@ -32,11 +32,6 @@ Public Class FileTests
         Session.Execute(101)
     End Sub
 
-    ''' <summary>The form and every control in it.</summary>
-    Friend Shared Function Controls(ByVal c As Control) As IEnumerable(Of Control)
-        Return {c}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) Controls(k)))
-    End Function
-
 
     <Fact>
     Public Sub NewProjectIsMadeFromThePrototypeFiles()

@@ -5,7 +5,7 @@ Public Class OptionsTests
 
     ''' <summary>The text box on the Options page's line captioned caption (Nothing when there is none).</summary>
     Private Shared Function Box(ByVal f As Form, ByVal caption As String) As TextBox
-        Return FileTests.Controls(f).OfType(Of Label).Where(Function(l) l.Text = caption).SelectMany(Function(l) l.Parent.Controls.OfType(Of TextBox)).FirstOrDefault()
+        Return Session.Controls(f).OfType(Of Label).Where(Function(l) l.Text = caption).SelectMany(Function(l) l.Parent.Controls.OfType(Of TextBox)).FirstOrDefault()
     End Function
 
     <Fact>
@@ -13,7 +13,7 @@ Public Class OptionsTests
         Session.Run(Sub()
                         Session.Execute(301)
                         Session.Answer(" Options", Sub(f)
-                                                       Dim interdef As CheckBox = FileTests.Controls(f).OfType(Of CheckBox).FirstOrDefault(Function(c) c.Text = "Default grid interval")
+                                                       Dim interdef As CheckBox = Session.Controls(f).OfType(Of CheckBox).FirstOrDefault(Function(c) c.Text = "Default grid interval")
                                                        If interdef Is Nothing OrElse Box(f, "Grid interval:") Is Nothing Then Return
                                                        interdef.Checked = False
                                                        Box(f, "Grid interval:").Text = "7"

@@ -291,14 +291,7 @@ Public Class PipesTests
                         ' M1 (invert 100) chosen, dH 0.5 typed.
                         d.listman.Items(0).Selected = True
                         Session.Answer("Add dH to manholes", Sub(f)
-                                                                 Dim all As New List(Of Control)
-                                                                 Dim walk As Action(Of Control) = Sub(c As Control)
-                                                                                                      all.Add(c)
-                                                                                                      For Each k As Control In c.Controls
-                                                                                                          walk(k)
-                                                                                                      Next
-                                                                                                  End Sub
-                                                                 walk(f)
+                                                                 Dim all As List(Of Control) = Session.Controls(f).ToList()
                                                                  all.OfType(Of TextBox).First().Text = "0.5"
                                                                  all.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                                                              End Sub)

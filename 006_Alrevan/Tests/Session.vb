@@ -65,6 +65,10 @@ Module Session
                                                                             For Each f As Form In Application.OpenForms.OfType(Of greport)().ToArray()
                                                                                 f.Close()
                                                                             Next
+                                                                            ' What earlier tests left is finalized while this thread waits: libgdiplus frees fonts
+                                                                            ' unsafely from the finalizer thread while this thread draws.
+                                                                            GC.Collect()
+                                                                            GC.WaitForPendingFinalizers()
                                                                             work()
                                                                         Catch ex As Exception
                                                                             failure = ex
@@ -215,20 +219,18 @@ Module Session
 
     ''' <summary>Chooses the file type (by its place) and types the file name into an open or save dialog (Mono's), then presses its Open or Save button.</summary>
     Sub ChooseFile(ByVal dialog As Form, ByVal name As String, Optional ByVal type As Integer = 0)
-        Dim all As New List(Of Control)
-        Dim walk As Action(Of Control) = Sub(c As Control)
-                                             all.Add(c)
-                                             For Each k As Control In c.Controls
-                                                 walk(k)
-                                             Next
-                                         End Sub
-        walk(dialog)
+        Dim all As List(Of Control) = Controls(dialog).ToList()
         ' The file types, then the file name.
         Dim boxes() As ComboBox = all.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
         boxes(0).SelectedIndex = type
         boxes(1).Text = name
         Press(dialog, all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
     End Sub
+
+    ''' <summary>The control and every control in it.</summary>
+    Function Controls(ByVal c As Control) As IEnumerable(Of Control)
+        Return {c}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) Controls(k)))
+    End Function
 
     ''' <summary>
     ''' Presses a dialog's button once the answer has returned, so that a box the press opens (a
