@@ -508,4 +508,40 @@ Public Class TopoTests
                         Assert.Contains(l, Function(r) r.StartsWith("|P1") AndAlso r.Contains("10.000"))
                     End Sub)
     End Sub
+
+    <Fact>
+    Public Sub BorderIsReadFromADisFile()
+        Session.Run(Sub()
+                        Session.Execute(301)
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        ' Border 1's corners as the lines panel saves a .dis file: x in columns 11-20, y in 21-30, the line's number from 43.
+                        Dim f As String = Path.Combine(AppPath, "border.dis")
+                        File.WriteAllLines(f, {New Double() {20, 20}, New Double() {80, 20}, New Double() {80, 80}, New Double() {20, 80}}.Select(Function(p, i) String.Format("{0,6}    {1,10:0.00}{2,10:0.00} {3,9:0.00}  1", i + 1, p(0), p(1), 100)))
+                        Session.Answer("Open", Sub(d) Session.ChooseFile(d, f))
+                        Session.Click(c.Load)
+                        Try
+                            ' The border is closed by its first point.
+                            Assert.Equal(5, c.Coorlist.Items.Count)
+                            Assert.Equal({20.0, 80, 80, 20, 20, 20, 20, 80, 80, 20}, tca_x.Skip(1).Take(5).Concat(tca_y.Skip(1).Take(5)))
+                        Finally
+                            Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                            c.Clearall.PerformClick()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SortPutsTheRowsInNameOrder()
+        Session.Run(Sub()
+                        TopoPoints()
+                        For Each n As String In {"C", "A", "B"}
+                            surfaceFrm.AddRowToList(n, 1, 2, 3)
+                        Next
+                        Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                        Toolbar("Sort")
+                        ' The blank row Clear all leaves sorts first.
+                        Assert.Equal({"", "A", "B", "C"}, surfaceFrm.CoorListTopo.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                        Assert.Equal({"A 1.000 2.000 3.000", "B 1.000 2.000 3.000", "C 1.000 2.000 3.000"}, Names())
+                    End Sub)
+    End Sub
 End Class

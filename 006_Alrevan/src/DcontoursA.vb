@@ -494,8 +494,8 @@ L0:
 		If (dca_x(1) <> dca_x(Time)) Or (dca_y(1) <> dca_y(Time)) Then
 			Coorlist.Items.Add("Bor" & Trim(Str(Coorlist.Items.Count + 1)))
 			Time = Coorlist.Items.Count
-			findx = PortVal(Mid(line, recording.xst, recording.xend - recording.xst + 1))
-			findY = PortVal(Mid(line, recording.yst, recording.yend - recording.yst + 1))
+			findx = dca_x(1)
+			findY = dca_y(1)
 			dca_x(Time) = findx
 			dca_y(Time) = findY
 			dca_lastx = findx

@@ -536,8 +536,8 @@ LocalErrorHandler2:
         If tca_x(1) <> tca_x(LineNumber) Or tca_y(1) <> tca_y(LineNumber) Then
             Coorlist.Items.Add("Bor" & Trim(Str(Coorlist.Items.Count + 1)))
             LineNumber = Coorlist.Items.Count
-            findx = PortVal(Mid(text, params.xst, params.xend - params.xst + 1))
-            findY = PortVal(Mid(text, params.yst, params.yend - params.yst + 1))
+            findx = tca_x(1)
+            findY = tca_y(1)
             tca_x(LineNumber) = findx
             tca_y(LineNumber) = findY
             tca_lastx = findx
