@@ -544,4 +544,35 @@ Public Class TopoTests
                         Assert.Equal({"A 1.000 2.000 3.000", "B 1.000 2.000 3.000", "C 1.000 2.000 3.000"}, Names())
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub DisplayHeightsLabelsTheContourThePickedLineCrosses()
+        Session.Run(Sub()
+                        TopoPlane()
+                        Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Dim old() As Short = p.Televations
+                        ' Heights on every contour layer, as the options' elevation boxes set them.
+                        p.Televations = New Short() {1, 1, 1, 1, 1}
+                        GlobalParams.generalParam.writeparameters(p)
+                        Dim f As String = project & ".l501"
+                        Try
+                            ' The line (45, 40)-(55, 40) crosses one contour, 105 at x = 50.
+                            AcadStub.Input.Add(New Double() {45, 40, 0}, New Double() {55, 40, 0})
+                            Session.Click(c.Display)
+                            Dim l() As String = File.ReadAllLines(f).Select(Function(s) s.Trim()).ToArray()
+                            Dim e As New Dictionary(Of String, String)
+                            For i As Integer = Array.LastIndexOf(l, "TEXT") + 1 To l.Length - 2 Step 2
+                                e(l(i)) = l(i + 1)
+                            Next
+                            ' The label's text and its alignment point, the crossing.
+                            Assert.Equal({"105", "50", "40"}, {e("1"), e("11"), e("21")})
+                        Finally
+                            p.Televations = old
+                            GlobalParams.generalParam.writeparameters(p)
+                            File.Delete(f)
+                            c.layer.PerformClick()
+                        End Try
+                    End Sub)
+    End Sub
 End Class

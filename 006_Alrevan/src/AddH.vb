@@ -1229,9 +1229,9 @@ ErrorHandler:
         If Err.Number = 9 Then
             Resume Next
         End If
-        ' Error 62 (input past end of file) marks the last buffered row as SEQEND and closes the
-        ' file through exit_loop.
-        If Err.Number = 62 Then
+        ' Error 62 (input past end of file; Mono's runtime numbers it 5) marks the last buffered row
+        ' as SEQEND and closes the file through exit_loop.
+        If Err.Number = 62 Or TypeOf Err.GetException() Is IO.EndOfStreamException Then
             If package(BreakFactor, 7) <> "SEQEND" Then
                 package(BreakFactor, 7) = "SEQEND"
             End If
