@@ -470,6 +470,115 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub ErasedLineLeavesTheList()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 100}, {40, 60, 105}, {70, 20, 102})
+                        Dim b As TbreaklineA = PickLine(303, {10, 20}, {40, 60})
+                        Try
+                            ' The panel comes anew and reads its lines back: an empty first line, then the two picked.
+                            b = PickLine(303, {40, 60}, {70, 20})
+                            b.lineslist.ClearSelected()
+                            b.lineslist.SetSelected(1, True)
+                            Session.Answer("", Sub(d) DirectCast(d, MessageForm).cmdYes.PerformClick())
+                            Session.Click(b.ToolTBreakBottom.Items("DeleteButtom"))
+                            Assert.Equal({"1", "2"}, b.lineslist.Items.Cast(Of String)())
+                            Assert.Equal({40.0, 70}, {tbreak(2).Coorx(1), tbreak(2).Coorx(2)})
+                        Finally
+                            b.Exitbutton.PerformClick()
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LinesSavedAsDisReadBack()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 100}, {40, 60, 105})
+                        Dim b As TbreaklineA = PickLine(303, {10, 20}, {40, 60})
+                        Dim f As String = Path.Combine(AppPath, "lines.Dis")
+                        Try
+                            Session.Answer("Save As breaklines file", Sub(d) Session.ChooseFile(d, f))
+                            Session.Click(b.ToolTBreakBottom.Items("SaveL"))
+                            ' No: the read points join the points list.
+                            Session.Answer("Read from .Dis file", Sub(d) Session.ChooseFile(d, f))
+                            Session.Answer(AppVerName, Sub(d) d.DialogResult = DialogResult.No)
+                            Session.Click(b.ToolTBreakBottom.Items("LoadL"))
+                            With tbreak(1)
+                                Assert.Equal({"Dis0", "Dis1"}, { .CoorName(1), .CoorName(2)})
+                                Assert.Equal({10.0, 20, 100, 40, 60, 105}, { .Coorx(1), .Coory(1), .CoorH(1), .Coorx(2), .Coory(2), .CoorH(2)})
+                            End With
+                            Assert.Equal(1, tbreaknum)
+                        Finally
+                            b.Exitbutton.PerformClick()
+                            File.Delete(f)
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                            TopoPoints()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LinesFilteredFromTheDrawing()
+        Session.Run(Sub()
+                        acadapp.ActiveDocument.Layers.Add("BRK")
+                        Dim pl As Object = acadapp.ActiveDocument.ModelSpace.AddLightWeightPolyline(New Double() {10, 20, 30, 40, 50, 60})
+                        pl.Layer = "BRK"
+                        pl.Elevation = 7
+                        Session.Execute(303)
+                        Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
+                        Try
+                            Session.Click(b.ToolTBreakUp.Items("Filter"))
+                            EditFilt.LayesList.SelectedItem = "BRK"
+                            EditFilt.type1.SelectedItem = "LWPolyline"
+                            EditFilt.Op1.Checked = True
+                            EditFilt.Brk.Checked = True
+                            ' Yes: the lines' points stay out of the points list.
+                            Session.Answer("Attention", Sub(d) d.DialogResult = DialogResult.Yes)
+                            Session.Answer(AppVerName, Sub(d) d.DialogResult = DialogResult.OK)
+                            EditFilt.Allbutton.PerformClick()
+                            Assert.Equal(1, tbreaknum)
+                            With tbreak(1)
+                                Assert.Equal(3, .numberofcoor)
+                                Assert.Equal({10.0, 20, 7, 50, 60, 7}, { .Coorx(1), .Coory(1), .CoorH(1), .Coorx(3), .Coory(3), .CoorH(3)})
+                            End With
+                        Finally
+                            pl.Delete()
+                            EditFilt.Exitbutton.PerformClick()
+                            b.Exitbutton.PerformClick()
+                            ' The filter writes .tbl, the panel .Tbl: two files where names keep their case.
+                            Array.ForEach(Directory.GetFiles(AppPath, "*.?bl"), AddressOf File.Delete)
+                            tbreaknum = 0 : ReDim tbreak(0)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LineHeightsRiseByDHAndComeBackFromTheSurface()
+        Session.Run(Sub()
+                        ' On z = 100 + x / 10 + y / 20: (10, 10) at 101.5, (30, 20) at 104.
+                        GridPlane()
+                        Dim b As TbreaklineA = PickLine(303, {10, 10}, {30, 20})
+                        Try
+                            Session.Answer("Add dH", Sub(d)
+                                                         d.Controls.OfType(Of TextBox)().First().Text = "1.5"
+                                                         d.DialogResult = DialogResult.OK
+                                                     End Sub)
+                            Session.Click(b.ToolTBreakBottom.Items("dh"))
+                            Assert.Equal({103.0F, 105.5F}, {tbreak(2).CoorH(1), tbreak(2).CoorH(2)})
+                            Session.Answer(AppVerName, Sub(d) d.DialogResult = DialogResult.Yes)
+                            Session.Click(b.ToolTBreakUp.Items("GetT"))
+                            Assert.Equal({101.5F, 104.0F}, {tbreak(2).CoorH(1), tbreak(2).CoorH(2)})
+                        Finally
+                            b.Exitbutton.PerformClick()
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                            tbreaknum = 0 : ReDim tbreak(0)
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DesignLinesReportGivesTheLength()
         Session.Run(Sub()
                         Session.Execute(400)
