@@ -142,7 +142,7 @@ Partial Module MODULE11
         ad.Clear()
         Exit Sub
 s:
-        If Err.Number = 62 Then
+        If Err.Number = 62 Or TypeOf Err.GetException() Is IO.EndOfStreamException Then
             FileClose(20)
             FileClose(22)
             If per = 0.4F Then

@@ -698,7 +698,7 @@ err123:
         End If
 
         ' 62 is input past end of file, raised by the report header check on a short report.
-        If Err.Number = 62 Then
+        If Err.Number = 62 Or TypeOf Err.GetException() Is IO.EndOfStreamException Then
             FileClose(1)
             Resume for123
         End If

@@ -396,7 +396,7 @@ errl:
 ab:
         ' Error 62 (input past end of file) is the normal exit when the last station block ends
         ' early. Both files are closed here.
-        If Err.Number = 62 Then
+        If Err.Number = 62 Or TypeOf Err.GetException() Is IO.EndOfStreamException Then
             FileClose(1)
             FileClose(2)
             Exit Function

@@ -2441,7 +2441,7 @@ AttemptedLoadError:
 lerror:
         ' handling errors
 
-        Select Case Err.Number
+        Select Case If(TypeOf Err.GetException() Is IO.EndOfStreamException, 62, Err.Number)
             Case 9  ' group code outside the entity array
 
                 nls = LineInput(nInNum)
