@@ -22,7 +22,7 @@ Module SAVING
         If dosntload("dplanesA") Then
             Exit Sub
         End If
-        Dim k As Short = deplanes(index).numberofcoor
+        Dim k As Short
         FileClose(1)
         FileOpen(1, project & ".dpl", OpenMode.Output)
         PrintLine(1, "Ver 1.1")
