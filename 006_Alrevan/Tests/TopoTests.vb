@@ -427,6 +427,13 @@ Public Class TopoTests
         Return b
     End Function
 
+    ''' <summary>Closes the lines panel and drops its lines (the file and the arrays), which later tests would see.</summary>
+    Private Shared Sub DropLines(ByVal b As TbreaklineA)
+        b.Exitbutton.PerformClick()
+        File.Delete(Session.ProjectFile(".Tbl"))
+        tbreaknum = 0 : ReDim tbreak(0)
+    End Sub
+
     <Fact>
     Public Sub PickedBreakLineCarriesTheSurface()
         Session.Run(Sub()
@@ -462,9 +469,7 @@ Public Class TopoTests
                                 Assert.Equal(105.0F, .CoorH(2))
                             End With
                         Finally
-                            b.Exitbutton.PerformClick()
-                            File.Delete(Session.ProjectFile(".Tbl"))
-                            tbreaknum = 0 : ReDim tbreak(0)
+                            DropLines(b)
                         End Try
                     End Sub)
     End Sub
@@ -484,9 +489,7 @@ Public Class TopoTests
                             Assert.Equal({"1", "2"}, b.lineslist.Items.Cast(Of String)())
                             Assert.Equal({40.0, 70}, {tbreak(2).Coorx(1), tbreak(2).Coorx(2)})
                         Finally
-                            b.Exitbutton.PerformClick()
-                            File.Delete(Session.ProjectFile(".Tbl"))
-                            tbreaknum = 0 : ReDim tbreak(0)
+                            DropLines(b)
                         End Try
                     End Sub)
     End Sub
@@ -510,10 +513,8 @@ Public Class TopoTests
                             End With
                             Assert.Equal(1, tbreaknum)
                         Finally
-                            b.Exitbutton.PerformClick()
+                            DropLines(b)
                             File.Delete(f)
-                            File.Delete(Session.ProjectFile(".Tbl"))
-                            tbreaknum = 0 : ReDim tbreak(0)
                             TopoPoints()
                         End Try
                     End Sub)
@@ -571,9 +572,7 @@ Public Class TopoTests
                             Session.Click(b.ToolTBreakUp.Items("GetT"))
                             Assert.Equal({101.5F, 104.0F}, {tbreak(2).CoorH(1), tbreak(2).CoorH(2)})
                         Finally
-                            b.Exitbutton.PerformClick()
-                            File.Delete(Session.ProjectFile(".Tbl"))
-                            tbreaknum = 0 : ReDim tbreak(0)
+                            DropLines(b)
                         End Try
                     End Sub)
     End Sub
