@@ -451,4 +451,34 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub SectionTextSavedAndLoadedBringsTheManholesBackOnTheirGround()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Dim g As SDFGrid.SDFlexGrid = s.listmanholes
+                        Dim name As String = Path.Combine(Path.GetTempPath(), "pipes" & Guid.NewGuid().ToString("N") & ".txt")
+                        Dim last() As String = {eworks.lastFileName, eworks.lastDirect} ' the file dialogs' folder, set back for the others
+                        Dim Table As Action(Of Form) = Sub(f)
+                                                           DirectCast(f, PipesWich).optSection.Checked = True
+                                                           DirectCast(f, PipesWich).okbutton.PerformClick()
+                                                       End Sub
+                        SlopesDown(g)
+                        Session.Answer(" Section table", Table)
+                        Session.Answer("Save table as section file", Sub(f) Session.ChooseFile(f, name))
+                        Session.Click(s.Tool_VerticalLeft.Items("Save"))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("EraseRight"))
+                        ' The ground profile 102.3, 101.8, 101 at 0, 50, 100: the loaded manholes take their ground and its slope.
+                        Session.Sql(".pip", "insert into existing_ground (pipes_id, ground_station, ground_elevation) values (" & id & ", 0, 102.3), (" & id & ", 50, 101.8), (" & id & ", 100, 101)")
+                        Session.Answer(" Section table", Table)
+                        Session.Answer("Import Section", Sub(f) Session.ChooseFile(f, name))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Tool_VerticalLeft.Items("Load"))
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
+                        File.Delete(name)
+                        Assert.Equal({"M1 0.00 100.00 102.300 ", "M2 50.00 99.50 101.800 -1.000", "M3 100.00 99.00 101.000 -1.600"}, Enumerable.Range(1, 3).Select(Function(r) String.Join(" ", {1, 2, 4, 15, 16}.Select(Function(c) g.get_TextMatrix(r, c)))))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
 End Class

@@ -525,14 +525,14 @@ Partial Class PipesSectionsAcad_frm
                                             lastthiselev = PortVal(.TextMatrix(.Row - 1, 2))
                                             itsdistance = PortVal(.TextMatrix(.Row - 1, 15))
                                             lastminusthis = thisstation - itsdistance
-                                            ' Grade in percent between this manhole and the
-                                            ' previous row is the column 2 difference divided by
-                                            ' the station difference, times 100. For stations 0
-                                            ' and 50 with column 2 values 100 and 99, (99 - 100) /
-                                            ' 50 * 100 = -2. Equal stations divide by zero in
-                                            ' Single, which gives infinity or NaN instead of
-                                            ' raising an error.
-                                            thispercent = (thiselev - lastthiselev) / (lastminusthis)
+                                            ' Ground grade in percent between this manhole and the
+                                            ' previous row: the column 15 (ground) difference over
+                                            ' the column 2 (station) difference, times 100 (the
+                                            ' names above hold the two the other way round). For
+                                            ' stations 0 and 50 on grounds 102.3 and 101.8 it is -1.
+                                            ' Equal stations divide by zero in Single, which gives
+                                            ' infinity or NaN instead of raising an error.
+                                            thispercent = (lastminusthis) / (thiselev - lastthiselev)
 
 
                                             thispercent = (thispercent) * 100
@@ -674,9 +674,9 @@ Partial Class PipesSectionsAcad_frm
                                             itsdistance = PortVal(.TextMatrix(.Row - 1, 15))
                                             lastminusthis = thisstation - itsdistance
                                             ' Same grade rule as the Sewage reader: for stations 0
-                                            ' and 50 with column 2 values 100 and 99 the result is
-                                            ' -2; equal stations give infinity or NaN.
-                                            thispercent = (thiselev - lastthiselev) / (lastminusthis)
+                                            ' and 50 on grounds 102.3 and 101.8 the result is
+                                            ' -1; equal stations give infinity or NaN.
+                                            thispercent = (lastminusthis) / (thiselev - lastthiselev)
 
 
                                             thispercent = (thispercent) * 100
