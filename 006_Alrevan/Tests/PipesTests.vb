@@ -481,4 +481,20 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub GetAllReadsTheGroundAndTheDesignOfEveryPipeline()
+        Session.Run(Sub()
+                        ' Ground z = 100 + x / 10, design flat 101; another pipeline, not shown, from x = 50 to 75.
+                        EarthworksTests.Surfaces(101, {0, -50, 100}, {200, -50, 120}, {200, 50, 120}, {0, 50, 100})
+                        Dim other As String = NewPipeline("S" & Guid.NewGuid().ToString("N").Substring(0, 5), "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y) values (" & other & ", 'M1', 0, 50, 0), (" & other & ", 'M2', 25, 75, 0)")
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Session.Click(s.Tool_VerticalLeft.Items("GetTAll"))
+                        Session.Click(s.Tool_VerticalLeft.Items("GetDAll"))
+                        ' Every 10 m and at the last manhole.
+                        Assert.Equal({"0 105", "10 106", "20 107", "25 107.5"}, Session.Rows(".pip", "select ground_station, round(ground_elevation, 2) from existing_ground where pipes_id = " & other & " order by ground_station").Select(Function(r) String.Join(" ", r)))
+                        Assert.Equal({"0 101", "10 101", "20 101", "25 101"}, Session.Rows(".pip", "select station, round(elevation, 2) from designed_ground where pipes_id = " & other & " order by station").Select(Function(r) String.Join(" ", r)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
 End Class
