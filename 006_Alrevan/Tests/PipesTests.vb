@@ -461,7 +461,7 @@ Public Class PipesTests
                         Dim last() As String = {eworks.lastFileName, eworks.lastDirect} ' the file dialogs' folder, set back for the others
                         Dim Table As Action(Of Form) = Sub(f)
                                                            DirectCast(f, PipesWich).optSection.Checked = True
-                                                           DirectCast(f, PipesWich).okbutton.PerformClick()
+                                                           Session.Press(f, DirectCast(f, PipesWich).okbutton)
                                                        End Sub
                         SlopesDown(g)
                         Session.Answer(" Section table", Table)
@@ -494,6 +494,19 @@ Public Class PipesTests
                         ' Every 10 m and at the last manhole.
                         Assert.Equal({"0 105", "10 106", "20 107", "25 107.5"}, Session.Rows(".pip", "select ground_station, round(ground_elevation, 2) from existing_ground where pipes_id = " & other & " order by ground_station").Select(Function(r) String.Join(" ", r)))
                         Assert.Equal({"0 101", "10 101", "20 101", "25 101"}, Session.Rows(".pip", "select station, round(elevation, 2) from designed_ground where pipes_id = " & other & " order by station").Select(Function(r) String.Join(" ", r)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub ToDCopiesTheGroundStationsIntoTheEmptyDesignTable()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Water Supply")
+                        s.listtopo.Rows = 4
+                        For Each c As String() In {New String() {"1", "0", "0.00"}, New String() {"2", "0", "30.00"}, New String() {"2", "1", "30.00"}, New String() {"3", "0", "45.00"}, New String() {"3", "1", "15.00"}}
+                            s.listtopo.set_TextMatrix(CInt(c(0)), CInt(c(1)), c(2))
+                        Next
+                        Session.Click(s.toolbarVerticalLeft.Items("ToD"))
+                        Assert.Equal({"0.00 ", "30.00 30.00", "45.00 15.00"}, Enumerable.Range(1, 3).Select(Function(r) s.listdesign.get_TextMatrix(r, 1) & " " & s.listdesign.get_TextMatrix(r, 2)))
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub

@@ -141,7 +141,7 @@ Module PipesSections
             ids.Add(pipes.GetpipesID(db, pipeName))
         End If
         For Each id As Integer In ids
-            Dim X() As Double = Nothing, Y() As Double = Nothing, st() As Single = Nothing, n As Short
+            Dim X() As Double = Nothing, Y() As Double = Nothing, st() As Single = Nothing, n As Short = 0
             If pipes.PipeTypeOf(id) = 3 Then
                 pipes.CalcStation(id, X, Y, st, n)
             Else
