@@ -451,4 +451,63 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub SectionTextSavedAndLoadedBringsTheManholesBackOnTheirGround()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        Dim g As SDFGrid.SDFlexGrid = s.listmanholes
+                        Dim name As String = Path.Combine(Path.GetTempPath(), "pipes" & Guid.NewGuid().ToString("N") & ".txt")
+                        Dim last() As String = {eworks.lastFileName, eworks.lastDirect} ' the file dialogs' folder, set back for the others
+                        Dim Table As Action(Of Form) = Sub(f)
+                                                           DirectCast(f, PipesWich).optSection.Checked = True
+                                                           Session.Press(f, DirectCast(f, PipesWich).okbutton)
+                                                       End Sub
+                        SlopesDown(g)
+                        Session.Answer(" Section table", Table)
+                        Session.Answer("Save table as section file", Sub(f) Session.ChooseFile(f, name))
+                        Session.Click(s.Tool_VerticalLeft.Items("Save"))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar_Vertical_Right.Items("EraseRight"))
+                        ' The ground profile 102.3, 101.8, 101 at 0, 50, 100: the loaded manholes take their ground and its slope.
+                        Session.Sql(".pip", "insert into existing_ground (pipes_id, ground_station, ground_elevation) values (" & id & ", 0, 102.3), (" & id & ", 50, 101.8), (" & id & ", 100, 101)")
+                        Session.Answer(" Section table", Table)
+                        Session.Answer("Import Section", Sub(f) Session.ChooseFile(f, name))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Tool_VerticalLeft.Items("Load"))
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
+                        File.Delete(name)
+                        Assert.Equal({"M1 0.00 100.00 102.300 ", "M2 50.00 99.50 101.800 -1.000", "M3 100.00 99.00 101.000 -1.600"}, Enumerable.Range(1, 3).Select(Function(r) String.Join(" ", {1, 2, 4, 15, 16}.Select(Function(c) g.get_TextMatrix(r, c)))))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub GetAllReadsTheGroundAndTheDesignOfEveryPipeline()
+        Session.Run(Sub()
+                        ' Ground z = 100 + x / 10, design flat 101; another pipeline, not shown, from x = 50 to 75.
+                        EarthworksTests.Surfaces(101, {0, -50, 100}, {200, -50, 120}, {200, 50, 120}, {0, 50, 100})
+                        Dim other As String = NewPipeline("S" & Guid.NewGuid().ToString("N").Substring(0, 5), "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y) values (" & other & ", 'M1', 0, 50, 0), (" & other & ", 'M2', 25, 75, 0)")
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing)
+                        Session.Click(s.Tool_VerticalLeft.Items("GetTAll"))
+                        Session.Click(s.Tool_VerticalLeft.Items("GetDAll"))
+                        ' Every 10 m and at the last manhole.
+                        Assert.Equal({"0 105", "10 106", "20 107", "25 107.5"}, Session.Rows(".pip", "select ground_station, round(ground_elevation, 2) from existing_ground where pipes_id = " & other & " order by ground_station").Select(Function(r) String.Join(" ", r)))
+                        Assert.Equal({"0 101", "10 101", "20 101", "25 101"}, Session.Rows(".pip", "select station, round(elevation, 2) from designed_ground where pipes_id = " & other & " order by station").Select(Function(r) String.Join(" ", r)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub ToDCopiesTheGroundStationsIntoTheEmptyDesignTable()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Water Supply")
+                        s.listtopo.Rows = 4
+                        For Each c As String() In {New String() {"1", "0", "0.00"}, New String() {"2", "0", "30.00"}, New String() {"2", "1", "30.00"}, New String() {"3", "0", "45.00"}, New String() {"3", "1", "15.00"}}
+                            s.listtopo.set_TextMatrix(CInt(c(0)), CInt(c(1)), c(2))
+                        Next
+                        Session.Click(s.toolbarVerticalLeft.Items("ToD"))
+                        Assert.Equal({"0.00 ", "30.00 30.00", "45.00 15.00"}, Enumerable.Range(1, 3).Select(Function(r) s.listdesign.get_TextMatrix(r, 1) & " " & s.listdesign.get_TextMatrix(r, 2)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
 End Class
