@@ -278,4 +278,33 @@ Public Class SectionsTests
                         Assert.Equal({"0 5.00 100.000 46", "50 5.00 101.000 46"}, Session.Rows(".rod", "select st, offset, elevation, indexput from " & Globalvalue & "structure1 order by st, indexput").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>A typical section (offset 5, dH -0.1) saved as a template (Saveb), changed to offset 7 and opened again (openb) is stored at 5 anew; EraseAll empties the typicals.</summary>
+    <Fact>
+    Public Sub TypicalSavedAsTemplateComesBackAndEraseAllEmptiesTheTypicals()
+        Session.Run(Sub()
+                        ProfileTests.Profile()
+                        Session.Execute(706)
+                        Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
+                        Dim name As String = Path.Combine(Path.GetTempPath(), "tml" & Guid.NewGuid().ToString("N"))
+                        Dim last() As String = {eworks.lastFileName, eworks.lastDirect}
+                        Dim rows As Func(Of String()()) = Function() Session.Rows(".rod", "select * from " & Globalvalue & "Tbasin1").Select(Function(r) {r(1), r(2)}).ToArray()
+                        s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
+                        s.TpDes.set_TextMatrix(46, 1, "5") : s.TpDes.set_TextMatrix(46, 2, "-0.1")
+                        s.Okbutton1.PerformClick()
+                        Session.Answer("Save tables", Sub(f) Session.ChooseFile(f, name))
+                        Session.Click(s.Toolbar3.Items("Saveb"))
+                        s.TpDes.set_TextMatrix(46, 1, "7")
+                        s.Okbutton1.PerformClick()
+                        Assert.Equal({"7", "-0.1"}, rows().Single())
+                        Session.Answer("Open", Sub(f) Session.ChooseFile(f, name & ".tml"))
+                        Session.Click(s.Toolbar3.Items("openb"))
+                        File.Delete(name & ".tml")
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
+                        Assert.Equal({"5", "-0.1"}, rows().Single())
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar3.Items("EraseAll"))
+                        Assert.Empty(rows())
+                        Assert.Empty(Session.Rows(".rod", "select * from " & Globalvalue & "Tnames"))
+                    End Sub)
+    End Sub
 End Class

@@ -442,13 +442,13 @@ errores:
         <VBFixedArray(80)> Dim INDEXPUT() As Int16
         <VBFixedArray(80)> Dim Cover() As Int16
         <VBFixedArray(80)> Dim WALL() As Fixedstringtype
-        <VBFixedArray(3)> Dim Slope() As Single
+        <VBFixedArray(4)> Dim Slope() As Single
         <VBFixedArray(80)> Dim SlopeIN() As String
         Dim Full As Boolean
         Sub Initialize()
             ReDim offset(80), Elev(80)
             ReDim INDEXPUT(80), Cover(80), WALL(80)
-            ReDim Slope(3), SlopeIN(80)
+            ReDim Slope(4), SlopeIN(80)
         End Sub
     End Structure
 
