@@ -307,4 +307,21 @@ Public Class SectionsTests
                         Assert.Empty(Session.Rows(".rod", "select * from " & Globalvalue & "Tnames"))
                     End Sub)
     End Sub
+    ''' <summary>Slopes inheritance (Slopes2 on the design tab) gives the design layer L1 of each section the section's own side slopes: 1, 1.5, 2, 3 at station 0, none (0) at 50.</summary>
+    <Fact>
+    Public Sub SlopesInheritanceGivesTheDesignLayersTheSectionsSideSlopes()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Session.Answer("Section layers", Sub(f)
+                                                             CType(f, LayersManager).LayersGrid.Rows.Add("L1", "Design", True)
+                                                             Session.Press(f, CType(f, LayersManager).okbutton)
+                                                         End Sub)
+                        Session.Click(s.ToolStrip1.Items("Layersb"))
+                        s.RightT.SelectedIndex = 1
+                        Session.Sql(".rod", "update " & Globalvalue & "names set dslopeLC = '1', dslopeLF = '1.5', dslopeRC = '2', dslopeRF = '3' where st = '0'")
+                        Session.Click(s.Toolbar2.Items("Slopes2"))
+                        Global.Alrevan.My.MyProject.Forms.SlopesStrDes.okbutton.PerformClick()
+                        Assert.Equal({"0.00 1 1.5 2 3 L1", "50.00 0 0 0 0 L1"}, Session.Rows(".rod", "select st, EslopeLC, EslopeLF, EslopeRC, EslopeRF, nameL from " & Globalvalue & "slopeLayer order by st").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
 End Class
