@@ -324,4 +324,17 @@ Public Class SectionsTests
                         Assert.Equal({"0.00 1 1.5 2 3 L1", "50.00 0 0 0 0 L1"}, Session.Rows(".rod", "select st, EslopeLC, EslopeLF, EslopeRC, EslopeRF, nameL from " & Globalvalue & "slopeLayer order by st").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>Update culverts with the runoff coefficient 0.2 in place of 0.4 halves the flow (0.2 x 60 x 100 / 3600 = 0.333 m3/s): one D60 (0.614 m3/s full) is enough.</summary>
+    <Fact>
+    Public Sub UpdateCulvertsResizesThemForTheNewCoefficient()
+        Session.Run(Sub()
+                        Dim p As GeneralParameters.Parameters
+                        generalParam.readparameters(p)
+                        Dim c As RoadCulverts = WallsTests.Culverts()
+                        c.Coof.Text = "0.2"
+                        Session.Click(c.ToolCulverts.Items("Updateb"))
+                        generalParam.writeparameters(p)
+                        Assert.Equal({"1 x D60"}, Session.Rows(".rod", "select Dimensions from RoadCulverts where RoadId = '" & ROADS.Globalvalue & "' and Dimensions <> ''").Select(Function(r) r(0)))
+                    End Sub)
+    End Sub
 End Class

@@ -162,7 +162,7 @@ Public Class WallsTests
     End Sub
 
     ''' <summary>A road (RoadsTests.Alignment) in the culverts pane with the culvert station 50, area 100 du., i 60 mm/hr, t 15 min, C 0.4, applied.</summary>
-    Private Shared Function Culverts() As RoadCulverts
+    Friend Shared Function Culverts() As RoadCulverts
         RoadsTests.Alignment("").okbutton.PerformClick()
         Session.Execute(734)
         Dim c As RoadCulverts = Session.Panel(Of RoadCulverts)()
