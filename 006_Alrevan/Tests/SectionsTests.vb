@@ -278,4 +278,63 @@ Public Class SectionsTests
                         Assert.Equal({"0 5.00 100.000 46", "50 5.00 101.000 46"}, Session.Rows(".rod", "select st, offset, elevation, indexput from " & Globalvalue & "structure1 order by st, indexput").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>A typical section (offset 5, dH -0.1) saved as a template (Saveb), changed to offset 7 and opened again (openb) is stored at 5 anew; EraseAll empties the typicals.</summary>
+    <Fact>
+    Public Sub TypicalSavedAsTemplateComesBackAndEraseAllEmptiesTheTypicals()
+        Session.Run(Sub()
+                        ProfileTests.Profile()
+                        Session.Execute(706)
+                        Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
+                        Dim name As String = Path.Combine(Path.GetTempPath(), "tml" & Guid.NewGuid().ToString("N"))
+                        Dim last() As String = {eworks.lastFileName, eworks.lastDirect}
+                        Dim rows As Func(Of String()()) = Function() Session.Rows(".rod", "select * from " & Globalvalue & "Tbasin1").Select(Function(r) {r(1), r(2)}).ToArray()
+                        s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
+                        s.TpDes.set_TextMatrix(46, 1, "5") : s.TpDes.set_TextMatrix(46, 2, "-0.1")
+                        s.Okbutton1.PerformClick()
+                        Session.Answer("Save tables", Sub(f) Session.ChooseFile(f, name))
+                        Session.Click(s.Toolbar3.Items("Saveb"))
+                        s.TpDes.set_TextMatrix(46, 1, "7")
+                        s.Okbutton1.PerformClick()
+                        Assert.Equal({"7", "-0.1"}, rows().Single())
+                        Session.Answer("Open", Sub(f) Session.ChooseFile(f, name & ".tml"))
+                        Session.Click(s.Toolbar3.Items("openb"))
+                        File.Delete(name & ".tml")
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
+                        Assert.Equal({"5", "-0.1"}, rows().Single())
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar3.Items("EraseAll"))
+                        Assert.Empty(rows())
+                        Assert.Empty(Session.Rows(".rod", "select * from " & Globalvalue & "Tnames"))
+                    End Sub)
+    End Sub
+    ''' <summary>Slopes inheritance (Slopes2 on the design tab) gives the design layer L1 of each section the section's own side slopes: 1, 1.5, 2, 3 at station 0, none (0) at 50.</summary>
+    <Fact>
+    Public Sub SlopesInheritanceGivesTheDesignLayersTheSectionsSideSlopes()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Session.Answer("Section layers", Sub(f)
+                                                             CType(f, LayersManager).LayersGrid.Rows.Add("L1", "Design", True)
+                                                             Session.Press(f, CType(f, LayersManager).okbutton)
+                                                         End Sub)
+                        Session.Click(s.ToolStrip1.Items("Layersb"))
+                        s.RightT.SelectedIndex = 1
+                        Session.Sql(".rod", "update " & Globalvalue & "names set dslopeLC = '1', dslopeLF = '1.5', dslopeRC = '2', dslopeRF = '3' where st = '0'")
+                        Session.Click(s.Toolbar2.Items("Slopes2"))
+                        Global.Alrevan.My.MyProject.Forms.SlopesStrDes.okbutton.PerformClick()
+                        Assert.Equal({"0.00 1 1.5 2 3 L1", "50.00 0 0 0 0 L1"}, Session.Rows(".rod", "select st, EslopeLC, EslopeLF, EslopeRC, EslopeRF, nameL from " & Globalvalue & "slopeLayer order by st").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
+    ''' <summary>Update culverts with the runoff coefficient 0.2 in place of 0.4 halves the flow (0.2 x 60 x 100 / 3600 = 0.333 m3/s): one D60 (0.614 m3/s full) is enough.</summary>
+    <Fact>
+    Public Sub UpdateCulvertsResizesThemForTheNewCoefficient()
+        Session.Run(Sub()
+                        Dim p As GeneralParameters.Parameters
+                        generalParam.readparameters(p)
+                        Dim c As RoadCulverts = WallsTests.Culverts()
+                        c.Coof.Text = "0.2"
+                        Session.Click(c.ToolCulverts.Items("Updateb"))
+                        generalParam.writeparameters(p)
+                        Assert.Equal({"1 x D60"}, Session.Rows(".rod", "select Dimensions from RoadCulverts where RoadId = '" & ROADS.Globalvalue & "' and Dimensions <> ''").Select(Function(r) r(0)))
+                    End Sub)
+    End Sub
 End Class
