@@ -288,4 +288,55 @@ Public Class ProfileTests
                         End Using
                     End Sub)
     End Sub
+
+    ''' <summary>Erase edges data deletes the road's rows of both edge profiles (LongDESR, LongDESL), not another road's.</summary>
+    <Fact>
+    Public Sub EraseEdgesDataDeletesOnlyTheRoadsEdgeProfiles()
+        Session.Run(Sub()
+                        RoadsTests.Alignment("").okbutton.PerformClick()
+                        Session.Execute(703)
+                        Dim r As String = Globalvalue
+                        For Each t As String In {"LongDESR", "LongDESL"}
+                            Session.Sql(".rod", "insert into " & t & " (road, st, elevation, indexput) values ('" & r & "', '0', '100', 1), ('zz', '0', '100', 1)")
+                        Next
+                        Session.Answer("warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(RoadsVAList.Toolbar1.Items("Erase_button"))
+                        Dim left As List(Of String) = Session.Rows(".rod", "select road from LongDESR where road in ('" & r & "', 'zz') union all select road from LongDESL where road in ('" & r & "', 'zz')").Select(Function(x) x(0)).ToList()
+                        Session.Sql(".rod", "delete from LongDESR where road = 'zz'") : Session.Sql(".rod", "delete from LongDESL where road = 'zz'")
+                        Assert.Equal({"zz", "zz"}, left)
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Set as center line makes the automatic alternative (the ground thinned, (0, 100) to (178.54, 110)) the road's design;
+    ''' Erase alternative then drops it from the alternatives and Delete all the rest (A1, the centre line's copy).
+    ''' </summary>
+    <Fact>
+    Public Sub AlternativeSetAsCenterLineThenEraseAndDeleteAll()
+        Session.Run(Sub()
+                        Profile()
+                        Dim r As String = Globalvalue
+                        Session.Answer("Name of centerline alterntive", Sub(f)
+                                                                            f.Controls.OfType(Of TextBox)().First().Text = "A1"
+                                                                            f.DialogResult = DialogResult.OK
+                                                                        End Sub)
+                        Session.Click(RoadsVAList.ToolAlt.Items("newbutton"))
+                        RoadsVAList.Sel3.SelectedIndex = 0
+                        Session.Click(RoadsVAList.ToolAlt.Items("copybutton"))
+                        RoadsVAList.Sel3.SelectedIndex = 4
+                        Session.Click(RoadsVAList.ToolAlt.Items("pastebutton"))
+                        Session.Click(RoadsVAList.ToolAlt.Items("Autobutton"))
+                        Session.Click(RoadsVAList.ToolAlt.Items("setcenterline"))
+                        Application.OpenForms.OfType(Of LongSetCenter)().First().okbutton.PerformClick()
+                        Dim des As List(Of String) = Session.Rows(".rod", "select st, elevation from LONGDES where road = '" & r & "' order by indexput").Select(Function(x) Val(x(0)) & " " & Math.Round(Val(x(1)), 3)).ToList()
+                        Assert.Equal({"0 100", "178.54 110"}, {des.First(), des.Last()})
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(RoadsVAList.ToolAlt.Items("erasebutton"))
+                        Assert.Equal({"A1"}, Session.Rows(".rod", "select distinct namea from " & r & "VerticalAlternatives").Select(Function(x) x(0)))
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(RoadsVAList.ToolAlt.Items("deleteall"))
+                        Assert.Empty(Session.Rows(".rod", "select namea from " & r & "VerticalAlternatives"))
+                        Assert.Equal(4, RoadsVAList.Sel3.Items.Count)
+                    End Sub)
+    End Sub
 End Class
