@@ -278,4 +278,35 @@ Public Class SectionsTests
                         Assert.Equal({"0 5.00 100.000 46", "50 5.00 101.000 46"}, Session.Rows(".rod", "select st, offset, elevation, indexput from " & Globalvalue & "structure1 order by st, indexput").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>Session.ChooseFile once the file type's new listing is in (Mono's dialog lists the folder on a thread that fails if the dialog is closed first).</summary>
+    Private Shared Sub ChooseFile(ByVal dialog As Form, ByVal name As String, ByVal type As Integer)
+        Session.Controls(dialog).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox)).SelectedIndex = type
+        Threading.Thread.Sleep(500)
+        Application.DoEvents()
+        Session.ChooseFile(dialog, name, type)
+    End Sub
+
+    ''' <summary>The ground saved as a section file (.Sec), station 50's erased, and loaded again from that file comes back: offsets -20, 0, 20 at 105.</summary>
+    <Fact>
+    Public Sub SectionsSavedAsASecFileComeBackAfterErase()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Dim name As String = Path.Combine(AppPath, "sections.Sec")
+                        Dim last() As String = {eworks.lastFileName, eworks.lastDirect}
+                        Session.Answer("Save table as section", Sub(f) ChooseFile(f, name, 0))
+                        Session.Answer("Select table", Sub(f) Session.Press(f, CType(f, RoadWich).okbutton))
+                        Session.Click(s.Toolbar5.Items("Saveas_button"))
+                        s.SectionsList.row = 2
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar5.Items("Erase_button"))
+                        Assert.Empty(Levels("exist1", "50"))
+                        Session.Answer("Open", Sub(f) ChooseFile(f, name, 1))
+                        Session.Answer("Select table", Sub(f) Session.Press(f, CType(f, RoadWich).okbutton))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar5.Items("Loadfrom_button"))
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
+                        File.Delete(name)
+                        Assert.Equal({"-20 105", "0 105", "20 105"}, Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "exist1 where st = '50' order by indexput").Select(Function(r) Val(r(0)) & " " & Val(r(1))))
+                    End Sub)
+    End Sub
 End Class
