@@ -222,7 +222,12 @@ Module Session
         Dim all As List(Of Control) = Controls(dialog).ToList()
         ' The file types, then the file name.
         Dim boxes() As ComboBox = all.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
-        boxes(0).SelectedIndex = type
+        If boxes(0).SelectedIndex <> type Then
+            boxes(0).SelectedIndex = type
+            ' Mono's dialog lists the folder again on a thread of its own, which fails if the dialog closes first.
+            Thread.Sleep(500)
+            Application.DoEvents()
+        End If
         boxes(1).Text = name
         Press(dialog, all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
     End Sub
