@@ -170,6 +170,21 @@ Public Class ProfileTests
                     End Sub)
     End Sub
 
+    ''' <summary>The profile with the alternative A1, pasted from the centre line (index 0), and the automatic alternative.</summary>
+    Private Shared Sub Alternatives()
+        Profile()
+        Session.Answer("Name of centerline alterntive", Sub(f)
+                                                            f.Controls.OfType(Of TextBox)().First().Text = "A1"
+                                                            f.DialogResult = DialogResult.OK
+                                                        End Sub)
+        Session.Click(RoadsVAList.ToolAlt.Items("newbutton"))
+        RoadsVAList.Sel3.SelectedIndex = 0
+        Session.Click(RoadsVAList.ToolAlt.Items("copybutton"))
+        RoadsVAList.Sel3.SelectedIndex = 4
+        Session.Click(RoadsVAList.ToolAlt.Items("pastebutton"))
+        Session.Click(RoadsVAList.ToolAlt.Items("Autobutton"))
+    End Sub
+
     ''' <summary>
     ''' A new alternative "A1" with the centre line's PVIs copied and pasted into it keeps them (index 1); the
     ''' automatic one (index 2) thins the ground profile to PVIs from (0, 100) to the road's end (178.54, 110).
@@ -177,17 +192,7 @@ Public Class ProfileTests
     <Fact>
     Public Sub AlternativesKeepThePastedDesignAndAutoDesignFollowsTheGround()
         Session.Run(Sub()
-                        Profile()
-                        Session.Answer("Name of centerline alterntive", Sub(f)
-                                                                            f.Controls.OfType(Of TextBox)().First().Text = "A1"
-                                                                            f.DialogResult = DialogResult.OK
-                                                                        End Sub)
-                        Session.Click(RoadsVAList.ToolAlt.Items("newbutton"))
-                        RoadsVAList.Sel3.SelectedIndex = 0
-                        Session.Click(RoadsVAList.ToolAlt.Items("copybutton"))
-                        RoadsVAList.Sel3.SelectedIndex = 4
-                        Session.Click(RoadsVAList.ToolAlt.Items("pastebutton"))
-                        Session.Click(RoadsVAList.ToolAlt.Items("Autobutton"))
+                        Alternatives()
                         Dim rows As IEnumerable(Of String) = Session.Rows(".rod", "select namea, indexalt, st, elevation from " & Globalvalue & "VerticalAlternatives order by indexalt, indexput").Select(Function(r) r(0) & " " & r(1) & " " & Val(r(2)) & " " & Math.Round(Val(r(3)), 3))
                         Assert.Equal({"A1 1 0 100", "A1 1 100 102", "A1 1 178.54 100.429", "AutoDesign 2 0 100"}, rows.Take(4))
                         Assert.Equal("AutoDesign 2 178.54 110", rows.Last())
@@ -314,18 +319,8 @@ Public Class ProfileTests
     <Fact>
     Public Sub AlternativeSetAsCenterLineThenEraseAndDeleteAll()
         Session.Run(Sub()
-                        Profile()
+                        Alternatives()
                         Dim r As String = Globalvalue
-                        Session.Answer("Name of centerline alterntive", Sub(f)
-                                                                            f.Controls.OfType(Of TextBox)().First().Text = "A1"
-                                                                            f.DialogResult = DialogResult.OK
-                                                                        End Sub)
-                        Session.Click(RoadsVAList.ToolAlt.Items("newbutton"))
-                        RoadsVAList.Sel3.SelectedIndex = 0
-                        Session.Click(RoadsVAList.ToolAlt.Items("copybutton"))
-                        RoadsVAList.Sel3.SelectedIndex = 4
-                        Session.Click(RoadsVAList.ToolAlt.Items("pastebutton"))
-                        Session.Click(RoadsVAList.ToolAlt.Items("Autobutton"))
                         Session.Click(RoadsVAList.ToolAlt.Items("setcenterline"))
                         Application.OpenForms.OfType(Of LongSetCenter)().First().okbutton.PerformClick()
                         Dim des As List(Of String) = Session.Rows(".rod", "select st, elevation from LONGDES where road = '" & r & "' order by indexput").Select(Function(x) Val(x(0)) & " " & Math.Round(Val(x(1)), 3)).ToList()
