@@ -222,13 +222,9 @@ Module Session
         Dim all As List(Of Control) = Controls(dialog).ToList()
         ' The file types, then the file name.
         Dim boxes() As ComboBox = all.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
-        If boxes(0).SelectedIndex <> type Then
-            boxes(0).SelectedIndex = type
-            ' Mono's dialog lists the folder again on a thread of its own, which fails if the dialog closes first.
-            Thread.Sleep(500)
-            Application.DoEvents()
-        End If
+        boxes(0).SelectedIndex = type
         boxes(1).Text = name
+        LetFolderList(dialog)
         Press(dialog, all.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
     End Sub
 
@@ -236,6 +232,13 @@ Module Session
     Function Controls(ByVal c As Control) As IEnumerable(Of Control)
         Return {c}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) Controls(k)))
     End Function
+
+    ''' <summary>Lets Mono's file dialog list its folder, which it does on a thread of its own that fails if the dialog has closed.</summary>
+    Private Sub LetFolderList(ByVal dialog As Form)
+        If Not Controls(dialog).Any(Function(c) c.GetType().Name = "MWFFileView") Then Exit Sub
+        Thread.Sleep(500)
+        Application.DoEvents()
+    End Sub
 
     ''' <summary>
     ''' Presses a dialog's button once the answer has returned, so that a box the press opens (a
@@ -319,6 +322,7 @@ Module Session
             Else
                 Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                 Unanswered.Add(f.Text & If(message Is Nothing, "", ": " & CStr(message.GetValue(f))))
+                LetFolderList(f)
                 f.Close()
             End If
         Next
