@@ -16,11 +16,16 @@ Public Class PipesTests
         Return Session.Rows(".pip", "select pipes_id from pipes_list where pipes_name = '" & name & "'").Single()(0)
     End Function
 
+    ''' <summary>A pipeline name of its own: the prefix and five random letters.</summary>
+    Private Shared Function UniqueName(ByVal prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 5)
+    End Function
+
     <Fact>
     Public Sub PipelinesListStoresNamesTypesAndNewIds()
         Session.Run(Sub()
-                        Dim a As String = NewPipeline("S" & Guid.NewGuid().ToString("N").Substring(0, 5), "Sewage")
-                        Dim b As String = NewPipeline("W" & Guid.NewGuid().ToString("N").Substring(0, 5), "Water Supply")
+                        Dim a As String = NewPipeline(UniqueName("S"), "Sewage")
+                        Dim b As String = NewPipeline(UniqueName("W"), "Water Supply")
                         Assert.Equal(Val(a) + 1, Val(b))
                         Assert.Equal({"0", "Round"}, Session.Rows(".pip", "select pipes_type, pipes_profile from pipes_list where pipes_id = " & a).Single())
                         Assert.Equal({"2", "Round"}, Session.Rows(".pip", "select pipes_type, pipes_profile from pipes_list where pipes_id = " & b).Single())
@@ -30,7 +35,7 @@ Public Class PipesTests
     <Fact>
     Public Sub ManholesReportGivesTheDepthsUnderTheGround()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, ground, il_lt, slope, diameter) values " &
                                         "(" & id & ", 'M2', 50, 102.5, '99.5', 1, 200), (" & id & ", 'M1', 0, 102, '100', null, 200)")
@@ -60,10 +65,17 @@ Public Class PipesTests
         Return h
     End Function
 
+    ''' <summary>A new sewage pipeline whose layout holds M1 (station 0 at 10, 10), M2 (50 at 40, 50) and M3 (150 at 100, 130); id gives its pipes_id.</summary>
+    Private Shared Function SewerM1M2M3(ByRef id As String) As Pipes_horizontalA
+        Dim name As String = UniqueName("S")
+        id = NewPipeline(name, "Sewage")
+        Return Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+    End Function
+
     <Fact>
     Public Sub LayoutApplyStoresTheManholesAndDrawsTheirBlocks()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
                         Assert.Equal({"M1 0 10 10", "M2 50 40 50", "M3 150 100 130"}, Session.Rows(".pip", "select manholes_name, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
@@ -85,7 +97,7 @@ Public Class PipesTests
     <Fact>
     Public Sub CrossingsFindTheDrawnLineAndItsClearanceOverThePipe()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, il_lt) values " &
                                         "(" & id & ", 'M1', 0, 10, 0, '99'), (" & id & ", 'M2', 100, 110, 0, '98')")
@@ -116,7 +128,7 @@ Public Class PipesTests
     End Sub
     ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
     Private Shared Function Sections(ByRef id As String, Optional ByVal type As String = "Sewage") As PipesSectionsAcad_frm
-        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+        Dim name As String = UniqueName("S")
         id = NewPipeline(name, type)
         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
                         "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
@@ -194,7 +206,7 @@ Public Class PipesTests
     <Fact>
     Public Sub PipeLengthsReportSumsThePipesOfEachDiameter()
         Session.Run(Sub()
-                        Dim id As String = NewPipeline("D" & Guid.NewGuid().ToString("N").Substring(0, 5), "Drainage")
+                        Dim id As String = NewPipeline(UniqueName("D"), "Drainage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, manholes_material) values " &
                                         "(" & id & ", 'M1', 0, 300, 'PVC'), (" & id & ", 'M2', 50, 200, 'PVC'), (" & id & ", 'M3', 150, 200, 'PVC'), (" & id & ", 'M4', 170, null, 'PVC')")
                         Session.Execute(904)
@@ -257,9 +269,8 @@ Public Class PipesTests
     <Fact>
     Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
-                        Dim id As String = NewPipeline(name, "Sewage")
-                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Dim id As String = Nothing
+                        Dim h As Pipes_horizontalA = SewerM1M2M3(id)
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
                         Session.Click(h.ToolPipes_Horizontal.Items("reverse"))
                         ' The manholes keep their names; the line runs from the last one, stations measured from it.
@@ -303,7 +314,7 @@ Public Class PipesTests
     <Fact>
     Public Sub ErasedPipelineGoesWithItsManholesOnOK()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
                         Session.Execute(900)
@@ -321,9 +332,8 @@ Public Class PipesTests
     <Fact>
     Public Sub LayoutDeleteRowAndClearAllLeaveTheirManholes()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
-                        Dim id As String = NewPipeline(name, "Sewage")
-                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Dim id As String = Nothing
+                        Dim h As Pipes_horizontalA = SewerM1M2M3(id)
                         Dim Manholes = Function() Session.Rows(".pip", "select manholes_name from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) r(0))
                         h.listmanholes.Row = 2
                         Session.Click(h.ToolPipes_Horizontal.Items("Delete"))
@@ -338,9 +348,7 @@ Public Class PipesTests
     <Fact>
     Public Sub LayoutShowsThePipelineAndGivesThePickedStation()
         Session.Run(Sub()
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
-                        NewPipeline(name, "Sewage")
-                        Dim h As Pipes_horizontalA = Layout(name, {"M1", "0", "10", "10"}, {"M2", "50", "40", "50"}, {"M3", "150", "100", "130"})
+                        Dim h As Pipes_horizontalA = SewerM1M2M3(Nothing)
                         Session.Click(h.ToolPipes_Horizontal.Items("Showe"))
                         Dim shown As Object = CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object).Last()
                         Assert.Equal({10.0, 10, 40, 50, 100, 130}, CType(shown.Coordinates, Double()))
@@ -375,7 +383,7 @@ Public Class PipesTests
         Session.Run(Sub()
                         Dim kept As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(kept)
-                        Dim name As String = "S" & Guid.NewGuid().ToString("N").Substring(0, 5)
+                        Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
                         Session.Execute(900)
@@ -486,7 +494,7 @@ Public Class PipesTests
         Session.Run(Sub()
                         ' Ground z = 100 + x / 10, design flat 101; another pipeline, not shown, from x = 50 to 75.
                         EarthworksTests.Surfaces(101, {0, -50, 100}, {200, -50, 120}, {200, 50, 120}, {0, 50, 100})
-                        Dim other As String = NewPipeline("S" & Guid.NewGuid().ToString("N").Substring(0, 5), "Sewage")
+                        Dim other As String = NewPipeline(UniqueName("S"), "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y) values (" & other & ", 'M1', 0, 50, 0), (" & other & ", 'M2', 25, 75, 0)")
                         Dim s As PipesSectionsAcad_frm = Sections(Nothing)
                         Session.Click(s.Tool_VerticalLeft.Items("GetTAll"))
