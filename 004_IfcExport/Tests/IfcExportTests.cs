@@ -29,7 +29,7 @@ namespace IfcExport.Tests
                 Exec(db, "INSERT INTO pipes_list (pipes_id, pipes_name, pipes_type) VALUES (@p0, @p1, @p2)", 1, "P1", 0);
                 string insert = "INSERT INTO manholes (pipes_id, manholes_id, manholes_name, manholes_x, manholes_y, manholes_st, il_lt, il_rt, slope, diameter, size, height, ground, Type, wall_thick, manholes_material, manhole_IL, azimut, angleRotate)"
                     + " VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17, @p18)";
-                Exec(db, insert, 1, 1, "M2", 1030.0, 2040.0, 50.0, "99.5", "0.2", 1.0, 0.3, "140", 2.5, 102.0, "Sewer", 0.02, "PVC", "99", "", "");
+                Exec(db, insert, 1, 1, "M2", 1000.0, 2040.0, 50.0, "99.5", "0.2", 1.0, 0.3, "140", 2.5, 102.0, "Sewer", 0.02, "PVC", "99", "", "");
                 Exec(db, insert, 1, 2, "M1", 1000.0, 2000.0, 0.0, "100", "0.5", null, null, "140/160", 2.0, 102.0, "Sewer", null, null, "", "0.5", "0");
             }
             if (surface)
@@ -101,6 +101,10 @@ namespace IfcExport.Tests
             }
             Assert.Contains(lines, l => l.Contains("'Pipeline P1','Pipeline - Sewage'"));
             Assert.Equal(4, lines.Count(l => l.Contains("IFCBUILDINGELEMENTPROXY("))); // the pipe, two manholes, the surface
+            // The pipe runs due north: its first ring lies 0.15 around M1's (1000, 2000, 100.5).
+            var ring = lines.SkipWhile(l => !l.Contains("'Pipe segment'")).Where(l => l.Contains("IFCCARTESIANPOINT")).Take(24)
+                .Select(l => Regex.Match(l, @"\(\((.*)\)\)").Groups[1].Value.Split(',').Select(double.Parse).ToArray());
+            Assert.All(ring, p => Assert.Equal(0.15, Math.Sqrt(Math.Pow(p[0] - 1000, 2) + Math.Pow(p[1] - 2000, 2) + Math.Pow(p[2] - 100.5, 2)), 2));
             Assert.Contains(lines, l => l.Contains("'Surface','Surface'"));
         }
 
@@ -170,7 +174,7 @@ namespace IfcExport.Tests
             Assert.Equal(new[] { "100", "99" }, line.Manholes.Select(m => m.Z));
             Pipe pipe = line.Pipes.Single();
             Assert.Equal(("1000", "2000", "100.5"), (pipe.LocationBegin.X, pipe.LocationBegin.Y, pipe.LocationBegin.Z));
-            Assert.Equal(("1030", "2040", "99.5"), (pipe.LocationEnd.X, pipe.LocationEnd.Y, pipe.LocationEnd.Z));
+            Assert.Equal(("1000", "2040", "99.5"), (pipe.LocationEnd.X, pipe.LocationEnd.Y, pipe.LocationEnd.Z));
             Assert.Equal(("50", "0.3", "1", "PVC"), (pipe.Length, pipe.Diameter, pipe.Slope, pipe.Material));
         }
     }

@@ -1730,10 +1730,10 @@ namespace IfcExport
             double c = (x1 - x0) / Math.Sqrt((x1 - x0) * (x1 - x0) + (y1 - y0) * (y1 - y0));
             double s = Math.Sign(y1 - y0) * Math.Sqrt(1 - c * c);
             
-            // cosGamma is dz over the 3D length, and sinGamma takes the sign of dx. For a level
-            // pipe, cosGamma is 0 and sinGamma is ±1.
+            // cosGamma is dz over the 3D length, and sinGamma, the plan length over it, is never
+            // negative. For a level pipe, cosGamma is 0 and sinGamma is 1.
             double cosGamma = (z1 - z0) / Math.Sqrt((x1 - x0) * (x1 - x0) + (y1 - y0) * (y1 - y0) + (z1 - z0) * (z1 - z0));
-            double sinGamma = Math.Sign(x1 - x0) * Math.Sqrt(1 - cosGamma * cosGamma);
+            double sinGamma = Math.Sqrt(1 - cosGamma * cosGamma);
 
             double deltaAngle = 2 * Math.PI / num;
             for (int i = 0; i < num; ++i)
