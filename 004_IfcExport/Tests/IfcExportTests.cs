@@ -29,7 +29,7 @@ namespace IfcExport.Tests
                 Exec(db, "INSERT INTO pipes_list (pipes_id, pipes_name, pipes_type) VALUES (@p0, @p1, @p2)", 1, "P1", 0);
                 string insert = "INSERT INTO manholes (pipes_id, manholes_id, manholes_name, manholes_x, manholes_y, manholes_st, il_lt, il_rt, slope, diameter, size, height, ground, Type, wall_thick, manholes_material, manhole_IL, azimut, angleRotate)"
                     + " VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17, @p18)";
-                Exec(db, insert, 1, 1, "M2", 1000.0, 2040.0, 50.0, "99.5", "0.2", 1.0, 0.3, "140", 2.5, 102.0, "Sewer", 0.02, "PVC", "99", "", "");
+                Exec(db, insert, 1, 1, "M2", 1000.0, 2040.0, 50.0, "99.5", "0.2", 1.0, 0.3, "*140", 2.5, 102.0, "Sewer", 0.02, "PVC", "99", "", "");
                 Exec(db, insert, 1, 2, "M1", 1000.0, 2000.0, 0.0, "100", "0.5", null, null, "140/160", 2.0, 102.0, "Sewer", null, null, "", "0.5", "0");
             }
             if (surface)

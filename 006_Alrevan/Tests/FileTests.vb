@@ -194,11 +194,17 @@ Public Class FileTests
                         ChooseFile("", xml)
                         Session.Execute(136)
                         Assert.Contains("<Faces", File.ReadAllText(xml))
+                        ' A sewer whose round manholes carry their sizes as the sections form stores them ("*100").
+                        Session.Sql(".pip", "insert into pipes_list (pipes_id, pipes_name, pipes_type) values (2, 'SX', 0)")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_x, manholes_y, manholes_st, il_lt, diameter, size) values " &
+                                        "(2, 'A1', 100, 100, 0, '103', 200, '*100'), (2, 'A2', 130, 140, 50, '102.5', 200, '*100'), (2, 'A3', 130, 200, 110, '102', 200, '*125')")
                         Session.Execute(135)
                         Dim ifc As String = Path.Combine(AppPath, "project.ifc")
                         ChooseFile("", ifc)
                         Session.Panel(Of ExportToIfc_frm)().cmdExport.PerformClick()
                         Assert.StartsWith("ISO-10303-21", File.ReadAllText(ifc))
+                        Dim lines() As String = File.ReadAllLines(ifc)
+                        Assert.Equal({3, 2}, {lines.Count(Function(l) l.Contains("'Manhole'")), lines.Count(Function(l) l.Contains("'Pipe segment'"))})
                     End Sub)
     End Sub
 

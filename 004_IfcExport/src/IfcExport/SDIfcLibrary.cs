@@ -522,7 +522,7 @@ namespace IfcExport
             else
             {
                 circularManHole = true; // our manhole is cylinder
-                manHoleSize = Convert.ToDouble(mh.Size);
+                manHoleSize = Convert.ToDouble(mh.Size.TrimStart('*'));
             }
 
             if (!circularManHole)
