@@ -218,11 +218,13 @@ Public Class TopoTests
     Public Sub PickModeAddsThePickedPoints()
         Session.Run(Sub()
                         TopoPoints({10, 20, 30})
+                        ' Without automatic names a new point takes the counter's value.
+                        globalcounter = 70
                         AcadStub.Input.Add(New Double() {7, 8, 0})
                         surfaceFrm.ModeBox.SelectedIndex = 1
                         WaitCad()
                         surfaceFrm.ModeBox.SelectedIndex = 0
-                        Assert.Equal(2, MyTopo.Tpontslist.Where(Function(p) p.x = "7.000" AndAlso p.y = "8.000").Count() + Names().Length)
+                        Assert.StartsWith("70 7.000 8.000 ", Names().Last())
                     End Sub)
     End Sub
 

@@ -281,7 +281,7 @@ Module AcadFunctions
         While GetPoint("Pick point:", px, py)
             Dim r As New AcadWorkerReturnArgument
             r.parentControl = parentControl : r.operationType = AcadOperationType.acadPickModeCoordinates
-            r.sender = sender : r.pointName = ""
+            r.sender = sender : r.pointName = If(sender = 1, designselect(), toposelect())
             ReDim r.point(2) : r.point(0) = px : r.point(1) = py : r.point(2) = NoHeight
             Report(r)
         End While
