@@ -130,6 +130,7 @@ Public Class TopoTests
     <Fact>
     Public Sub BlockRotationComesBackFromTheDrawing()
         Session.Run(Sub()
+                        FileTests.NewProject()
                         TopoPoints({10, 20, 30})
                         Dim p As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(p)
@@ -143,6 +144,9 @@ Public Class TopoTests
                         Try
                             Toolbar("Update")
                             Assert.Equal("45", surfaceFrm.CoorListTopo.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "P1").SubItems(5).Text)
+                            ' File › Save writes it into the .tco, columns 77-85.
+                            Session.Execute(102)
+                            Assert.Equal("45", Mid(File.ReadAllLines(Session.ProjectFile(".tco")).Single(Function(l) l.StartsWith("P1 ")), 77).Trim())
                         Finally
                             acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
                             p.Topo_Blocks_Mode = blocks

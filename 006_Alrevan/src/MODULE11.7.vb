@@ -209,6 +209,9 @@ errt1:
                 tsudab = angle * 180 / 3.14159265359
                 tstr = findn & " " & findx & " " & findY & " " & findh & "  " & gCOD & " " & tsudab & " "
                 Coorlist.Items(index) = New ListViewItem(New String() {findn, findx, findY, findh, gCOD, tsudab})
+                ' The angle also goes into the points list behind the row, which File › Save writes.
+                Dim pts As List(Of MyTopo.TDpoints) = If(surfaceFrm.CurrentUsedSurface = GlobalEnums.SurfacesType.Design, Dpontslist, Tpontslist)
+                Dim pt As MyTopo.TDpoints = pts(index) : pt.angle = tsudab : pts(index) = pt
             End If
             index += 1
         End While
