@@ -158,21 +158,33 @@ Public Class TopoTests
     <Fact>
     Public Sub ScanOfNamesFindsThePointsNameText()
         Session.Run(Sub()
-                        TopoPoints({10, 20, 30})
-                        ' The name P1 drawn beside its point on the names layer, turned 90 degrees.
-                        Dim f As String = Path.Combine(AppPath, "name.dxf")
-                        File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES", "0", "TEXT", "8", layersNamesGlobal(LayersName("Topopointsnames")), "10", "11", "20", "21", "30", "0", "40", "1", "1", "P1", "50", "90", "0", "ENDSEC", "0", "EOF"})
-                        acadapp.ActiveDocument.Import(f, New Double() {0, 0, 0}, 1)
-                        Try
-                            Toolbar("FilterNames")
-                            Dim row As String = File.ReadAllLines(Session.ProjectFile(".tco2")).Single()
-                            ' From column 60: the name's X, Y and rotation.
-                            Assert.Equal({"|", "11", "21", "90"}, row.Substring(59).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Take(4))
-                        Finally
-                            acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
-                            ' The scan leaves the file's lines in the list in place of the points' rows.
-                            TopoPoints()
-                        End Try
+                        For Each s As String In {"Topo", "Design"}
+                            Session.Execute(If(s = "Topo", 300, 400))
+                            Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                            Toolbar("Clearall")
+                            ' N1 (20, 30) and N2 (60, 35) typed into the list: Enter on the last row adds a blank one after it.
+                            For Each p() As String In {New String() {"N1", "20", "30"}, New String() {"N2", "60", "35"}}
+                                surfaceFrm.CoordealName.Text = p(0) : surfaceFrm.CoordealX.Text = p(1) : surfaceFrm.CoordealY.Text = p(2)
+                                Press(surfaceFrm.CoordealY, Keys.Enter)
+                            Next
+                            ' Their names drawn beside them on the names layer, turned 90 and 45 degrees.
+                            Dim text = Function(n As String, x As String, y As String, r As String) {"0", "TEXT", "8", layersNamesGlobal(LayersName(s & "pointsnames")), "10", x, "20", y, "30", "0", "40", "1", "1", n, "50", r}
+                            Dim f As String = Path.Combine(AppPath, "name.dxf")
+                            File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES"}.Concat(text("N1", "21", "31", "90")).Concat(text("N2", "61.5", "36", "45")).Concat({"0", "ENDSEC", "0", "EOF"}))
+                            acadapp.ActiveDocument.Import(f, New Double() {0, 0, 0}, 1)
+                            Try
+                                Toolbar("FilterNames")
+                                ' The point's line (columns 1-59), then from column 60 its name's X, Y and rotation and its height label's (none).
+                                Assert.Equal({"N1 20 30 | 21 31 90 0 0 0", "N2 60 35 | 61.5 36 45 0 0 0"}, File.ReadAllLines(Session.ProjectFile(If(s = "Topo", ".tco2", ".dco2"))).Select(Function(l) String.Join(" ", l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))))
+                            Finally
+                                For i As Integer = 1 To 2
+                                    acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
+                                Next
+                                ' The scan leaves the file's lines in the list in place of the points' rows.
+                                Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                                Toolbar("Clearall")
+                            End Try
+                        Next
                     End Sub)
     End Sub
 

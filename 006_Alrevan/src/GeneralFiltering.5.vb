@@ -67,14 +67,15 @@ Partial Module GeneralFiltering
                 dd = surfaceFrm.CoorListTopo
             Case SurfacesType.Design
                 fileName = ".dco2"
+                dd = surfaceFrm.CoorListDesign
         End Select
 
         FileClose(1)
         FileOpen(1, project & fileName, OpenMode.Output)
-        ' Starts at 1 because item 0 is the blank entry that the reload below puts first.
-        For x = 1 To dd.items.count - 1
-            If dd.Items(x).ToString <> "" Then
+        For x = 0 To dd.items.count - 1
+            If dd.Items(x).Text <> "" Then
                 Call coor_find(dd.Items(x))
+                lineText = "" : StrFromTDPoint(If(currentSurfaceType = SurfacesType.Design, Dpontslist, Tpontslist)(x), lineText)
 
                 Call MakeWindowByPointAndDist(findX, findY, distncode, windowMin, windowMax)
 
