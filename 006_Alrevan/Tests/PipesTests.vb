@@ -95,6 +95,23 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub LayoutPickModeNamesAndStationsThePickedManholes()
+        Session.Run(Sub()
+                        Dim name As String = UniqueName("S")
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Dim h As Pipes_horizontalA = Layout(name)
+                        AcadStub.Input.Clear()
+                        AcadStub.Input.Add(New Double() {100, 100, 0}, New Double() {130, 140, 0}, New Double() {190, 220, 0})
+                        h.modebox.SelectedIndex = 2
+                        EarthworksTests.Settle()
+                        h.okbutton.PerformClick()
+                        ' Named MN and the next numbers; stations 0, 50 and 50 + 100.
+                        Dim rows As List(Of String()) = Session.Rows(".pip", "select manholes_coor, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st")
+                        Dim n As Integer = Val(Mid(rows(0)(0), 3))
+                        Assert.Equal({"MN" & n & " 0 100 100", "MN" & n + 1 & " 50 130 140", "MN" & n + 2 & " 150 190 220"}, rows.Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub CrossingsFindTheDrawnLineAndItsClearanceOverThePipe()
         Session.Run(Sub()
                         Dim name As String = UniqueName("S")

@@ -143,7 +143,7 @@ Module AcadFunctions
         End While
     End Sub
 
-    ''' <summary>Pick mode of the grids (roads, pipelines): each point goes to the grid's row.</summary>
+    ''' <summary>Pick mode of the grids (roads, pipelines): each point goes to the grid's row, named MN and the next manhole number unless nonameFlag.</summary>
     Public Sub a14pickmodegrid(ByVal parentControl As ParentControlType, ByRef lastx As Double, ByRef lasty As Double, ByVal prompt1 As String, ByVal prompt2 As String, ByRef closePoly As Boolean, ByVal nonameFlag As Boolean, ByVal userFlag As Short)
         Dim px, py As Double, first As Boolean = True
         While GetPoint(If(first, prompt1, prompt2), px, py, Not first, lastx, lasty)
@@ -152,6 +152,7 @@ Module AcadFunctions
             r.parentControl = parentControl : r.operationType = AcadOperationType.a14pickmodegrid
             r.lastx = px : r.lasty = py : r.userFlag = userFlag
             ReDim r.pn(2) : r.pn(0) = px : r.pn(1) = py
+            If Not nonameFlag Then r.pointName = "MN" & MNcount : MNcount += 1
             Report(r)
             first = False
         End While

@@ -170,7 +170,7 @@ L0:
         If last > 0 Then ip_lastx = ROADS.PortVal(IPGrid.get_TextMatrix(last, 1)) : ip_lasty = ROADS.PortVal(IPGrid.get_TextMatrix(last, 2))
         RestoreACADWindow(100)
         If modebox.SelectedIndex = 2 Then
-            AcadCommands.AcadCommnadsMode.CommandPickModeGrid(AcadCommands.ParentControlType.roadsHorizontal, ip_lastx, ip_lasty, CShort(Insertion.CheckState), "Pick point/Set/(Esc)nd:", "S", False, False, 0)
+            AcadCommands.AcadCommnadsMode.CommandPickModeGrid(AcadCommands.ParentControlType.roadsHorizontal, ip_lastx, ip_lasty, CShort(Insertion.CheckState), "Pick point/Set/(Esc)nd:", "S", False, True, 0)
         Else
             AcadCommands.AcadCommnadsMode.CommandLocateModeGrid(AcadCommands.ParentControlType.roadsHorizontal, ip_lastx, ip_lasty, CShort(Insertion.CheckState), "Pick point/Set/(Esc)nd:", "S", 0)
         End If
