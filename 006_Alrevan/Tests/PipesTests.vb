@@ -112,6 +112,20 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub ComputeWaterCoordinatesPutsADesignPointAtEveryStationInterval()
+        Session.Run(Sub()
+                        Dim name As String = UniqueName("W")
+                        Dim id As String = NewPipeline(name, "Water Supply")
+                        Session.Sql(".pip", "update pipes_list set DistBetweenStations = 25 where pipes_id = " & id)
+                        Session.Execute(400)
+                        Dim h As Pipes_horizontalA = Layout(name, {"W1", "0", "0", "0"}, {"W2", "100", "80", "60"})
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
+                        Session.Click(h.ToolPipes_Horizontal.Items("Compute"))
+                        ' Every 25 m of the 100 m from (0,0) to (80,60).
+                        Assert.Equal({"0 0", "20 15", "40 30", "60 45", "80 60"}, Dpontslist.Skip(Dpontslist.Count - 5).Select(Function(p) Val(p.x) & " " & Val(p.y)))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub CrossingsFindTheDrawnLineAndItsClearanceOverThePipe()
         Session.Run(Sub()
                         Dim name As String = UniqueName("S")

@@ -202,6 +202,7 @@ Partial Friend Class Pipes_horizontalA
         Dim c As Short
         Dim startMN As Single
         Dim stationFromDB As Single
+        Dim stDisplay As GlobalStructures.StationsDisplayParams
         Dim elevationSETGRDC As Single
         Dim Filelang As GeneralParameters.Parameters
         porom = Trim(Combo1.Text)
@@ -219,6 +220,7 @@ Partial Friend Class Pipes_horizontalA
             pomp = rs("pipes_id").Value
         End If
         rs.Close()
+        PipelinesDB.GetStationDisplayParams(porom, stDisplay) : stationFromDB = stDisplay.DistBetweenStation
         l = pipes.pipesdb.CreateQueryDef("", "select pipes_id,manholes_name,manholes_st,diameter,manholes_x,manholes_y,manholes_ele FROM manholes WHERE pipes_id=" & pomp & " ORDER BY manholes_st ASC")
         rs = l.OpenRecordset
         If rs.RecordCount = 0 Then
