@@ -157,12 +157,12 @@ Public Class PipesTests
                         Assert.Equal({"40", "97", "-1.6", "W", "0.5"}, Session.Rows(".pip", "select station, i_l, round(dh, 2), type, cross_min from crossings where pipes_id = " & id).Single())
                     End Sub)
     End Sub
-    ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
-    Private Shared Function Sections(ByRef id As String, Optional ByVal type As String = "Sewage") As PipesSectionsAcad_frm
+    ''' <summary>A new sewer of manholes M1, M2, M3 at stations 0, 50, 100 (x, x + 50, x + 100 on y = 0) over the ground 102.30, 101.80, 101.00, M1's invert 100.00, open in the Sections form.</summary>
+    Private Shared Function Sections(ByRef id As String, Optional ByVal type As String = "Sewage", Optional ByVal x As Integer = 10) As PipesSectionsAcad_frm
         Dim name As String = UniqueName("S")
         id = NewPipeline(name, type)
         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, manholes_x, manholes_y, ground, il_lt) values " &
-                        "(" & id & ", 'M1', 0, 10, 0, 102.3, '100'), (" & id & ", 'M2', 50, 60, 0, 101.8, null), (" & id & ", 'M3', 100, 110, 0, 101, null)")
+                        "(" & id & ", 'M1', 0, " & x & ", 0, 102.3, '100'), (" & id & ", 'M2', 50, " & x + 50 & ", 0, 101.8, null), (" & id & ", 'M3', 100, " & x + 100 & ", 0, 101, null)")
         Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
         ' The form reads the pipelines when it opens: one left open by a failed test is left by its Exit first.
         If isPipesSectionsFormLoad Then s.btnExit.PerformClick()
@@ -189,7 +189,8 @@ Public Class PipesTests
     Public Sub SectionsCarryTheSlopesDownToInvertsDepthsAndSizes()
         Session.Run(Sub()
                         Dim id As String = Nothing
-                        Dim s As PipesSectionsAcad_frm = Sections(id)
+                        ' No surface under the pipeline: Apply, then leaving the form, keeps the manholes' ground.
+                        Dim s As PipesSectionsAcad_frm = Sections(id, , 100010)
                         Dim g As SDFGrid.SDFlexGrid = s.listmanholes
                         SlopesDown(g)
                         Assert.Equal({100, 99.5, 99}, Enumerable.Range(1, 3).Select(Function(r) Math.Round(Val(g.get_TextMatrix(r, 4)), 3)))
@@ -197,8 +198,8 @@ Public Class PipesTests
                         ' Size: the round manhole of each depth (to 2 m 100, to 3 m 125).
                         Session.Click(s.Toolbar_Vertical_Right.Items("S"))
                         s.btnOk.PerformClick()
-                        Assert.Equal({"100 *125", "99.5 *125", "99 *100"}, Session.Rows(".pip", "select il_lt, size from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
                         s.btnExit.PerformClick()
+                        Assert.Equal({"100 *125 102.3", "99.5 *125 101.8", "99 *100 101"}, Session.Rows(".pip", "select il_lt, size, ground from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
     <Fact>

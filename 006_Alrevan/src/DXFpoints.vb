@@ -1787,8 +1787,8 @@ erro_roterr:
             Select Case surfaceType
                 Case GlobalEnums.SurfacesType.Topography
                     ReturnHeight = GetHeightDll3(ObjptrTopo, x, y, 1, 0, 10.0#)
-                    If ReturnHeight = -99999.99 Then ReturnHeight = Level2B(x, y, 0)
-                    If ReturnHeight <> -99999.99 Then ReturnHeight = ReturnHeight / 100 + lh
+                    If CStr(ReturnHeight) = -99999.99 Then ReturnHeight = Level2B(x, y, 0)
+                    If CStr(ReturnHeight) <> -99999.99 Then ReturnHeight = ReturnHeight / 100 + lh
                     Return ReturnHeight
 
                 Case GlobalEnums.SurfacesType.Design

@@ -177,7 +177,7 @@ Module PipesSections
                 w.AddNew()
                 w.Fields("pipes_id").Value = id
                 w.Fields(If(kind = "Design", "station", "ground_station")).Value = Math.Round(s, 3)
-                w.Fields(If(kind = "Design", "elevation", "ground_elevation")).Value = If(h = -99999.99 Or h = 0, -5000, h)
+                w.Fields(If(kind = "Design", "elevation", "ground_elevation")).Value = If(h = -99999.99F Or h = 0, -5000, h)
                 w.Fields("indexput").Value = GetVerticaltopo
                 w.Update()
                 GetVerticaltopo += 1
