@@ -94,6 +94,18 @@ Public Class ProfileTests
     Public Sub DesignedSlopeAddsAPointAtTheGradeFromTheLastOne()
         Session.Run(Sub()
                         Dim d As SDFGrid.SDFlexGrid = Profile()
+                        ' Slope "a" is no number: "Wrong data", then Exit, and no point is added.
+                        Session.Answer("Define designed slope", Sub(f)
+                                                                    CType(f, RoadVerticalSlopesA).SlopeText.Text = "a"
+                                                                    CType(f, RoadVerticalSlopesA).ToText.Text = "250"
+                                                                    Session.Answer(AppVerName, Sub(m)
+                                                                                                   m.DialogResult = DialogResult.OK
+                                                                                                   Session.Press(f, CType(f, RoadVerticalSlopesA).Exitbutton)
+                                                                                               End Sub)
+                                                                    Session.Press(f, CType(f, RoadVerticalSlopesA).okbutton)
+                                                                End Sub)
+                        Session.Click(Longtdu.ToolbarDES.Items("Ucs"))
+                        Assert.Equal("", d.get_TextMatrix(4, 1))
                         Session.Answer("Define designed slope", Sub(f)
                                                                     CType(f, RoadVerticalSlopesA).SlopeText.Text = "-1"
                                                                     CType(f, RoadVerticalSlopesA).ToText.Text = "190"

@@ -28,13 +28,13 @@ Public Class RoadsTests
                     End Sub)
     End Sub
 
-    ''' <summary>A new road with the IPs (0,0), (100,0) radius 50 with the clothoids given, (100,100), computed in its pane.</summary>
+    ''' <summary>A new road with the IPs (0,0), (100,0) radius 50 with the clothoids given, (100,100), and the blank row the pane keeps last, computed in its pane.</summary>
     Friend Shared Function Alignment(ByVal clothoid As String) As CenterA
         Dim road() As String = NewRoad()
         Session.Execute(701)
         Dim c As CenterA = Session.Panel(Of CenterA)()
         c.Roadselect.SelectedIndex = c.Roadselect.Items.IndexOf(road(1))
-        c.IPGrid.Rows = 4
+        c.IPGrid.Rows = 5
         Dim ips()() As String = {New String() {"A", "0", "0", "", "", ""}, New String() {"B", "100", "0", "50", clothoid, clothoid}, New String() {"C", "100", "100", "", "", ""}}
         For r As Integer = 1 To 3
             For k As Integer = 0 To 5

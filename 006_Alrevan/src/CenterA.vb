@@ -66,7 +66,7 @@ L0:
         n = 0
         ReDim nm(IPGrid.Rows), X(IPGrid.Rows), Y(IPGrid.Rows), r(IPGrid.Rows), clo(IPGrid.Rows), clo2(IPGrid.Rows)
         For i As Integer = 1 To IPGrid.Rows - 1
-            If IsNumeric(ConvertPoint(IPGrid.get_TextMatrix(i, 1))) And IsNumeric(ConvertPoint(IPGrid.get_TextMatrix(i, 2))) Then
+            If IsNumeric(IPGrid.get_TextMatrix(i, 1)) And IsNumeric(IPGrid.get_TextMatrix(i, 2)) Then
                 n += 1
                 nm(n) = IPGrid.get_TextMatrix(i, 0)
                 If nm(n) = "" Then nm(n) = "IP" & n

@@ -37,7 +37,7 @@ Partial Module ROADS
     ''' <summary>The value of a grid cell as a number, or Nothing when the cell is empty or not a number.</summary>
     Private Function CellNum(ByRef g As Object, ByVal r As Integer, ByVal c As Integer) As Double?
         Dim t As String = Trim(g.get_TextMatrix(r, c) & "")
-        If t = "" OrElse Not IsNumeric(ConvertPoint(t)) Then Return Nothing
+        If t = "" OrElse Not IsNumeric(t) Then Return Nothing
         Return CDbl(ConvertPoint(t))
     End Function
 
@@ -200,7 +200,7 @@ e:
 
     ''' <summary>A slope as it is stored: the number with two decimals, "" for none.</summary>
     Public Function xsectslopes(ByVal s As String) As String
-        If Trim(s) = "" OrElse Not IsNumeric(ConvertPoint(s)) Then Return ""
+        If Trim(s) = "" OrElse Not IsNumeric(s) Then Return ""
         Return makestring(Math.Round(CDbl(ConvertPoint(s)), 2), False)
     End Function
 

@@ -18,7 +18,7 @@ Partial Friend Class RoadSectiFind
             For r As Integer = 1 To .Rows - 1
                 If String.Compare(Trim(.get_TextMatrix(r, 1) & ""), t, True) = 0 Then found = r : Exit For
             Next
-            If found = 0 AndAlso IsNumeric(ConvertPoint(t)) Then
+            If found = 0 AndAlso IsNumeric(t) Then
                 For r As Integer = 1 To .Rows - 1
                     Dim s As String = Trim(.get_TextMatrix(r, 2) & "")
                     If s <> "" AndAlso MyCsng(ConvertPoint(s)) >= MyCsng(ConvertPoint(t)) Then found = r : Exit For

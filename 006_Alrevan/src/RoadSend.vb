@@ -92,7 +92,7 @@ Partial Friend Class RoadSend
             Dim rows As New List(Of Object())
             Dim v As String = vall
             Do While Not rs.EOF
-                If Trim(rs.Fields("st").Value & "") = src Or (IsNumeric(ConvertPoint(rs.Fields("st").Value & "")) AndAlso MyCsng(ConvertPoint(rs.Fields("st").Value & "")) = MyCsng(ConvertPoint(src))) Then
+                If Trim(rs.Fields("st").Value & "") = src Or (IsNumeric(rs.Fields("st").Value & "") AndAlso MyCsng(ConvertPoint(rs.Fields("st").Value & "")) = MyCsng(ConvertPoint(src))) Then
                     Dim a(rs.Fields.Count - 1) As Object
                     For f As Integer = 0 To rs.Fields.Count - 1
                         a(f) = rs.Fields(f).Value

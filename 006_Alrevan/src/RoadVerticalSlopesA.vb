@@ -15,7 +15,7 @@ Partial Friend Class RoadVerticalSlopesA
     End Sub
 
     Private Sub okbutton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles okbutton.Click
-        If Not IsNumeric(ConvertPoint(SlopeText.Text)) Or Not IsNumeric(ConvertPoint(ToText.Text)) Then
+        If Not IsNumeric(SlopeText.Text) Or Not IsNumeric(ToText.Text) Then
             MsgBox("Wrong data", MsgBoxStyle.Exclamation, AppVerName)
             Exit Sub
         End If

@@ -54,7 +54,7 @@ L0:
         qd.Parameters("pRoad").Value = Road
         rs = qd.OpenRecordset()
         Do While Not rs.EOF
-            If IsNumeric(ConvertPoint(rs.Fields("st").Value & "")) Then
+            If IsNumeric(rs.Fields("st").Value & "") Then
                 np += 1
                 ReDim Preserve pst(np), pel(np), ptt(np)
                 pst(np) = ROADS.PortVal(rs.Fields("st").Value) : pel(np) = ROADS.PortVal(rs.Fields("elevation").Value) : ptt(np) = ROADS.PortVal(rs.Fields("tt").Value & "")

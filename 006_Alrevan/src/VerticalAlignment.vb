@@ -54,7 +54,7 @@ Module VerticalAlignment
             Dim l As New SortedDictionary(Of Single, Single)
             Do While Not rs.EOF
                 Dim inv As String = Trim(rs.Fields("Invert").Value & "")
-                If inv <> "" AndAlso IsNumeric(ConvertPoint(inv)) Then l(MyCsng(rs.Fields("st").Value & "")) = MyCsng(ConvertPoint(inv))
+                If inv <> "" AndAlso IsNumeric(inv) Then l(MyCsng(rs.Fields("st").Value & "")) = MyCsng(ConvertPoint(inv))
                 rs.MoveNext()
             Loop
             ReDim s(l.Count), e(l.Count)
