@@ -1004,7 +1004,7 @@ report1:
 
             A1 = EleDH
             ' A null or -1 in field 2 sets EleDH to 0.
-            If Not IsDBNull(Locrs.Fields(2).value) And Locrs.Fields(2).value <> -1 Then
+            If Not IsDBNull(Locrs.Fields(2).value) AndAlso Locrs.Fields(2).value <> -1 Then
                 EleDH = CShort(Locrs.Fields(2).value)
             Else
                 EleDH = CShort(0)

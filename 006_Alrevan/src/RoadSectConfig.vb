@@ -64,6 +64,7 @@ Partial Friend Class RoadSectConfig
                 rs.AddNew()
                 rs.Fields("st").Value = CStr(CSng(s)) ' as the section tables write and find it (trim(st) = "50")
                 rs.Fields("name").Value = makestring(s, False)
+                rs.Fields("hide1").Value = ""
                 rs.Fields("indexput").Value = 0
                 rs.Fields("UpdateSect").Value = True
                 rs.Update()
