@@ -142,7 +142,6 @@ Public Class RoadsTests
     Public Sub ToolFitsTheHandComputedSegments(ByVal id As Integer, ByVal entities As String, ByVal answers As String, ByVal expected As String)
         Session.Run(Sub()
                         Dim t As String = Tool(id, entities, answers)
-                        IO.File.AppendAllText("/tmp/out.txt", id & " " & t & " // " & String.Join("/", Session.Unanswered) & vbLf)
                         Assert.Equal(expected, t)
                     End Sub)
     End Sub
