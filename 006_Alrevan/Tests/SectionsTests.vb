@@ -99,8 +99,9 @@ Public Class SectionsTests
                         Assert.Equal({"50.00", "50.00", "0.00", "160.00", "50.00", "1000.00", "4000.00"}, rows(1))
                         Assert.Equal({"Total", "1000.00", "4000.00"}, rows(2))
                         Session.Click(e.ToolRoadRbt.Items("Reportb"))
-                        ' The detailed report (.rd4): the section at 50 with its fill and cut areas.
+                        ' The detailed report (.rd4): the sections at 0 and 50, that at 50 with its fill and cut areas.
                         Dim rd4() As String = File.ReadAllLines(project & ".rd4")
+                        Assert.Contains("|Section No':0.00  St :0         |", rd4)
                         Assert.Contains("|Section No':50.00  St :50       |", rd4)
                         Assert.Contains(rd4, Function(l) l.StartsWith(" 0.00       160.00 "))
                     End Sub)

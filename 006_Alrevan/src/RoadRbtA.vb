@@ -634,7 +634,7 @@ report:
             Locg.Close()
             Locg = Nothing
 
-            For i = 1 To UBound(SL1)
+            For i = 0 To UBound(SL1)
                 If SL1(i) = 2 Then
                     NAME = Space(89)
                     A5 = Stations(i)
