@@ -94,7 +94,7 @@ Public Class GeometryTests
     <Fact>
     Public Sub TransformationMovesThePointsOntoTheNewSystemAndClearClearsIt()
         Session.Run(Sub()
-                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {50, 0, 100})
+                        TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {50, 0, -999})
                         Session.Execute(1008)
                         Dim t As TransformA = Session.Panel(Of TransformA)()
                         t.Topo.Checked = True
@@ -104,7 +104,7 @@ Public Class GeometryTests
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         t.okbutton.PerformClick()
                         Dim p As MyTopo.TDpoints = MyTopo.Tpontslist.First(Function(k) k.name = "P3")
-                        Assert.Equal({"10.000", "60.000"}, {p.x, p.y})
+                        Assert.Equal({"10.000", "60.000", ""}, {p.x, p.y, p.z})
                         Session.Click(t.Deleteb)
                         Assert.Equal({"", "", ""}, {t.start1.Text, t.Op1x.Text, t.Np2y.Text})
                     End Sub)

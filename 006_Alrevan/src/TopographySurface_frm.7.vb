@@ -462,7 +462,7 @@ er:
                 If findh <> -5000 Then
                     tempstr = makeC(findh)
                 Else
-                    tempstr = ""
+                    tempstr = "-999"
                 End If
 
                 UpdatePointsListAndCoorList(i, findn, xnew, ynew, CSng(tempstr), gCOD)
