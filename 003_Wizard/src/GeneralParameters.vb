@@ -108,7 +108,7 @@ Public Class GeneralParameters
         <VBFixedArray(4)> Dim Tcla() As contourslayertype
         <VBFixedArray(4)> Dim Dcla() As contourslayertype
         Dim Autoc As Short
-        Dim fromc As Short
+        Dim fromc As Integer
         Dim ewgrba As Short
         Dim ewgrtba As Short
         Dim xst As Short

@@ -65,14 +65,14 @@ Public Class FileTests
     Public Sub ConfigurationRestartsThePointNamesAfterTheNumberGiven()
         Session.Run(Sub()
                         Session.Answer(" System scale", Sub(f)
-                                           DirectCast(f, Config).fromc.Text = "57"
+                                           DirectCast(f, Config).fromc.Text = "40000"
                                            DirectCast(f, Config).okbutton.PerformClick()
                                        End Sub)
                         Session.Execute(113)
                         Dim p As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(p)
-                        Assert.Equal(58, CInt(globalcounter))
-                        Assert.Equal("58", Trim(p.fromc))
+                        Assert.Equal(40001, CInt(globalcounter))
+                        Assert.Equal("40001", Trim(p.fromc))
                         Assert.Equal(0, CInt(globalauto))
                     End Sub)
     End Sub

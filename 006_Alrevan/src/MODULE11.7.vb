@@ -99,7 +99,7 @@ err_printstart:
     End Sub
 
     Sub setnewauto(ByVal A As String)
-        Dim tvau As Short
+        Dim tvau As Integer
         Dim parms As GeneralParameters.Parameters
         GlobalParams.generalParam.readparameters(parms)
         ' Val("57") gives 57, so counter 58 is stored and automatic numbering is turned off. Input
