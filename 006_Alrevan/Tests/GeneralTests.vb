@@ -71,7 +71,7 @@ Public Class GeneralTests
                     End Sub)
     End Sub
 
-    ''' <summary>J056: the grid of the 20 by 20 topography: 401 nodes a side, its base level the lowest point + 250.</summary>
+    ''' <summary>J056: the grid of the 20 by 20 topography: 401 nodes a side, its base level the lowest point + 250; 4 points in each surface.</summary>
     <Fact>
     Public Sub ProjectParametersShowTheSurfacesGrid()
         Session.Run(Sub()
@@ -80,6 +80,8 @@ Public Class GeneralTests
                         Dim v As List(Of String) = Session.Panel(Of PparamA)().Values.Items.Cast(Of String).ToList()
                         Assert.Contains("Grid nodes X    401", v)
                         Assert.Contains("Base level      350", v)
+                        Assert.Contains("Topo. points    4", v)
+                        Assert.Contains("Design points   4", v)
                     End Sub)
     End Sub
 
