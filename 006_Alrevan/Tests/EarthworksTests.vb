@@ -163,11 +163,11 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J185: Clear border brings back the Extents, so Apply covers the whole 20 by 20 surface (cut and fill 100 each); Locate table draws the report on EWtable.</summary>
+    ''' <summary>J185: Clear border brings back the Extents, so Apply covers the whole 30 by 30 surface, flat at 100 under a design at 101 (every node fills: fill 900 over 900 m2); Locate table draws the report on EWtable.</summary>
     <Fact>
     Public Sub GeneralClearBorderReportsTheExtentsAndLocatesTheTable()
         Session.Run(Sub()
-                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Surfaces(101, {0, 0, 100}, {30, 0, 100}, {30, 30, 100}, {0, 30, 100})
                         Session.Execute(500)
                         Dim g As EwgenA = Session.Panel(Of EwgenA)()
                         AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5}, New Double() {15, 15})
@@ -177,9 +177,8 @@ Public Class EarthworksTests
                         Session.Click(g.Eraseg)
                         Assert.Equal({"Extents"}, g.Coorlist.Items.Cast(Of String))
                         g.reportbutton.PerformClick()
-                        Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(2).Select(Function(t) Val(t)).ToArray()
-                        Assert.Equal(100.0, v(0), 2.0)
-                        Assert.Equal(100.0, v(1), 2.0)
+                        Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
+                        Assert.Equal({0.0, 900.0, 0.0, 900.0}, v)
                         AcadStub.Input.Add(New Double() {100, 0})
                         Session.Click(g.Locate)
                         Assert.Contains("General earthworks", Entities("EWtable", "TEXT").Select(Function(t) t("1").Trim()))

@@ -99,7 +99,7 @@ Partial Module eworks
         ' cells going down, then the bottom cells going back left.
         If temp1 = convertstring("Extents", phead.lang) Then
             With ewborders
-                ReDim .points(2 * Nx + 2 * ny)
+                ReDim .points(2 * Nx + 2 * ny + 1)
                 Dim maxx, maxy, ii, jj As Integer
 
                 For y = 0 To ny
