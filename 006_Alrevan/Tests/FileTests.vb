@@ -36,7 +36,18 @@ Public Class FileTests
     <Fact>
     Public Sub NewProjectIsMadeFromThePrototypeFiles()
         Session.Run(Sub()
-                        Dim name As String = NewProject()
+                        ' The project before had both surfaces: the new project, and it opened again (unsaved), has neither.
+                        Dim name As String = Nothing
+                        For Each open As Boolean In {False, True}
+                            EarthworksTests.Surfaces(53, {0, 0, 50}, {60, 0, 50}, {60, 60, 50}, {0, 60, 50})
+                            If open Then OpenProject(name) Else name = NewProject()
+                            Session.Execute(404)
+                            Dim s As TsectA = Session.Panel(Of TsectA)()
+                            s.StepBox.Text = "30"
+                            AcadStub.Input.Add(New Double() {0, 30, 0}, New Double() {60, 30, 0})
+                            s.PickLine.PerformClick()
+                            Assert.Equal("30.00  -  -", CStr(s.Heights.Items(1)))
+                        Next
                         Assert.Equal(name, trueproject.Replace("\", "/"))
                         For Each ext As String In {".prj", ".cap", ".par", ".pr1", ".pip", ".bor", ".scl", ".dpl", ".rod"}
                             Assert.Equal(File.ReadAllBytes(Path.Combine(AppPath, "prototype" & ext)), File.ReadAllBytes(name & ext))

@@ -67,6 +67,9 @@ Partial Friend Class ew
             ' The grid values are zeroed here, matching what open_sub reads from the .par file.
             di = 0 : dj = 0 : Nx = 0 : ny = 0 : lx = 0 : ly = 0
             lh = 0
+            ' A new project has no surfaces: those of the project before are released.
+            If ObjptrTopo <> 0 Then DestroyDll3(ObjptrTopo) : ObjptrTopo = 0
+            If ObjptrDesign <> 0 Then DestroyDll3(ObjptrDesign) : ObjptrDesign = 0
             'read parameters from parameter file
             Dim p As GeneralParameters.Parameters = Nothing
             GlobalParams.generalParam.readparameters(p)
@@ -315,15 +318,10 @@ Partial Friend Class ew
             surfaceFrm.InitFormData(GlobalEnums.SurfacesType.Topography, False)
 
 
+            ' Any previous topography object is destroyed and its handle set to 0, so 0 always
+            ' means no object is loaded; both .cor and .tri must exist for a new one to be built.
+            If ObjptrTopo <> 0 Then DestroyDll3(ObjptrTopo) : ObjptrTopo = 0
             If Dir(project & ".cor", vbNormal) <> "" And Dir(project & ".tri", vbNormal) <> "" Then
-
-                ' Any previous topography object is destroyed and its handle set to 0 before a new
-                ' one is created, so 0 always means no object is loaded; both .cor and .tri must
-                ' exist for a new one to be built.
-                If ObjptrTopo <> 0 Then
-                    DestroyDll3(ObjptrTopo)
-                    ObjptrTopo = 0
-                End If
                 ObjptrTopo = CreateDll3()
                 PntrTopo = LoadDataAndCreateCellsDll3(ObjptrTopo, project & ".cor", project & ".tri")
             End If
@@ -331,6 +329,7 @@ Partial Friend Class ew
             ' The design object and every per-road point object are released here whether or not
             ' design files exist; a new design object is built only when both .dor and .dri are
             ' present.
+            If ObjptrDesign <> 0 Then DestroyDll3(ObjptrDesign) : ObjptrDesign = 0
             If ObjptrRoad <> 0 Then
                 DestroyDll3(ObjptrRoad)
                 ObjptrRoad = 0
@@ -341,10 +340,6 @@ Partial Friend Class ew
                 End If
             End If
             If Dir(project & ".dor", vbNormal) <> "" And Dir(project & ".dri", vbNormal) <> "" Then
-                If ObjptrDesign <> 0 Then
-                    DestroyDll3(ObjptrDesign)
-                    ObjptrDesign = 0
-                End If
                 ObjptrDesign = CreateDll3()
                 PntrDesign = LoadDataAndCreateCellsDll3(ObjptrDesign, project & ".dor", project & ".dri")
             End If
