@@ -22,7 +22,10 @@ Public Class HelpTests
     <Fact>
     Public Sub LicenseSettingsStoreTheNetworkLicenceAndShowItAgain()
         Session.Run(Sub()
-                        Dim lic As String = Path.Combine(AppPath, "server.lic")
+                        ' The licence file chosen on the server, as the Open button gives it.
+                        Dim lic As String = Path.Combine(AppPath, "licsrv", "AlreVan 10.lic")
+                        Directory.CreateDirectory(Path.GetDirectoryName(lic))
+                        File.WriteAllText(lic, "licence")
                         Session.Answer("License settings", Sub(f)
                                                                DirectCast(f, LicenseSettings).Network.PerformClick()
                                                                DirectCast(f, LicenseSettings).NetPath.Text = lic
@@ -31,10 +34,12 @@ Public Class HelpTests
                         Session.Execute(1600)
                         Assert.Equal("True", Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\AlreVan\License\Network", "Network", Nothing))
                         Assert.Equal(lic, Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\AlreVan\License\Network Path", "Network Path", Nothing))
+                        Assert.Equal(lic, FindCivilLicPath(False))
                         Dim shown As String = Nothing
                         Session.Answer("License settings", Sub(f)
                                                                shown = If(DirectCast(f, LicenseSettings).Network.Checked, DirectCast(f, LicenseSettings).NetPath.Text, "")
-                                                               DirectCast(f, LicenseSettings).Exitbutton.PerformClick()
+                                                               DirectCast(f, LicenseSettings).Local.PerformClick()
+                                                               DirectCast(f, LicenseSettings).okbutton.PerformClick()
                                                            End Sub)
                         Session.Execute(1600)
                         Assert.Equal(lic, shown)

@@ -18,14 +18,14 @@ Partial Module LicenseMainTrialActivation
     Public mainTrialActivation As New TrialActivation()
 
     ''' <summary>
-    ''' The licence file: the network path chosen in the licence settings when the network licence
-    ''' is on, else the file in the data folder. DirExists tells whether its folder exists; the
+    ''' The licence file: the network path chosen in the licence settings (its folder or the file)
+    ''' when the network licence is on, else the file in the data folder. DirExists tells whether its folder exists; the
     ''' result is "" when the file is not there.
     ''' </summary>
     Public Function FindCivilLicPath(ByRef DirExists As Boolean) As String
         Dim folder As String = MODULE11.AppPath
         Try
-            Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\AlreVan\License")
+            Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\AlreVan\License\Network")
             If key IsNot Nothing AndAlso CStr(key.GetValue("Network", "False")) = "True" Then
                 Dim netKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\AlreVan\License\Network Path")
                 If netKey IsNot Nothing AndAlso CStr(netKey.GetValue("Network Path", "")) <> "" Then folder = CStr(netKey.GetValue("Network Path"))
@@ -33,7 +33,7 @@ Partial Module LicenseMainTrialActivation
         Catch ex As Exception
         End Try
         DirExists = System.IO.Directory.Exists(folder)
-        Dim file As String = System.IO.Path.Combine(folder.TrimEnd("\"c, "/"c), LIC_FILE)
+        Dim file As String = If(System.IO.File.Exists(folder), folder, System.IO.Path.Combine(folder.TrimEnd("\"c, "/"c), LIC_FILE))
         If System.IO.File.Exists(file) Then Return file
         Logger.LogInfo("No licence file at " & file)
         Return ""
