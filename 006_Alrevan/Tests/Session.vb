@@ -193,6 +193,8 @@ Module Session
     ''' caption begins with title. Other dialogs are closed unanswered (Cancel).
     ''' </summary>
     Sub Answer(ByVal title As String, ByVal answer As Action(Of Form))
+        ' A dialog hidden now is a new question when shown again, even if no look saw it hidden.
+        seen.RemoveAll(Function(f) Not f.Visible)
         answers.Add(New KeyValuePair(Of String, Action(Of Form))(title, answer))
     End Sub
 
