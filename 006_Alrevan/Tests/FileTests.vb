@@ -107,8 +107,14 @@ Public Class FileTests
     <Fact>
     Public Sub SaveAsInThe2016FormatAsksTheDrawingFormat()
         Session.Run(Sub()
-                        NewProject()
+                        Dim current As String = NewProject()
                         Dim name As String = Path.Combine(AppPath, "copy" & Guid.NewGuid().ToString("N").Substring(0, 6))
+                        ' The prototype is refused even when its overwrite would be accepted.
+                        ChooseFile("Save as project", Path.Combine(AppPath, "prototype.prj"))
+                        Session.Answer("Save", Sub(f) f.DialogResult = DialogResult.Yes)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Execute(103)
+                        Assert.Equal(current, trueproject.Replace("\", "/"))
                         ChooseFile("Save as project", name & ".prj", 1)
                         Session.Answer("", Sub(f)
                                                DirectCast(f, MessageForm).opt3.Checked = True
@@ -152,9 +158,11 @@ Public Class FileTests
         Session.Run(Sub()
                         Dim old As String = NewProject()
                         Dim current As String = NewProject()
+                        ChooseFile("Delete project", Path.Combine(AppPath, "prototype.prj"))
                         ChooseFile("Delete project", old & ".prj")
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Execute(104)
+                        Assert.True(File.Exists(Path.Combine(AppPath, "prototype.prj")))
                         Assert.False(File.Exists(old & ".prj"))
                         Assert.False(File.Exists(old & ".rod"))
                         Assert.False(File.Exists(old & ".pip"))
@@ -170,12 +178,13 @@ Public Class FileTests
                         Session.Execute(105)
                         Dim other As String = Path.Combine(AppPath, "unzip")
                         Directory.CreateDirectory(other)
-                        File.Move(name & ".zip", Path.Combine(other, Path.GetFileName(name) & ".zip"))
-                        ChooseFile("Extract from zip", Path.Combine(other, Path.GetFileName(name) & ".zip"))
+                        ' An archive named otherwise than its project: the project is the one .prj unpacked beside it.
+                        File.Move(name & ".zip", Path.Combine(other, "x.zip"))
+                        ChooseFile("Extract from zip", Path.Combine(other, "x.zip"))
                         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
                         Session.Execute(108)
                         Assert.True(File.Exists(Path.Combine(other, Path.GetFileName(name) & ".prj")))
-                        Assert.Equal(Path.Combine(other, Path.GetFileName(name)), trueproject)
+                        Assert.Equal(Path.Combine(other, Path.GetFileName(name)), trueproject.Replace("\", "/"))
                     End Sub)
     End Sub
 

@@ -35,7 +35,7 @@ reSaveAs:
         If System.IO.File.Exists(true2project & ".prj") Then
             ' The built-in noname and prototype projects can never be overwritten; the dialog
             ' opens again.
-            If UCase(true2project) = UCase(AppPath & "\noname") Or UCase(true2project) = UCase(AppPath & "\prototype") Then
+            If UCase(Replace(true2project, "/", "\")) = UCase(Replace(AppPath, "/", "\") & "\noname") Or UCase(Replace(true2project, "/", "\")) = UCase(Replace(AppPath, "/", "\") & "\prototype") Then
                 MsgBox(convertstring("Can't overwrite system's projects ('NONAME' , 'PROTOTYPE'), access denied", sett.lang), MsgBoxStyle.Information, convertstring("Attention!", sett.lang))
                 GoTo reSaveAs
             Else

@@ -310,9 +310,9 @@ noerror:
             Dim len_ As Short
 
             len_ = 1
-            ' This walks back from the end of file1 to the last backslash. For "C:\a\proj" the
-            ' loop stops at len_ = 4 and projPath becomes "C:\a".
-            While Mid(file1, Len(file1) - len_, 1) <> "\"
+            ' This walks back from the end of file1 to the last backslash or slash. For "C:\a\proj"
+            ' the loop stops at len_ = 4 and projPath becomes "C:\a".
+            While Mid(file1, Len(file1) - len_, 1) <> "\" And Mid(file1, Len(file1) - len_, 1) <> "/"
                 len_ = len_ + 1
             End While
 

@@ -215,7 +215,7 @@ grp1:
         lastDirect = VB.Left(lastFileName, Len(lastFileName) - GetDir(lastFileName) - 1)
         newproject = cut_point(OpenFileDialog1.FileName)
         ' The names are compared in upper case, so "NoName" and "NONAME" are both refused.
-        If UCase(newproject) = UCase(AppPath & "\noname") Or UCase(newproject) = UCase(AppPath & "\prototype") Then
+        If UCase(Replace(newproject, "/", "\")) = UCase(Replace(AppPath, "/", "\") & "\noname") Or UCase(Replace(newproject, "/", "\")) = UCase(Replace(AppPath, "/", "\") & "\prototype") Then
             MsgBox(convertstring("Can't delete system's projects ('NONAME' , 'PROTOTYPE'), access denied", parameters.lang), MsgBoxStyle.Information, convertstring("Attention!", parameters.lang))
             GoTo grp1
         End If
