@@ -318,9 +318,13 @@ Partial Friend Class ew
             surfaceFrm.InitFormData(GlobalEnums.SurfacesType.Topography, False)
 
 
-            ' Any previous topography object is destroyed and its handle set to 0, so 0 always
-            ' means no object is loaded; both .cor and .tri must exist for a new one to be built.
-            If ObjptrTopo <> 0 Then DestroyDll3(ObjptrTopo) : ObjptrTopo = 0
+            ' Any previous topography object is destroyed and its handle set to 0 before a new
+            ' one is created, so 0 always means no object is loaded; both .cor and .tri must
+            ' exist for a new one to be built.
+            If ObjptrTopo <> 0 Then
+                DestroyDll3(ObjptrTopo)
+                ObjptrTopo = 0
+            End If
             If Dir(project & ".cor", vbNormal) <> "" And Dir(project & ".tri", vbNormal) <> "" Then
                 ObjptrTopo = CreateDll3()
                 PntrTopo = LoadDataAndCreateCellsDll3(ObjptrTopo, project & ".cor", project & ".tri")
@@ -329,7 +333,6 @@ Partial Friend Class ew
             ' The design object and every per-road point object are released here whether or not
             ' design files exist; a new design object is built only when both .dor and .dri are
             ' present.
-            If ObjptrDesign <> 0 Then DestroyDll3(ObjptrDesign) : ObjptrDesign = 0
             If ObjptrRoad <> 0 Then
                 DestroyDll3(ObjptrRoad)
                 ObjptrRoad = 0
@@ -338,6 +341,10 @@ Partial Friend Class ew
                         DestroyDll3(ObjectRoadPoints.PointToRoad(ii))
                     Next
                 End If
+            End If
+            If ObjptrDesign <> 0 Then
+                DestroyDll3(ObjptrDesign)
+                ObjptrDesign = 0
             End If
             If Dir(project & ".dor", vbNormal) <> "" And Dir(project & ".dri", vbNormal) <> "" Then
                 ObjptrDesign = CreateDll3()
