@@ -200,6 +200,11 @@ Public Class PipesTests
                         s.btnOk.PerformClick()
                         s.btnExit.PerformClick()
                         Assert.Equal({"100 *125 102.3", "99.5 *125 101.8", "99 *100 101"}, Session.Rows(".pip", "select il_lt, size, ground from manholes where pipes_id = " & id & " order by manholes_st").Select(Function(r) String.Join(" ", r)))
+                        ' Nor is a design taken: Get design leaves gaps (-5000) every 10 m.
+                        s = Sections(id, , 100010)
+                        Session.Click(s.toolbarVerticalLeft.Items("GetD"))
+                        s.btnExit.PerformClick()
+                        Assert.Equal({"-5000"}, Session.Rows(".pip", "select distinct elevation from designed_ground where pipes_id = " & id).Select(Function(r) r(0)))
                     End Sub)
     End Sub
     <Fact>

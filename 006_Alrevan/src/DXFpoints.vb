@@ -1801,7 +1801,7 @@ erro_roterr:
                             ReturnHeight = GetHeightDll3(ObjptrDesign, x, y, 0, 0, 10.0#)
 
                             If ReturnHeight = 0 Or CStr(ReturnHeight) = -99999.99 Then ReturnHeight = Level2B(x, y, 1)
-                            If ReturnHeight <> -99999.99 Then ReturnHeight = ReturnHeight / 100 + lh
+                            If CStr(ReturnHeight) <> -99999.99 Then ReturnHeight = ReturnHeight / 100 + lh
                         End If
                     End If
                     Return ReturnHeight
