@@ -443,6 +443,8 @@ Public Class PipesTests
     <Fact>
     Public Sub SelectedPolylineBecomesTheDesignLine()
         Session.Run(Sub()
+                        ' A ground under the pipeline (Apply draws the profile only with one).
+                        EarthworksTests.Surfaces(101, {0, -50, 100}, {200, -50, 120}, {200, 50, 120}, {0, 50, 100})
                         Dim s As PipesSectionsAcad_frm = Sections(Nothing)
                         Dim Design = Function() CType(s.docPs.ModelSpace, IEnumerable).Cast(Of Object).Where(Function(e) UCase(e.Layer) = "VEREDIT").ToList()
                         ' Slopes -1%, then Apply draws the design line from the grid.
