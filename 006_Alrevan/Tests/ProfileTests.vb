@@ -230,7 +230,11 @@ Public Class ProfileTests
                     End Sub)
     End Sub
 
-    ''' <summary>Wall init from 0 to 20 every 10, top 3 above and base 1 under the ground (0, 100)-(20, 102): the wall data saved.</summary>
+    ''' <summary>
+    ''' Wall init from 0 to 40, top 2 above and base 1 under the ground (0, 50)-(40, 52): interval 0 is
+    ''' refused; every 15 m, the last step short, the wall data is saved, though the wall's drawing
+    ''' left the progress bar at 100.
+    ''' </summary>
     <Fact>
     Public Sub WallInitSetsTheWallAboveAndUnderTheGround()
         Session.Run(Sub()
@@ -239,14 +243,22 @@ Public Class ProfileTests
                         RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
                         Dim g As SDFGrid.SDFlexGrid = Longtdu.sdflexExist
                         g.Rows = 4
-                        g.set_TextMatrix(1, 1, "0") : g.set_TextMatrix(1, 2, "100") : g.set_TextMatrix(2, 1, "20") : g.set_TextMatrix(2, 2, "102")
+                        g.set_TextMatrix(1, 1, "0") : g.set_TextMatrix(1, 2, "50") : g.set_TextMatrix(2, 1, "40") : g.set_TextMatrix(2, 2, "52")
+                        Dim message As String = Nothing
                         Session.Answer(" Wall init", Sub(f)
                                                          Dim d As Wallinit = CType(f, Wallinit)
-                                                         d.txtFrom.Text = "0" : d.txtTo.Text = "20" : d.txtInterval.Text = "10" : d.txtHeight.Text = "3" : d.txtDepth.Text = "1"
+                                                         d.txtFrom.Text = "0" : d.txtTo.Text = "40" : d.txtInterval.Text = "0" : d.txtHeight.Text = "2" : d.txtDepth.Text = "1"
+                                                         Session.Answer(AppVerName, Sub(m)
+                                                                                        message = CStr(m.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m))
+                                                                                        m.DialogResult = DialogResult.OK
+                                                                                        d.txtInterval.Text = "15"
+                                                                                        Session.Press(f, d.okbutton)
+                                                                                    End Sub)
                                                          Session.Press(f, d.okbutton)
                                                      End Sub)
                         Session.Click(RoadsVAList.toolbarWallVert.Items("Init"))
-                        Assert.Equal({"0 103 99", "10 104 100", "20 105 101"}, Session.Rows(".rod", "select st, walltop, wallbase from walldata where road = '" & w(0) & "' order by indexput").Select(Function(r) String.Join(" ", r.Select(Function(v) Val(v)))))
+                        Assert.Equal("Missing or wrong data", message)
+                        Assert.Equal({"0 52 49", "15 52.75 49.75", "30 53.5 50.5", "40 54 51"}, Session.Rows(".rod", "select st, walltop, wallbase from walldata where road = '" & w(0) & "' order by indexput").Select(Function(r) String.Join(" ", r.Select(Function(v) Val(v)))))
                     End Sub)
     End Sub
 

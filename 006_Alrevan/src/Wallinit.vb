@@ -64,6 +64,8 @@ Friend Class Wallinit
         End With
         Fillnum10(Longtdu.sdflexWallData)
         RoadsVAList.UpdateWall()
+        ' UpdateWallData steps the bar on from 0, as after a wall chosen in the box (ShowWall leaves it at 100).
+        ew.ProgressBar.Value = 0
         RoadsVAList.UpdateWallData(RoadsVAList.cmbWallSelect.Text)
         RoadsVAList.ShowWall()
         Me.Close()
