@@ -88,7 +88,7 @@ Module Session
         Directory.CreateDirectory(Path.Combine(dir, "Log"))
         For Each f As String In Directory.GetFiles(Session.Bin)
             Dim n As String = Path.GetFileName(f)
-            If n.StartsWith("prototype.") OrElse n = "NONAME.tran" OrElse n.EndsWith(".prt") Then File.Copy(f, Path.Combine(dir, n))
+            If n.StartsWith("prototype.") OrElse n = "NONAME.tran" OrElse n.EndsWith(".prt", StringComparison.OrdinalIgnoreCase) Then File.Copy(f, Path.Combine(dir, n))
         Next
         ' The drawing program the setup wizard chose (the shipped settings name none).
         Dim settings As String = Path.Combine(dir, "prototype.pr1")
