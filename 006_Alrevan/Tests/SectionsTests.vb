@@ -103,7 +103,16 @@ Public Class SectionsTests
                         Dim rd4() As String = File.ReadAllLines(project & ".rd4")
                         Assert.Contains("|Section No':0.00  St :0         |", rd4)
                         Assert.Contains("|Section No':50.00  St :50       |", rd4)
-                        Assert.Contains(rd4, Function(l) l.StartsWith(" 0.00       160.00 "))
+                        ' Its table in the frame and captions of ROADSEW4.PRT, each value in its cell.
+                        Dim at As Integer = Array.IndexOf(rd4, "|Section No':50.00  St :50       |")
+                        Dim frame As String = "+" & String.Concat(Enumerable.Repeat("----------+", 8))
+                        Assert.Equal({frame, "|Areas                |Left side slopes     |Designed G.L.        |Existing G.L.        |", frame,
+                                      "|Fill area |Cut area  |Fill slope|Cut slope |Elevation |Offset    |Elevation |Offset    |", frame}, rd4.Skip(at + 1).Take(5))
+                        Assert.Equal("|0.00      |160.00    |1:0       |1:0       |          |          |    105.00|-20.000   |", rd4(at + 6))
+                        Assert.StartsWith("|Stripping            |Right side slopes    |", rd4(at + 8))
+                        Assert.StartsWith("|Width     |Area      |Fill slope|Cut slope |", rd4(at + 10))
+                        Assert.StartsWith("|40.00     |0.00      |1:0       |1:0       |", rd4(at + 12))
+                        Assert.Equal(frame, rd4(at + 13))
                     End Sub)
     End Sub
 
