@@ -107,6 +107,36 @@ Public Class SectionsTests
                     End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Two roads of DesignedSections ticked in Select roads are reported together in .rdall: each road's table (fill 1000,
+    ''' cut 4000 as above), then their total volumes, fill 2000, cut 8000, and "****"; a road picked in the box after is alone again.
+    ''' </summary>
+    <Fact>
+    Public Sub RoadEarthworksOfTheRoadsTickedInSelectRoadsAddUpInTheTotals()
+        Session.Run(Sub()
+                        DesignedSections() : DesignedSections()
+                        Dim r() As String = Session.Rows(".rod", "select RoadName from roadslist order by indexput").Select(Function(x) x(0)).ToArray()
+                        Session.Execute(705)
+                        Dim e As RoadEarthworks_frm = Session.Panel(Of RoadEarthworks_frm)()
+                        e.Selectbut.PerformClick()
+                        Dim l As CheckedListBox = Global.Alrevan.My.MyProject.Forms.RoadRepTag.RoadsList
+                        l.SetItemChecked(l.Items.Count - 2, True) : l.SetItemChecked(l.Items.Count - 1, True)
+                        e.okbutton.PerformClick()
+                        Dim all() As String = File.ReadAllLines(project & ".rdall")
+                        Assert.Equal(r.Skip(r.Length - 2), all.Where(Function(t) r.Contains(t)))
+                        Assert.Equal(2, all.Count(Function(t) t.StartsWith("|Total ") AndAlso t.EndsWith("1000.00|     4000.00|")))
+                        Dim v As String = all(Array.IndexOf(all, "Total volumes") + 4)
+                        Assert.Equal({"2000.00", "8000.00"}, {Mid(v, 2, 10).Trim(), Mid(v, 26, 10).Trim()})
+                        Assert.Equal("****", all.Last())
+                        Session.Click(e.ToolRoadRbt.Items("Reportb")) ' neither hangs nor fails for several roads
+                        Session.Click(e.ToolRoadRbt.Items("summarize"))
+                        e.Roadselect.SelectedIndex = e.Roadselect.Items.Count - 2
+                        Assert.True(e.SectionsList.Enabled)
+                        e.okbutton.PerformClick()
+                        Assert.Equal({r.Last()}, File.ReadAllLines(project & ".rd3").Where(Function(t) r.Contains(t)))
+                    End Sub)
+    End Sub
+
     ''' <summary>A design layer added in Section layers is stored with the road and offered when a table is chosen.</summary>
     <Fact>
     Public Sub SectionLayersAddsALayerToTheRoad()
