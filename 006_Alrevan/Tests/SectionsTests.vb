@@ -98,6 +98,8 @@ Public Class SectionsTests
                         Assert.Equal({"0.00", "0.00", "40.00", "0.00", "0.00", "0.00", "0.00"}, rows(0))
                         Assert.Equal({"50.00", "50.00", "0.00", "160.00", "50.00", "1000.00", "4000.00"}, rows(1))
                         Assert.Equal({"Total", "1000.00", "4000.00"}, rows(2))
+                        ' The table's lines, header and total too, as wide as its frame.
+                        Assert.All(File.ReadAllLines(project & ".rd3").Where(Function(l) l.StartsWith("|") OrElse l.StartsWith("+")), Sub(l) Assert.Equal(80, l.Length))
                         Session.Click(e.ToolRoadRbt.Items("Reportb"))
                         ' The detailed report (.rd4): the sections at 0 and 50, that at 50 with its fill and cut areas.
                         Dim rd4() As String = File.ReadAllLines(project & ".rd4")

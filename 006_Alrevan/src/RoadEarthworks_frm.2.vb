@@ -143,7 +143,7 @@ Partial Friend Class RoadEarthworks_frm
         PrintLine(f, convertstring("Cross earthworks", cPara.lang) & "  (" & convertstring("stripping", cPara.lang) & ": " & stfill.Text & " / " & stcut.Text & ")")
         Dim line As String = "+--------+----------+----------+----------+----------+------------+------------+"
         PrintLine(f, line)
-        PrintLine(f, "|Section |Station   |Fill area |Cut area  |Length    |Fill vol.  |Cut vol.    |")
+        PrintLine(f, "|Section |Station   |Fill area |Cut area  |Length    |Fill vol.   |Cut vol.    |")
         PrintLine(f, line)
         For j As Integer = 1 To n
             GetSectallData(Road, ysect(j), A1, A2, A3, A6, Casse, A4, db, A15, A16, 0)
@@ -165,7 +165,7 @@ Partial Friend Class RoadEarthworks_frm
             lastF = fl : lastC = c : lastSF = sF : lastSC = sC
         Next
         PrintLine(f, line)
-        PrintLine(f, "|Total" & Space(50) & "|" & makestring(fill).PadLeft(12) & "|" & makestring(cut).PadLeft(12) & "|")
+        PrintLine(f, "|Total" & Space(47) & "|" & makestring(fill).PadLeft(12) & "|" & makestring(cut).PadLeft(12) & "|")
         PrintLine(f, line)
         PrintLine(f, convertstring("Stripping", cPara.lang) & ":  " & makestring(stripF) & " (fill)  " & makestring(stripC) & " (cut)")
         PrintLine(f, "***")
