@@ -51,12 +51,17 @@ namespace AutoCADControl
                 try
                 {
                     // A non-zero id stored from an earlier run is killed before a new instance is
-                    // created, so each control owns at most one helper process. A process that has
-                    // already exited throws, and that is only logged.
+                    // created, if that process is still AutoCAD, so each control owns at most one
+                    // helper process. A process that has already exited throws, and that is only
+                    // logged.
                     acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                     if (acadPipesProcessId != 0)
                     {
-                        Process.GetProcessById((int)acadPipesProcessId).Kill();
+                        using (Process pipesProcess = Process.GetProcessById((int)acadPipesProcessId))
+                        {
+                            if (string.Equals(pipesProcess.ProcessName, "acad", StringComparison.OrdinalIgnoreCase))
+                                pipesProcess.Kill();
+                        }
                     }
                 }
                 catch (Exception ex)
@@ -198,7 +203,11 @@ namespace AutoCADControl
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
                         {
-                            Process.GetProcessById((int)acadPipesProcessId).Kill();
+                            using (Process pipesProcess = Process.GetProcessById((int)acadPipesProcessId))
+                            {
+                                if (string.Equals(pipesProcess.ProcessName, "ZWCAD", StringComparison.OrdinalIgnoreCase))
+                                    pipesProcess.Kill();
+                            }
                         }
                     }
                     catch (Exception ex)
