@@ -80,7 +80,9 @@ namespace AutoCADControl
 
           // 调用getEntity方法选择实体
 
-                AcadApp.ActiveDocument.Utility.GetEntity(obj, Value, msg);
+                AcadApp.ActiveDocument.Utility.GetEntity(ref obj, ref pickPoint, msg);
+
+                SelectObj = obj;
 
             }
 
