@@ -68,7 +68,11 @@ namespace AutoCADControl
                         // lookup or kill is only logged, and the start goes on.
                         acadMainProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Main);
                         if (acadMainProcessId != 0)
-                            Process.GetProcessById((int)acadMainProcessId).Kill();
+                        {
+                            Process acadMainProcess = Process.GetProcessById((int)acadMainProcessId);
+                            if (string.Equals(acadMainProcess.ProcessName, "acad", StringComparison.OrdinalIgnoreCase))
+                                acadMainProcess.Kill();
+                        }
                     }
                     catch (Exception)
                     {
@@ -78,7 +82,11 @@ namespace AutoCADControl
                     {
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
-                            Process.GetProcessById((int)acadPipesProcessId).Kill();
+                        {
+                            Process acadPipesProcess = Process.GetProcessById((int)acadPipesProcessId);
+                            if (string.Equals(acadPipesProcess.ProcessName, "acad", StringComparison.OrdinalIgnoreCase))
+                                acadPipesProcess.Kill();
+                        }
                     }
                     catch (Exception)
                     {
@@ -243,7 +251,11 @@ namespace AutoCADControl
                     {
                         acadMainProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Main);
                         if (acadMainProcessId != 0)
-                            Process.GetProcessById((int)acadMainProcessId).Kill();
+                        {
+                            Process acadMainProcess = Process.GetProcessById((int)acadMainProcessId);
+                            if (string.Equals(acadMainProcess.ProcessName, "ZWCAD", StringComparison.OrdinalIgnoreCase))
+                                acadMainProcess.Kill();
+                        }
                     }
                     catch (Exception)
                     {
@@ -253,7 +265,11 @@ namespace AutoCADControl
                     {
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
-                            Process.GetProcessById((int)acadPipesProcessId).Kill();
+                        {
+                            Process acadPipesProcess = Process.GetProcessById((int)acadPipesProcessId);
+                            if (string.Equals(acadPipesProcess.ProcessName, "ZWCAD", StringComparison.OrdinalIgnoreCase))
+                                acadPipesProcess.Kill();
+                        }
                     }
                     catch (Exception)
                     {
