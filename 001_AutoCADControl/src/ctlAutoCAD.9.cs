@@ -46,7 +46,15 @@ namespace AutoCADControl
             Objset = AcadApp.ActiveDocument.SelectionSets.Add("Test1");
 
             Objset.SelectOnScreen();
-            Objset.Item(0);
+            try
+            {
+                // Item throws when nothing was picked on screen.
+                Objset.Item(0);
+            }
+            catch
+            {
+
+            }
             // Deleting the set frees "Test1" for the next call.
             Objset.Delete();
         }
@@ -57,6 +65,15 @@ namespace AutoCADControl
             dynamic Objset = null;
             try
             {
+                try
+                {
+                    // Add reuses the name "Test1", so any set left under that name is removed first.
+                    Sset.Item("Test1").Delete();
+                }
+                catch
+                {
+
+                }
                 Objset = AcadApp.ActiveDocument.SelectionSets.Add("Test1");
                 Int32[] filterType = new Int32[1];
                 // DXF group code 8 filters on layer name, here layer "0".
