@@ -744,8 +744,8 @@ Public Class GeneralParameters
     ''' <summary>
     ''' Writes param to the prototype file, replacing the whole file. param is ByVal, so the
     ''' caller's fields are not changed; its arrays are shared but only read here. Any failure, such
-    ''' as a missing folder or a locked file, is swallowed, and nothing tells the caller the file
-    ''' was not saved.
+    ''' as a missing folder or a locked file, is shown to the user in a message, and the file is
+    ''' not saved.
     ''' </summary>
     Public Sub writeparameters(ByVal param As Parameters)
         Try
@@ -762,7 +762,7 @@ Public Class GeneralParameters
             End Using
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
