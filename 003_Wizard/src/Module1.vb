@@ -140,10 +140,12 @@ Module Module1
             ' missing, GetValue returns Nothing and ToString throws. In either case the Catch
             ' resets both outputs to "", so a failure never leaves one output filled and the other
             ' empty.
-            pathData = regkey.GetValue("PathData").ToString
+            Dim pathValue As Object = regkey.GetValue("PathData")
 
-            version = regkey.GetValue("AlrevanVersion").ToString
+            Dim versionValue As Object = regkey.GetValue("AlrevanVersion")
             regkey.Close()
+            pathData = pathValue.ToString
+            version = versionValue.ToString
         Catch ex As Exception
             pathData = ""
             version = ""
