@@ -43,6 +43,7 @@ Public Class SplashWizard
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, AppVerCaption)
             Exit Sub
         End Try
     End Sub
