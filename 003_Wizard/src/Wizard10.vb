@@ -120,7 +120,7 @@ Public Class Wizard10
             End
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
