@@ -204,8 +204,8 @@ Module AddH
 ErrorHandler:
         If Err.Number <> 0 Then
             MsgBox(("AddCountoursHeight() :") & (Err.Description), MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground)
-            ' Resume retries the failing statement after the message.
-            Resume
+            ' The function then ends after the message and returns False.
+            Err.Clear()
         End If
         printstatus("", -1)
         Return errore
@@ -353,6 +353,7 @@ nextentity:
             ' With many set, autoelevations picks the layers. Otherwise only layers that exist in
             ' the drawing and are not frozen count. The COM lookup runs under Resume Next, and a
             ' failed lookup leaves Err set, so that layer is skipped.
+            access = False
             If many Then
                 If autoelevations(c1) = 1 Then access = True
             Else
@@ -386,6 +387,8 @@ nextentity:
 
                         If GetAsyncKeyState(System.Windows.Forms.Keys.Escape) < 0 Then
                             printstatus("<Cancel>", 0)
+                            FileClose(2)
+                            FileClose(1)
                             Exit Function
                         End If
 
@@ -516,6 +519,7 @@ nextentity:
 
             On Error Resume Next
 
+            acadlayers = acadapp.ActiveDocument.Layers
             Dim layeraux As Object = acadlayers.Item(layersNamesGlobal(tslot))
             layeraux.Lock = True
 
@@ -676,7 +680,7 @@ nocontours:
                 End If
             End If
         Loop
-        readnextline = True
+        readnextline = pointdef
         Exit Function
 exitloop:
         readnextline = False
@@ -1801,7 +1805,7 @@ nlimiterror:
 
                         lines(i).Add(("0"))
                         lines(i).Add(("ENDSEC"))
-                        lines(i).Add(("2"))
+                        lines(i).Add(("0"))
                         lines(i).Add(("EOF"))
                         File.WriteAllLines(project & ".l" & Trim(Str(layer2 + i)), lines(i))
 
