@@ -14,6 +14,8 @@ Friend Class AlreVan_Layers
 	Dim LNames(57) As OldLayersName
 	
 	Dim project As String
+    ' Layer names in array order, set by GetLayers.
+    Dim LayerNames() As String
     ''' <summary>
     ''' Brings older project files up to date by adding the ACAD_Styles column and the AddHeights
     ''' and CoordSystem tables. Each step runs only when its check finds the column or table
@@ -123,6 +125,7 @@ ErrHandler: 'User defined error handler
         End If
         cancel = False
         project = project_str
+        LayerNames = cls_AlreVan_Layersnames
         FillNames()
 L0:
         If FlagNew Then
@@ -235,7 +238,7 @@ ErrHandler: 'User defined error handler
             TriesCnt = TriesCnt + 1
             If TriesCnt < 5 Then
                 Err.Clear()
-                GoTo L0
+                Resume L0
             End If
         End If
         ' db and ws are closed, if they were opened, before error 6 is raised.
@@ -259,23 +262,28 @@ ErrHandler: 'User defined error handler
 
         ws = ROADS.DAODBEngine_definst.Workspaces(0)
         db = ws.OpenDatabase(project & ".prj") ' oPEN THE DATABASE
-        ' Rows are written by position: the i-th record of the table receives element i, and the
-        ' layer name is not compared.
+        ' Each record receives the element whose name, in the array passed to GetLayers, matches
+        ' its Layers_Name.
         rs = db.OpenRecordset("Layers", DAO.RecordsetTypeEnum.dbOpenTable)
-        For i = 1 To LayersNum
-            rs.Edit()
-            rs.Fields("Layers_Exist").Value = cls_Layerson(i)
-            rs.Fields("Layers_Scale").Value = cls_Layersscale(i)
-            rs.Update()
+        Do While Not rs.EOF
+            For i = 1 To LayersNum
+                If rs.Fields("Layers_Name").Value = LayerNames(i) Then
+                    rs.Edit()
+                    rs.Fields("Layers_Exist").Value = cls_Layerson(i)
+                    rs.Fields("Layers_Scale").Value = cls_Layersscale(i)
+                    rs.Update()
+                    Exit For
+                End If
+            Next i
             rs.MoveNext()
-        Next i
+        Loop
         db.Close()
         ws.Close()
         db = Nothing
         ws = Nothing
         Exit Sub
 
-' Errors are not raised again, so the call returns as if it succeeded.
+' Errors are raised again as error 6 after the database is closed.
 ErrHandler: 'User defined error handler
         If db Is Nothing = False Then
             db.Close()
@@ -283,6 +291,7 @@ ErrHandler: 'User defined error handler
             db = Nothing
             ws = Nothing
         End If
+        Err.Raise(6) 'Raise an error
     End Sub
     ''' <summary>
     ''' Each entry pairs a display name with the stored layer name, and GetLayerIndex maps from the
@@ -393,8 +402,12 @@ ErrHandler: 'User defined error handler
         ws = Nothing
         Exit Function
 
-' The handler is empty, so any error, including a Null export name, returns Nothing.
+' The handler closes the database, and any error, including a Null export name, returns Nothing.
 ErrHandler: 'User defined error handler
+        If db Is Nothing = False Then db.Close()
+        If ws Is Nothing = False Then ws.Close()
+        db = Nothing
+        ws = Nothing
     End Function
 
     Sub UpdateLayers(ByRef cls_layersnames() As String, ByRef cls_AlreVan_Layersnames() As String, ByRef cls_styles() As String)
@@ -407,20 +420,22 @@ ErrHandler: 'User defined error handler
         ws = ROADS.DAODBEngine_definst.Workspaces(0)
         db = ws.OpenDatabase(project & ".prj") ' oPEN THE DATABASE
         rs = db.OpenRecordset("select * from Layers", DAO.RecordsetTypeEnum.dbOpenDynaset)
-        ' The cursor moves only when a name matches, so rows and array entries are paired in one
-        ' forward pass. A row whose name matches no later entry blocks every update after it, and
-        ' reading past the last row jumps to the handler.
-        For i = 1 To LayersNum
-            If rs.Fields("Layers_Name").Value = cls_AlreVan_Layersnames(i) Then
-                rs.Edit()
-                rs.Fields("Layers_Dxf_Name").Value = cls_layersnames(i)
-                ' An empty style keeps the stored one, so a style cannot be cleared through this
-                ' method.
-                If cls_styles(i) <> "" Then rs.Fields("ACAD_Styles").Value = cls_styles(i)
-                rs.Update()
-                rs.MoveNext()
-            End If
-        Next
+        ' Each row is updated from the array entry whose name matches it; a row with no
+        ' matching entry is left as it is.
+        Do While Not rs.EOF
+            For i = 1 To LayersNum
+                If rs.Fields("Layers_Name").Value = cls_AlreVan_Layersnames(i) Then
+                    rs.Edit()
+                    rs.Fields("Layers_Dxf_Name").Value = cls_layersnames(i)
+                    ' An empty style keeps the stored one, so a style cannot be cleared through this
+                    ' method.
+                    If cls_styles(i) <> "" Then rs.Fields("ACAD_Styles").Value = cls_styles(i)
+                    rs.Update()
+                    Exit For
+                End If
+            Next
+            rs.MoveNext()
+        Loop
         db.Close()
         ws.Close()
         db = Nothing
@@ -431,6 +446,6 @@ ErrHandler: 'User defined error handler
         ws.Close()
         db = Nothing
         ws = Nothing
-
+        Err.Raise(6) 'Raise an error
     End Sub
 End Class
