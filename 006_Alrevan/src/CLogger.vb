@@ -133,7 +133,7 @@ Public Class CLogger
         CreateFile = False
         If (m_Fso Is Nothing) Then Exit Function
 
-        m_Fso.CreateTextFile(FileName)
+        m_Fso.CreateTextFile(FileName).Close()
 
         CreateFile = True
         Exit Function
@@ -169,7 +169,8 @@ ErrHandler:
         RenameFile = False
         If (m_Fso Is Nothing) Then Exit Function
 
-        RenameFile = m_Fso.MoveFile(FileName, newname)
+        m_Fso.MoveFile(FileName, newname)
+        RenameFile = True
         Exit Function
 ErrHandler:
     End Function
