@@ -95,7 +95,7 @@ Friend Class Config
 			Loop 
 			FileClose(1)
 		Else
-			For i = 1 To 54
+			For i = 1 To ScaleList.Rows - 2
 				ScaleList.set_TextMatrix(i, 1, Scale_Default(i))
 			Next 
 		End If
@@ -128,6 +128,7 @@ reterr:
 			Me.Close()
 		Catch ex As Exception
 			FileClose(1)
+			MsgBox(ex.Message)
 		End Try
 	End Sub
 
