@@ -79,14 +79,14 @@ ErrHandler:
             crossrecord.MoveFirst()
             For I = 1 To crossrecord.RecordCount
                 If Not IsDBNull(crossrecord.Fields("type").Value) Then
-                    CrossType.set_TextMatrix(I, 0, crossrecord.Fields("type").Value)
-                    CrossType.set_TextMatrix(I, 1, crossrecord.Fields("description").Value)
+                    CrossType.set_TextMatrix(CrossType.Rows - 1, 0, crossrecord.Fields("type").Value)
+                    CrossType.set_TextMatrix(CrossType.Rows - 1, 1, crossrecord.Fields("description").Value)
                     If Not IsDBNull(crossrecord.Fields("cross_min").Value) Then
-                        CrossType.set_TextMatrix(I, 2, makestring(crossrecord.Fields("cross_min").Value, False))
+                        CrossType.set_TextMatrix(CrossType.Rows - 1, 2, makestring(crossrecord.Fields("cross_min").Value, False))
                     Else
                         ' A missing clearance shows as 0.30, the same default that OK writes for
                         ' an empty cell.
-                        CrossType.set_TextMatrix(I, 2, "0.30")
+                        CrossType.set_TextMatrix(CrossType.Rows - 1, 2, "0.30")
                     End If
 
                     ' One row is added per loaded record, so the next record has a row to fill.
@@ -119,6 +119,14 @@ ErrHandler:
         Dim I As Short
         Dim Ep As Short
         Dim crossrecords As DAO.Recordset
+        For Ep = 1 To CrossType.Rows - 2
+            If CrossType.get_TextMatrix(Ep, 0) <> "" And CrossType.get_TextMatrix(Ep, 1) <> "" And CrossType.get_TextMatrix(Ep, 2) <> "" Then
+                If Not IsNumeric(CrossType.get_TextMatrix(Ep, 2)) Then
+                    MsgBox("The clearance in row " & Ep & " must be a number.")
+                    Exit Sub
+                End If
+            End If
+        Next
         crossquery = pipesdb.CreateQueryDef("", "select * from cross_type")
         crossrecords = crossquery.OpenRecordset
         If crossrecords.RecordCount <> 0 Then
