@@ -714,7 +714,7 @@ error_handler:
         Cursor.Current = System.Windows.Forms.Cursors.Default
         errNum = Err.Number
         ecode = DisplayError("DrawText", "dxfengvb.BAS", ErrorToString, Err.Number)
-        Resume
+        Exit Function
 
 
     End Function
