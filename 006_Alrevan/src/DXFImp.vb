@@ -45,8 +45,8 @@ Module DXFimp
         ' to dcoor and Dpontslist.
         If sender = LayersName.Item("Topopointsnames") Then
 
-            itemx = New System.Windows.Forms.ListViewItem(count)
             count = tcoor.Coorlist.Items.Count
+            itemx = New System.Windows.Forms.ListViewItem(count)
 
             itemx.SubItems.Add(makestring(ptx, False))
             itemx.SubItems.Add(makestring(pty, False))
@@ -55,8 +55,8 @@ Module DXFimp
             tcoor.Coorlist.Items.Add(itemx)
             AddRowToTDlist(itemx, Tpontslist)
         Else
-            itemx = New System.Windows.Forms.ListViewItem(count)
             count = dcoor.Coorlist.Items.Count
+            itemx = New System.Windows.Forms.ListViewItem(count)
 
             itemx.SubItems.Add(makestring(ptx, False))
             itemx.SubItems.Add(makestring(pty, False))
@@ -89,8 +89,8 @@ Module DXFimp
 
 
                 If sender = LayersName.Item("Topopointsnames") Then
-                    itemx = New System.Windows.Forms.ListViewItem(count)
                     count = tcoor.Coorlist.Items.Count
+                    itemx = New System.Windows.Forms.ListViewItem(count)
 
                     itemx.SubItems.Add(makestring(ptx, False))
                     itemx.SubItems.Add(makestring(pty, False))
@@ -100,8 +100,8 @@ Module DXFimp
                     tcoor.Coorlist.Items.Add(itemx)
                     AddRowToTDlist(itemx, Tpontslist)
                 Else
-                    itemx = New System.Windows.Forms.ListViewItem(count)
                     count = dcoor.Coorlist.Items.Count
+                    itemx = New System.Windows.Forms.ListViewItem(count)
 
                     itemx.SubItems.Add(makestring(ptx, False))
                     itemx.SubItems.Add(makestring(pty, False))
@@ -143,8 +143,8 @@ Err_:
 
         If sender = LayersName.Item("Topopointsnames") Then
 
-            itemx = New System.Windows.Forms.ListViewItem(count)
             count = tcoor.Coorlist.Items.Count
+            itemx = New System.Windows.Forms.ListViewItem(count)
 
             itemx.SubItems.Add(makestring(ptx, False))
             itemx.SubItems.Add(makestring(pty, False))
@@ -153,8 +153,8 @@ Err_:
             tcoor.Coorlist.Items.Add(itemx)
             AddRowToTDlist(itemx, Tpontslist)
         Else
-            itemx = New System.Windows.Forms.ListViewItem(count)
             count = dcoor.Coorlist.Items.Count
+            itemx = New System.Windows.Forms.ListViewItem(count)
 
             itemx.SubItems.Add(makestring(ptx, False))
             itemx.SubItems.Add(makestring(pty, False))
@@ -177,8 +177,8 @@ Err_:
         h = PortVal(ENTITY(31))
 
         If sender = LayersName.Item("Topopointsnames") Then
-            itemx = New System.Windows.Forms.ListViewItem(count)
             count = tcoor.Coorlist.Items.Count
+            itemx = New System.Windows.Forms.ListViewItem(count)
 
             itemx.SubItems.Add(makestring(ptx, False))
             itemx.SubItems.Add(makestring(pty, False))
@@ -187,8 +187,8 @@ Err_:
             tcoor.Coorlist.Items.Add(itemx)
             AddRowToTDlist(itemx, Tpontslist)
         Else
-            itemx = New System.Windows.Forms.ListViewItem(count)
             count = dcoor.Coorlist.Items.Count
+            itemx = New System.Windows.Forms.ListViewItem(count)
 
             itemx.SubItems.Add(makestring(ptx, False))
             itemx.SubItems.Add(makestring(pty, False))
