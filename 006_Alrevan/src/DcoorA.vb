@@ -33,7 +33,7 @@ Friend Class DcoorA
                     Coorlist.EnsureVisible(linen)
                     acad.makeListitems(RTrim(strng), Coorlist.Items.Item(linen))
                     TopographyGeometry.CoorDealBuilder(Coorlist.Items(linen))
-                    MyTopo.updateRowToTDlist(Coorlist.Items(linen), Dpontslist, Coorlist.Items(selecteditem).Index)
+                    MyTopo.updateRowToTDlist(Coorlist.Items(linen), Dpontslist, linen)
                     cil(LayersName.Item("Designpointsnames")) = True
                 End If
             Case 1
@@ -41,7 +41,7 @@ Friend Class DcoorA
                 tempListItem = New ListViewItem(newitm)
                 acad.makeListitems(RTrim(strng), tempListItem)
                 Coorlist.Items.Insert(linen, tempListItem)
-                MyTopo.AddRowToTDlist(tempListItem, Dpontslist)
+                MyTopo.InsertRowToTDlist(tempListItem, linen, Dpontslist)
                 Coorlist.Items(linen).Selected = True
                 Coorlist.EnsureVisible(linen)
                 TopographyGeometry.CoorDealBuilder(Coorlist.Items(linen))
@@ -430,7 +430,7 @@ error2:
             MyTopo.RemoveRowTDlist(selectedindex, Dpontslist)
 
         End If
-        If selectedindex > Coorlist.Items.Count Then selectedindex = Coorlist.Items.Count - 1
+        If selectedindex >= Coorlist.Items.Count Then selectedindex = Coorlist.Items.Count - 1
         Coorlist.Items(selectedindex).Selected = True
         If Coorlist.FocusedItem.Index > -1 Then
             Call TopographyGeometry.CoorDealBuilder(Coorlist.Items(selectedindex))
@@ -578,6 +578,7 @@ error1:
                     TopographyGeometry.MakeCoorlistLine(Coorlist.Items(i), temp_line)
                     Call adddundo(0, i, temp_line)
                     Coorlist.Items.Item(i).Text = newline
+                    MyTopo.updateRowToTDlist(Coorlist.Items(i), Dpontslist, i)
                     cil(LayersName.Item("Designpointsnames")) = True
                 End If
             Next i
@@ -837,10 +838,12 @@ error1:
                             End If
                         End If
 
-                        Call makepointstr(findn, makeNum(findx), makeNum(findY), makeNum(forZGet), lvItm.Text, "", False)
+                        Call makepoint(findn, makeNum(findx), makeNum(findY), makeNum(forZGet), lvItm, "")
                         Call TopographyGeometry.MakeCoorlistLine(Coorlist.Items.Item(i), temp_line)
                         Call adddundo(0, i, temp_line)
-                        Coorlist.Items.Item(i).Text = lvItm.Text
+                        Coorlist.Items.Item(i) = lvItm
+                        Coorlist.Items.Item(i).Selected = True
+                        MyTopo.updateRowToTDlist(Coorlist.Items(i), Dpontslist, i)
                     End If
                 End If
             Next i
@@ -859,6 +862,7 @@ error1:
                             forZGet = GetHeightDll3(ObjptrDesign, findx, findY, 1, 0, 10)
                             If forZGet = 0 Or CStr(forZGet) = "-99999.99" Then
                                 forZGet = GetTopoHeightMultiSurface(findx, findY)
+                                forZGet = (forZGet - lh) * 100
                             End If
                             forZGet = forZGet / 100 + lh
                         End If
@@ -1286,27 +1290,27 @@ error1:
 					TopographyGeometry.CoorDealBuilder(Coorlist.Items(Coorlist.FocusedItem.Index + 1))
 				End If
 			Case Keys.Z, Keys.F11
-				If EventArgs.Shift = 2 Then undobutton_Click()
+				If EventArgs.Control Then undobutton_Click()
 			Case Keys.Up
 				If Coorlist.FocusedItem.Index > 0 Then
 					TopographyGeometry.CoorDealBuilder(Coorlist.Items(Coorlist.FocusedItem.Index - 1))
 				End If
 			Case Keys.Y, Keys.F10
-				If EventArgs.Shift = 2 Then Erase_button_Click()
+				If EventArgs.Control Then Erase_button_Click()
 			Case Keys.F, Keys.NumPad6
-				If EventArgs.Shift = 2 Then Freeze_button_Click()
+				If EventArgs.Control Then Freeze_button_Click()
 			Case Keys.A, Keys.NumPad1
-				If EventArgs.Shift = 2 Then Markallbutton_Click()
+				If EventArgs.Control Then Markallbutton_Click()
 			Case Keys.N, Keys.Decimal
-				If EventArgs.Shift = 2 Then insert_button_click()
+				If EventArgs.Control Then insert_button_click()
 			Case Keys.L, Keys.Separator
-				If EventArgs.Shift = 2 Then Locate_button_Click()
+				If EventArgs.Control Then Locate_button_Click()
 			Case Keys.C, Keys.NumPad3
-				If EventArgs.Shift = 2 Then copy_button_click()
+				If EventArgs.Control Then copy_button_click()
 			Case Keys.V, Keys.F7
-				If EventArgs.Shift = 2 Then paste_button_click()
+				If EventArgs.Control Then paste_button_click()
 			Case Keys.K, Keys.Add
-				If EventArgs.Shift = 2 Then
+				If EventArgs.Control Then
 					If Block_mode.CheckState = 1 Then
 						Block_mode.CheckState = 0
 					Else
@@ -1314,7 +1318,7 @@ error1:
 					End If
 				End If
 			Case Keys.T, Keys.F5
-				If EventArgs.Shift = 2 Then
+				If EventArgs.Control Then
 					delete_all()
 					VB6.ShowForm(Config, 0, Me)
 					CObj(Config.Controls("fromc")).SelectionStart = 0
