@@ -63,6 +63,7 @@ Partial Friend Class Dimensions_frm
             ' If this station has no record and the first row of TypicalList is current, it falls
             ' back to any record for the wall.
             If (r1.RecordCount = 0) And (TypicalList.row = 1) Then
+                r1.Close()
                 qd = db.CreateQueryDef("", "PARAMETERS pWall Text; select * from " & tabele1 & " where wall=[pWall]")
                 qd.Parameters("pWall").Value = SpecialValue
                 r1 = qd.OpenRecordset(DAO.RecordsetTypeEnum.dbOpenDynaset)
@@ -115,6 +116,7 @@ Partial Friend Class Dimensions_frm
                     Next
                 End With
             End If
+            r1.Close()
             GetWall = 0
         End If
         Exit Function
