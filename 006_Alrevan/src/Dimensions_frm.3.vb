@@ -57,12 +57,14 @@ Handles CommandBars1.ResizeEvent
             ' 6000 twips gives 3360. Exactly 800 with a bottom of 7800 gives 46%. Anything else
             ' gives 50%.
             rigt2 = pipes.GetSystemMetrics(16)
-            ArrangeRest()
             If rigt2 > 800 Then
                 Pic.Height = TwipsToPixelsY(PixelsToTwipsY(Me.ClientRectangle.Height) * 0.56)
+            ElseIf rigt2 = 800 And Botom = 7800 Then
+                Pic.Height = TwipsToPixelsY(PixelsToTwipsY(Me.ClientRectangle.Height) * 0.46)
             Else
-
+                Pic.Height = TwipsToPixelsY(PixelsToTwipsY(Me.ClientRectangle.Height) * 0.5)
             End If
+            ArrangeRest()
         Else
             Pic.Top = 27
             FrameVer.Top = 27
@@ -299,7 +301,6 @@ ERR1:
 			For spacelist = TypicalList.Rows - 1 To 2 Step -1
 				If TypicalList.TextMatrix(spacelist, 2) = "" Then
 					TypicalList.RemoveItem(spacelist)
-					spacelist = spacelist - 1
 				End If
 			Next spacelist
 			ACommand2 = "Click the location of the Typical section on the Wall centerline"
