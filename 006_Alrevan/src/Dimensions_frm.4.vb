@@ -150,6 +150,7 @@ Fal_Topo:
             End With
 
             tn.Update()
+            tn.Close()
             Return Nothing
         End If
         Return Nothing
@@ -193,6 +194,7 @@ callede:
         If tn5.RecordCount > 0 Then
             Globalvalue = tn5.Fields.Item(0).Value
         End If
+        tn5.Close()
 
         Dim roadCode As String
         Dim wallName As String
@@ -219,7 +221,7 @@ callede:
         tnm4 = sql.OpenRecordset()
 
         If tnm4.RecordCount > 0 Then
-            tnm4.MoveNext()
+            tnm4.MoveLast()
             tnm4.MoveFirst()
         End If
 
@@ -327,6 +329,8 @@ callede:
 
         End With
 
+        tnm4.Close()
+
         Fillnum10(TypicalList)
 
         Dim myc As LineColores
@@ -369,6 +373,7 @@ callede:
 
 
         tnm = db.OpenRecordset("select * from roadslist where road='" & Replace(Globalvalue, "'", "''") & "' ;")
+        tnm.Close()
 
         ' From here on errors are ignored, so the progress bar, the saved index and the current
         ' wall are always updated.
