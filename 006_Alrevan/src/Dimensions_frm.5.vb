@@ -242,9 +242,10 @@ Partial Class Dimensions_frm
                     db = Nothing
 
 
+                    Err.Clear()
                     ws = DAODBEngine_definst.Workspaces(0)
                     db = ws.OpenDatabase(project & ".rod")
-                    DbOpen = True
+                    DbOpen = (Err.Number = 0)
 
                     Dim strArray() As String = VB6.CopyArray(GetWallsDisplayNames())
                     ' If the name list is empty, UBound is -1 and the loop adds nothing.
@@ -280,6 +281,7 @@ Partial Class Dimensions_frm
 
                 If Rs.RecordCount = 0 Then
                 End If
+                Rs.Close()
                 If Roadselect.Items.Count > 0 Then
                 Else
                     Rs = db.OpenRecordset("select distinct * from Roadslist ", DAO.RecordsetTypeEnum.dbOpenDynaset)
@@ -295,6 +297,7 @@ Partial Class Dimensions_frm
                     Else
                         DefaultWall2()
                     End If
+                    Rs.Close()
                 End If
                 If Roadselect.Items.Count = 0 Then
                     Dim strArray() As String = VB6.CopyArray(GetWallsDisplayNames())
