@@ -54,6 +54,7 @@ Partial Friend Class Dimensions_frm
                 Next v
             End With
 MARCA1:
+            If M IsNot Nothing Then
             With M
                 For v = 2 To .rows - 1
                     .row = v
@@ -62,6 +63,7 @@ MARCA1:
                     Next
                 Next
             End With
+            End If
             GetWall22(CV, CVR, CH, CHR, DC, H1, V1, HR, EP, ES, NC)
             Call SectArray(Globalvalue, L, n, I, False)
             ' Columns 1 and 2 of the selected row give the two values passed to Wdimension.
@@ -208,8 +210,8 @@ Es_Error:
         GetWall22(CV, CVR, CH, CHR, DC, H1, V1, HR, EP, ES, NC)
 
         For nwall = 1 To TypicalList.Rows - 1
-            ' Only rows that have both column 5 and column 1 filled are rebuilt.
-            If TypicalList.TextMatrix(nwall, 5) <> "" And TypicalList.TextMatrix(nwall, 1) <> "" Then
+            ' Only rows that have column 5 filled and numbers in columns 1 and 2 are rebuilt.
+            If TypicalList.TextMatrix(nwall, 5) <> "" And TypicalList.TextMatrix(nwall, 1) <> "" And IsNumeric(TypicalList.TextMatrix(nwall, 1)) And IsNumeric(TypicalList.TextMatrix(nwall, 2)) Then
 
                 '************************* GOBACK TO ZERO********************************************************
                 Array.Clear(CV, 0, CV.Length)
@@ -268,6 +270,7 @@ Es_Error:
         ' Any "]" is removed from the name so it cannot close the bracketed table name early.
         rs2 = db.OpenRecordset("select distinct *  from [" & Replace(W, "]", "") & "] where st<> '""'  ORDER BY INDEXPUT")
         nresul = rs2.RecordCount
+        rs2.Close()
 
 
         ' Index 0 leaves the data unchanged. Index 1 clears wa(-1) and index 2 clears wa(1) on
@@ -328,6 +331,7 @@ Es_Error:
             ob = db.OpenRecordset("Roadslist", RecordsetTypeEnum.dbOpenDynaset)
             If ob.RecordCount = 0 Then
             End If
+            ob.Close()
             If Roadselect1.Items.Count > 0 Then
 
             Else
@@ -347,6 +351,7 @@ Es_Error:
                     Call DefaultWall2()
 
                 End If
+                ob.Close()
             End If
         End If
 
@@ -379,6 +384,7 @@ Es_Error:
                 Call DefaultWall2()
 
             End If
+            ob.Close()
             List = VB6.CopyArray(GetWallsDisplayNames())  'Array of images of roads in the database
             If Len(List(0)) > 0 Then
                 Roadselect1.Items.Clear()
