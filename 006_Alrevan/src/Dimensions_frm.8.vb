@@ -266,9 +266,8 @@ Err_:
 
             Case 33
                 SectArray(Globalvalue, Names, pH, Inda, True)
-                ' Kill raises an error other than 13 when wall.dxf is missing, so the handler ends
-                ' here without redrawing.
-                Kill(AppPath & "\wall.dxf")
+                ' Any existing wall.dxf is deleted before the drawing is generated again.
+                If System.IO.File.Exists(AppPath & "\wall.dxf") Then Kill(AppPath & "\wall.dxf")
                 Select Case cm
                     Case 0
                         cm = 1
@@ -383,6 +382,7 @@ err_:
                         End If
                         TypicalList.TextMatrix(row, 1) = makestring(Station, False)
                         InsertRow(row, Station)
+                        Added = 1
                         Exit For
                     End If
                 Next
