@@ -85,6 +85,7 @@ Module DxfBuildFunctions
                 End If
                 fileList.Add(TopographySurface.allFileString(n))
             Next
+            PrepareDXFForAppend = True
 
         Catch ex As Exception
 
@@ -109,11 +110,11 @@ Module DxfBuildFunctions
         FileClose(slot)
         FileOpen(slot, FileName & "_", OpenMode.Output)
         Do Until EOF(filedxf1)
-            Input(filedxf1, linet)
-            Input(filedxf1, linet2)
+            linet = LineInput(filedxf1)
+            linet2 = LineInput(filedxf1)
             If (linet = "0") And (linet2 = "ENDSEC") Then
-                Input(filedxf1, line1)
-                Input(filedxf1, line2)
+                line1 = LineInput(filedxf1)
+                line2 = LineInput(filedxf1)
                 If (line1 = "0") And (line2 = "EOF") Then
                     FileClose(slot)
                     FileClose(filedxf1)
@@ -325,11 +326,12 @@ final:
             fileList.Add(scale.ToString)
             fileList.Add("1")
             fileList.Add(pointName)
-            fileList.Add("7")
             ' The style index is read from the layer name, starting at its sixth character. For
             ' example, "LAYER12" gives styles(12). If that fails, the TEXT entity is already in
             ' the list without group 7.
-            fileList.Add(styles(CInt(Mid(layerName, 6))))
+            Dim style As String = styles(CInt(Mid(layerName, 6)))
+            fileList.Add("7")
+            fileList.Add(style)
         Catch ex As Exception
 
         End Try
