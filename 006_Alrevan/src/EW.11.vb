@@ -115,7 +115,7 @@ ErrorHandler:
     End Sub
     ''' <summary>
     ''' Fills toolbar drop-down 12 with the project's roads and selects the first. Any error,
-    ''' including an empty Roadslist failing at MoveFirst, is cleared and the drop-down keeps its
+    ''' including an empty Roadslist failing at MoveLast, is cleared and the drop-down keeps its
     ''' old contents.
     ''' </summary>
     Public Sub change_control()
@@ -128,6 +128,7 @@ ErrorHandler:
         ' DbOpen is set before any query runs and the database is left open here.
         DbOpen = True
         ds = db.OpenRecordset("select distinct *  from Roadslist ", , )
+        ds.MoveLast()
         ' The array bound equals RecordCount, so it has one spare slot. With 3 records, indices 0
         ' to 3 exist and the loops use 0 to 2.
         ReDim roadnames(ds.RecordCount)
