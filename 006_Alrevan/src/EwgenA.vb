@@ -136,7 +136,9 @@ errocom:
                 Answer = MsgBox(convertstring("No report has been computed", param.lang), MsgBoxStyle.Information, "Error message")
                 Cursor.Current = Cursors.Default
             Case Else
-
+                Cursor.Current = Cursors.Default
+                FileClose(1)
+                Answer = MsgBox(Err.Description, MsgBoxStyle.Critical, "Error message")
         End Select
     End Sub
 	
@@ -167,9 +169,9 @@ errocom:
                     ' from it.
                     .num = Coorlist.Items.Count
                     For i = 1 To .num
-                        bCol(i) = .points(i).X
-                        bRow(i) = .points(i).Y
-                        bStr(i) = .points(i).Name
+                        .points(i).X = bCol(i)
+                        .points(i).Y = bRow(i)
+                        .points(i).Name = bStr(i)
                     Next i
                 End If
             End With
@@ -629,6 +631,8 @@ makor1:
                 VB6.ShowForm(greport, 0, Me)
                 greport.Text = convertstring("General earthworks report", param.lang)
                 stcut.Focus()
+            Else
+                Exit Sub
             End If
         End If
         computed.CheckState = System.Windows.Forms.CheckState.Checked
@@ -636,6 +640,7 @@ makor1:
         Exit Sub
 
 intsyserr0:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "Error message")
     End Sub
 	
 	Private Sub Setbutton_Click()
@@ -698,7 +703,15 @@ intsyserr0:
         Exit Sub
 
 read_err:
-
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "Error message")
+        Resume read_layer
+read_layer:
+        On Error Resume Next
+        If BricscadVersion Then
+            icadDoc.activelayer = icadDoc.Layers.Item(layername)
+        Else
+            acadapp.ActiveDocument.activelayer = acadapp.ActiveDocument.Layers.Item(layername)
+        End If
     End Sub
 	
 	''' <summary>
