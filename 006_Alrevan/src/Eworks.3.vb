@@ -152,6 +152,7 @@ Endsub:
         ' di*dj*0.4.
         CutVol = di * dj * d1 / 100
         FillVol = di * dj * d2 / 100
+        RectangleVolume2 = True
         Exit Function
 
 ' On error, CutVol and FillVol are left unchanged.
