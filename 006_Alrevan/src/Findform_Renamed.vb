@@ -73,7 +73,7 @@ Friend Class Findform_Renamed
             FirstTime = whatcount + 1
             i = currentplist.Count
             If i > 0 Then
-                While FirstTime < i - 1
+                While FirstTime <= i
                     CoorFindFromList(currentplist.Item(FirstTime - 1))
                     ' Entries with a blank findn are skipped in every mode.
                     If Microsoft.VisualBasic.Trim(findn) <> "" Then
@@ -133,7 +133,7 @@ Friend Class Findform_Renamed
                 End If
                 ' The pass ended without a hit, so the next click starts over from the first
                 ' entry.
-                If FirstTime = i - 1 Then
+                If FirstTime > i Then
                     whatcount = 0
                 End If
             End If
@@ -405,16 +405,16 @@ ErrTrap:
             tmpfrom = ""
             tmpto = ""
             If CheckIfRangeIn(tmpfrom, tmpto, NamesToFind(i)) Then
-                ' A range with a non-numeric end, or a non-numeric name, returns False at once;
-                ' later entries in the list are not tried.
+                ' A range with a non-numeric end, or a non-numeric name, skips this entry;
+                ' later entries in the list are still tried.
                 If Not IsNumeric(tmpfrom) Or Not IsNumeric(tmpto) Then
                     IsNameExist = False
-                    Exit Function
+                    Continue For
 
                 End If
                 If Not IsNumeric(Name_Renamed) Then
                     IsNameExist = False
-                    Exit Function
+                    Continue For
                 End If
 
                 tmpfrom_single = PortVal(tmpfrom)
@@ -480,7 +480,8 @@ ErrTrap:
     ''' </summary>
     Private Sub FindDistomat()
         On Error GoTo ErrTrap
-        Dim i, dtIdx As Object
+        Dim i As Object
+        Static dtIdx As Object
         Dim s As Object
 
         If FindIndex = 0 Then
@@ -516,6 +517,9 @@ ErrTrap:
                     Exit For
                 End If
             Next i
+            If i > Distomat1.Grid.Rows - 1 Then
+                FindIndex = 1
+            End If
         End If
         If dtIdx <> i And dtIdx > 0 Then
             Distomat1.MakeFindLine(CSng(dtIdx))
