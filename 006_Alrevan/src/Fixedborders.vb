@@ -84,6 +84,7 @@ Module Fixedborders
                 Resume Next
             End If
         End If
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     Public Function no(ByRef num As Byte) As Byte
@@ -95,7 +96,6 @@ Module Fixedborders
     End Function
 
     Public Function Trueifintersect(ByRef balance As Boolean, x1 As Single, y1 As Single, x2 As Single, y2 As Single, x3 As Single, y3 As Single, x4 As Single, y4 As Single) As Boolean
-        'balance用来保存连续两个交点的情况
         Dim po As Object, x As Single, y As Single
         LineLine(po, x1, y1, x2, y2, x3, y3, x4, y4, x, y)
 
@@ -105,16 +105,14 @@ Module Fixedborders
         miny12 = Math.Max(Math.Min(y1, y2), Math.Min(y3, y4))
         maxy12 = Math.Min(Math.Max(y1, y2), Math.Max(y3, y4))
 
-        ' An intersection at an endpoint is counted only every other time, so a ray through a
-        ' vertex shared by two consecutive edges counts once.
+        ' An intersection at an endpoint is counted only when the edge rises above the ray, so a
+        ' ray through a vertex counts once where the boundary crosses it, and zero or two times at
+        ' a local top or bottom.
         If (x = x1 And y = y1) Or (x = x2 And y = y2) Or (x = x3 And y = y3) Or (x = x4 And y = y4) Then
             If x >= minx12 And x <= maxx12 And y >= miny12 And y <= maxy12 Then
                 '为真的情况
-                If balance = False Then
-                    balance = True
+                If Math.Max(y3, y4) > y Then
                     Trueifintersect = True
-                Else
-                    balance = False
                 End If
             End If
         Else
