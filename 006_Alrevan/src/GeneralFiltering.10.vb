@@ -50,7 +50,7 @@ Partial Module GeneralFiltering
         ' The error handler ends this loop, not the bound. Reading pt past its last element raises
         ' error 9 while r = 2, which jumps to copy_points. PointKoef is 2 for type 24 (x,y pairs)
         ' and 3 for types 2 and 23 (x,y,z).
-        For p = 0 To 10000 Step PointKoef
+        For p = 0 To UBound(pt) + 1 Step PointKoef
             m = 0
             k = 0
             Dim arcXCords() As Double = Nothing
@@ -92,7 +92,7 @@ Partial Module GeneralFiltering
                     Cursor.Current = Cursors.Default
                 End If
                 ' At the end of the coordinate array the segment runs back to the first vertex.
-                If UBound(pt) - 1 <= p Then
+                If UBound(pt) - PointKoef + 1 <= p Then
                     nexttPx = XCords(1)
                     nexttPy = YCords(1)
                     previousPx = XCords(Mdistomat2.count)
@@ -153,6 +153,7 @@ Partial Module GeneralFiltering
                         If UBound(XCords) < Mdistomat2.count Then
                             ReDim Preserve XCords(Mdistomat2.count)
                             ReDim Preserve YCords(Mdistomat2.count)
+                            ReDim Preserve ZCords(Mdistomat2.count)
                         End If
                         XCords(Mdistomat2.count) = arcXCords(l)
                         YCords(Mdistomat2.count) = arcYCords(l)
@@ -182,6 +183,7 @@ copy_points:
             For d = 0 To maxIndex - 1 Step PointKoef
                 exPoints(d) = XCords(c)
                 exPoints(d + 1) = YCords(c)
+                If PointKoef = 3 Then exPoints(d + 2) = ZCords(c)
                 c = c + 1
             Next
         End If
