@@ -112,9 +112,9 @@ Partial Module GeneralFiltering
         End If
 
         Exit Function
-' Any error ends the function quietly; points already added stay in CurTDlist.
+' Any error is passed on to the caller; points already added stay in CurTDlist.
 ErrorHandler:
-        Exit Function
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Function
 
