@@ -195,13 +195,15 @@ ErrHand:
         errname = Err.Description
 
         ' On an Overflow error the failing statement is skipped and the scan goes on. Any other
-        ' error hides the progress bar and ends the scan.
+        ' error hides the progress bar, ends the scan and is raised again to the caller.
         If Err.Description = "Overflow" Then
             Err.Clear()
             Resume Next
         End If
 
+        Dim errNum As Integer = Err.Number
         ProgressBarFinish()
+        Err.Raise(errNum, , CStr(errname))
     End Sub
 
 End Module
