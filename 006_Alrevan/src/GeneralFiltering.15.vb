@@ -87,7 +87,7 @@ Partial Module GeneralFiltering
         g = 0
         ' BricsCAD set items start at 1 and the other host's start at 0, so Xci sets the first
         ' index.
-        For n = Xci To totalxexe - 1
+        For n = Xci To totalxexe - 1 + Xci
             ' Example: n=50 of 200 gives 25 percent.
             ratio = (n) / (totalxexe)
             g = (100) * ratio
@@ -112,9 +112,9 @@ Partial Module GeneralFiltering
                             ' "12.34".
                             aaa1 = InStr(1, VB.Trim(valstr1), " ")
                             If aaa1 > 1 Then Mid(valstr1, aaa1, 1) = "."
-                            ' Drops one leading non-digit, for example "+5.2" becomes "5.2". In
-                            ' this branch a leading minus is dropped too.
-                            If (Not IsNumeric(Left(valstr1, 1))) Then valstr1 = Mid(valstr1, 2, Len(valstr1) - 1)
+                            ' Drops one leading non-digit, for example "+5.2" becomes "5.2". A
+                            ' leading minus is kept.
+                            If Not IsNumeric(Left(valstr1, 1)) And Left(valstr1, 1) <> "-" Then valstr1 = Mid(valstr1, 2, Len(valstr1) - 1)
                             If (Not IsNumeric(Right(valstr1, 1))) Then valstr1 = Mid(valstr1, 1, Len(valstr1) - 1)
 
                             If IsNumeric(valstr1) Then
@@ -166,9 +166,9 @@ Partial Module GeneralFiltering
                         For Xci = 1 To As1.count
                             ERName = As1.Item(Xci).TextString
                             Rname = As1.Item(Xci).Layer
-                            ' In this branch attributes are matched against lstNamesSt. The other
-                            ' branch matches lstHeightsSt.
-                            If Rname = lstNamesSt Then
+                            ' In this branch attributes are matched against lstHeightsSt, as in
+                            ' the other branch.
+                            If Rname = lstHeightsSt Then
                                 perStr = Blocki.insertionPoint
                                 valstr1 = ERName
                                 If Not IsNumeric(Left(valstr1, 1)) Then valstr1 = Mid(valstr1, 2, Len(valstr1) - 1)
