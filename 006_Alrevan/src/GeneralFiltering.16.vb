@@ -41,7 +41,7 @@ Partial Module GeneralFiltering
                     FilteredEntities(FilteredNum).Linewidth = Linewidth
                     FilteredEntities(FilteredNum).LayerName = EntName
                     Dim vertices As Object = SelEntity.Item(i + 1).coordinates
-                    FilteredEntities(FilteredNum).NumOfCoor = UBound(vertices)
+                    FilteredEntities(FilteredNum).NumOfCoor = vertices.count
 
                     ReDim Preserve FilteredEntities(FilteredNum).Coor(vertices.count)
                     k = 1
