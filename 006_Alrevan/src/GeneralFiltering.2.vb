@@ -531,6 +531,8 @@ Partial Module GeneralFiltering
                 If GetAsyncKeyState(27) < 0 Then
 
                     printstatus("<Cancel>")
+                    FileClose(1)
+                    ProgressBarFinish()
                     Cursor.Current = Cursors.Default
                     ByWindow = False
 
