@@ -256,9 +256,9 @@ EXIT_FUNC:
         Pointcodes = count
 
         If BricscadVersion = True Then
-            matrix(0) = objEntity.Item(i).center.X
-            matrix(1) = objEntity.Item(i).center.Y
-            matrix(2) = objEntity.Item(i).center.z
+            matrix(0) = objEntity.center.X
+            matrix(1) = objEntity.center.Y
+            matrix(2) = objEntity.center.z
         Else
             ArrayCopy(objEntity.center, matrix)
         End If
