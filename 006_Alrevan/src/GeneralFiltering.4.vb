@@ -39,7 +39,7 @@ Partial Module GeneralFiltering
                 WP2(2) = 0
 
                 WP1 = VB6.CopyArray(WP2)
-                Temp = FindPointName(WP1)
+                If FindPointName(WP1) <> "" Then Temp = FindPointName(WP1)
                 Mid(sa, 1, 10) = sp
             End If
             ' Coordinates always come from the insertion point; the box centre is only used to
