@@ -78,6 +78,8 @@ Partial Module GeneralFiltering
                 lineText = "" : StrFromTDPoint(If(currentSurfaceType = SurfacesType.Design, Dpontslist, Tpontslist)(x), lineText)
 
                 Call MakeWindowByPointAndDist(findX, findY, distncode, windowMin, windowMax)
+                xx = 0 : yy = 0 : dtext_rotation = 0
+                dposx = 0 : dposy = 0 : rotation_text = 0
 
                 ' Pass 1 searches the name layer and pass 2 the elevation layer of the same
                 ' surface.
@@ -135,6 +137,7 @@ Partial Module GeneralFiltering
                         pickset.Clear()
                         pickset.Select(1, CoordA, CoordB, entType, entData)
                     End If
+                    On Error GoTo L0
 
 
                     ' Both branches are read back through the active selection set.
@@ -188,8 +191,8 @@ Partial Module GeneralFiltering
                         End Select
                     End If
                 Next
-                ' The position and rotation values are not reset per point, so a label that is not
-                ' found keeps the previous point's values.
+                ' The position and rotation values are reset per point, so a label that is not
+                ' found is written as zeros.
                 Dim str0 As String
                 ' Fixed columns: name X and Y at 3 and 15, name rotation at 27, elevation X and Y
                 ' at 31 and 43, elevation rotation at 55. Mid cuts off anything longer than its
