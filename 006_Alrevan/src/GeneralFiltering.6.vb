@@ -392,7 +392,7 @@ getout:
             For pp = 0 To lastpoly Step 3
 
                 ' The name written to the file uses ii before the increment below. PointNo for the
-                ' list uses ii after it.
+                ' list uses the same value.
                 PrintLine(1, "dis" + CStr(ii))
                 PrintLine(1, makeC(coordinates(pp)))
                 PrintLine(1, makeC(coordinates(pp + 1)))
@@ -403,7 +403,7 @@ getout:
                 LineText = Space(80)
                 ii = ii + 1
                 Pcode = Space(10)
-                Pcode = LSet("dis" + CStr(ii), Len(Pcode))
+                Pcode = LSet("dis" + CStr(ii - 1), Len(Pcode))
                 Mid(LineText, 1, 10) = Pcode
                 PointNo = Pcode
 
@@ -424,6 +424,7 @@ getout:
 
                 'extract the elevations
                 Pcode = Space(10)
+                Zcoord = ""
 
                 If UCase(filteringItemData.EntityNames) = "ACDB2DPOLYLINE" Then
                     If filteringItemData.PolylineElevation <> -5000 Then
@@ -441,18 +442,19 @@ getout:
                     End If
                 End If
                 ' Vertices also go into CurTDlist only when FLG = 6. TotalPoints then grows for
-                ' every vertex, whether or not it lies inside the window.
+                ' every vertex added to the list.
                 If FLG = 6 Then
                     If ByWindow = True Then
                         Lastx = coordinates(pp)
                         lasty = coordinates(pp + 1)
                         If InsideWin(Lastx, lasty) = True Then
                             AddItemtoTDlist(PointNo, Xcoord, Ycoord, Zcoord, "", CurTDlist)
+                            TotalPoints = TotalPoints + 1
                         End If
                     Else 'if cond. for ByWindow
                         AddItemtoTDlist(PointNo, Xcoord, Ycoord, Zcoord, "", CurTDlist)
+                        TotalPoints = TotalPoints + 1
                     End If 'if cond. for ByWindow
-                    TotalPoints = TotalPoints + 1
                 End If
             Next
             ' A closed polyline repeats its first vertex to close the ring. Since ii grew by the
@@ -468,7 +470,7 @@ getout:
                 PrintLine(1, 0)
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
