@@ -127,7 +127,7 @@ Partial Module GeneralFiltering
             If objEntity.closed = True Then FLG2 = 1 Else FLG2 = 0
             coordinates = objEntity.coordinates
 
-            WriteTO(coordinates.count, FLG2)
+            WriteTO((UBound(coordinates) + 1) / 3, FLG2)
             Addcounter = Addcounter + 1
 
             STR_11 = ""
@@ -199,7 +199,7 @@ Partial Module GeneralFiltering
             Next i
 
             If FLG2 = 1 Then
-                origentity = ii - UBound(objEntity.coordinates)
+                origentity = ii - ((UBound(objEntity.coordinates) + 1) / 3)
                 PrintLine(1, "dis" & origentity)
                 PrintLine(1, makeC(coordinates(0)))
                 PrintLine(1, makeC(coordinates(1)))
@@ -244,10 +244,10 @@ err_:
                 Road(j) = rs.Fields("Road").Value
                 rs.MoveNext()
             Next j
-            rs.Close()
-            rs = Nothing
 
         End If
+        rs.Close()
+        rs = Nothing
         If Num_Roads > 0 Then
             For k = 1 To Num_Roads
                 Call GEtRoadData(layerC, CLx, CLy, clr, cldl, cls, BearingRoad, Road(k), False, "")
@@ -297,6 +297,7 @@ err_:
 
         Exit Function
 errHandler:
+        If Not rs Is Nothing Then rs.Close()
         Err()
     End Function
 
