@@ -35,10 +35,12 @@ Partial Module GeneralFiltering
                 ' collections.
                 If (SEL1.Item(i + 1).EntityName = "3dPoly" And entitiesSelected.Polylines = True) Or (SEL1.Item(i + 1).EntityName = "LightWeightPolyline" And entitiesSelected.LWPolyline = True) Then
                     bou = SEL1.Item(i + 1).coordinates
-                    AddRoadsLots(3, startfilter, bou, j, 0)
                     RLotsFilteringCount = RLotsFilteringCount + 1
+                    ReDim Preserve FilteredLots(RLotsFilteringCount)
+                    AddRoadsLots(3, RLotsFilteringCount, bou, j, 0)
+                    startfilter = startfilter + 1
+                    FilteredLots(RLotsFilteringCount).LotId = startfilter
                 End If
-                startfilter = startfilter + 1
             Next
         Else
             For i = 0 To SEL1.count - 1
@@ -86,8 +88,10 @@ select1:
                         End If
 
                 End Select
-                startfilter = startfilter + 1
-                FilteredLots(RLotsFilteringCount).LotId = startfilter
+                If RLotsFNum + RLotsFilteringCount > startfilter Then
+                    startfilter = startfilter + 1
+                    FilteredLots(RLotsFilteringCount).LotId = startfilter
+                End If
 
             Next
 
@@ -168,7 +172,8 @@ err_:
                 I1 = I1 + 1
             Next
         ElseIf mode = 3 Then
-            DEPLANES(PNum).numberofcoor = exPoints.count + 1
+            FilteredLots(PNum).numP = exPoints.count + 1
+            ReDim FilteredLots(PNum).BorderCoord(FilteredLots(PNum).numP)
             I1 = 1
             For i = 1 To exPoints.count
                 countdpl = countdpl + 1
