@@ -1,8 +1,8 @@
 Partial Module GeneralFiltering
 
     Public Function Filter_Design_Planes_Polyline(SEL1 As Object, entitiesSelected As GlobalStructures.FilteringEntitiesSelected, t As MsgBoxResult) As Object
-        ' Any runtime error jumps to errore and returns Nothing, skipping the SEL1.Clear and list
-        ' selection steps.
+        ' Any runtime error jumps to errore, which reports it, clears SEL1 and returns Nothing,
+        ' skipping the list selection steps.
         On Error GoTo errore
         Dim planecount As Short
         DPlanesFilteringCount = 0
@@ -89,6 +89,8 @@ Partial Module GeneralFiltering
 
         Exit Function
 errore:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        SEL1.Clear()
     End Function
 
 End Module
