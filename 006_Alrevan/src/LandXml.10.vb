@@ -22,20 +22,21 @@ Partial Module LandXml
 			rsInt = db.OpenRecordset(" select distinct * from " & RoadId & TablName & " where st='" & stA & "' ORDER BY INDEXPUT")
 		End If
 
+		If Not rsInt.EOF Then rsInt.MoveLast()
 		If rsInt.RecordCount > 0 Then
 			sects.st = stA
 			' Elev and offs are 1-based, with one slot per returned row.
 			ReDim sects.Elev(rsInt.RecordCount)
 			ReDim sects.offs(rsInt.RecordCount)
 			rsInt.MoveFirst()
-			If TablName = " sectLayers" Then
+			If TablName = "sectLayers" Then
 				sects.layer = rsInt.Fields(" NameL").Value
 			End If
 			Dim ii As Short
 
 
 			For ii = 1 To rsInt.RecordCount
-				If TablName = " sectLayers" Then
+				If TablName = "sectLayers" Then
                     sects.Elev(ii) = rsInt.Fields(" Elev").Value
 				Else
                     sects.Elev(ii) = rsInt.Fields(" Elevation").Value
@@ -62,6 +63,7 @@ TRATT:
 		Dim rsM As DAO.Recordset
 		Dim ii As Object
 		rsP = db.OpenRecordset(" select distinct * from Longdes where road='" & Replace(Road, "'", "''") & "' ORDER BY INDEXPUT")
+		If Not rsP.EOF Then rsP.MoveLast()
 		With rsP
 			If .RecordCount > 0 Then
 				' Arrays are 1-based. Index 0 stays unused, so each array holds RecordCount + 1
@@ -91,9 +93,11 @@ TRATT:
 			End If
 		End With
 
+		rsP.Close()
         ' The result comes from this second query: without existing ground points the function
         ' returns False, even when design points were read.
         rsM = db.OpenRecordset(" select distinct * from Longexist where road='" & Replace(Road, "'", "''") & "' ORDER BY INDEXPUT")
+		If Not rsM.EOF Then rsM.MoveLast()
 		With rsM
 			If .RecordCount > 0 Then
 				ReDim exelev(rsM.RecordCount)
@@ -107,8 +111,10 @@ TRATT:
 
 				readfromvertical = True
 				numex = CShort(rsM.RecordCount)
+				rsM.Close()
 			Else
 				readfromvertical = False
+				rsM.Close()
 				Exit Function
 			End If
 		End With
@@ -144,7 +150,7 @@ TRATT:
 				newNode3 = doc.createElement(" PVI")
 
 				newNode2 = oNewElement1.appendChild(newNode3)
-                newNode2.Text = CStr(exst(ii)) & " " & CStr(exelev(ii))
+                newNode2.Text = Trim(Str(exst(ii))) & " " & Trim(Str(exelev(ii)))
 
 			Next ii
 		End If
@@ -162,16 +168,17 @@ TRATT:
 					newNode3 = doc.createElement(" PVI")
 					newNode2 = oNewElement1.appendChild(newNode3)
 
-					newNode2.Text = CStr(desst(ii)) & " " & CStr(deselev(ii))
+					newNode2.Text = Trim(Str(desst(ii))) & " " & Trim(Str(deselev(ii)))
 				Else
 					newNode3 = doc.createElement(" CircCurve")
 					newNode2 = oNewElement1.appendChild(newNode3)
 
+                    rad = 0
                     RadiusCalc(desst, deselev, desclo(ii), ii, rad)
-                    newNode2.setAttribute(" length", desclo(ii))
-                    newNode2.setAttribute(" radius", rad)
+                    newNode2.setAttribute(" length", Trim(Str(desclo(ii))))
+                    newNode2.setAttribute(" radius", Trim(Str(rad)))
 
-					newNode2.Text = CStr(desst(ii)) & " " & CStr(deselev(ii))
+					newNode2.Text = Trim(Str(desst(ii))) & " " & Trim(Str(deselev(ii)))
 
 				End If
 			Next ii
@@ -246,7 +253,7 @@ TRATT:
 TRATT:
         Dim num
         num = 0
-        Resume
+        Err.Raise(Err.Number)
     End Sub
     Sub CreateLine(ByRef docElement As Object, ByRef doc As Object, ByVal indTG As Short, ByRef Staline As Single() , ByRef tgy As Double() , ByRef tgx As Double() )
 
@@ -266,7 +273,7 @@ TRATT:
 TRATT:
         Dim num
         num = 0
-        Resume
+        Err.Raise(Err.Number)
     End Sub
 
 
