@@ -212,7 +212,7 @@ Partial Module LandXml
         Exit Sub
 L0:
         coll2 = 0
-        Resume
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
     Public Sub CreateStart(ByRef docElement As Object, ByRef doc As Object, ByVal indTG As Short, ByRef tgy() As Double, ByRef tgx() As Double)
         Dim coll1, coll2, coll3 As Object
