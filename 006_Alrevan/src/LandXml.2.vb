@@ -162,7 +162,7 @@ Failure:
         Exit Sub
 Failure:
         xmlLine = 0
-        Resume
+        MsgBox(Err.Description)
     End Sub
 
     Sub CreateLine1(ByRef docElement As Object, ByRef doc As Object, ByVal indTG As Short)
@@ -212,7 +212,7 @@ Failure:
         Exit Sub
 Failure:
         xmlLine = 0
-        Resume
+        MsgBox(Err.Description)
     End Sub
     Sub CreateSpiral1(ByRef docElement As Object, ByRef doc As Object, ByVal indTG As Short, _
         ByVal indIP As Short, ByVal ClotInOrOut As Boolean)
@@ -258,7 +258,7 @@ Failure:
         Exit Sub
 Failure:
         xmlLine = 0
-        Resume
+        MsgBox(Err.Description)
     End Sub
 
 
