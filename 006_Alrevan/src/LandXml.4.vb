@@ -132,9 +132,9 @@ err_:
         Dim j As Object, ar(num) As String, k As Object
         For j = 0 To num
             '-----------------------------------Point Name X Y Z COD ANGLE
-            If Code(j) <> "-5000.555" And z(j) <> -5000 Then
+            If Code(j) <> -5000.555F And z(j) <> -5000 Then
                 ar(j) = namep(j) & "  " & X(j) & "  " & Y(j) & "  " & z(j) & "  " & Code(j) & "   " & ang(j)
-            ElseIf Code(j) = "-5000.555" And z(j) <> -5000 Then
+            ElseIf Code(j) = -5000.555F And z(j) <> -5000 Then
                 ar(j) = namep(j) & "  " & X(j) & "  " & Y(j) & "  " & z(j) & " 0 " & ang(j)
             Else
                 ar(j) = namep(j) & " " & X(j) & " " & Y(j)
@@ -189,7 +189,7 @@ err_:
                     End If
                 End If
                 ' Columns 3 and 4 default to 20 and -20 when the matching parameter is zero.
-                If rs5.Fields(3).Value = "" Or IsDBNull(rs5.Fields(3).Value) Then
+                If IsDBNull(rs5.Fields(3).Value) OrElse rs5.Fields(3).Value = "" Then
                     If param.r1 = 0 Then
                         rs5.Fields(3).Value = "20"
                     Else
@@ -229,6 +229,10 @@ err_:
         rs5 = Nothing
         Exit Sub
 err_:
+        If Not rs1 Is Nothing Then rs1.Close()
+        If Not rs2 Is Nothing Then rs2.Close()
+        If Not rs3 Is Nothing Then rs3.Close()
+        If Not rs5 Is Nothing Then rs5.Close()
         Err.Clear()
     End Sub
     ''' <summary>
@@ -240,6 +244,7 @@ err_:
         Dim rs, rs2, rs3 As DAO.Recordset
         Dim Label As String
         rs2 = ROADS.db.OpenRecordset("select * from roadslist order by indexput", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        If Not rs2.EOF Then rs2.MoveLast()
         If rs2.RecordCount > 0 Then
             If rs2.RecordCount = 1 Then
                 Label = rs2.Fields("Road").Value
@@ -248,16 +253,22 @@ err_:
                 ' "r1names".
                 rs3 = ROADS.db.OpenRecordset("select * from " & Label & "names order by indexput", DAO.RecordsetTypeEnum.dbOpenDynaset)
                 If rs.RecordCount = 0 And rs3.RecordCount = 0 Then
-                    Return 0
+                    CheckExistRoads = 0
                 Else
-                    Return 1
+                    CheckExistRoads = 1
                 End If
+                rs.Close()
+                rs3.Close()
             Else
-                Return rs2.RecordCount
+                CheckExistRoads = rs2.RecordCount
             End If
         End If
+        rs2.Close()
         Exit Function
 err_:
+        If Not rs Is Nothing Then rs.Close()
+        If Not rs2 Is Nothing Then rs2.Close()
+        If Not rs3 Is Nothing Then rs3.Close()
         Err.Clear()
     End Function
 
