@@ -215,6 +215,8 @@ errwsx:
 			q = "delete * from centerlines where road = '" & Replace(IND, "'", "''") & "'"
 			ROADS.db.Execute(q)
 		End If
+		ptr.Close()
+		ptr = Nothing
 
 		ptr2 = ROADS.db.OpenRecordset("CENTERLINES", DAO.RecordsetTypeEnum.dbOpenDynaset)
 
@@ -246,6 +248,8 @@ errwsx:
 
 			ptr2.Update()
 		Next
+		ptr2.Close()
+		ptr2 = Nothing
 
 		addtotopo(vett, ipX, ipY, ".dco")
 
@@ -254,6 +258,8 @@ errwsx:
 flellsx:
 
 		MsgBox(Err.Description)
+		If Not ptr Is Nothing Then ptr.Close()
+		If Not ptr2 Is Nothing Then ptr2.Close()
 
 	End Sub
 
