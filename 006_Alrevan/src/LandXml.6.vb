@@ -65,7 +65,7 @@ Partial Module LandXml
 			ElseIf Elements(i).Name = "spiral" Then
 				' The spiral length goes on the current point: as the entry spiral when a curve
 				' follows, otherwise as the exit spiral.
-				If Elements(i + 1).Name = "curve" Then
+				If i < UBound(Elements) AndAlso Elements(i + 1).Name = "curve" Then
 					cloIn(numip) = Elements(i).Length
 				Else
 					clout(numip) = Elements(i).Length
@@ -105,6 +105,8 @@ Partial Module LandXml
 
 						ReDim Preserve ipX(numip + 1)
 						ReDim Preserve ipY(numip + 1)
+						ReDim Preserve cloIn(numip + 1)
+						ReDim Preserve clout(numip + 1)
 						ReDim Preserve Radius(numip + 1)
 
 						ipX(UBound(ipX)) = Elements(i + 1).xe
@@ -123,6 +125,8 @@ Partial Module LandXml
 
 							ReDim Preserve ipX(numip + 1)
 							ReDim Preserve ipY(numip + 1)
+							ReDim Preserve cloIn(numip + 1)
+							ReDim Preserve clout(numip + 1)
 							ReDim Preserve Radius(numip + 1)
 
 							ipX(UBound(ipX)) = ipxP2
