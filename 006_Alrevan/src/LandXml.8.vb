@@ -76,7 +76,7 @@ Partial Module LandXml
                     If Not IsDBNull(.Fields("Depedg").Value) Then
                         Ditch(i).Depedg = GlobalStringFunctions.ConvertPoint(.Fields("Depedg").Value)
                     Else
-                        If Not IsDBNull(.Fields("DepB").Value) And .Fields("DepB").Value <> "-5000" Then
+                        If Not IsDBNull(.Fields("DepB").Value) AndAlso .Fields("DepB").Value <> "-5000" Then
                             Ditch(i).Depedg = GlobalStringFunctions.ConvertPoint(.Fields("DepB").Value)
                         Else
                             Ditch(i).Depedg = 0
@@ -137,6 +137,7 @@ Partial Module LandXml
                     End If
                 End If
             End With
+            rdtCheckDitch.Close()
         Next
 
         Exit Sub
