@@ -15,6 +15,7 @@ Partial Module LandXml
             If .RecordCount <> 0 Then
                 ' ReDim without Preserve gives fresh default entries, so fields skipped below stay
                 ' zero or empty.
+                rs.MoveLast()
                 ReDim Ditch(rs.RecordCount)
                 rs.MoveFirst()
                 For i = 1 To rs.RecordCount
@@ -108,6 +109,7 @@ Partial Module LandXml
                 getDitch = False
             End If
         End With
+        If Not rs Is Nothing Then rs.Close()
         Exit Function
 err_:
         ' Every error, number 9 included, resumes at the next statement. A failing field leaves
