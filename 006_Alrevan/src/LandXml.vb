@@ -54,12 +54,12 @@ Partial Module LandXml
         e.setAttributeNode(attr)
         'date
         attr = doctemp.createAttribute("date")
-        attr.value = Trim(Format(Today, "yyyy-mm-DD"))
+        attr.value = Trim(Format(Today, "yyyy-MM-dd"))
         e = doctemp.selectSingleNode("//LandXML")
         e.setAttributeNode(attr)
         'time
         attr = doctemp.createAttribute("time")
-        attr.value = Trim(Format(TimeOfDay, "hh:mm:ss"))
+        attr.value = Trim(Format(TimeOfDay, "HH:mm:ss"))
         e = doctemp.selectSingleNode("//LandXML")
         e.setAttributeNode(attr)
         attr = doctemp.createAttribute("readOnly")
@@ -220,6 +220,7 @@ SaveAsRL:
         Exit Sub
 Err1:
         i = 0
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
 End Module
