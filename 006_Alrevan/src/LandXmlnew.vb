@@ -13,8 +13,9 @@ Partial Module LandXml
         tb = db.OpenRecordset("select distinct * from Roadslist order by indexput")
         If tb.RecordCount = 0 Then
             num = 0
-            Exit Sub
+            GoTo PROC_EXIT
         End If
+        tb.MoveLast()
         num = tb.RecordCount
         ' Sized to num so the loop can use 1 to num. Slot 0 stays empty.
         ReDim rids(num)
@@ -26,6 +27,7 @@ Partial Module LandXml
             tb.MoveNext()
         Next i
         PROC_EXIT:
+        If Not tb Is Nothing Then tb.Close()
         Exit Sub
         PROC_ERR:
         MsgBox(errmsg(Err.Number))
@@ -45,10 +47,10 @@ Partial Module LandXml
         element = Element2.appendChild(subElement)
 
         Element2 = doc.selectSingleNode("//Units")
-        subElement = doc.createElement("Imperial")
+        subElement = doc.createElement(IIf(params.MetricSystem = 0, "Metric", "Imperial"))
         element = Element2.appendChild(subElement)
 
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         AttributeElement = doc.createAttribute("linearUnit")
         ' MetricSystem 0 means metric. Any other value writes the foot, squarefoot and cubicYard
         ' units.
@@ -57,7 +59,7 @@ Partial Module LandXml
         Else
             AttributeElement.value = "foot"
         End If
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
 
         AttributeElement = doc.createAttribute("areaUnit")
@@ -66,7 +68,7 @@ Partial Module LandXml
         Else
             AttributeElement.value = "squarefoot"
         End If
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
 
         AttributeElement = doc.createAttribute("volumeUnit")
@@ -75,17 +77,17 @@ Partial Module LandXml
         Else
             AttributeElement.value = "cubicYard"
         End If
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
 
         AttributeElement = doc.createAttribute("temperatureUnit")
         AttributeElement.value = "celsius"
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
 
         AttributeElement = doc.createAttribute("pressureUnit")
         AttributeElement.value = "HPA"
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
 
         AttributeElement = doc.createAttribute("angularUnit")
@@ -96,7 +98,7 @@ Partial Module LandXml
         Else
             AttributeElement.value = "grads"
         End If
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
 
         AttributeElement = doc.createAttribute("directionUnit")
@@ -105,7 +107,7 @@ Partial Module LandXml
         Else
             AttributeElement.value = "grads"
         End If
-        Element2 = doc.selectSingleNode("//Imperial")
+        Element2 = doc.selectSingleNode("//Units/*")
         Element2.setAttributeNode(AttributeElement)
         Exit Sub
         PROC_ERR:
@@ -156,7 +158,7 @@ Partial Module LandXml
         ' The name attribute gets the id returned by GetRoadName, not the RoadName passed in.
         subElement1.setAttribute("name", RoadId)
 
-        subElement1.setAttribute("length", Staline(numTG))
+        subElement1.setAttribute("length", Staline(numTG) - Staline(1))
         subElement1.setAttribute("staStart", Staline(1))
         CreateCoordGeom(subElement1, doc, cloIn, cloOut, Radius, Staline, tgy, tgx, Rotation, cenx, ceny, numTG, numip, ipY, ipX)
         ' For centerline-only export, profiles, cross sections and ditches are skipped.
@@ -223,8 +225,9 @@ Partial Module LandXml
         ' layers table.
         tb = db.OpenRecordset("select distinct nameL from " + RoadId + "sectLayers")
         If tb.RecordCount = 0 Then
-            Return False
+            GoTo PROC_EXIT
         End If
+        tb.MoveLast()
         numL = tb.RecordCount
         ReDim Layers(numL)
         tb.MoveFirst()
@@ -232,8 +235,9 @@ Partial Module LandXml
             Layers(i) = tb.Fields("NameL").Value
             tb.MoveNext()
         Next i
-        Return True
+        SectLayers = True
         PROC_EXIT:
+        If Not tb Is Nothing Then tb.Close()
         Exit Function
         ' On error the function returns False after the message.
         PROC_ERR:
