@@ -122,6 +122,9 @@ ErrorToolLayers:
         Dim i As Short
         Dim num As Short
         Dim Msg As Object
+        Dim savedNames As Array = Nothing
+        Dim savedOld As Array = Nothing
+        Dim savedStyles As Array = Nothing
 
         On Error GoTo errorh
         generalParam.readparameters(p)
@@ -150,6 +153,9 @@ again:
                 Exit Sub
             End If
 
+            savedNames = CType(layersnames.Clone(), Array)
+            savedOld = CType(Oldlayersnames.Clone(), Array)
+            savedStyles = CType(layersstyles.Clone(), Array)
             Array.Clear(layersnames, 0, layersnames.Length)
             Array.Clear(Oldlayersnames, 0, Oldlayersnames.Length)
 
@@ -201,14 +207,20 @@ again:
 
 errorh:
         Select Case (Err.Number)
-            Case (54)
+            Case (53)
                 ans = MsgBox(convertstring("File not found!", p.lang), MsgBoxStyle.OkCancel, convertstring("Error message", p.lang))
-                If ans = MsgBoxResult.Cancel Then GoTo again
+                If ans = MsgBoxResult.Ok Then Resume again
             Case (32755)
                 Exit Sub
             Case Else
                 FileClose(1)
+                If savedNames IsNot Nothing Then
+                    Array.Copy(savedNames, layersnames, savedNames.Length)
+                    Array.Copy(savedOld, Oldlayersnames, savedOld.Length)
+                    Array.Copy(savedStyles, layersstyles, savedStyles.Length)
+                End If
                 System.Windows.Forms.Cursor.Current = Cursors.Default
+                MsgBox(Err.Description, MsgBoxStyle.Critical, convertstring("Error message", p.lang))
         End Select
     End Sub
     Private Sub SaveLayersToTxt()
@@ -256,14 +268,16 @@ again1:
 
             For i = 1 To LayersNum
 
-                idLines(i) = LayersList.TextMatrix(i, 0)
-                layNames(i) = LayersList.TextMatrix(i, 1)
-                layStyles(i) = LayersList.TextMatrix(i, 2)
+                If i < LayersList.Rows Then
+                    idLines(i) = LayersList.TextMatrix(i, 0)
+                    layNames(i) = LayersList.TextMatrix(i, 1)
+                    layStyles(i) = LayersList.TextMatrix(i, 2)
+                End If
 
             Next
 
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".txt"
+            SaveFileDialog1.FileName = cut_point(SaveFileDialog1.FileName) & ".txt"
             FileOpen(1, (SaveFileDialog1.FileName), OpenMode.Output)
             If LayersNum > 0 Then
                 For i = 1 To LayersNum
@@ -285,10 +299,11 @@ Erro:
             Resume again1
         End If
 
-        ' Any other error falls through to ErrorFile and is dropped.
+        ' Any other error is reported and then falls through to ErrorFile.
         If Err.Number = 32755 Then
             Resume ErrorFile
         End If
+        MsgBox(Err.Description, MsgBoxStyle.Critical, convertstring("Error message", p.lang))
 ErrorFile:
         Cursor.Current = Cursors.Default
 
