@@ -73,7 +73,7 @@ Module LayersSettings
                     layeraux.Scale = CShort(rs.Fields("Scale").Value)
                     layeraux.Exist = CShort(rs.Fields("Exist").Value)
                     layeraux.Name = CStr(rs.Fields("Name").Value)
-                    If Not IsDBNull(rs.Fields("DxfName").Value) Then layeraux.DxfName = rs.Fields("DxfName").Value.ToString.Replace(" ", "")
+                    If Not IsDBNull(rs.Fields("DxfName").Value) Then layeraux.DxfName = rs.Fields("DxfName").Value.ToString.Replace(" ", "") Else layeraux.DxfName = Nothing
 
                     If rs.Fields("Id").Value = 1 Then
                         layeraux.Index = cont
@@ -122,6 +122,7 @@ Module LayersSettings
 
                 cont = 1
                 For j = 1 To Num_reg
+                    layeraux3 = Nothing
                     If Not IsDBNull(rs.Fields("Id").Value) Then layeraux3.Id = CShort(rs.Fields("Id").Value)
                     layeraux3.Scale = CShort(rs.Fields("Scale").Value)
                     layeraux3.Exist = CShort(rs.Fields("Exist").Value)
@@ -165,7 +166,7 @@ Module LayersSettings
                         End If
                     Next
                 Else
-                    For Each pair In Layers_Coll_aux
+                    For Each pair In Layers_Coll_aux.Concat(pipelinesLayers_aux)
                         If pair.Value.Id = 0 Or pair.Value.Id = 1 Then
                             For i As Short = 1 To globalLayers.Count
                                 If cls_AlreVanLayersNames(i) = pair.Value.Name Then
@@ -333,8 +334,8 @@ Module LayersSettings
             db = Nothing
             ws = Nothing
         Catch ex As Exception
-            db.Close()
-            ws.Close()
+            If Not db Is Nothing Then db.Close()
+            If Not ws Is Nothing Then ws.Close()
             db = Nothing
             ws = Nothing
         End Try
@@ -411,8 +412,8 @@ Module LayersSettings
                     rs.Fields("Exist").Value = globalLayers(rs.Fields("Name").Value).Exist
                     rs.Fields("Scale").Value = globalLayers(rs.Fields("Name").Value).Scale
                     rs.Update()
-                    rs.MoveNext()
                 End If
+                rs.MoveNext()
             Next
 
             db.Close()
@@ -420,8 +421,8 @@ Module LayersSettings
             db = Nothing
             ws = Nothing
         Catch ex As Exception
-            db.Close()
-            ws.Close()
+            If Not db Is Nothing Then db.Close()
+            If Not ws Is Nothing Then ws.Close()
             db = Nothing
             ws = Nothing
         End Try
