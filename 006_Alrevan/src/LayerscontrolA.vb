@@ -36,10 +36,10 @@ Partial Friend Class LayerscontrolA
 
     ''' <summary>
     ''' Items(1) is DeleteL and Items(2) is DXF, following the AddRange order. Both are disabled
-    ''' when the list is empty. DXF is also disabled for rows whose attachednumber is 2.
+    ''' when the list is empty or no row is selected. DXF is also disabled for rows whose attachednumber is 2.
     ''' </summary>
     Public Sub showcurrentlayer()
-        If Llist.Items.Count = 0 Then
+        If Llist.Items.Count = 0 OrElse Llist.SelectedIndex < 0 Then
           Lname.Text = ""
           ToolLayersControl.Items(2).Enabled = False
           ToolLayersControl.Items(1).Enabled = False
@@ -63,10 +63,12 @@ Partial Friend Class LayerscontrolA
     Dim layernumber As Short
     Dim layerindex As Integer
     Dim ifound As Boolean
+    Dim exporting As Boolean
     Dim l1 As String, l2 As String, k1 As String, k2 As String, z As String
     Dim i As String, s As String, c1 As Object
 
     On Error GoTo error_handler
+    generalParam.readparameters(pp)
 1:  'ShowDxf:
     SaveFileDialog1.FileName = ""
     SaveFileDialog1.Title = convertstring("Export DXF", pp.lang)
@@ -88,6 +90,7 @@ Partial Friend Class LayerscontrolA
     ' Cancel (2) on the overwrite prompt reopens the save dialog rather than aborting the export.
     If kk = 2 Then GoTo 1
 2:  'SorolIntc:
+    exporting = True
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
     prompt = convertstring("Creating DXF...", pp.lang)
     printstatus(prompt, -1)
@@ -288,6 +291,7 @@ Partial Friend Class LayerscontrolA
     PrintLine(2, "ENDSEC")
     PrintLine(2, "0")
     PrintLine(2, "EOF")
+    FileClose(1)
     FileClose(2)
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     prompt = ""
@@ -295,17 +299,20 @@ Partial Friend Class LayerscontrolA
 
     Exit Sub
 error_handler:
-    ' Error 53 means the target file does not exist yet, so export continues at label 2. Case
-    ' 32755 falls through to the cleanup below. Any other error shows a message and then Resume
-    ' retries the statement that failed.
+    ' Error 53 before label 2 means the target file does not exist yet, so export continues at
+    ' label 2. Case 32755 falls through to the cleanup below. Any other error shows a message
+    ' and then goes to the cleanup.
     Select Case Err.Number
         Case 53
-            Resume 2
+            If Not exporting Then Resume 2
+            MsgBox(convertstring("Error in creating the DXF", pp.lang), MsgBoxStyle.Information, convertstring("Error message", pp.lang))
+            Resume 3
         Case 32755
         Case Else
             MsgBox(convertstring("Error in creating the DXF", pp.lang), MsgBoxStyle.Information, convertstring("Error message", pp.lang))
-            Resume
+            Resume 3
     End Select
+3:
     FileClose()
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     prompt = ""
@@ -350,6 +357,10 @@ error_handler:
             Resume Next
         Case Else
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
+            Refresh_layers_list()
+            showcurrentlayer()
+            nullstr = ""
+            ACADrefresh(nullstr)
             Exit Sub
     End Select
   End Sub
