@@ -281,8 +281,8 @@ Partial Module MODULE11
         Scale_Gl_Val(26) = 1000
         Scale_Gl_Val(27) = 1100
         Scale_Gl_Val(28) = 1200
-        Scale_Gl_Val(29) = 1300
-        Scale_Gl_Val(30) = 1250
+        Scale_Gl_Val(29) = 1250
+        Scale_Gl_Val(30) = 1300
         Scale_Gl_Val(31) = 1400
         Scale_Gl_Val(32) = 1500
         Scale_Gl_Val(33) = 1600
@@ -430,9 +430,13 @@ ErrorHandler:
 		db = Nothing
 		ws = Nothing
 		Exit Sub
-' Any error ends silently here. The database and workspace stay open, and transarr keeps whatever
-' rows were already written.
+' Any error ends silently here. The recordset, database and workspace are closed, and transarr
+' keeps whatever rows were already written.
 ErrorHandler:
+		On Error Resume Next
+		If Not rs Is Nothing Then rs.Close()
+		If Not db Is Nothing Then db.Close()
+		If Not ws Is Nothing Then ws.Close()
 	End Sub
 	
 	''' <summary>
