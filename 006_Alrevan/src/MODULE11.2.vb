@@ -396,6 +396,7 @@ Partial Module MODULE11
         Exit Sub
 everror:
         ntot = 0
-        Resume
+        FileClose(3)
+        MsgBox(Err.Description)
     End Sub
 End Module
