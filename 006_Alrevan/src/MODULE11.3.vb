@@ -270,6 +270,8 @@ err_:
         FileClose(2)
         Exit Sub
 err_:
+        FileClose(2)
+        last_ip = 0
         Exit Sub
     End Sub
 
