@@ -321,9 +321,9 @@ newime2:
 
         Exit Sub
 L1:
-        ' Only error 9 grows the array here.
+        ' Errors 9 and 91 grow the array here.
         Select Case Err.Number
-            Case 9
+            Case 9, 91
                 ReDim Preserve tempcoor.points(tempcoor.num + 30)
                 Resume
         End Select
