@@ -225,7 +225,7 @@ L0:
         Dim reply As String
         Dim words() As String = A.Split(" ")
         Dim position As Integer = InStr(I, A, " ")
-        coorName = A.Substring(I, position)
+        If position > 0 Then coorName = A.Substring(0, position - 1)
         'coor Name 
         I = 0
         Do : I = I + 1 : reply = Mid(A, I, 1) : Loop While (reply = " " Or reply = ",") And I < Lon
@@ -238,13 +238,14 @@ L0:
         If I = Lon And reply <> " " And reply <> "," Then I = I + 1
         coorName = Mid(A, B, I - B)
         If I >= Lon Then Exit Sub
+        B = I
         Do : I = I + 1 : reply = Mid(A, I, 1) : Loop While (reply = " " Or reply = ",") And I < Lon
         'coor X
         If I = Lon Then
             If reply <> " " And reply <> "," Then coorX = reply
             Exit Sub
         End If
-        ' A wide gap marks an empty column. The span here is measured from the start of the name,
+        ' A wide gap marks an empty column. The span here is measured from the end of the name,
         ' so if the next token starts 11 or more characters after it, X stays empty and that token
         ' is read as Y.
         If (I - B) < 11 Then
