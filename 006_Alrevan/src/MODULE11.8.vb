@@ -447,7 +447,7 @@ newslot_t:
         Exit Sub
 
 exit_ceternum:
-        dist = -5000
+        g = -5000
         h = -5000
         If istxt = True Then
 
