@@ -117,17 +117,16 @@ Partial Module MODULE11
                 ' The marker names the layer number, e.g. "assa12" restores project.l12.
                 target = project & ".l" & Mid(contents(i), 5)
 
-                ' The scan stops two lines before the end, and the If below then adds the last two
-                ' lines. Example with the six lines assa1,a,b,assa2,c,d: l1 gets a,b. At assa2 the
-                ' inner loop stops at i=3, i becomes 4 = 6-2, so l2 gets c,d.
-                While Left(contents(i + 1), 4) <> "assa" And i < contents.Length - 3
+                ' The scan stops one line before the end, and the If below then adds the last line
+                ' unless it is a marker. Example with the six lines assa1,a,b,assa2,c,d: l1 gets a,b. At assa2 the
+                ' inner loop stops at i=4, i becomes 5 = 6-1, so l2 gets c,d.
+                While Left(contents(i + 1), 4) <> "assa" And i < contents.Length - 2
                     ad.Add(contents(i + 1))
                     i = i + 1
                 End While
                 i = i + 1
-                If i = contents.Length - 2 Then
+                If i = contents.Length - 1 AndAlso Left(contents(i), 4) <> "assa" Then
                     ad.Add(contents(i))
-                    ad.Add(contents(i + 1))
                     i = i + 1
                 End If
 
@@ -314,6 +313,9 @@ lid:
                 Resume
 
             End If
+        Else
+            FileClose(20)
+            FileClose(22)
         End If
     End Sub
 
