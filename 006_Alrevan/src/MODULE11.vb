@@ -136,7 +136,7 @@ Partial Module MODULE11
     Public Const VER_PLATFORM_WIN32_NT As Short = 2
     Public Const PROCESS_ALL_ACCESS As Integer = &H1F0FFF
     Public Const sm_cxfullscreen As Short = 16
-    Public Const SM_CXSIZE As Short = 31
+    Public Const SM_CXSIZE As Short = 30
     Public Const maxi As Short = 256
     Public KnowPoint As KnowPoints
     ''' <summary>
