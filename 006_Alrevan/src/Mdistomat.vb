@@ -430,7 +430,7 @@ contst:
 cont0:
                     ' Station records of type 02SO are dropped only after the set-up warning was
                     ' found in the first pass.
-                    If Eltov = "02SO" And LastNum = 1 Then GoTo conti
+                    If Eltov = "02SO" And LastNum = 1 Then nnn = nnn + 1 : GoTo conti
                     HasDist = 0
                     PrintLine(n1, " ")
                     ' nnn counts station records in the same order as the first pass, so line(nnn)
@@ -504,6 +504,7 @@ cont9:
                         Else
                             wayst = Stit1
                         End If
+                        If Len(wayst) > 10 Then wayst = Right(wayst, 10)
                         wayst = Space(10 - Len(wayst)) & wayst
                     End If
                     SD = Format(PortVal(avu), "#####0.000")
@@ -596,18 +597,29 @@ ERR:
             ReDim Preserve line(UBound(line) + 100)
             ReDim Preserve descSt(UBound(descSt) + 100)
             ReDim Preserve nameStArr(UBound(nameStArr) + 100)
+            PtIn = GrowRows(PtIn, 100)
             Resume
         End If
         FileClose()
+        bExist = False
         On Error Resume Next
     End Sub
+    Private Function GrowRows(ByVal arr As String(,), ByVal extra As Integer) As String(,)
+        Dim res(UBound(arr, 1) + extra, UBound(arr, 2)) As String
+        For i As Integer = 0 To UBound(arr, 1)
+            For j As Integer = 0 To UBound(arr, 2)
+                res(i, j) = arr(i, j)
+            Next
+        Next
+        Return res
+    End Function
     Function NamePoint(ByRef Descript As String, ByRef pnt As String) As String
         If Descript <> "" Then
             l = Len(Descript) + 1 + Len(pnt)
             If l > 10 Then
                 ' If the description plus space plus point name exceeds 10 characters, the
                 ' description is cut to fit. For example, "BOUNDARY" and "105" give "BOUNDA 105".
-                Dim m As Object = 9 - Len(pnt)
+                Dim m As Object = Math.Max(0, 9 - Len(pnt))
                 Descript = Left(Descript, m)
                 NamePoint = Descript & " " & pnt
             Else
@@ -616,9 +628,9 @@ ERR:
             ' Descript is ByRef, so the caller's description is cleared after one use.
             Descript = ""
         Else
-            ' When there is no description and the name is 10 or more characters, no value is
-            ' assigned and the result is Nothing.
-            If Len(pnt) < 10 Then NamePoint = Space(10 - Len(pnt)) & pnt
+            ' When there is no description and the name is 10 or more characters, the name is
+            ' returned as it is.
+            If Len(pnt) < 10 Then NamePoint = Space(10 - Len(pnt)) & pnt Else NamePoint = pnt
         End If
     End Function
 End Module
