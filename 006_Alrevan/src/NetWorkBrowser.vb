@@ -11,7 +11,7 @@ Public Class NetWorkBrowser
     'here is the API that lists the NETWORK COMPUTERS
     Public Declare Unicode Function NetServerEnum Lib "netapi32" (ByVal Servername As IntPtr, ByVal Level As Integer, ByRef bufptr As IntPtr, ByVal PrefMaxLen As Integer, ByRef entriesread As Integer, ByRef TotalEntries As Integer, ByVal serverType As Integer, ByRef Domain As String, ByVal ResumeHandle As IntPtr) As Integer
 
-    Public Declare Unicode Function NetApiBufferFree Lib "netapi32.dll" (ByRef buffer As IntPtr) As Long
+    Public Declare Unicode Function NetApiBufferFree Lib "netapi32.dll" (ByVal buffer As IntPtr) As Long
 
 #End Region
 
@@ -47,7 +47,7 @@ Public Class NetWorkBrowser
                 If Status = 0 Then
                     ' loop through computers to get individual name
                     For I As Integer = 0 To TotalEntries - 1
-                        templist = New IntPtr(CType(OutPutBuff, Integer) + (I * structsize))
+                        templist = New IntPtr(OutPutBuff.ToInt64() + (I * structsize))
                         Dim info As _SERVER_INFO_100 = CType(Marshal.PtrToStructure(templist, GetType(_SERVER_INFO_100)), _SERVER_INFO_100)
                         '
                         ' get name
@@ -56,6 +56,8 @@ Public Class NetWorkBrowser
                     Next
 
                 End If
+                Call NetApiBufferFree(OutPutBuff)
+                OutPutBuff = IntPtr.Zero
             Next
         Catch ex As Exception
         Finally
