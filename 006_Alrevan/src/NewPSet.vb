@@ -33,6 +33,7 @@ Module NewPSet
         Dim INH As String
         Dim dhh As String
         Dim UNIT As String
+        Dim FileOpened As Boolean
         '
         On Error GoTo Errdt
         DataReceive = Nothing
@@ -47,13 +48,14 @@ Module NewPSet
         filenumber = FreeFile()
         '
         FileOpen(filenumber, FileName, OpenMode.Input)
+        FileOpened = True
         'Read data from file
         i = 1
         '
         'reads whole line of data
         '
         While Not EOF(filenumber)
-            Input(filenumber, ObjectLine)
+            ObjectLine = LineInput(filenumber)
             If ObjectLine <> "" Then
                 ' A line feed left over from the previous line's CR LF is dropped, so the
                 ' record type stays in the first two characters.
@@ -196,6 +198,10 @@ Errdt:
                 ReDim Preserve DataReceive(i + 10)
                 Resume
             Case Else
+                If Not FileOpened Then
+                    CoorRecieveSdr = False
+                    Exit Function
+                End If
                 Resume Next
         End Select
     End Function
@@ -231,12 +237,15 @@ skip:
         Dim Minutes As Double, seconds As Double
         p = InStr(angle, ".")
         TempString = Format(PortVal(Left$(angle, p)), "000")
-        Minutes = PortVal(Mid$(angle, p + 1, 4)) / 10000 * 3600
+        Minutes = Math.Round(PortVal(Mid$(angle, p + 1, 4)) / 10000 * 3600)
         Degrees = Int(Minutes / 60)
         seconds = Minutes - Degrees * 60
+        If Degrees = 60 Then
+            Degrees = 0
+            TempString = Format(PortVal(Left$(angle, p)) + 1, "000")
+        End If
 
         AString = Format(Degrees, "00")
-        ' The "00" format rounds the remaining seconds to whole units.
         DegString = Format(seconds, "00")
 
         If DecPoint Then
