@@ -43,6 +43,8 @@ Partial Public Class Options
                     PipeType = param.Piptype
                 End If
             End If
+            rsgr.Close()
+            rsgr = Nothing
             ' SelectedIndex -1 means nothing is selected, and the stored layer scale is then left
             ' untouched.
             If pageOptionsPipes.Pipescombo.SelectedIndex <> -1 Then
@@ -155,13 +157,16 @@ Partial Public Class Options
             ' the dynaset reopened. The loop below then fills in that new row, and the AddNew
             ' branch further down is reached only if the reopened set is still empty.
             If rsgr.RecordCount = 0 Then
+                rsgr.Close()
                 rsgr = pipes.pipesdb.OpenRecordset("pipes_types", DAO.RecordsetTypeEnum.dbOpenTable)
                 rsgr.AddNew()
                 rsgr.Fields("pipes_type").Value = strPipeTypes(curPipeType)
                 rsgr.Update()
+                rsgr.Close()
                 rsgr = pipes.pipesdb.OpenRecordset("select * from pipes_types where pipes_type ='" & strPipeTypes(curPipeType) & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
             End If
             If rsgr.RecordCount <> 0 Then
+                rsgr.MoveLast()
                 rsgr.MoveFirst()
                 ' Every row with this type name gets the same cover, slope and drop settings from
                 ' the dialog.
@@ -509,8 +514,8 @@ Partial Public Class Options
                     End If
                 End If
             End If
-            ' rsgr is closed only on this page. The other pages leave it as the plan-page
-            ' recordset or Nothing.
+            ' rsgr is closed here for this page. The plan page closes its own recordset after
+            ' reading the pipe type.
             rsgr.Close()
             rsgr = Nothing
             ' The raw CheckState is stored, so an indeterminate box is saved as 2 rather than
@@ -541,8 +546,9 @@ Partial Public Class Options
         GlobalParams.generalParam.writeparameters(param)
         Exit Sub
 ErrHandler:
-        ' Clearing the description and falling out of the method swallows the error; the caller
-        ' gets no signal, and the stored parameters keep their earlier values.
+        ' The error is shown to the user, then the description is cleared and the method exits;
+        ' the stored parameters keep their earlier values.
+        MsgBox(Err.Description)
         Err.Description = ""
 
     End Sub
