@@ -69,6 +69,7 @@ eh:
 
         Dim i As Short
         Dim Grd As SDFGrid.SDFlexGrid
+        Dim first As Short = num
 
         Grd = pageOptionsTopo.CoorSyslist
         If Grd.Rows > 2 Then
@@ -92,7 +93,9 @@ eh:
         Grd = Nothing
         Exit Sub
 eh:
-        Err()
+        ' The caller's count is put back, so a table read only in part is not applied.
+        num = first
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     ''' <summary>
