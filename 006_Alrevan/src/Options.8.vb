@@ -141,7 +141,7 @@ Partial Class Options
                     tbreak_lastx = .Coorx(.numberofcoor)
                     tbreak_lasty = .Coory(.numberofcoor)
                     If Tbreakline.CoorGrid.get_TextMatrix(Tbreakline.CoorGrid.Rows - 2, 0) = "" Then _
-                        Tbreakline.CoorGrid.RemoveItem(Tbreakline.CoorGrid.Rows)
+                        Tbreakline.CoorGrid.RemoveItem(Tbreakline.CoorGrid.Rows - 2)
                     ' Walk upward so removing an empty row does not shift rows not yet checked.
                     For template = (Tbreakline.CoorGrid.Rows - 2) To 1 Step -1
                         If Tbreakline.CoorGrid.get_TextMatrix(template, 0) = "" Then _
