@@ -10,7 +10,7 @@ Module PipelinesDB
 
     ''' <summary>
     ''' Builds a new pipeline file at dbname and leaves it open in pipesdb. Any error jumps to
-    ''' Err_Handler and is cleared, so creation stops silently at the failing step, and tables
+    ''' Err_Handler and is cleared, so creation stops at the failing step and returns False, and tables
     ''' appended before it remain in the file. CreateDatabase raises an error when the file already
     ''' exists.
     ''' </summary>
@@ -272,8 +272,8 @@ Module PipelinesDB
             .Fields.Append(.CreateField("cType", DAO.DataTypeEnum.dbText))
             .Fields.Append(.CreateField("recVavA", DAO.DataTypeEnum.dbText))
             .Fields.Append(.CreateField("recVavB", DAO.DataTypeEnum.dbText))
-            .Fields.Append(.CreateField("recVavAfile", DAO.DataTypeEnum.dbText, 800))
-            .Fields.Append(.CreateField("recVavBfile", DAO.DataTypeEnum.dbText, 800))
+            .Fields.Append(.CreateField("recVavAfile", DAO.DataTypeEnum.dbText, 255))
+            .Fields.Append(.CreateField("recVavBfile", DAO.DataTypeEnum.dbText, 255))
 
         End With
 
@@ -281,7 +281,7 @@ Module PipelinesDB
         With TBD19
             .Fields.Append(.CreateField("indexput", DAO.DataTypeEnum.dbInteger))
             .Fields.Append(.CreateField("TypeN", DAO.DataTypeEnum.dbText, 20))
-            .Fields.Append(.CreateField("block", DAO.DataTypeEnum.dbText, 1024))
+            .Fields.Append(.CreateField("block", DAO.DataTypeEnum.dbText, 255))
 
         End With
 
@@ -365,10 +365,19 @@ Module PipelinesDB
         rset.Fields("midot").Value = "Cm"
         rset.Fields("cover").Value = "50"
         rset.Update()
+        RS.Close()
+        RS = Nothing
+        rset.Close()
+        rset = Nothing
+        Createpipesdb = True
+        Exit Function
 
 Err_Handler:
-        ' Reached on success as well, since execution falls through into the label.
+        ' Reached only when a step fails; the function then returns False.
+        If Not RS Is Nothing Then RS.Close()
+        If Not rset Is Nothing Then rset.Close()
         Err.Clear()
+        Createpipesdb = False
 
     End Function
 
@@ -661,7 +670,7 @@ Err_Handler:
             Dim typevalve As DAO.TableDef
             typevalve = pipesdb.CreateTableDef("typevalve")
             With typevalve
-                .Fields.Append(.CreateField("inputind", DAO.DataTypeEnum.dbInteger))
+                .Fields.Append(.CreateField("indexput", DAO.DataTypeEnum.dbInteger))
                 .Fields.Append(.CreateField("TypeN", DAO.DataTypeEnum.dbText, 20))
                 .Fields.Append(.CreateField("block", DAO.DataTypeEnum.dbText))
 
@@ -827,7 +836,10 @@ Err_Handler:
         On Error GoTo Err_handle
         wrk = ROADS.DAODBEngine_definst.Workspaces(0)
 
-        If Dir(MODULE11.project & ".pip") = "" Or dirchk = True Then Call Createpipesdb(pipes.pipesdb, MODULE11.project & ".pip")
+        If Dir(MODULE11.project & ".pip") = "" Or dirchk = True Then
+            If Not CBool(Createpipesdb(pipes.pipesdb, MODULE11.project & ".pip")) Then Exit Function
+            pipes.pipesdb.Close()
+        End If
         ' Only the first opener calls OpenDatabase; later callers get pipes.pipesdb. The first
         ' result must therefore end up in pipes.pipesdb for sharing to work.
         If pipes.cntDbOpen = 0 Then
@@ -837,6 +849,7 @@ Err_Handler:
         End If
         ' Reached only when no error occurred, so a failed open does not raise the count.
         pipes.cntDbOpen = pipes.cntDbOpen + 1
+        OpenpipesDB = True
         Exit Function
 Err_handle:
         Err.Clear()
@@ -893,7 +906,7 @@ Err_Handler:
                 rset = Nothing
                 PipeNamePrefix = pipeNamePrefixValue
             Catch ex As Exception
-                rset.Close()
+                If rset IsNot Nothing Then rset.Close()
                 rset = Nothing
                 PipeNamePrefix = String.Empty
             End Try
@@ -969,7 +982,7 @@ Err_Handler:
             rset = Nothing
 
         Catch ex As Exception
-            rset.Close()
+            If rset IsNot Nothing Then rset.Close()
             rset = Nothing
 
         End Try
