@@ -22,7 +22,7 @@ ByVal square_profile As Boolean, ByVal pipe_name As String, ByRef manholesAzimut
         Dim params As New GeneralParameters.Parameters
         Dim _dX1 As Single
 
-        ' Any runtime error leaves silently. Drawing stops part way and the parameters are not
+        ' Any runtime error is logged and leaves. Drawing stops part way and the parameters are not
         ' written back.
         On Error GoTo L6
 
@@ -61,7 +61,7 @@ ByVal square_profile As Boolean, ByVal pipe_name As String, ByRef manholesAzimut
             Case "Cm"
                 unitPipeDiameter = 0.01
             Case "Inches"
-                unitPipeDiameter = 0.025
+                unitPipeDiameter = 0.0254
         End Select
 
         Dim unitPipeManholeSize As Single = 1
@@ -71,7 +71,7 @@ ByVal square_profile As Boolean, ByVal pipe_name As String, ByRef manholesAzimut
             Case "Cm"
                 unitPipeManholeSize = 0.01
             Case "Inches"
-                unitPipeManholeSize = 0.025
+                unitPipeManholeSize = 0.0254
         End Select
 
         'Vector to hold the pipe radius.
@@ -282,6 +282,7 @@ ByVal square_profile As Boolean, ByVal pipe_name As String, ByRef manholesAzimut
             ElseIf (figur = nr2) Then
                 Alfa67 = geom.alfa(X(figur - 1), Y(figur - 1), X(figur), Y(figur))
                 Alfa1 = 0
+                oczek = 0
             Else
                 Alfa67 = geom.alfa(X(figur - 1), Y(figur - 1), X(figur), Y(figur))
                 dial67 = geom.alfa(X(figur), Y(figur), X(figur + 1), Y(figur + 1))
@@ -538,6 +539,7 @@ ByVal square_profile As Boolean, ByVal pipe_name As String, ByRef manholesAzimut
 
         Exit Sub
 L6:
+        LogManager.GetLogger(GetType(PipelinesLayout)).Error("Playout failed", Err.GetException())
 
     End Sub
 
@@ -576,7 +578,7 @@ ByVal unitPipeDiameter As Short, ByRef styles() As String, ByRef profiles() As S
             Case 2
                 slp = 0.01
             Case 3
-                slp = 0.025
+                slp = 0.0254
         End Select
 
         For ernie = 1 To nr2
@@ -668,7 +670,7 @@ L0:
             Case 2
                 slp = 0.01
             Case 3
-                slp = 0.025
+                slp = 0.0254
         End Select
 
         hig = 0.002 * sca
@@ -726,7 +728,7 @@ L0:
                                 trans2(x1, y1, 1.5 + dial1, uaddl, alfa, X3, Y3)
                                 pText(DXFINVB.l, X3, Y3, uadd, alfa * 180 / PI, oczek, 0, styles(Mid(DXFINVB.l, 6)))
 
-                                PrintLine(oczek, "T.L. " & d.ToString)
+                                PrintLine(oczek, "T.L. " & makestring(d))
                             End If
                         Else
                             alfa = geom.alfa(x2, y2, x1, y1)
@@ -740,7 +742,7 @@ L0:
 
                                 pText(DXFINVB.l, X3, Y3, uadd, alfa * 180 / PI, oczek, 0, styles(Mid(DXFINVB.l, 6)))
 
-                                PrintLine(oczek, "T.L. " & d.ToString)
+                                PrintLine(oczek, "T.L. " & makestring(d))
 
                             End If
                         End If
