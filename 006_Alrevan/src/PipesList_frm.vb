@@ -70,8 +70,8 @@ ErrorHandler:
                 nameqdef = pipesdb.CreateQueryDef("", "PARAMETERS pname Text; select * from pipes_list where pipes_name = pname")
                 nameqdef.Parameters("pname").Value = delpipes(q).Name
                 rs = nameqdef.OpenRecordset(DAO.RecordsetTypeEnum.dbOpenDynaset)
-                ' The name must exist in pipes_list. Otherwise reading the field raises an error,
-                ' and the remaining queued names are not processed.
+                ' A name that was never saved has no row in pipes_list and is skipped.
+                If rs.EOF Then Continue For
                 i = rs.Fields("pipes_id").Value
                 ptype = delpipes(q).type
                 pipesdb.Execute("Delete * from  manholes where pipes_id = " & i)
@@ -91,7 +91,7 @@ ErrorHandler:
 
                     Dim rs2 As Object, qdef As Object, k As Object
 
-                    ' Walks ids j+1, j+2 and so on, and stops at the first id with no cables rows.
+                    ' Walks ids j+1, j+2 and so on, and stops at the first id with no pipes_list row.
                     ' For example, deleting id 3 moves rows 4 to 3 and 5 to 4, then stops at the
                     ' first empty id.
                     Do
@@ -110,7 +110,7 @@ ErrorHandler:
                                 rs2("pipes_id") = rs2("pipes_id") - 1
 
                                 If Strings.Right(rs2("manholes"), 1) <> "+" Then
-                                    rs2("manholes") = j + Mid(rs2("manholes"), 2, Len(rs2("manholes")))
+                                    rs2("manholes") = Trim(Str(j)) & Mid(rs2("manholes"), Len(Trim(Str(j + 1))) + 1, Len(rs2("manholes")))
                                 Else
                                     ' The label becomes "<new id>.<position>". For example, j=3
                                     ' and k=2 give "3.2".
@@ -123,7 +123,7 @@ ErrorHandler:
 
                             Next
                         Else
-                            Exit Do
+                            If pipesdb.OpenRecordset("select * FROM pipes_list WHERE pipes_id=" & j + 1).RecordCount = 0 Then Exit Do
                         End If
 
                         j = j + 1
@@ -152,7 +152,7 @@ ErrorHandler:
 
                             Next
                         Else
-                            Exit Do
+                            If pipesdb.OpenRecordset("select * FROM pipes_list WHERE pipes_id=" & j + 1).RecordCount = 0 Then Exit Do
                         End If
 
                         j = j + 1
@@ -179,6 +179,11 @@ ErrorHandler:
                                 rs2.MoveNext()
 
                             Next
+                            pipesdb.Execute("Update manholes set pipes_id = " & j & " where pipes_id = " & j + 1)
+                            pipesdb.Execute("Update crossings set pipes_id = " & j & " where pipes_id = " & j + 1)
+                            pipesdb.Execute("Update existing_ground set pipes_id = " & j & " where pipes_id = " & j + 1)
+                            pipesdb.Execute("Update designed_ground set pipes_id = " & j & " where pipes_id = " & j + 1)
+                            pipesdb.Execute("Update design set pipes_id = " & j & " where pipes_id = " & j + 1)
                         Else
                             Exit Do
                         End If
@@ -223,6 +228,7 @@ ErrorHandler:
             listpipes.TextMatrix(1, 0) = ""
             listpipes.TextMatrix(1, 1) = ""
             listpipes.TextMatrix(1, 2) = ""
+            listpipes.TextMatrix(1, 3) = ""
 
             deleteall = True
 
@@ -501,6 +507,7 @@ ErrorHandler:
 
                     listpipes.ComboAddItem(2, comboItems)
 
+                    comboItems = New List(Of String)
                     For i = 0 To 3
                         comboItems.Add(type_pipes(i))
                     Next
