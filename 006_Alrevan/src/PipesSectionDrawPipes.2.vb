@@ -482,7 +482,7 @@ Partial Module PipesSectionDrawPipes
 
                     kav1(gslLayerName, y6 + xbase, 0.0, y6 + xbase, -0.03 * sca, 0.0, 0.0)
 
-                    If y6 - exa(num_of_stations) - y6 > 2 * text_spaces Then
+                    If y6 - exa(num_of_stations) > 2 * text_spaces Then
 
                         kav1(pipelinLayerName, y6 + xbase, lengha, y6 + xbase, 0.0, 0.0, 0.0)
 
@@ -870,11 +870,11 @@ Partial Module PipesSectionDrawPipes
                         sheetOverlap = CShort(Overlap)
                     End If
 
-                    ' Once a sheet reaches past 93% of lg_max, it is stretched to lg_max and
+                    ' Once a sheet reaches past 93% of the range from lg_min to lg_max, it is stretched to lg_max and
                     ' becomes the last sheet. This keeps a short leftover sheet from being
                     ' produced. For lg_min = 0, lg_max = 1000, criteria = 300, Overlap = 20 the
                     ' sheets are 0–300, 280–600, 580–900 and 880–1000.
-                    If et > 0.93 * lg_max Then
+                    If et - lg_min > 0.93 * (lg_max - lg_min) Then
                         et = lg_max
                         FinishLoop = 1
                     End If
@@ -884,7 +884,7 @@ Partial Module PipesSectionDrawPipes
 
                     Call PipesSections.FindMinMax(lg, g, num, lg2, g2e, num2, exa, y_inlet_in_st, num_of_stations, dy, num_sect, dx, et)
 
-                    Grid(PipelineType.Sewage, dx, et, xbase, dy, sca, sch, distBetweenSt)
+                    Grid(PipelineType.WaterSupply, dx, et, xbase, dy, sca, sch, distBetweenSt)
 
                     pipesbas = pipesbas * scale_
 
@@ -1003,7 +1003,7 @@ Partial Module PipesSectionDrawPipes
 
                         kav1(gslLayerName, y6 + xbase, 0.0, y6 + xbase, -0.03 * sca, 0.0, 0.0)
 
-                        If y6 - exa(num_of_stations) - y6 > 2 * text_spaces Then
+                        If y6 - exa(num_of_stations) > 2 * text_spaces Then
                             kav1(pipelinLayerName, y6 + xbase, lengha, y6 + xbase, 0.0, 0.0, 0.0)
 
                         Else
@@ -1301,6 +1301,7 @@ Partial Module PipesSectionDrawPipes
 
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Module
