@@ -12,6 +12,7 @@ Partial Module PipesSectionDrawPipes
             ' File number 3 must already be open.
             PrintLine(3, designGridCaption)
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -32,6 +33,7 @@ Partial Module PipesSectionDrawPipes
             ' a, b are zero.
             kav1(layerNameFrame, p2(0), p1(1), p1(0), p2(1), b, a)
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
