@@ -63,7 +63,7 @@ Partial Module PipesSectionDrawPipes
             Dim ATK As Single
             Dim StrId As String
             Dim yyl As Short
-            Dim Grd1() As Single, Grd2() As Single, Gdiameter() As Single, nGrd As Short
+            Dim Grd1() As Single, Grd2() As Single, Gdiameter() As Single, Gwall() As Single, nGrd As Short
             Dim StrEl As Single
             Dim u6 As Short
             Dim v1 As Short
@@ -387,12 +387,12 @@ Partial Module PipesSectionDrawPipes
                 Else
                     ReDim MG(nry + 1 + 1) 'number of point above Pipe + 1
                     ReDim LCG(nry + 1 + 1)
-                    Layer = pipelinesLayersList("Design_G.L.").DxfName
+                    Layer = pipelinesLayersList("Existing_G.L.").DxfName
                     bt = 0
                     ' In exact mode, the existing line comes from ground2 at the pipe stations.
                     pipes.Ground_range(st, ground2, nry, MG, LCG, nlg, leftx, rightx)
 
-                    lph = 0.0004 * sca
+                    lph = 0.0002 * sca
                     re = 0.0#
                     tce = 0
                     seiz = 0
@@ -594,6 +594,7 @@ Partial Module PipesSectionDrawPipes
             ReDim Grd1(nry + 2)
             ReDim Grd2(nry + 2)
             ReDim Gdiameter(nry + 2)
+            ReDim Gwall(nry + 2)
 
             ' Only stations with an invert level take part in the pipe outline. Stations with a
             ' zero invert are dropped, not drawn at level 0.
@@ -603,6 +604,7 @@ Partial Module PipesSectionDrawPipes
                     nGrd = nGrd + 1
                     Grd1(nGrd) = st(bt)
                     Grd2(nGrd) = inlet(bt)
+                    Gwall(nGrd) = wallthicks(bt)
                 End If
             Next
             'Ths below is done to preserve exposure
@@ -627,10 +629,10 @@ Partial Module PipesSectionDrawPipes
                 For bt = nGrd To 1 Step -1
                     If Grd1(bt) < rightx Then Exit For
                 Next bt
-                ' Points at or right of rightx are dropped by shortening nGrd, and the last kept
-                ' point is moved onto rightx.
-                nGrd = bt
-                Grd2(nGrd) = RoadLayout.inter(Grd1(bt - 1), Grd2(bt - 1), Grd1(bt), Grd2(bt), rightx)
+                ' Points past the first one at or right of rightx are dropped by shortening nGrd,
+                ' and that point is moved onto rightx.
+                nGrd = bt + 1
+                Grd2(nGrd) = RoadLayout.inter(Grd1(bt), Grd2(bt), Grd1(bt + 1), Grd2(bt + 1), rightx)
                 Grd1(nGrd) = rightx
 
             End If
@@ -705,7 +707,7 @@ Partial Module PipesSectionDrawPipes
                 If Grd2(bt) <> 0 Then
                     ' Wall thickness is in millimetres: 10 mm with TXSCALE 10 lowers the line by
                     ' 0.1.
-                    ss = wallthicks(bt) / 1000 * TXSCALE
+                    ss = Gwall(bt) / 1000 * TXSCALE
 
                     Select Case plc
                         Case 0
@@ -835,7 +837,7 @@ Partial Module PipesSectionDrawPipes
             Do
                 bt = bt + 1
                 If Grd2(bt) <> 0 Then
-                    ss = wallthicks(bt) / 1000 * TXSCALE
+                    ss = Gwall(bt) / 1000 * TXSCALE
                     Select Case plc
                         Case 0
                             t8t = Grd1(bt)
@@ -878,7 +880,7 @@ Partial Module PipesSectionDrawPipes
                                 re = 0.0#
                                 seiz = 0
                                 RoadLayout.vertex(LayerName, T3, t2, re, seiz)
-                                StrEl = Gdiameter(bt) * TXSCALE * maxmidot + ss
+                                StrEl = Gdiameter(bt) * TXSCALE * maxmidot
                             End If
                             t2 = Grd1(bt) + xbase
                             T3 = t8 + StrEl + ss
