@@ -99,7 +99,7 @@ Partial Module PipesSectionDrawPipes
         ' Each pText is followed by the PrintLine(3, ...) that carries its string; keep the pair
         ' together.
         pText(DXFINVB.l, xl1 + xbase, yl, si, 0, 3, dxf)
-        If hebrew = 1 Or hebrew = 2 Then
+        If hebrew = 1 Then
             PrintLine(3, convert_text("רום קרקע")) 'GROUND LEVEL
         Else
             PrintLine(3, "GROUND LEVEL")
@@ -445,6 +445,13 @@ Partial Module PipesSectionDrawPipes
         ReDim hb(nr2)
         ReDim deptman5(nr2)
 
+        For m = 0 To az
+            t1 = nam(m) : x = Right(t1, 1)
+            If x = "-" Or x = "+" Then nam(m) = Left(t1, Len(t1) - 1)
+            If x = "-" Then fank(m) = 1
+            If x = "+" Then fank(m) = 2
+        Next m
+
         LayMan = pipelinesLayersList("Manhole").DxfName
 
         For m = 0 To az
@@ -575,7 +582,7 @@ Partial Module PipesSectionDrawPipes
             Aaa = 0
             While Not inlet(Aaa) <> 0 : Aaa = Aaa + 1 : End While
 
-            For jj = 0 To num
+            For jj = 1 To num
                 If lg(jj) < st(Aaa) Or lg(jj) > st(az) Then
                     If dxf = 0 And PipesCadVersion Then
 
@@ -663,11 +670,11 @@ Partial Module PipesSectionDrawPipes
 
                 If dxf = 0 And PipesCadVersion Then
 
-                    pText(layer_depth, xb1(azi) - si, mtip, 0.0015 * sca, 0, 3, dxf)
+                    pText(layer_depth, stX - si, mtip, 0.0015 * sca, 0, 3, dxf)
 
                 Else
 
-                    pText(layer_depth, xb1(azi) - si, mtip, 0.0025 * sca, 0, 3, dxf)
+                    pText(layer_depth, stX - si, mtip, 0.0025 * sca, 0, 3, dxf)
 
                 End If
 
@@ -711,7 +718,7 @@ Partial Module PipesSectionDrawPipes
                 If dxf = 0 Then
                     pText(DXFINVB.l, xhb - 1.5 * si, Txk, TEXTHEIGHT, 0, 3, dxf)
                     PrintLine(3, Del1(jj - 1))
-                    If Math.Abs(CDbl(DiamF) - 0.25) < 0.001 Then
+                    If Math.Abs(CDbl(DiamF) - 0.025) < 0.001 Then
                         phi2(exa(jj - 1), DXFINVB.l, xhb, Txk - (1.5 * si), TEXTHEIGHT, 0, 3, dxf)
                     Else
                         phi(exa(jj - 1), DXFINVB.l, xhb, Txk - (1.5 * si), TEXTHEIGHT, 0, 3, dxf)
@@ -719,7 +726,7 @@ Partial Module PipesSectionDrawPipes
                 Else
                     pText(DXFINVB.l, xhb - 4 * si, Txk, 0.003 * sca, 0, 3, dxf)
                     PrintLine(3, Del1(jj - 1))
-                    If Math.Abs(CDbl(DiamF) - 0.25) < 0.001 Then
+                    If Math.Abs(CDbl(DiamF) - 0.025) < 0.001 Then
                         phi2(exa(jj - 1), DXFINVB.l, xhb, Txk - (1 * si), TEXTHEIGHT, 0, 3, dxf)
                     Else
                         phi(exa(jj - 1), DXFINVB.l, xhb, Txk - (1 * si), TEXTHEIGHT, 0, 3, dxf)
@@ -801,6 +808,7 @@ Partial Module PipesSectionDrawPipes
             If Not GP.ShowCrossDiameter Then
                 phi(bl, DXFINVB.l, ystart, Ldif * sb1 - pipesbas + (2 * si), si, Math.PI / 2, 3, dxf)
             Else
+                pText(DXFINVB.l, ystart, Ldif * sb1 - pipesbas + (2 * si), si, 90, 3, dxf)
                 PrintLine(3, "")
             End If
 
@@ -808,10 +816,10 @@ Partial Module PipesSectionDrawPipes
             ' name 4 si, shifted 2.2 si across.
             If dxf = 0 And PipesCadVersion Then
 
-                pText(LayDesG, ystart, Ldif * sb1 - pipesbas + (6 * si), si * 0.7, 90, 3, dxf)
+                pText(LayTInvert, ystart, Ldif * sb1 - pipesbas + (6 * si), si * 0.7, 90, 3, dxf)
 
             Else
-                pText(LayDesG, ystart, Ldif * sb1 - pipesbas + (6 * si), si, 90, 3, dxf)
+                pText(LayTInvert, ystart, Ldif * sb1 - pipesbas + (6 * si), si, 90, 3, dxf)
             End If
 
 
@@ -822,10 +830,10 @@ Partial Module PipesSectionDrawPipes
             End If
 
             If dxf = 0 And PipesCadVersion Then
-                pText(LayTInvert, ystart + (2.2 * si), Ldif * sb1 - pipesbas + (4 * si), si * 0.7, 90, 3, dxf)
+                pText(LayDesG, ystart + (2.2 * si), Ldif * sb1 - pipesbas + (4 * si), si * 0.7, 90, 3, dxf)
             Else
 
-                pText(LayTInvert, ystart + (2.2 * si), Ldif * sb1 - pipesbas + (4 * si), si, 90, 3, dxf)
+                pText(LayDesG, ystart + (2.2 * si), Ldif * sb1 - pipesbas + (4 * si), si, 90, 3, dxf)
             End If
 
             GetPipeNameToDisplay(pipesdb, PipeId, cross_st(i3), cross_il(i3), hov)
