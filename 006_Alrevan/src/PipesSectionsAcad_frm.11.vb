@@ -53,7 +53,7 @@ Partial Friend Class PipesSectionsAcad_frm
         ' maxpiperow stays 0 when no row has a chainage, and then every Keepslope interior-row
         ' test below fails.
         For r = listmanholes.Rows - 1 To 1 Step -1
-            If listmanholes.get_TextMatrix(r, 2) <> "" And IsNumeric(listmanholes.get_TextMatrix(1, 2)) Then ' row for ground
+            If listmanholes.get_TextMatrix(r, 2) <> "" And IsNumeric(listmanholes.get_TextMatrix(r, 2)) Then ' row for ground
                 maxpiperow = r
                 Exit For
             End If
@@ -470,7 +470,7 @@ skipDivzeroS4:
                                     listmanholes.set_TextMatrix(r2, 7, (((pozIniCorr - pozIniPrevFine) / (progrIniFine - progrIniPrevFine)) * 100).ToString)
                                 End If
                             Else
-                                If (progrIniFine - progrIniPrevFine - 1) <> 0 Then
+                                If (progrIniFine - progrIniPrevFine - recoverValue) <> 0 Then
                                     listmanholes.set_TextMatrix(r2, 7, (((pozIniCorr - pozIniPrevFine) / (progrIniFine - progrIniPrevFine - recoverValue)) * 100).ToString)
                                 End If
                             End If
