@@ -165,6 +165,7 @@ Err_:
 		If txbScaleHeight.Text = "0" Or txbScaleLength.Text = "0" Then
 			txbScaleHeight.Text = CStr(100)
 			txbScaleLength.Text = CStr(1000)
+			hfactor = txbScaleLength.Text.ToInteger() / txbScaleHeight.Text.ToInteger()
 		End If
 
 
@@ -253,9 +254,9 @@ Err_:
 				RangeFrom = leftrange
 				RangeTo = CSng(rightrange.Format("0.00"))
 
-				' An empty or non-numeric distance box raises an error here, which jumps to Err_
-				' and skips the drawing steps.
-				If Single.Parse(Dist.Text) <> RangeTo Then
+				' A non-numeric distance box raises an error here, which jumps to Err_
+				' and skips the drawing steps. An empty box counts as changed.
+				If Dist.Text = "" OrElse Single.Parse(Dist.Text) <> RangeTo Then
 					FlagVerChanged = True
 				End If
 
@@ -391,6 +392,7 @@ Err_:
 	Public Sub SaveProject()
 		Dim i, firstdisk As Object
 		Dim n As Short
+		Dim dbClosed As Boolean
 		Dim param As GeneralParameters.Parameters
 
 		On Error GoTo Err_
@@ -422,6 +424,7 @@ Err_:
 			' The database is closed before the project files are copied. It is reopened at the
 			' end from the working copy.
 			pipesdb.Close()
+			dbClosed = True
 
 
             Call savetcoor()
@@ -467,6 +470,7 @@ Err_:
 
 			ws = DAODBEngine_definst.Workspaces.Item(0)
 			pipesdb = ws.OpenDatabase(project & ".pip")
+			dbClosed = False
 
 
 			percent = 0
@@ -483,6 +487,11 @@ Err_:
 		' continues.
 		If Err.Number = 53 Then
 			Resume Next
+		End If
+
+		If dbClosed Then
+			ws = DAODBEngine_definst.Workspaces.Item(0)
+			pipesdb = ws.OpenDatabase(project & ".pip")
 		End If
 
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -701,7 +710,7 @@ Err_:
                             If (CalcHeight - SecondHeight <> 0) Then listmanholes.set_TextMatrix(WSide, 7, CStr(((NewHeight - SecondOffset) / (CalcHeight - SecondHeight)) * 100))
 
                         Else
-                            If CalcHeight - SecondHeight - 1 <> 0 Then listmanholes.set_TextMatrix(WSide, 7, CStr(((NewHeight - SecondOffset) / (CalcHeight - SecondHeight - tempoffset)) * 100))
+                            If CalcHeight - SecondHeight - tempoffset <> 0 Then listmanholes.set_TextMatrix(WSide, 7, CStr(((NewHeight - SecondOffset) / (CalcHeight - SecondHeight - tempoffset)) * 100))
                         End If
 
                         ' Section slope (2,5cm/m)
