@@ -12,7 +12,7 @@ Partial Class PipesSectionsAcad_frm
     End Sub
 
     Private Sub CommandBarsPipes_Execute(ByVal sender As System.Object, ByVal e As AxXtremeCommandBars._DCommandBarsEvents_ExecuteEvent) Handles CommandBarsPipes.Execute
-        ' Any error from a command jumps to L0, and the handler returns without a message.
+        ' Any error from a command jumps to L0, which shows the error before the handler returns.
         On Error GoTo L0
         With e
             Select Case .control.Id
@@ -23,6 +23,7 @@ Partial Class PipesSectionsAcad_frm
         End With
 L0:
         If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
         End If
     End Sub
 
@@ -85,9 +86,9 @@ L0:
                         listmanholes.TextMatrix(i, 5) = Dh
                     End If
 
-                    ' DhTotal grows by the computed drop even when No kept an existing value in
-                    ' column 5, so downstream shifts use computed drops only.
-                    DhTotal += Dh
+                    ' DhTotal grows by the drop now in column 5, whether computed here or kept
+                    ' when No was chosen.
+                    DhTotal += listmanholes.TextMatrix(i, 5).ToSingle
                     FlagVerChanged = True
 
                     ' This test and the one before RecalcManholes must stay identical, so the
@@ -112,6 +113,7 @@ L0:
 
 ' Reached on success too; any error raised above skips RecalcManholes.
 L0:
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
     End Sub
 
     Private Sub listtopo_LeaveCell(ByVal Sender As Object, ByVal e As System.EventArgs) Handles listtopo.LeaveCell
@@ -184,7 +186,7 @@ L0:
                 listmanholes.ComboAddItem(12, lstMaterialName)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, AppVerName)
         End Try
 
     End Sub
@@ -279,17 +281,18 @@ L0:
                         ' station of 95 with step 10 gives CInt(11.5) = 12 rows.
                         listdesign.Rows = CInt(GroundStations(GroundPointCount) / Step1 + 2)
                         listdesign.col = 2
-                        ' i is a Short, so the step and the end value are converted to whole
-                        ' numbers: an EveryDist of 2.5 steps by 2.
-                        For i = 0 To CShort(GroundStations(GroundPointCount)) Step (Step1)
+                        ' st is a Single, so the step and the end value keep their fractions:
+                        ' an EveryDist of 2.5 steps by 2.5.
+                        Dim st As Single
+                        For st = 0 To GroundStations(GroundPointCount) Step (Step1)
                             j = j + 1
-                            listdesign.TextMatrix(j, 1) = makestring(i, False)
-                            If i > 1 Then listdesign.TextMatrix(j, 2) = makestring(Step1, False)
+                            listdesign.TextMatrix(j, 1) = makestring(st, False)
+                            If j > 1 Then listdesign.TextMatrix(j, 2) = makestring(Step1, False)
                         Next
-                        ' After the loop i is one step past the last station written, so i - Step1
+                        ' After the loop st is one step past the last station written, so st - Step1
                         ' is that station. For example, an end of 95 with step 10 writes 0 to 90,
                         ' then this adds 95 with distance 5.
-                        If i - Step1 <> GroundStations(GroundPointCount) Then
+                        If st - Step1 <> GroundStations(GroundPointCount) Then
                             If listdesign.Rows <= j + 1 Then listdesign.AddItem("", 0)
                             listdesign.TextMatrix(j + 1, 1) = makestring(GroundStations(GroundPointCount), False)
                             If j > 0 Then listdesign.TextMatrix(j + 1, 2) = makestring(GroundStations(GroundPointCount) - PortVal(listdesign.TextMatrix(j, 1)), False)
@@ -354,6 +357,7 @@ L0:
             End If
             FlagVerChanged = True
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, AppVerName)
         End Try
     End Sub
     Private Sub AddDivisionEveryIP(iPCount As Short, iPStations() As Double)
@@ -383,7 +387,7 @@ L0:
                 Next
                 ' The number of removals is fixed when the loop starts.
                 For iRow As Integer = t To listdesign.Rows - 1
-                    listdesign.RemoveItem(listdesign.Rows)
+                    listdesign.RemoveItem(listdesign.Rows - 1)
                 Next
                 listdesign.AddItem("")
             End If
@@ -429,7 +433,7 @@ L0:
                     listdesign.TextMatrix(i + 1, 2) = (surfaceStations(surfacePointsCount) - PortVal(listdesign.TextMatrix(i, 1))).ToString
                 End If
                 For iRow As Integer = i + 1 To listdesign.Rows - 2
-                    listdesign.RemoveItem(listdesign.Rows)
+                    listdesign.RemoveItem(listdesign.Rows - 1)
                 Next
                 listdesign.AddItem("")
             End If
