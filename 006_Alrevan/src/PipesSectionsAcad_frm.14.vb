@@ -118,9 +118,11 @@ Partial Friend Class PipesSectionsAcad_frm
         ftype(3) = -4 : fdata(3) = "and>"
         ftype(4) = -4 : fdata(4) = "or>"
 
+        Dim usedNamedSet As Boolean = False
         Try
             selSet = acadAppPS.ActiveDocument.ActiveSelectionSet
         Catch ex As Exception
+            usedNamedSet = True
             ' With no active selection set, a named set is added. Add fails when that name
             ' already exists, and the existing set is then reused.
             Try
@@ -134,9 +136,11 @@ Partial Friend Class PipesSectionsAcad_frm
         ' Mode 5 selects from the whole drawing, so the two zero points only fill the call's
         ' arguments.
         Call selSet.Select(5, pt, points, ftype, fdata)
-        ' The active set is read again after Select so the count and items below reflect the
-        ' filtered result.
-        selSet = acadAppPS.ActiveDocument.ActiveSelectionSet
+        ' When the active set is used, it is read again after Select so the count and items
+        ' below reflect the filtered result.
+        If Not usedNamedSet Then
+            selSet = acadAppPS.ActiveDocument.ActiveSelectionSet
+        End If
 
         ' Range means the edge of Manhole by its station
         range0 = ROADS.Gmin * dxf
@@ -385,7 +389,8 @@ Partial Friend Class PipesSectionsAcad_frm
                                 ' add a new line
                                 If gridP.TextMatrix(j1, 1) <> "0.00" Then
                                     gridP.AddItem("", j1)
-                                    gridP.TextMatrix(j1, 2) = gridP.TextMatrix(j1, 1)
+                                    gridP.TextMatrix(j1, 1) = "0.00"
+                                    gridP.TextMatrix(j1 + 1, 2) = gridP.TextMatrix(j1 + 1, 1)
                                     gridP.TextMatrix(j1, 3) = formerZ
                                 End If
                             End If
