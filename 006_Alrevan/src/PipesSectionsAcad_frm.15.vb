@@ -190,7 +190,8 @@ Partial Class PipesSectionsAcad_frm
                             ' With more vertices than manholes, every existing station must match
                             ' some vertex within 0.01, otherwise the call aborts. Extra vertices
                             ' then become new rows.
-                            For i = 1 To gr2.Rows - 2
+                            For i = 1 To gr2.Rows - 1
+                                isDoubleType = (gr2.TextMatrix(i, 2) = "")
 
                                 For KK = 0 To ChainAge.Count - 1
 
@@ -222,7 +223,7 @@ Partial Class PipesSectionsAcad_frm
                                             If i = 1 Then
                                                 gr2.TextMatrix(i, 3) = 0.0#
                                             Else
-                                                gr2.TextMatrix(i, 3) = makeC2(gr2.TextMatrix(i + 1, 2).ToSingle() - gr2.TextMatrix(i, 2).ToSingle())
+                                                gr2.TextMatrix(i, 3) = makeC2(gr2.TextMatrix(i, 2).ToSingle() - gr2.TextMatrix(i - 1, 2).ToSingle())
                                             End If
                                             gr2.TextMatrix(i, 4) = makeC2(KH)
                                             gr2.col = 4 : gr2.row = i
@@ -231,7 +232,7 @@ Partial Class PipesSectionsAcad_frm
                                         ElseIf Math.Abs(gr2.TextMatrix(i + 1, 2).ToSingle() - z) < 0.01 Then
                                             gr2.TextMatrix(i + 1, 2) = makeC2(z)
                                             If i = 1 Then
-                                                gr2.TextMatrix(i + 1, 3) = 0.0#
+                                                gr2.TextMatrix(i + 1, 3) = makeC2(gr2.TextMatrix(i + 1, 2).ToSingle() - gr2.TextMatrix(i, 2).ToSingle())
                                             Else
                                                 gr2.TextMatrix(i + 1, 3) = makeC2(gr2.TextMatrix(i + 1, 2).ToSingle() - gr2.TextMatrix(i, 2).ToSingle())
                                             End If
@@ -271,7 +272,7 @@ Partial Class PipesSectionsAcad_frm
                                             If i = 1 Then
                                                 gr2.TextMatrix(i, 3) = 0.0#
                                             Else
-                                                gr2.TextMatrix(i, 3) = makeC2(gr2.TextMatrix(i + 1, 2).ToSingle() - gr2.TextMatrix(i, 2).ToSingle())
+                                                gr2.TextMatrix(i, 3) = makeC2(gr2.TextMatrix(i, 2).ToSingle() - gr2.TextMatrix(i - 1, 2).ToSingle())
                                             End If
                                             gr2.TextMatrix(i, 4) = makeC2(KH)
                                             gr2.col = 4 : gr2.row = i
@@ -280,7 +281,7 @@ Partial Class PipesSectionsAcad_frm
                                         ElseIf Math.Abs(gr2.TextMatrix(i + 1, 2).ToSingle() - z) < 0.01 Then
                                             gr2.TextMatrix(i + 1, 2) = makeC2(z)
                                             If i = 1 Then
-                                                gr2.TextMatrix(i + 1, 3) = 0.0#
+                                                gr2.TextMatrix(i + 1, 3) = makeC2(gr2.TextMatrix(i + 1, 2).ToSingle() - gr2.TextMatrix(i, 2).ToSingle())
                                             Else
                                                 gr2.TextMatrix(i + 1, 3) = makeC2(gr2.TextMatrix(i + 1, 2).ToSingle() - gr2.TextMatrix(i, 2).ToSingle())
                                             End If
