@@ -280,15 +280,17 @@ Err_Renamed:
                 Dim myTable = pipes.pipesdb.OpenRecordset("select station, diam, matName from design where pipes_id = " & PipeId & " order by station")
 
                 Dim myRows As Object
-                With myTable
-                    ' MoveLast first makes RecordCount the full count before GetRows. With no
-                    ' records MoveLast throws, and the catch leaves the grid untouched.
-                    .MoveLast()
-                    .MoveFirst()
-                    myRows = .GetRows(.RecordCount)
-                End With
-
-                myTable.Close()
+                Try
+                    With myTable
+                        ' MoveLast first makes RecordCount the full count before GetRows. With no
+                        ' records MoveLast throws, and the catch leaves the grid untouched.
+                        .MoveLast()
+                        .MoveFirst()
+                        myRows = .GetRows(.RecordCount)
+                    End With
+                Finally
+                    myTable.Close()
+                End Try
                 myTable = Nothing
 
                 If IsNothing(myRows) Then
