@@ -107,7 +107,7 @@ Partial Friend Class PipesSectionsAcad_frm
                         docPs = CtlAutoCAD1.OpenDocument(AppPath & "\" & KentrisName) ' Let's Open the related DWG file for that pipe
                     Catch ex As Exception
                         Logger.LogError("DrawPipeAcad OpenDocument Error= " & ex.Message)
-                        docPs = CtlAutoCAD1.OpenDocument(KentrisName & "\" & acaddrawing)
+                        docPs = CtlAutoCAD1.OpenDocument(AppPath & "\" & acaddrawing)
                     End Try
                 Else
                     docPs = Nothing
@@ -132,7 +132,7 @@ Partial Friend Class PipesSectionsAcad_frm
 
                     Catch ex As Exception
                         Logger.LogError("DrawPipeAcad OpenDocument Error= " & ex.Message)
-                        docPs = CtlAutoCAD1.OpenDocument(KentrisName & "\" & acaddrawing)
+                        docPs = CtlAutoCAD1.OpenDocument(AppPath & "\" & acaddrawing)
                     End Try
                 End If
                 ' This is recorded even when the fallback open was used, so the next call for this
@@ -190,7 +190,7 @@ Partial Friend Class PipesSectionsAcad_frm
                     konel = NpointsM
                     For Lc = 1 To NpointsM
                         userX(Lc) = CType(G_LevelIDVALPoly(Lc - 1), Single)
-                        If DWGPolyTopVP(Lc) <> "" Then
+                        If DWGPolyTopVP(Lc - 1) <> "" Then
                             flagsides = True
                             userY(Lc) = CType(DWGPolyTopVP(Lc - 1), Single)
                         Else
@@ -209,6 +209,8 @@ Partial Friend Class PipesSectionsAcad_frm
                         If DWGTopVP(Lc) <> "" Then
                             flagsides = True
                             userY(Lc + 1) = CType(DWGTopVP(Lc), Single)
+                        Else
+                            konel = konel - 1
                         End If
                     Next
 
@@ -219,7 +221,7 @@ Partial Friend Class PipesSectionsAcad_frm
             ' Vertical exaggeration, length scale over height scale. For example, 1000 / 100 gives
             ' 10, so Gmin = pipesbas / 10. With `/` a zero height gives Infinity instead of an
             ' exception.
-            Dim horscale As Single = txbScaleLength.Text.ToInteger() / txbScaleHeight.Text.ToInteger()
+            Dim horscale As Single = txbScaleLength.Text.ToSingle() / txbScaleHeight.Text.ToSingle()
             Gmin = pipesbas / horscale
 
             ' A design line needs at least two points and at least one level. Otherwise the
