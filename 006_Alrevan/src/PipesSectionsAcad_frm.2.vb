@@ -394,6 +394,10 @@ L0:
         ' Remembered so the next pipeline switch saves this profile choice for the current
         ' pipeline.
         groundind = combo_topo.SelectedIndex
+        If Not rs1 Is Nothing Then rs1.Close()
+        If Not qdf3 Is Nothing Then qdf3.Close()
+        If Not rs Is Nothing Then rs.Close()
+        If Not qdf1 Is Nothing Then qdf1.Close()
         Err()
     End Sub
 
