@@ -325,9 +325,11 @@ checkif:
         End If
         Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
-' Any failure closes the file and returns silently, so the file may hold only the lines written so
+' Any failure shows the error and closes the file, so the file may hold only the lines written so
 ' far.
 errors:
+        Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Warning!")
         FileClose(3)
         Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
