@@ -82,11 +82,10 @@ err_:
         Dim i, ans As Short
         Dim curParams As GeneralParameters.Parameters
         generalParam.readparameters(curParams)
-        ' Set before the prompt, so the table counts as changed even when the user cancels.
-        FlagVerChanged = True
         If CurPipeType = 3 Then
             ans = MsgBox(convertstring("About to erase all manholes details", curParams.lang), MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.Critical, convertstring("Warning", curParams.lang))
             If ans = MsgBoxResult.Cancel Then Exit Sub
+            FlagVerChanged = True
             ' Station columns 2 and 3, and column 6, are kept.
             For i = 1 To listcables.Rows - 1
                 listcables.TextMatrix(i, 4) = "" 'ground level
@@ -105,6 +104,7 @@ err_:
             If ans = MsgBoxResult.Cancel Then
                 Exit Sub
             End If
+            FlagVerChanged = True
             ' With this setting the design table shrinks to one blank row, stations included;
             ' otherwise only columns 3 to 5 are blanked and the stations stay.
             If curParams.pipesCompupeAirValve = 1 Then
@@ -130,6 +130,7 @@ err_:
         ElseIf CurPipeType <> 2 Then ' manhole sewage in the new mapping
             ans = MsgBox(convertstring("About to erase all manholes details", curParams.lang), MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.Critical, convertstring("Warning", curParams.lang))
             If ans = MsgBoxResult.Cancel Then Exit Sub
+            FlagVerChanged = True
             ' Station columns 2 and 3 are kept; everything from column 4 to 12 is blanked.
             For i = 1 To listmanholes.Rows - 1
                 listmanholes.TextMatrix(i, 4) = ""
@@ -168,6 +169,7 @@ Err_:
         Dim PipesDXF_ As PipesDXF
         PipesDXF_ = New PipesDXF '                    get the user's choice of files.
         PipesDXF_.ShowDialog()
+        PipesDXF_.Dispose()
     End Sub
 
 
