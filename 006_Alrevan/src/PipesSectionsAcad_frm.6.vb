@@ -166,7 +166,7 @@ Partial Friend Class PipesSectionsAcad_frm
                         If cmbPipelineName.Items(CInt(i)) = Rs("pipes_name").value Then
                             If exist Then
                                 If Not IsDBNull(Rs("pipes_type").value) Then
-                                    CurPipeType = CShort(Rs.pipes_type.value)
+                                    CurPipeType = CShort(Rs("pipes_type").value)
                                 Else
                                     CurPipeType = gen_param.Piptype
                                 End If
@@ -174,10 +174,13 @@ Partial Friend Class PipesSectionsAcad_frm
                                 Exit For
                             Else
                                 CurPipeType = gen_param.Piptype
+                                currentPipelineIndex = CInt(i)
+                                Exit For
                             End If
                         End If
                     Next
                 End If
+                Rs.Close()
 
 
             ElseIf rset.RecordCount <> 0 And pipes.Currentpipe = 0 Then
@@ -208,6 +211,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 rs = Nothing
                 currentPipelineIndex = 0
             End If
+            rset.Close()
 
 
             ' CurPipeType must be settled before this call and before ReorderUI, because both
