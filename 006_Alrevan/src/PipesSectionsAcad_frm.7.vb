@@ -27,6 +27,7 @@ Partial Friend Class PipesSectionsAcad_frm
         GlobalParams.generalParam.readparameters(parameters)
         Dim myDB As DAO.Database
         myDB = pipes.pipesdb
+        Dim rs As DAO.Recordset
 
         Dim id As Object
         Dim K1 As Object
@@ -50,12 +51,12 @@ Partial Friend Class PipesSectionsAcad_frm
 
             pipes.Getdatproject(myDB, ProjectUnits, file, path, AB, Kfile, False, 0)
 
-            Dim rs As DAO.Recordset
             ' Single quotes in the pipeline name are doubled so the name stays inside the SQL
             ' string literal. If no row matches, reading pipes_id fails and the error goes to
             ' Err_.
             rs = pipes.pipesdb.OpenRecordset("select * from pipes_list WHERE pipes_name='" & Replace(cmbPipelineName.Text, "'", "''") & "'")
             id = rs.Fields("pipes_id").Value
+            rs.Close() : rs = Nothing
 
             ' This is the factor to millimetres: 1 cm = 10 mm and 1 inch = 25.4 mm. Any other unit
             ' name leaves scale at 0.
@@ -223,6 +224,7 @@ Partial Friend Class PipesSectionsAcad_frm
 
         Exit Sub
 Err_:
+        If Not rs Is Nothing Then rs.Close()
         Err.Raise(Err.Number)
     End Sub
 
@@ -253,8 +255,7 @@ Err_:
 
         Dim dum As Short
 
-        ' On error, control jumps to Err_, which does nothing, so the progress bar reset is
-        ' skipped.
+        ' On error, control jumps to Err_, which shows the error and finishes the progress bar.
         dum = GetVerticaltopo(pipes.pipesdb, "Design", cmbPipelineName.Text, True)
 
         percent = 0
@@ -263,6 +264,8 @@ Err_:
         Exit Sub
 
 Err_:
+        MsgBox(Err.Description, MsgBoxStyle.OkOnly, AppVerName)
+        Call ProgressBarFinish()
     End Sub
 
     Private Sub gett_Click()
@@ -276,8 +279,11 @@ Err_:
         percent = 0
         ew.ProgressBar.Value = 100
         Call ProgressBarFinish()
+        Exit Sub
 
 Err_:
+        MsgBox(Err.Description, MsgBoxStyle.OkOnly, AppVerName)
+        Call ProgressBarFinish()
     End Sub
 
     ''' <summary>
