@@ -154,9 +154,9 @@ Partial Friend Class PipesSectionsAcad_frm
                     End If
                 End If
             Next
-            ' Fills every row that has a column 6 value but no column 5 value. Column 5 is then
+            ' Fills every row below row 1 that has a column 6 value but no column 5 value. Column 5 is then
             ' kept equal to column 6 minus column 4.
-            For h = 1 To .Rows - 1
+            For h = 2 To .Rows - 1
                 If .TextMatrix(h, 5) = "" And .TextMatrix(h, 6) <> "" Then
                     ii = h + 1
                     iii = h
@@ -178,7 +178,7 @@ Partial Friend Class PipesSectionsAcad_frm
 
             Exit Sub
 L0:
-            For h = 1 To .Rows - 1
+            For h = 2 To .Rows - 1
                 If .TextMatrix(h, 5) = "" And .TextMatrix(h, 6) <> "" Then
                     ii = h + 1
                     iii = h
