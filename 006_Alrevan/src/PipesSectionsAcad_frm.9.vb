@@ -112,7 +112,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 End If
             ElseIf (listdesign.col = 5) Then
                 If (i = 1) Then
-                ElseIf (listdesign.TextMatrix(i, 5) <> "") And IsNumeric(listdesign.TextMatrix(i, 5)) And (listdesign.TextMatrix(i, 1) <> "") And IsNumeric(listdesign.TextMatrix(i, 1)) Then
+                ElseIf (listdesign.TextMatrix(i, 5) <> "") And IsNumeric(listdesign.TextMatrix(i, 5)) And (listdesign.TextMatrix(i, 1) <> "") And IsNumeric(listdesign.TextMatrix(i, 1)) And (listdesign.TextMatrix(i - 1, 3) <> "") And IsNumeric(listdesign.TextMatrix(i - 1, 3)) Then
                     listdesign.TextMatrix(i, 5) = GlobalStringFunctions.makestring(CDbl(listdesign.TextMatrix(i, 5)), False)
                     pendo = ROADS.PortVal(listdesign.TextMatrix(i - 1, 1))
                     pendn = ROADS.PortVal(listdesign.TextMatrix(i, 1))
@@ -169,7 +169,7 @@ Partial Friend Class PipesSectionsAcad_frm
                 End If
             ElseIf (listdesign.col = 5) Then
                 If (i = 1) Then
-                ElseIf (listdesign.TextMatrix(i, 5) <> "") And IsNumeric(listdesign.TextMatrix(i, 5)) And (listdesign.TextMatrix(i, 1) <> "") And IsNumeric(listdesign.TextMatrix(i, 1)) Then
+                ElseIf (listdesign.TextMatrix(i, 5) <> "") And IsNumeric(listdesign.TextMatrix(i, 5)) And (listdesign.TextMatrix(i, 1) <> "") And IsNumeric(listdesign.TextMatrix(i, 1)) And (listdesign.TextMatrix(i - 1, 3) <> "") And IsNumeric(listdesign.TextMatrix(i - 1, 3)) Then
                     listdesign.TextMatrix(i, 5) = GlobalStringFunctions.makestring(CDbl(listdesign.TextMatrix(i, 5)), False)
                     pendo = ROADS.PortVal(listdesign.TextMatrix(i - 1, 1))
                     pendn = ROADS.PortVal(listdesign.TextMatrix(i, 1))
