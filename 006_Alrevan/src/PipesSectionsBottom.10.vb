@@ -334,7 +334,7 @@ Partial Friend Class PipesSectionsBottom
 											' greater station. An equal station is overwritten and
 											' otherwise a row is inserted before it, so stations
 											' stay ascending.
-											For gRow = ivnt To LongEdit.rows
+											For gRow = ivnt To LongEdit.rows - 1
 												If CSng(dTemp) <= CSng(LongEdit.TextMatrix(gRow, 1)) Then    'buscar mayores o iguales
 													If CSng(dTemp) = CSng(LongEdit.TextMatrix(gRow, 1)) Then
 														LongEdit.TextMatrix(gRow, 1) = makeNum(CDbl(Temp(jjaux)))
@@ -350,6 +350,12 @@ Partial Friend Class PipesSectionsBottom
 													Exit For
 												End If
 											Next
+											' No row has an equal or greater station: the vertex goes on a new last row.
+											If gRow = LongEdit.rows Then
+												LongEdit.rows = LongEdit.rows + 1
+												LongEdit.TextMatrix(gRow, 1) = makeNum(CDbl(Temp(jjaux)))
+												ivnt = gRow
+											End If
 										End If
 									End If
 
@@ -379,7 +385,7 @@ Partial Friend Class PipesSectionsBottom
 							ReDim Preserve dy(LongEdit.rows)
 							nry = LongEdit.rows
 							dx(ivnt) = makeNum(CDbl(Temp(jjaux)))
-							dy(ivnt) = makeNum((CDbl(Temp(jjaux + 1)) + vxThrow) / edge)
+							dy(ivnt) = makeNum(CDbl(Temp(jjaux + 1)) / hfactor + vxThrow)
 
 							ivnt = LongEdit.row
 
