@@ -45,6 +45,7 @@ Partial Class PipesSectionsBottom
 ' Any error ends the fill with no message. Rows already written keep their new values.
 L0:
         Err.Clear()
+        If Not rs Is Nothing Then rs.Close()
     End Sub
 
     Sub AddRow3(ByRef CurrRow As Short, ByRef Ob As Object)
