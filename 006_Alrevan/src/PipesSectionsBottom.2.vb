@@ -67,8 +67,8 @@ Partial Friend Class PipesSectionsBottom
         Dim valves() As PipesDorot.Valve
         Dim NumValves As Short
 
-        ' Any error, such as CSng on an empty or non-numeric station cell, ends the update
-        ' silently. Rows filled before that point keep their new values.
+        ' Any error ends the update silently. Rows filled before that point keep their new
+        ' values.
         On Error GoTo ErrHand
         pipes.GetValvesFromDB(valves, NumValves, pipesid)
 
@@ -76,9 +76,8 @@ Partial Friend Class PipesSectionsBottom
         Dim j As Short
         Dim k As Short
         Dim hh As Short
-        ' With a single data row (Rows = 2), columns 13–17 are not cleared and keep their previous
-        ' text.
-        If listdesign.Rows > 2 Then
+        ' Columns 13–17 are cleared on every data row before the valves are placed.
+        If listdesign.Rows > 1 Then
             For j = 1 To listdesign.Rows - 1
 
                 listdesign.set_TextMatrix(j, 13, "")
@@ -98,7 +97,7 @@ Partial Friend Class PipesSectionsBottom
                     ' moves past each matched row, so a valve whose row lies above an earlier
                     ' match is never found. A valve with no matching station leaves hh unchanged,
                     ' and each row takes at most one valve.
-                    If valves(i).Station = CSng(listdesign.get_TextMatrix(k, 1)) Then
+                    If IsNumeric(listdesign.get_TextMatrix(k, 1)) AndAlso valves(i).Station = CSng(listdesign.get_TextMatrix(k, 1)) Then
                         listdesign.set_TextMatrix(k, 13, valves(i).Vtype)
                         listdesign.set_TextMatrix(k, 14, valves(i).VtypeB)
                         listdesign.set_TextMatrix(k, 15, valves(i).size)
@@ -125,7 +124,7 @@ ErrHand:
         Dim j As Short
         Dim k As Short
         Dim hh As Short
-        If listdesign.Rows > 2 Then
+        If listdesign.Rows > 1 Then
             For j = 1 To listdesign.Rows - 1
 
                 listdesign.set_TextMatrix(j, 13, "")
