@@ -218,7 +218,7 @@ Partial Friend Class PipesSectionsBottom
 						SA = S + ant
 						ipC = PortVal(listdesign.TextMatrix(i, 1))
 						If iXgr > 0 And ipC <= XgrF(iXgr) Then
-							If ipC > xP(ip) Then
+							If ipC > XgrF(iXgr) Then
 								ipC = ipC - 0.01
 							End If
 							pen = PortVal(listdesign.TextMatrix(i, 11))
@@ -352,7 +352,7 @@ Partial Friend Class PipesSectionsBottom
 										ipC = ipC - 0.01
 									End If
 								End If
-								pen = PortVal(listdesign.TextMatrix(i, 11))
+								pen = PortVal(listdesign.TextMatrix(ir, 11))
 								If pen = 0 Then
 									If iXgr > 0 And ipC <= XgrF(iXgr) Then
 										OnLong(XgrF, YgrF, iXgr, ipC, pen)
