@@ -28,8 +28,7 @@ Partial Friend Class PipesSectionsBottom
 		If listmanholes.row < 1 Then Exit Sub
 		
         ' Any runtime error from here on, such as CDbl on non-numeric cell text, jumps to L0. That
-        ' skips every remaining step, including the reset of cellselect and cellselectvalue at the
-        ' end.
+        ' skips every remaining step; cellselect and cellselectvalue are still reset at L0.
         Err.Clear() : On Error GoTo L0
 		
 		generalParam.readparameters(param)
@@ -361,7 +360,7 @@ Partial Friend Class PipesSectionsBottom
                             If p = 0 Then 'inside line
                                 If Ground - b <> 0 Then listmanholes.set_TextMatrix(n, 7, makestring(((Elevation - LowerValue) / (Ground - b)) * 100))
                             Else
-                                If Ground - b - 1 <> 0 Then listmanholes.set_TextMatrix(n, 7, makestring(((Elevation - LowerValue) / (Ground - b - InverValue)) * 100))
+                                If Ground - b - InverValue <> 0 Then listmanholes.set_TextMatrix(n, 7, makestring(((Elevation - LowerValue) / (Ground - b - InverValue)) * 100))
                             End If
                             
                             slope = 0
@@ -476,12 +475,16 @@ Partial Friend Class PipesSectionsBottom
             End If
         End If
 		
-        ' Resetting here stops the next cell leave from comparing against a stale value. This line
-        ' is not reached after an error.
+        ' Resetting here stops the next cell leave from comparing against a stale value. After an
+        ' error the same reset is done at L0.
         cellselectvalue = 0 : cellselect = 0
 L0: 
-		' The error is cleared and dropped without any message, so a failed recalculation leaves
-		' the cells partly updated.
+		' After an error the message is shown and the selection state is reset; the cells may
+		' still be partly updated.
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+			cellselectvalue = 0 : cellselect = 0
+		End If
 		Err.Clear()
     End Sub
 End Class
