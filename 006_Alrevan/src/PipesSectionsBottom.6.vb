@@ -125,7 +125,7 @@ l0:
                 If (listcables.TextMatrix(Counter, 4) = "" And IsNumeric(listcables.TextMatrix(Counter, 5)) And listcables.TextMatrix(Counter, 5) <> "" And IsNumeric(listcables.TextMatrix(Counter, 6)) And listcables.TextMatrix(Counter, 6) <> "") Then
                     listcables.TextMatrix(Counter, 4) = makeC(CDbl(listcables.TextMatrix(Counter, 6)) - CDbl(listcables.TextMatrix(Counter, 5)))
                 Else
-                    If (listcables.TextMatrix(Counter, 4) <> "" And IsNumeric(listcables.TextMatrix(Counter, 5)) And listcables.TextMatrix(Counter, 6) <> "" And IsNumeric(listcables.TextMatrix(Counter, 6))) Then
+                    If (listcables.TextMatrix(Counter, 4) <> "" And IsNumeric(listcables.TextMatrix(Counter, 4)) And listcables.TextMatrix(Counter, 6) <> "" And IsNumeric(listcables.TextMatrix(Counter, 6))) Then
                         listcables.TextMatrix(Counter, 4) = makeC(listcables.TextMatrix(Counter, 4))
                         listcables.TextMatrix(Counter, 5) = makeC(CDbl(listcables.TextMatrix(Counter, 6)) - CDbl(listcables.TextMatrix(Counter, 4)))
                         Ground = CStr(PortVal(listcables.TextMatrix(Counter, 6)))
