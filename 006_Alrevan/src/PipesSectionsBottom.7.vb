@@ -169,6 +169,8 @@ last:
         pipesv = pp.OpenRecordset
         pipesv.MoveFirst()
         i = pipesv.Fields("pipes_id").Value
+        pipesv.Close()
+        pp.Close()
         If combo_topo.SelectedIndex = 0 Then
             'Existing groundtopo.
             qdf1 = pipesdb.CreateQueryDef("", "select * from existing_ground where pipes_id = " & i & " order by ground_station asc")
@@ -254,6 +256,8 @@ last:
         If listtopo.Rows = jj Then
             listtopo.AddItem("")
         End If
+        pipesv.Close()
+        qdf1.Close()
         ' Stored last so the next change passes this set to UpdateGround.
         groundind = combo_topo.SelectedIndex
     End Sub
