@@ -53,6 +53,7 @@ Partial Friend Class PipesSectionsBottom
         Exit Sub
 
 FormCloseError:
+        MsgBox(Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground)
         Closepipesdb(pipesdb)
         Resume Next
 
@@ -156,7 +157,8 @@ Errhandle:
         Exit Sub
 
 Errhandle:
-
+        MsgBox(Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground)
+        ProgressBarFinish()
     End Sub
     Private Sub getd_Click()
         Dim Result As Short
@@ -264,8 +266,9 @@ Errhandle:
         Result = Fill_Sizes(pipesdb)
         Result = UpdatemanholesDetails(pipesdb, PipesSectionsRight.Combo1.Text, True)
         Result = fill_man_size(pipesdb, True)
+        Exit Sub
 Errhandle:
-
+        MsgBox(Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground)
     End Sub
     Private Sub command_KeelSlopeMH()
         Dim Drop_ As Single
@@ -296,10 +299,10 @@ Errhandle:
         End If
         ' Starts at row 2, so row 1 never gets a drop.
         For j = 2 To listmanholes.Rows - 1
-            If PortVal(listmanholes.get_TextMatrix(j, 5)) = 0 Then
+            If Delet_cond = 1 Or PortVal(listmanholes.get_TextMatrix(j, 5)) = 0 Then
                 Dh_ = listmanholes.get_TextMatrix(j, 13)
                 If InStr(1, Dh_, "*") Then Dh_ = Mid(Dh_, 2)
-                ' Only runs when column 5 is empty or zero. The asterisk prefix is stripped from
+                ' Runs when column 5 is empty or zero, or when all drops are re-calculated. The asterisk prefix is stripped from
                 ' column 13 first. Example: column 7 = 200 and column 13 = 50 give 200 * 50 * 0.01
                 ' / 100 = 1. An empty or non-numeric column 7 raises in CDbl and ends the pass at
                 ' that row.
@@ -389,7 +392,7 @@ Errhandle:
             End If
         Else            'Design
             If listdesign.Rows = 2 Then
-                listdesign.set_TextMatrix(1, 2, "")
+                listdesign.set_TextMatrix(1, 0, "")
                 listdesign.set_TextMatrix(1, 1, "")
                 listdesign.set_TextMatrix(1, 2, "")
                 listdesign.set_TextMatrix(1, 3, "")
