@@ -116,9 +116,9 @@ Partial Friend Class PipesSectionsBottom
         With listmanholes
             For irow = lastrow To .Rows - 1
 
-                ' The "reached" test rounds to 1 decimal, but the equality tests below round to 2,
+                ' The "reached" test and the equality tests below round to 2 decimals,
                 ' so 12.345 counts as equal to a row of 12.35.
-                If System.Math.Round(Station, 1) >= .TextMatrix(irow, 2) Then
+                If System.Math.Round(Station, 2) >= System.Math.Round(CDbl(.TextMatrix(irow, 2)), 2) Then
                     'if it is equeal
                     If System.Math.Round(Station, 2) = System.Math.Round(CDbl(.TextMatrix(irow, 2)), 2) Then
                         .TextMatrix(irow, 4) = ROADS.makeNum(Elev)
@@ -129,7 +129,7 @@ Partial Friend Class PipesSectionsBottom
                     End If
 
 
-                    If .TextMatrix(irow + 1, 2) <> "" Then
+                    If irow < .Rows - 1 AndAlso .TextMatrix(irow + 1, 2) <> "" Then
 
                         If System.Math.Round(Station, 2) < System.Math.Round(CDbl(.TextMatrix(irow + 1, 2)), 2) Then
                             .row = irow + 1
@@ -156,7 +156,14 @@ Partial Friend Class PipesSectionsBottom
                     Else
                         If irow = .Rows - 1 Then
                             If Station > CDbl(.TextMatrix(irow, 2)) Then
-
+                                .Rows = .Rows + 1
+                                .TextMatrix(.Rows - 1, 2) = ROADS.makeNum(Station)  'stathmos
+                                .TextMatrix(.Rows - 1, 4) = ROADS.makeNum(Elev)
+                                lastrow = .Rows - 1
+                                .row = .Rows - 1
+                                .col = 4
+                                .col = 8
+                                Exit Sub
                             End If
 
                         End If
