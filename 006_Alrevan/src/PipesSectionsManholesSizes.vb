@@ -70,16 +70,18 @@ bye:
             If szlen > 0 Then
                 For i = 1 To szlen
                     If typelist.Rows - 1 < i Then typelist.AddItem("", 0)
-                    If ((lekro("type") <> "") And (lekro("length") <> "") And lekro("width") <> "") Then
+                    If ((lekro("type") & "" <> "") And (lekro("length") & "" <> "") And lekro("width") & "" <> "") Then
                         typelist.set_TextMatrix(i, 0, lekro("type"))
                         typelist.set_TextMatrix(i, 1, lekro("length"))
                         typelist.set_TextMatrix(i, 2, lekro("width"))
-                        lekro.MoveNext()
                     End If
+                    lekro.MoveNext()
                 Next i
                 ' A blank row is added after the loaded rows for new input.
                 typelist.AddItem("", 0)
             End If
+            lekro.Close()
+            db.Close()
 
         Else
             ' Saves the rows of the shape being left before the grid is cleared. Because shape is
@@ -282,6 +284,8 @@ bye:
                 End If
             Next i
         End If
+        lekro.Close()
+        db.Close()
     End Sub
 
     Private Sub ToolSize_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolSize.ItemClicked
