@@ -276,6 +276,7 @@ Partial Friend Class PipesSectionsRight
 				.listmanholes.TextMatrix(1, 0) = ""
 				.listmanholes.TextMatrix(1, 1) = ""
 				.listmanholes.TextMatrix(1, 2) = ""
+				.listmanholes.TextMatrix(1, 3) = ""
 				.listmanholes.TextMatrix(1, 4) = ""
 				.listmanholes.TextMatrix(1, 5) = ""
 				.listmanholes.TextMatrix(1, 6) = ""
@@ -294,6 +295,7 @@ Partial Friend Class PipesSectionsRight
 				.listmanholes.TextMatrix(1, 19) = ""
 				.listmanholes.TextMatrix(1, 20) = ""
 				.listmanholes.TextMatrix(1, 21) = ""
+				.listmanholes.TextMatrix(1, 22) = ""
 				If CurPipeType = 2 Then
 					For j4 = 2 To .listdesign.Rows - 1
 						.listdesign.RemoveItem(2)
@@ -310,6 +312,11 @@ Partial Friend Class PipesSectionsRight
 					.listdesign.TextMatrix(1, 10) = ""
 					.listdesign.TextMatrix(1, 11) = ""
 					.listdesign.TextMatrix(1, 12) = ""
+					.listdesign.TextMatrix(1, 13) = ""
+					.listdesign.TextMatrix(1, 14) = ""
+					.listdesign.TextMatrix(1, 15) = ""
+					.listdesign.TextMatrix(1, 16) = ""
+					.listdesign.TextMatrix(1, 17) = ""
 				End If
 				If CurPipeType = 3 Then
 					For j4 = 2 To .listcables.Rows - 1
@@ -323,6 +330,13 @@ Partial Friend Class PipesSectionsRight
 					.listcables.TextMatrix(1, 6) = ""
 					.listcables.TextMatrix(1, 7) = ""
 					.listcables.TextMatrix(1, 8) = ""
+					.listcables.TextMatrix(1, 9) = ""
+					.listcables.TextMatrix(1, 10) = ""
+					.listcables.TextMatrix(1, 11) = ""
+					.listcables.TextMatrix(1, 12) = ""
+					.listcables.TextMatrix(1, 13) = ""
+					.listcables.TextMatrix(1, 14) = ""
+					.listcables.TextMatrix(1, 15) = ""
 				End If
 
 				For j4 = 2 To .listtopo.Rows - 1
@@ -549,6 +563,7 @@ Partial Friend Class PipesSectionsRight
 
 						If Not IsDBNull(i.Fields("manholes_material").Value) Then .listmanholes.TextMatrix(j4, 12) = i.Fields("manholes_material").Value
 
+						materialsList.Clear()
 						.listmanholes.SetComboList(12, j4, True)
 						For len2 = 1 To materialsnum
 							materialsList.Add(materialsdb.materialName(len2))
