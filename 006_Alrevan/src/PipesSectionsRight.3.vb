@@ -63,7 +63,7 @@ Partial Friend Class PipesSectionsRight
 				Params.Piptype = 0
 			Case "Drainage"
 				Params.Piptype = 1
-			Case "Water supply"
+			Case "Water supply", "Water Supply"
 				Params.Piptype = 2
 			Case "Cables"
 				Params.Piptype = 3
@@ -153,6 +153,12 @@ end_solve1A:
 err_handler: 
 		' Any failure ends loading quietly, leaving the panel with whatever was filled so far.
 		Err.Clear()
+		Resume err_cleanup
+err_cleanup:
+		On Error Resume Next
+		tble.Close()
+		tble2.Close()
+		Tbl1.Close()
 	End Sub
 	
 	Private Sub Pipes_VerticalRight_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
