@@ -463,6 +463,7 @@ Dim groundi As Short
 ' The ground level is looked up at the chainage just written to column 2, from the data
 ' GetdatGround loaded for this pipe line. Column 2 must hold a number, since CSng fails on other
 ' text.
+If IsNumeric(.TextMatrix(.row, 2)) Then
 OnLongp(igida, igidk, triplex, CSng(.TextMatrix(.row, 2)), groundz, groundp, groundi)
 .col=15
 If IsNumeric(groundz) Then
@@ -492,9 +493,10 @@ If .row > 1 Then
             End If
 
 End If
-                        End If
+End If
                         .Rows = .Rows + 1
                         .row = .row + 1
+                        End If
                     Loop
                     FileClose(3)
                 End With
@@ -605,6 +607,7 @@ Dim x1, x2, d2, y1, y2 As Single
 Dim groundz, groundp As Single
 Dim groundi As Short
 ' The ground level is looked up at the chainage in column 2, which must be numeric for CSng.
+If IsNumeric(.TextMatrix(.row, 2)) Then
 OnLongp(igida, igidk, triplex, CSng(.TextMatrix(.row, 2)), groundz, groundp, groundi)
 .col=15
 If IsNumeric(groundz) Then
@@ -629,9 +632,10 @@ If .row > 1 Then
     End If
 
 End If
-                        End If
+End If
                         .Rows = .Rows + 1
                         .row = .row + 1
+                        End If
                     Loop
                     FileClose(3)
                 End With
@@ -639,6 +643,7 @@ End If
 
             End If
         End Select
+        FileClose(3)
         Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
 nekscre:
