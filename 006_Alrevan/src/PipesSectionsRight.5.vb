@@ -334,10 +334,9 @@ Partial Class PipesSectionsRight
         Cursor.Current = Windows.Forms.Cursors.Default
         Exit Sub
 Err_Renamed:
-
+L1000:
         FileClose(3)
         Cursor.Current = Windows.Forms.Cursors.Default
-L1000:
     End Sub
 
     Private Sub SSCommand2_Click()
