@@ -242,10 +242,12 @@ Partial Friend Class PipesSectionsRight
             End If
         Else
             If (obj1.pipesCompupeAirValve = 1 And RangeTo <> 0) Then
-                ValvesFromListDesign(v, countvals, True)
-                UpdateValvesInDB(v, countvals, pipesID, True)
+                If CurPipeType = 2 Then
+                    ValvesFromListDesign(v, countvals, True)
+                    UpdateValvesInDB(v, countvals, pipesID, True)
+                End If
                 DrawpipeCad(CurPipeType, pipesID)
-                If obj.PipesManualValves = 0 Then
+                If CurPipeType = 2 And obj.PipesManualValves = 0 Then
                     PipesSectionsBottom.UpdateValvesInDesignTable(pipesID)
                 End If
             Else
