@@ -61,6 +61,7 @@ Friend Class Pipes_designRange
         Exit Sub
 err_:
 
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppVerName)
         Err.Clear()
 
     End Sub
@@ -88,7 +89,7 @@ err_:
             ReDim Stations(nStations), OR_cutDes(nStations), OR_fillDes(nStations), Decleration(nStations)
             For i = 1 To Stlist.Rows - 2
                 ' Option Strict Off converts the cell text to Single. Non-numeric text raises an
-                ' error that jumps to err_, and the dialog closes without saving.
+                ' error that jumps to err_, and the dialog stays open without saving.
                 Stations(i) = Stlist.TextMatrix(i, 0)
                 OR_cutDes(i) = Stlist.TextMatrix(i, 1)
                 OR_fillDes(i) = Stlist.TextMatrix(i, 2)
@@ -103,8 +104,8 @@ err_:
         Me.Close()
         Exit Sub
 err_:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppVerName)
         Err.Clear()
-        Me.Close()
     End Sub
 
     Private Sub TooldH_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles TooldH.ItemClicked
