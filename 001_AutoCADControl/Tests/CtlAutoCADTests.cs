@@ -124,5 +124,18 @@ namespace AutoCADControl.Tests
             Document opened = (Document)ctl.OpenDocument(file);
             Assert.Equal("AcDbLine", opened.ModelSpace.Item(0).EntityName);
         }
+
+        [Fact]
+        public void UtilityGetEntity_gives_the_picked_entity_and_point()
+        {
+            var ctl = Started();
+            Entity line = ctl.AcadApp.ActiveDocument.ModelSpace.AddLine(new double[3], new double[] { 10, 0, 0 });
+            Input.Clear();
+            Input.Add(new double[] { 4, 1 });
+            object picked = null, point = null;
+            ctl.UtilityGetEntity("Pick:", ref picked, ref point);
+            Assert.Same(line, picked);
+            Assert.Equal(new double[] { 4, 1, 0 }, (double[])point);
+        }
     }
 }
