@@ -693,6 +693,9 @@ Public Class TopoTests
                             Next
                             ' The label's text and its alignment point, the crossing.
                             Assert.Equal({"105", "50", "40"}, {e("1"), e("11"), e("21")})
+                            ' The labelled contour layer file still ends with the DXF trailer.
+                            Dim t() As String = File.ReadAllLines(project & ".l" & LayersName("Topocontours0"))
+                            Assert.Equal({"0", "ENDSEC", "0", "EOF"}, t.Skip(t.Length - 4))
                         Finally
                             p.Televations = old
                             GlobalParams.generalParam.writeparameters(p)
