@@ -94,7 +94,7 @@ Partial Module GeneralFiltering
         ew.ProgressBar.Value = 0
         Dim j As Double
         j = 0
-        For I = i2 To cc - 1
+        For I = i2 To cc - 1 + i2
 
             Number = I / cc
 
