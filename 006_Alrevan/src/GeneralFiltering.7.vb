@@ -150,7 +150,7 @@ Partial Module GeneralFiltering
                 ii = ii + 1
                 STR_10 = Space(10)
 
-                STR_10 = LSet("dis" & ii, Len(STR_10))
+                STR_10 = LSet("dis" & (ii - 1), Len(STR_10))
                 Mid(strH, 1, 10) = STR_10
                 STR_11 = STR_10
 
@@ -164,6 +164,7 @@ Partial Module GeneralFiltering
                 Mid(strH, 22, 10) = STR_10
                 STR_33 = STR_10
                 STR_10 = Space(10)
+                STR_ff = ""
 
                 If EntityType = "ACDB2DPOLYLINE" Then
                     Dim z1 As Double = objEntity.Elevation
@@ -189,11 +190,12 @@ Partial Module GeneralFiltering
                         x = coordinates(i + 1)
                         If InsideWin(y, x) Then
                             AddItemtoTDlist(STR_11, STR_22, STR_33, STR_ff, "", CurTDlist)
+                            TotalPoints = TotalPoints + 1
                         End If
                     Else
                         AddItemtoTDlist(STR_11, STR_22, STR_33, STR_ff, "", CurTDlist)
+                        TotalPoints = TotalPoints + 1
                     End If
-                    TotalPoints = TotalPoints + 1
                 End If
 
             Next i
