@@ -203,4 +203,28 @@ Public Class EarthworksTests
                         Assert.Equal({"Error message: " & message}, Session.Unanswered.Skip(n))
                     End Sub)
     End Sub
+
+    ''' <summary>Delete takes the selected point off the picked border: (19,19) picked among the square (5,5)-(15,15) and deleted, Apply gives the square's cut and fill (12.5 each).</summary>
+    <Fact>
+    Public Sub GeneralDeleteTakesTheSelectedPointOffTheBorder()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
+                        Session.Execute(500)
+                        Dim g As EwgenA = Session.Panel(Of EwgenA)()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(g.Eraseg)
+                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5}, New Double() {19, 19}, New Double() {15, 15}, New Double() {5, 15})
+                        g.Modebox.SelectedIndex = 1
+                        Settle()
+                        g.Coorlist.SelectedIndex = 2
+                        Session.Click(g.Delete)
+                        Assert.Equal(4, g.Coorlist.Items.Count)
+                        g.reportbutton.PerformClick()
+                        Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
+                        Assert.Equal(12.5, v(0), 0.2)
+                        Assert.Equal(12.5, v(1), 0.2)
+                        Assert.Equal(50.0, v(2), 1.0)
+                        Assert.Equal(50.0, v(3), 1.0)
+                    End Sub)
+    End Sub
 End Class
