@@ -227,4 +227,24 @@ Public Class EarthworksTests
                         Assert.Equal(50.0, v(3), 1.0)
                     End Sub)
     End Sub
+
+    ''' <summary>A picked border of two points does not close, so Apply gives no report, the second time too (not the earlier Extents report).</summary>
+    <Fact>
+    Public Sub GeneralTwoPointBorderGivesNoReport()
+        Session.Run(Sub()
+                        Surfaces(101, {0, 0, 100}, {30, 0, 100}, {30, 30, 100}, {0, 30, 100})
+                        Session.Execute(500)
+                        Dim g As EwgenA = Session.Panel(Of EwgenA)()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(g.Eraseg)
+                        g.reportbutton.PerformClick()
+                        Global.Alrevan.My.MyProject.Forms.greport.Close()
+                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5})
+                        g.Modebox.SelectedIndex = 1
+                        Settle()
+                        g.reportbutton.PerformClick()
+                        g.reportbutton.PerformClick()
+                        Assert.False(Application.OpenForms.OfType(Of greport)().Any())
+                    End Sub)
+    End Sub
 End Class
