@@ -291,4 +291,26 @@ Public Class FileTests
                         Assert.Equal(5, File.ReadAllLines(tco).Count(Function(l) l.Trim() <> ""))
                     End Sub)
     End Sub
+
+    ''' <summary>A pipelines section layer changed in Layers control is still the project's when the project is opened again.</summary>
+    <Fact>
+    Public Sub OpenKeepsThePipelinesSectionLayersOfTheProject()
+        Session.Run(Sub()
+                        Dim name As String = NewProject()
+                        Session.Answer(" Layers control", Sub(f)
+                                           Dim form As LayersSettings_frm = DirectCast(f, LayersSettings_frm)
+                                           form.cmbLayersGroup.SelectedIndex = 1
+                                           Dim grid As SDFGrid.SDFlexGrid = form.LayersList
+                                           Dim row As Integer = Enumerable.Range(1, grid.Rows - 1).First(Function(r) grid.get_TextMatrix(r, 0) = "Data")
+                                           grid.set_TextMatrix(row, 1, "PDATA")
+                                           form.okbutton.PerformClick()
+                                       End Sub)
+                        Session.Execute(114)
+                        Session.Execute(102)
+                        NewProject()
+                        OpenProject(name)
+                        Assert.Equal("PDATA", Session.Rows(".prj", "select DxfName from Layers where Id = 2 and Name = 'Data'").Single()(0))
+                        Assert.Equal("PDATA", pipelinesLayersList("Data").DxfName)
+                    End Sub)
+    End Sub
 End Class
