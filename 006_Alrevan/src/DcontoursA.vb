@@ -514,11 +514,11 @@ L1:
 				ReDim Preserve dca_x(Time + 20)
 				ReDim Preserve dca_y(Time + 20)
 				Resume
-			Case &H36
+			Case &H35
 				newp = MsgBox(convertstring("File not found!", recording.lang), MsgBoxStyle.OkCancel, convertstring("Error message", recording.lang))
 				If newp = MsgBoxResult.Cancel Then Exit Sub
 				' OK in the message box returns to the file dialog.
-				GoTo L0
+				Resume L0
 			Case &H7FD3
 				Resume Next
 			Case Else
