@@ -556,10 +556,10 @@ LocalErrorHandler:
                 ' and point 22 grows them to 42.
                 ReDim Preserve tca_x(LineNumber + 20), tca_y(LineNumber + 20)
                 Resume
-            Case 54
+            Case 53
                 ' Cancel returns to the file dialog so another file can be chosen.
                 test = MsgBox(convertstring("File not found!", params.lang), MsgBoxStyle.OkCancel, convertstring("Error message", params.lang))
-                If test = MsgBoxResult.Cancel Then GoTo LocalErrorHandler2
+                If test = MsgBoxResult.Cancel Then Resume LocalErrorHandler2
             Case 32755
             Case Else
                 FileClose(1)
