@@ -226,10 +226,10 @@ lineinp:
         System.Windows.Forms.Cursor.Current = Cursors.Default
         Exit Sub
 err_:
-        ' Error 54 offers to pick another file and returns to the dialog on OK. Error 32755 exits
+        ' Error 53 offers to pick another file and returns to the dialog on OK. Error 32755 exits
         ' without a message. Anything else closes file 1 and exits.
         Select Case Err.Number
-            Case 54
+            Case 53
                 ans = MsgBox(convertstring("File not found!", params.lang), MsgBoxStyle.OkCancel, convertstring("Error message", params.lang))
                 If ans = MsgBoxResult.Cancel Then Exit Sub
             Case 32755
@@ -239,7 +239,7 @@ err_:
                 System.Windows.Forms.Cursor.Current = Cursors.Default
                 Exit Sub
         End Select
-        GoTo loaddata
+        Resume loaddata
 
     End Sub
     Public Sub SaveGuardrailsfile()
