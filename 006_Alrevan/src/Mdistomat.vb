@@ -238,7 +238,7 @@ ERR:
         LastNum = 0
         LastNum1 = 0
         Do Until EOF(num)
-            Input(num, stit)
+            stit = LineInput(num)
             If stit <> "" Then
                 ' A leading line feed is dropped so the two-character record code starts at the
                 ' first character.
@@ -410,7 +410,7 @@ contst:
                         nameofstation(StLine) = ""
                     Next
                 Else
-                    Input(num, nameofstation(Stepn))
+                    nameofstation(Stepn) = LineInput(num)
                 End If
             Next
             For Stepn = 1 To 100
