@@ -151,4 +151,27 @@ Public Class GeometryTests
                         Assert.Equal({"100.000", "0.000"}, {p.x, p.y})
                     End Sub)
     End Sub
+
+    ''' <summary>An SDR file in the 16-character layout: a point name longer than the 10 columns still loads (its right 10 characters) with the points after it.</summary>
+    <Fact>
+    Public Sub SdrFileWithALongPointNameLoads()
+        Session.Run(Sub()
+                        Dim data As String = Path.Combine(AppPath, "long.sdr")
+                        File.WriteAllLines(data, {"00NMSDR33", "02TP" & "ST1".PadRight(16) & "0".PadRight(16) & "1.50".PadRight(32) & "1.50",
+                                                  "03NM1.50", SdrObs("P2", 100), SdrObs("BOUNDARY0105", 50), SdrObs("P4", 25)})
+                        Session.Execute(1000)
+                        Dim d As Distomat1 = Application.OpenForms.OfType(Of Distomat1)().First()
+                        d.LoadFile(data)
+                        File.Delete(data)
+                        File.Delete(data & "m")
+                        Dim points = Enumerable.Range(1, d.Grid.Rows - 1).Where(Function(r) d.Grid.TextMatrix(r, 6) <> "")
+                        Assert.Equal({"P2 100.000", "UNDARY0105 50.000", "P4 25.000"}, points.Select(Function(r) d.Grid.TextMatrix(r, 3) & " " & d.Grid.TextMatrix(r, 6)))
+                        d.Close()
+                    End Sub)
+    End Sub
+
+    ''' <summary>An SDR observation (09) of station ST1 in the 16-character layout: point, slope distance, vertical 90, horizontal 0.</summary>
+    Private Shared Function SdrObs(ByVal name As String, ByVal sd As Double) As String
+        Return "09F1" & "ST1".PadRight(16) & name.PadRight(16) & CStr(sd).PadRight(16) & "90.0000".PadRight(16) & "0.0000"
+    End Function
 End Class
