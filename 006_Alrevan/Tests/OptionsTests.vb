@@ -51,4 +51,24 @@ Public Class OptionsTests
                         Assert.Equal(stored, p.MaxRoadWallDist)
                     End Sub)
     End Sub
+
+    ''' <summary>An offset that is not a number leaves the stored coordinate systems as they were, those after it included.</summary>
+    <Fact>
+    Public Sub CoordinateSystemsStayWhenAnOffsetIsNotANumber()
+        Session.Run(Sub()
+                        Session.Sql(".prj", "delete from CoordSystem")
+                        Session.Sql(".prj", "insert into CoordSystem values ('A', '1', '2', 1), ('B', '3', '4', 2), ('C', '5', '6', 3)")
+                        Session.Execute(301)
+                        Session.Answer(" Options", Sub(f)
+                                                       ' The page is a form of its own, kept in a private field of the dialog.
+                                                       Dim page As Object = f.GetType().GetField("pageOptionsTopo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                                       Dim g As SDFGrid.SDFlexGrid = DirectCast(page, OptionsTopo).CoorSyslist
+                                                       g.set_TextMatrix(2, 1, "x")
+                                                       DirectCast(f, Options).cmd_ok.PerformClick()
+                                                   End Sub)
+                        Session.Click(Session.Panel(Of TcontoursA)().Status)
+                        Assert.Equal({"A 1 2", "B 3 4", "C 5 6"}, Session.Rows(".prj", "select sysname, dx, dy from CoordSystem order by indexput").Select(Function(r) String.Join(" ", r)))
+                        Session.Sql(".prj", "delete from CoordSystem")
+                    End Sub)
+    End Sub
 End Class
