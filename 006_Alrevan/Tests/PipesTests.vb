@@ -557,4 +557,22 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub ErasedCablesPipelineLeavesTheNextPipelineItsManholes()
+        Session.Run(Sub()
+                        Dim cables As String = UniqueName("C")
+                        NewPipeline(cables, "Cables")
+                        Dim name As String = UniqueName("S")
+                        Dim id As String = NewPipeline(name, "Sewage")
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
+                        Session.Execute(900)
+                        Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
+                        list.listpipes.Row = Enumerable.Range(1, list.listpipes.Rows - 1).First(Function(r) list.listpipes.TextMatrix(r, 0) = cables)
+                        Session.Answer("", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(list.ToolPipes_list.Items("Delete"))
+                        list.btnOk.PerformClick()
+                        ' The later pipeline moves down to the erased id, and its manholes go with it.
+                        Assert.Equal({"M1"}, Session.Rows(".pip", "select manholes_name from manholes where pipes_id = (select pipes_id from pipes_list where pipes_name = '" & name & "')").Select(Function(r) r(0)))
+                    End Sub)
+    End Sub
 End Class
