@@ -270,7 +270,7 @@ Partial Module PipesSectionDrawPipes
             Case "Cm"
                 DiamF = CStr(0.01)
             Case "Inches"
-                DiamF = CStr(0.025)
+                DiamF = CStr(0.0254)
         End Select
 
         Select Case GetDiamUnitByPipeType(GlobalEnums.PipelineType.Cables, GlobalEnums.UnitType.ManholeSize)
@@ -279,7 +279,7 @@ Partial Module PipesSectionDrawPipes
             Case "Cm"
                 ManFact = CStr(0.01)
             Case "Inches"
-                ManFact = CStr(0.025)
+                ManFact = CStr(0.0254)
         End Select
 
         ' A station on neither profile keeps an empty ground entry and gets no ground label.
