@@ -575,4 +575,23 @@ Public Class PipesTests
                         Assert.Equal({"M1"}, Session.Rows(".pip", "select manholes_name from manholes where pipes_id = (select pipes_id from pipes_list where pipes_name = '" & name & "')").Select(Function(r) r(0)))
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub CablesTypesAfterOneWithNoNameAreShownAndKeptOnOK()
+        Session.Run(Sub()
+                        Session.Sql(".pip", "delete from type_list")
+                        Session.Sql(".pip", "insert into type_list (type, length, width) values ('', 1, 1), ('T1', 2, 1), ('T2', 3, 1)")
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Cables")
+                        Dim shown() As String = Nothing
+                        Session.Answer(" Manhole's size", Sub(f)
+                                                                  Dim m As PipesSectionsManholesSizes = DirectCast(f, PipesSectionsManholesSizes)
+                                                                  shown = Enumerable.Range(1, 3).Select(Function(r) m.typelist.get_TextMatrix(r, 0)).ToArray()
+                                                                  m.okbutton.PerformClick()
+                                                              End Sub)
+                        Session.Click(s.Tool_VerticalLeft.Items("Status"))
+                        ' The type with no name shows as a blank row and is not kept; the types after it are.
+                        Assert.Equal({"", "T1", "T2"}, shown)
+                        Assert.Equal({"T1", "T2"}, Session.Rows(".pip", "select type from type_list order by type").Select(Function(r) r(0)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
 End Class
