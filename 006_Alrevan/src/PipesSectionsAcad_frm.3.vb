@@ -109,7 +109,7 @@ Partial Class PipesSectionsAcad_frm
                     GetDir(lastFileName) - 1)
 
             Dim StLine As String
-            ' File number 3 is closed first because the Cables cases and the error-52 exit can
+            ' File number 3 is closed first because the error-52 exit can
             ' leave it open from an earlier import.
             FileClose(3)
             FileOpen(3, OpenFileDialog1.FileName, OpenMode.Input)
@@ -245,8 +245,6 @@ Partial Class PipesSectionsAcad_frm
                                 End While
                                 FileClose(3)
                             End With
-                        ' Cables has no reader here, so file 3 stays open until the next
-                        ' FileClose(3).
                         Case "Cables"
 
 
@@ -507,7 +505,9 @@ Partial Class PipesSectionsAcad_frm
                                         ' The station comes from OnLongp, using the ground points
                                         ' loaded before the loop and the value just written to
                                         ' column 2. It goes into column 15 and is read back from
-                                        ' there for the grade.
+                                        ' there for the grade. A column 2 that is not a number gets
+                                        ' neither.
+                                        If IsNumeric(.TextMatrix(.Row, 2)) Then
                                         OnLongp(ptX, ptY, ptName, CSng(.TextMatrix(.Row, 2)), dist, k)
                                         .Col = 15
                                         If IsNumeric(dist) = True Then
@@ -540,13 +540,12 @@ Partial Class PipesSectionsAcad_frm
                                             .Col = 16
                                             .Text = makeC(thispercent)
                                         End If
+                                        End If
 
 
+                                        .Rows = .Rows + 1
+                                        .Row = .Row + 1
                                     End If
-                                    ' This sits outside the piece-count check, so a line with the
-                                    ' wrong count still adds a row, which stays empty.
-                                    .Rows = .Rows + 1
-                                    .Row = .Row + 1
                                 End While
                                 FileClose(3)
                             End With
@@ -657,6 +656,7 @@ Partial Class PipesSectionsAcad_frm
                                         End If
 
 
+                                        If IsNumeric(.TextMatrix(.Row, 2)) Then
                                         OnLongp(ptX, ptY, ptName, CSng(.TextMatrix(.Row, 2)), dist, k)
                                         .Col = 15
                                         If IsNumeric(dist) = True Then
@@ -684,13 +684,12 @@ Partial Class PipesSectionsAcad_frm
                                             .Col = 16
                                             .Text = makeC(thispercent)
                                         End If
+                                        End If
 
 
+                                        .Rows = .Rows + 1
+                                        .Row = .Row + 1
                                     End If
-                                    ' Outside the piece-count check, so a line with the wrong
-                                    ' count still adds an empty row.
-                                    .Rows = .Rows + 1
-                                    .Row = .Row + 1
                                 End While
                                 FileClose(3)
                             End With
@@ -702,6 +701,7 @@ Partial Class PipesSectionsAcad_frm
             End Select
 
 
+            FileClose(3)
             Cursor.Current = System.Windows.Forms.Cursors.Default
 
             Exit Sub
