@@ -522,9 +522,22 @@ Public Class PipesTests
                         Session.Answer("Import Section", Sub(f) Session.ChooseFile(f, name))
                         Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Click(s.Tool_VerticalLeft.Items("Load"))
+                        Assert.Equal({"M1 0.00 100.00 102.300 ", "M2 50.00 99.50 101.800 -1.000", "M3 100.00 99.00 101.000 -1.600"}, Enumerable.Range(1, 3).Select(Function(r) String.Join(" ", {1, 2, 4, 15, 16}.Select(Function(c) g.get_TextMatrix(r, c)))))
+                        ' A blank line after M1, and a manhole M4 with no station yet at the end.
+                        Dim lines As List(Of String) = File.ReadAllLines(name).ToList()
+                        Dim m4() As String = Regex.Split(lines(2), "::")
+                        m4(0) = "M4" : m4(1) = ""
+                        lines.Insert(1, "")
+                        lines.Add(String.Join("::", m4))
+                        File.WriteAllLines(name, lines)
+                        Session.Answer(" Section table", Table)
+                        Session.Answer("Import Section", Sub(f) Session.ChooseFile(f, name))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Tool_VerticalLeft.Items("Load"))
                         eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
                         File.Delete(name)
-                        Assert.Equal({"M1 0.00 100.00 102.300 ", "M2 50.00 99.50 101.800 -1.000", "M3 100.00 99.00 101.000 -1.600"}, Enumerable.Range(1, 3).Select(Function(r) String.Join(" ", {1, 2, 4, 15, 16}.Select(Function(c) g.get_TextMatrix(r, c)))))
+                        ' No row for the blank line; M4 gets no ground and no ground slope.
+                        Assert.Equal({"M1 0.00 102.300 ", "M2 50.00 101.800 -1.000", "M3 100.00 101.000 -1.600", "M4   "}, Enumerable.Range(1, 4).Select(Function(r) String.Join(" ", {1, 2, 15, 16}.Select(Function(c) g.get_TextMatrix(r, c)))))
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
@@ -591,6 +604,26 @@ Public Class PipesTests
                         ' The type with no name shows as a blank row and is not kept; the types after it are.
                         Assert.Equal({"", "T1", "T2"}, shown)
                         Assert.Equal({"T1", "T2"}, Session.Rows(".pip", "select type from type_list order by type").Select(Function(r) r(0)))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub DivisionEveryDistanceStepsByAFractionOfAMetre()
+        Session.Run(Sub()
+                        Dim id As String = Nothing
+                        Dim s As PipesSectionsAcad_frm = Sections(id, "Water Supply")
+                        Session.Sql(".pip", "insert into existing_ground (pipes_id, ground_station, ground_elevation) values (" & id & ", 0, 102), (" & id & ", 10, 101)")
+                        Dim kept As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(kept)
+                        Session.Answer(" Pipe's division", Sub(f)
+                                                               Dim d As PipesDivisionDlg = DirectCast(f, PipesDivisionDlg)
+                                                               d.chkEveryIp.Checked = False : d.chkEveryDistance.Checked = True : d.txtDistance.Text = "2.5"
+                                                               d.okbutton.PerformClick()
+                                                           End Sub)
+                        Session.Click(s.Tool_VerticalLeft.Items("btnPipeDivision"))
+                        GlobalParams.generalParam.writeparameters(kept)
+                        ' Every 2.5 m to the ground's end at 10, each 2.5 m from the point before.
+                        Assert.Equal({"0.00 ", "2.50 2.50", "5.00 2.50", "7.50 2.50", "10.00 2.50"}, Enumerable.Range(1, s.listdesign.Rows - 1).Select(Function(r) s.listdesign.get_TextMatrix(r, 1) & " " & s.listdesign.get_TextMatrix(r, 2)).Where(Function(t) t <> " "))
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
