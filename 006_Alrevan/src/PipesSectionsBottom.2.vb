@@ -142,7 +142,7 @@ ErrHand:
 
                     ' Same station matching as UpdateValvesInDesignList: a forward-only scan from
                     ' hh, so valves must follow the row order.
-                    If valves(i).Station = CSng(listdesign.get_TextMatrix(k, 1)) Then
+                    If IsNumeric(listdesign.get_TextMatrix(k, 1)) AndAlso valves(i).Station = CSng(listdesign.get_TextMatrix(k, 1)) Then
                         listdesign.set_TextMatrix(k, 13, valves(i).Vtype)
                         listdesign.set_TextMatrix(k, 14, valves(i).VtypeB)
                         listdesign.set_TextMatrix(k, 15, valves(i).size)
