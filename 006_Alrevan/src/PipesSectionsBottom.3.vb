@@ -424,7 +424,7 @@ Partial Friend Class PipesSectionsBottom
 								distB = PortVal(listdesign.TextMatrix(ir, 1))
 								SA = PenB / 100 * (distB - distA) + ant
 								ipC = PortVal(listdesign.TextMatrix(ir, 1))
-								pen = PortVal(listdesign.TextMatrix(i, 11))
+								pen = PortVal(listdesign.TextMatrix(ir, 11))
 								If pen = 0 Then
 									If iXgr > 0 And ipC <= XgrF(iXgr) Then
 										OnLong(XgrF, YgrF, iXgr, ipC, pen)
@@ -445,7 +445,7 @@ Partial Friend Class PipesSectionsBottom
 										ipC = ipC - 0.01
 									End If
 								End If
-								pen = PortVal(listdesign.TextMatrix(i, 11))
+								pen = PortVal(listdesign.TextMatrix(ir, 11))
 								If pen = 0 Then
 									If iXgr > 0 And ipC <= XgrF(iXgr) Then
 										OnLong(XgrF, YgrF, iXgr, ipC, pen)
