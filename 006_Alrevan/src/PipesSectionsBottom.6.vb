@@ -190,9 +190,9 @@ l0:
                 End If
             End If
         Next
-        ' Rows with a ground level but no depth get their invert by interpolation between the row
+        ' Rows below row 1 with a ground level but no depth get their invert by interpolation between the row
         ' above and the next row that has a depth.
-        For Counter = 1 To listcables.Rows - 1
+        For Counter = 2 To listcables.Rows - 1
             If (listcables.TextMatrix(Counter, 5) = "" And listcables.TextMatrix(Counter, 6) <> "") Then
                 foundearlier1 = Counter + 1
                 foundbefore1 = Counter
@@ -212,7 +212,7 @@ l0:
         Exit Sub
 ' Also reached only by the GoTo above. On Error still points to l1 here.
 l0:
-        For Counter = 1 To listcables.Rows - 1
+        For Counter = 2 To listcables.Rows - 1
             If (listcables.TextMatrix(Counter, 5) = "" And listcables.TextMatrix(Counter, 6) <> "") Then
                 foundearlier1 = Counter + 1
                 foundbefore1 = Counter
