@@ -86,7 +86,7 @@ Partial Friend Class PipesSectionsAcad_frm
                     If .TextMatrix(i, 4) = "" And IsNumeric(.TextMatrix(i, 5)) And .TextMatrix(i, 5) <> "" And IsNumeric(.TextMatrix(i, 6)) And .TextMatrix(i, 6) <> "" Then
                         .TextMatrix(i, 4) = GlobalStringFunctions.makeC(.TextMatrix(i, 6) - .TextMatrix(i, 5))
                     Else
-                        If .TextMatrix(i, 4) <> "" And IsNumeric(.TextMatrix(i, 5)) And .TextMatrix(i, 6) <> "" And IsNumeric(.TextMatrix(i, 6)) Then
+                        If .TextMatrix(i, 4) <> "" And IsNumeric(.TextMatrix(i, 4)) And .TextMatrix(i, 6) <> "" And IsNumeric(.TextMatrix(i, 6)) Then
                             .TextMatrix(i, 4) = GlobalStringFunctions.makeC(.TextMatrix(i, 4))
                             .TextMatrix(i, 5) = GlobalStringFunctions.makeC(.TextMatrix(i, 6) - .TextMatrix(i, 4))
                             Ground = ROADS.PortVal(.TextMatrix(i, 6))
