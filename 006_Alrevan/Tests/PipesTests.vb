@@ -627,4 +627,44 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    <Fact>
+    Public Sub CablesDepthFillsTheGapBelowAFirstRowWithoutDepth()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Cables")
+                        Dim g As SDFGrid.SDFlexGrid = s.listcables
+                        ' Row 1: invert 100 over ground 102, no depth; row 2: ground only; row 3: invert 99 over ground 101.
+                        g.Rows = 4
+                        Dim cells()() As String = {New String() {"0", "100", "", "102"}, New String() {"50", "", "", "101.8"}, New String() {"100", "", "", "101"}}
+                        For r As Integer = 1 To 3
+                            For Each c As Integer In {2, 4, 5, 6}
+                                g.set_TextMatrix(r, c, cells(r - 1)(If(c = 2, 0, c - 3)))
+                            Next
+                        Next
+                        ' The depth 2 typed into row 3 gives its invert 99; row 2 lies on the grade from 100 to 99.
+                        g.Row = 3 : g.Col = 5
+                        g.set_TextMatrix(3, 5, "2")
+                        g.Col = 1
+                        Assert.Equal({99.5, 2.3}, {Math.Round(Val(g.get_TextMatrix(2, 4)), 3), Math.Round(Val(g.get_TextMatrix(2, 5)), 3)})
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
+    <Fact>
+    Public Sub DesignSlopeAfterARowWithoutLevelGivesNoLevel()
+        Session.Run(Sub()
+                        Dim s As PipesSectionsAcad_frm = Sections(Nothing, "Water Supply")
+                        Dim g As SDFGrid.SDFlexGrid = s.listdesign
+                        ' Level 100 at 0; no level at 50; the slope -1% typed at 100 has no level to start from.
+                        g.Rows = 4
+                        Dim cells()() As String = {New String() {"0", "100"}, New String() {"50", ""}, New String() {"100", ""}}
+                        For r As Integer = 1 To 3
+                            g.set_TextMatrix(r, 1, cells(r - 1)(0)) : g.set_TextMatrix(r, 3, cells(r - 1)(1))
+                            g.set_TextMatrix(r, 4, "") : g.set_TextMatrix(r, 5, "")
+                        Next
+                        g.Row = 3 : g.Col = 5
+                        g.set_TextMatrix(3, 5, "-1")
+                        g.Col = 1
+                        Assert.Equal("", g.get_TextMatrix(3, 3))
+                        s.btnExit.PerformClick()
+                    End Sub)
+    End Sub
 End Class
