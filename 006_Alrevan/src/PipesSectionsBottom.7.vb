@@ -91,7 +91,7 @@ Partial Friend Class PipesSectionsBottom
                     If mancd = 0 Then
                         If x2 - zz <> 0 Then listmanholes.TextMatrix(i, 7) = makestring(((zz1 - Zini) / (x2 - zz)) * 100, False)
                     Else
-                        If (x2 - zz - 1) <> 0 Then listmanholes.TextMatrix(i, 7) = makestring(((zz1 - Zini) / (x2 - zz - piccolo)) * 100, False)
+                        If (x2 - zz - piccolo) <> 0 Then listmanholes.TextMatrix(i, 7) = makestring(((zz1 - Zini) / (x2 - zz - piccolo)) * 100, False)
                     End If
                     piccolo = 0
                     If Keepslope = True Then
