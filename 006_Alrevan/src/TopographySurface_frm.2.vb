@@ -233,23 +233,23 @@ Partial Public Class TopographySurface_frm
 					lblLinesItems.Text = Str(currentCoorList.FocusedItem.Index) & ":" & Trim(currentCoorList.Items.Count)
 				End If
 			Case System.Windows.Forms.Keys.Y, System.Windows.Forms.Keys.F10
-				If eventArgs.Shift = 2 Then EraseCurrentRow()
+				If eventArgs.Control Then EraseCurrentRow()
 			Case System.Windows.Forms.Keys.F, System.Windows.Forms.Keys.NumPad6
-				If eventArgs.Shift = 2 Then FreezeRow()
+				If eventArgs.Control Then FreezeRow()
 			Case System.Windows.Forms.Keys.A, System.Windows.Forms.Keys.NumPad1
-				If eventArgs.Shift = 2 Then MarkaAllLines()
+				If eventArgs.Control Then MarkaAllLines()
 			Case System.Windows.Forms.Keys.N, System.Windows.Forms.Keys.Decimal
-				If eventArgs.Shift = 2 Then
+				If eventArgs.Control Then
 				End If
 			Case System.Windows.Forms.Keys.L, System.Windows.Forms.Keys.Separator
-				If eventArgs.Shift = 2 Then LocatePointOnDrawing()
+				If eventArgs.Control Then LocatePointOnDrawing()
 			Case System.Windows.Forms.Keys.C, System.Windows.Forms.Keys.NumPad3
-				If eventArgs.Shift = 2 Then CopyCoorLine()
+				If eventArgs.Control Then CopyCoorLine()
 			Case System.Windows.Forms.Keys.V, System.Windows.Forms.Keys.F7
-				If eventArgs.Shift = 2 Then
+				If eventArgs.Control Then
 				End If
 			Case System.Windows.Forms.Keys.K, System.Windows.Forms.Keys.Add
-				If eventArgs.Shift = 2 Then
+				If eventArgs.Control Then
 					' Indeterminate is treated like Unchecked and becomes Checked.
 					If Block_mode.CheckState = CheckState.Checked Then
 						Block_mode.CheckState = CheckState.Unchecked
@@ -258,9 +258,9 @@ Partial Public Class TopographySurface_frm
 					End If
 				End If
 			Case System.Windows.Forms.Keys.Z, System.Windows.Forms.Keys.F11
-				If eventArgs.Shift = 2 Then UndoAction()
+				If eventArgs.Control Then UndoAction()
 			Case System.Windows.Forms.Keys.T, System.Windows.Forms.Keys.F5
-				If eventArgs.Shift = 2 Then
+				If eventArgs.Control Then
 					delete_all()
 					VB6.Support.ShowForm(Config, 0, Me)
 					CObj(Config.Controls.Item("fromc")).SelectionStart = 0
