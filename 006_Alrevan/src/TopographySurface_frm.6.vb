@@ -676,7 +676,7 @@ ErrClose:
 
                 makeListitems(RTrim(strng), NewItem)
                 currentCoorList.Items.Insert(linen, NewItem)
-                MyTopo.AddRowToTDlist(NewItem, MyTopo.Tpontslist)
+                MyTopo.InsertRowToTDlist(NewItem, linen, MyTopo.Tpontslist)
                 currentCoorList.Items(linen).Selected = True
                 currentCoorList.EnsureVisible(linen)
 
