@@ -33,7 +33,7 @@ Partial Public Class TcoorA
 				Dim newitemword As New ListViewItem(newitem)
                 makeListitems(RTrim(strng), newitemword)
 				Coorlist.Items.Insert(linen, newitemword)
-				Call AddRowToTDlist(newitemword, Tpontslist)
+				Call InsertRowToTDlist(newitemword, linen, Tpontslist)
 				Coorlist.Items.Item(linen).Selected = True
 				Coorlist.EnsureVisible(linen)
 				Call CoorDealBuilder(Coorlist.Items(linen))
@@ -125,21 +125,21 @@ erx:
                     Call CoorDealBuilder(Coorlist.Items(Coorlist.FocusedItem.Index - 1))
                 End If
             Case System.Windows.Forms.Keys.F10, System.Windows.Forms.Keys.Y
-                If eventArgs.Shift = 2 Then Erase_button_Click()
+                If eventArgs.Control Then Erase_button_Click()
             Case System.Windows.Forms.Keys.F, System.Windows.Forms.Keys.NumPad6
-                If eventArgs.Shift = 2 Then Freeze_button_Click()
+                If eventArgs.Control Then Freeze_button_Click()
             Case System.Windows.Forms.Keys.A, System.Windows.Forms.Keys.NumPad1
-                If eventArgs.Shift = 2 Then Markallbutton_Click()
+                If eventArgs.Control Then Markallbutton_Click()
             Case System.Windows.Forms.Keys.N, System.Windows.Forms.Keys.Decimal
-                If eventArgs.Shift = 2 Then insert_button_click()
+                If eventArgs.Control Then insert_button_click()
             Case System.Windows.Forms.Keys.L, System.Windows.Forms.Keys.Separator
-                If eventArgs.Shift = 2 Then Locate_button_Click()
+                If eventArgs.Control Then Locate_button_Click()
             Case System.Windows.Forms.Keys.C, System.Windows.Forms.Keys.NumPad3
-                If eventArgs.Shift = 2 Then copy_button_click()
+                If eventArgs.Control Then copy_button_click()
             Case System.Windows.Forms.Keys.V, System.Windows.Forms.Keys.F7
-                If eventArgs.Shift = 2 Then paste_button_click()
+                If eventArgs.Control Then paste_button_click()
             Case System.Windows.Forms.Keys.K, System.Windows.Forms.Keys.Add
-                If eventArgs.Shift = 2 Then
+                If eventArgs.Control Then
                     If Block_mode.CheckState = System.Windows.Forms.CheckState.Checked Then
                         Block_mode.CheckState = System.Windows.Forms.CheckState.Unchecked
                     Else
@@ -147,9 +147,9 @@ erx:
                     End If
                 End If
             Case System.Windows.Forms.Keys.Z, System.Windows.Forms.Keys.F11
-                If eventArgs.Shift = 2 Then undobutton_Click()
+                If eventArgs.Control Then undobutton_Click()
             Case System.Windows.Forms.Keys.T, System.Windows.Forms.Keys.F5
-                If eventArgs.Shift = 2 Then
+                If eventArgs.Control Then
                     delete_all()
                     VB6.ShowForm(Config, 0, Me)
                     CObj(Config.Controls("fromc")).SelectionStart = 0
