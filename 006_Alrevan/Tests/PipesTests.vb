@@ -667,4 +667,32 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
+    ''' <summary>The crossing types G, a record without a type, then E: the Types form lists G and E, then its blank row; a clearance typed as text: OK refuses it with a message, and the stored crossing types stay as they were.</summary>
+    <Fact>
+    Public Sub CrossingTypesAfterARecordWithoutATypeAreListedAndStayWhenAClearanceIsNotANumber()
+        Session.Run(Sub()
+                        Session.Sql(".pip", "delete from cross_type")
+                        Session.Sql(".pip", "insert into cross_type (type, description, cross_min) values ('G', 'Gas', 0.4), (null, 'None', 0.2), ('E', 'Electric', 0.6)")
+                        Dim shown As New List(Of String)
+                        Session.Answer(" Options", Sub(f)
+                                                       Dim t As Crossings_status = DirectCast(f, Crossings_status)
+                                                       For r As Integer = 1 To t.CrossType.Rows - 1
+                                                           shown.Add(t.CrossType.get_TextMatrix(r, 0) & " " & t.CrossType.get_TextMatrix(r, 1))
+                                                       Next
+                                                       t.CrossType.set_TextMatrix(2, 2, "0.6m")
+                                                       ' Pressed once the answer has returned, so that the message box it opens is answered too.
+                                                       t.BeginInvoke(New MethodInvoker(Sub()
+                                                                                           t.okbutton.PerformClick()
+                                                                                           If t.Visible Then t.Exitbutton.PerformClick()
+                                                                                       End Sub))
+                                                   End Sub)
+                        ' As the Crossings pane's Types button opens it.
+                        Call New Crossings_status().ShowDialog()
+                        Dim kept As List(Of String()) = Session.Rows(".pip", "select type, round(cross_min, 2) from cross_type")
+                        Session.Sql(".pip", "delete from cross_type")
+                        Assert.Equal({"G Gas", "E Electric", " "}, shown)
+                        Assert.Equal({"G 0.4", " 0.2", "E 0.6"}, kept.Select(Function(r) r(0) & " " & r(1)))
+                        Assert.EndsWith("must be a number.", Session.Unanswered.Last())
+                    End Sub)
+    End Sub
 End Class
