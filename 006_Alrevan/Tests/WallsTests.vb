@@ -202,4 +202,17 @@ Public Class WallsTests
                         Assert.Empty(Session.Rows(".rod", "select * from RoadCulverts where RoadId = '" & road & "'"))
                     End Sub)
     End Sub
+    ''' <summary>Switch view (button 33) on a typical when wall.dxf is not there yet: the section is drawn into wall.dxf.</summary>
+    <Fact>
+    Public Sub SwitchViewDrawsTheSectionWhenWallDxfIsMissing()
+        Session.Run(Sub()
+                        Dim d As Dimensions_frm = Dimensioned(NewWall()(1))
+                        Dim dxf As String = AppPath & "\wall.dxf"
+                        If File.Exists(dxf) Then File.Delete(dxf)
+                        Dim e As New AxXtremeCommandBars._DCommandBarsEvents_ExecuteEvent(New XtremeCommandBars.CommandBarButton With {.Id = 33})
+                        GetType(Dimensions_frm).GetMethod("CommandBars1_Execute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d, New Object() {d.CommandBars1, e})
+                        Assert.True(File.Exists(dxf))
+                        d.Close()
+                    End Sub)
+    End Sub
 End Class
