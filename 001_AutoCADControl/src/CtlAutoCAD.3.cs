@@ -57,11 +57,7 @@ namespace AutoCADControl
                     acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                     if (acadPipesProcessId != 0)
                     {
-                        using (Process pipesProcess = Process.GetProcessById((int)acadPipesProcessId))
-                        {
-                            if (string.Equals(pipesProcess.ProcessName, "acad", StringComparison.OrdinalIgnoreCase))
-                                pipesProcess.Kill();
-                        }
+                        KillIfNamed(acadPipesProcessId, "acad");
                     }
                 }
                 catch (Exception ex)
@@ -203,11 +199,7 @@ namespace AutoCADControl
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
                         {
-                            using (Process pipesProcess = Process.GetProcessById((int)acadPipesProcessId))
-                            {
-                                if (string.Equals(pipesProcess.ProcessName, "ZWCAD", StringComparison.OrdinalIgnoreCase))
-                                    pipesProcess.Kill();
-                            }
+                            KillIfNamed(acadPipesProcessId, "ZWCAD");
                         }
                     }
                     catch (Exception ex)

@@ -68,11 +68,7 @@ namespace AutoCADControl
                         // lookup or kill is only logged, and the start goes on.
                         acadMainProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Main);
                         if (acadMainProcessId != 0)
-                        {
-                            Process acadMainProcess = Process.GetProcessById((int)acadMainProcessId);
-                            if (string.Equals(acadMainProcess.ProcessName, "acad", StringComparison.OrdinalIgnoreCase))
-                                acadMainProcess.Kill();
-                        }
+                        KillIfNamed(acadMainProcessId, "acad");
                     }
                     catch (Exception)
                     {
@@ -82,11 +78,7 @@ namespace AutoCADControl
                     {
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
-                        {
-                            Process acadPipesProcess = Process.GetProcessById((int)acadPipesProcessId);
-                            if (string.Equals(acadPipesProcess.ProcessName, "acad", StringComparison.OrdinalIgnoreCase))
-                                acadPipesProcess.Kill();
-                        }
+                        KillIfNamed(acadPipesProcessId, "acad");
                     }
                     catch (Exception)
                     {
@@ -251,11 +243,7 @@ namespace AutoCADControl
                     {
                         acadMainProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Main);
                         if (acadMainProcessId != 0)
-                        {
-                            Process acadMainProcess = Process.GetProcessById((int)acadMainProcessId);
-                            if (string.Equals(acadMainProcess.ProcessName, "ZWCAD", StringComparison.OrdinalIgnoreCase))
-                                acadMainProcess.Kill();
-                        }
+                        KillIfNamed(acadMainProcessId, "ZWCAD");
                     }
                     catch (Exception)
                     {
@@ -265,11 +253,7 @@ namespace AutoCADControl
                     {
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
-                        {
-                            Process acadPipesProcess = Process.GetProcessById((int)acadPipesProcessId);
-                            if (string.Equals(acadPipesProcess.ProcessName, "ZWCAD", StringComparison.OrdinalIgnoreCase))
-                                acadPipesProcess.Kill();
-                        }
+                        KillIfNamed(acadPipesProcessId, "ZWCAD");
                     }
                     catch (Exception)
                     {
@@ -332,6 +316,17 @@ namespace AutoCADControl
                 }
             }
             return false;
+        }
+
+        // Kills the process of that id only while it still runs the named program: an id stored by
+        // an earlier run may belong to another process by now (after a reboot, or once it ended).
+        private static void KillIfNamed(uint processId, string processName)
+        {
+            using (Process process = Process.GetProcessById((int)processId))
+            {
+                if (string.Equals(process.ProcessName, processName, StringComparison.OrdinalIgnoreCase))
+                    process.Kill();
+            }
         }
     }
 }
