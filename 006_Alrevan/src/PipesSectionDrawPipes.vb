@@ -445,6 +445,7 @@ Partial Module PipesSectionDrawPipes
         ReDim hb(nr2)
         ReDim deptman5(nr2)
 
+        ' A trailing - or + on a name is stripped and kept in fank as 1 or 2.
         For m = 0 To az
             t1 = nam(m) : x = Right(t1, 1)
             If x = "-" Or x = "+" Then nam(m) = Left(t1, Len(t1) - 1)
@@ -684,17 +685,6 @@ Partial Module PipesSectionDrawPipes
         Next jj
         az = azi - 1
 
-        ReDim fank(az)
-
-        For jj = 0 To az
-            t1 = nam(jj) : x = Right(t1, 1)
-
-            ' A trailing - or + on a name is stripped and kept in fank as 1 or 2.
-            If x = "-" Or x = "+" Then nam(jj) = Left(t1, Len(t1) - 1)
-            If x = "-" Then fank(jj) = 1
-            If x = "+" Then fank(jj) = 2
-        Next jj
-
         If dxf = 0 And PipesCadVersion Then
             TEXTHEIGHT = (0.0015 * sca)
 
@@ -718,7 +708,7 @@ Partial Module PipesSectionDrawPipes
                 If dxf = 0 Then
                     pText(DXFINVB.l, xhb - 1.5 * si, Txk, TEXTHEIGHT, 0, 3, dxf)
                     PrintLine(3, Del1(jj - 1))
-                    If Math.Abs(CDbl(DiamF) - 0.025) < 0.001 Then
+                    If Math.Abs(CDbl(DiamF) - 0.0254) < 0.001 Then
                         phi2(exa(jj - 1), DXFINVB.l, xhb, Txk - (1.5 * si), TEXTHEIGHT, 0, 3, dxf)
                     Else
                         phi(exa(jj - 1), DXFINVB.l, xhb, Txk - (1.5 * si), TEXTHEIGHT, 0, 3, dxf)
@@ -726,7 +716,7 @@ Partial Module PipesSectionDrawPipes
                 Else
                     pText(DXFINVB.l, xhb - 4 * si, Txk, 0.003 * sca, 0, 3, dxf)
                     PrintLine(3, Del1(jj - 1))
-                    If Math.Abs(CDbl(DiamF) - 0.025) < 0.001 Then
+                    If Math.Abs(CDbl(DiamF) - 0.0254) < 0.001 Then
                         phi2(exa(jj - 1), DXFINVB.l, xhb, Txk - (1 * si), TEXTHEIGHT, 0, 3, dxf)
                     Else
                         phi(exa(jj - 1), DXFINVB.l, xhb, Txk - (1 * si), TEXTHEIGHT, 0, 3, dxf)
