@@ -56,23 +56,36 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J046/J184: z = 100 + x / 10 under a flat design at 101, the border picked as the square (5,5)-(15,15): cut and fill 12.5 each (on the grid's nodes).</summary>
+    ''' <summary>J046/J184: z = 100 + x / 10 under a flat design at 101, the border picked as the square (5,5)-(15,15): cut and fill 12.5 each (on the grid's nodes), also when a picked point is deleted from it.</summary>
     <Fact>
     Public Sub GeneralApplyReportsTheCutAndFillInsideThePickedBorder()
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
                         Session.Execute(500)
                         Dim g As EwgenA = Session.Panel(Of EwgenA)()
-                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5}, New Double() {15, 15}, New Double() {5, 15})
-                        g.Modebox.SelectedIndex = 1
-                        Settle()
-                        g.reportbutton.PerformClick()
-                        Assert.Equal(5, g.Coorlist.Items.Count)
-                        Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
-                        Assert.Equal(12.5, v(0), 0.2)
-                        Assert.Equal(12.5, v(1), 0.2)
-                        Assert.Equal(50.0, v(2), 1.0)
-                        Assert.Equal(50.0, v(3), 1.0)
+                        ' Then picked again with (19,19) among its corners, and Delete takes that point off: the same report.
+                        For Each picked As Double()() In {New Double()() {New Double() {5, 5}, New Double() {15, 5}, New Double() {15, 15}, New Double() {5, 15}},
+                                                          New Double()() {New Double() {5, 5}, New Double() {15, 5}, New Double() {19, 19}, New Double() {15, 15}, New Double() {5, 15}}}
+                            If picked.Length = 5 Then
+                                Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                                Session.Click(g.Eraseg)
+                            End If
+                            AcadStub.Input.Add(picked)
+                            g.Modebox.SelectedIndex = 1
+                            Settle()
+                            If picked.Length = 5 Then
+                                g.Coorlist.SelectedIndex = 2
+                                Session.Click(g.Delete)
+                                Assert.Equal(4, g.Coorlist.Items.Count)
+                            End If
+                            g.reportbutton.PerformClick()
+                            Assert.Equal(5, g.Coorlist.Items.Count)
+                            Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
+                            Assert.Equal(12.5, v(0), 0.2)
+                            Assert.Equal(12.5, v(1), 0.2)
+                            Assert.Equal(50.0, v(2), 1.0)
+                            Assert.Equal(50.0, v(3), 1.0)
+                        Next
                     End Sub)
     End Sub
 
@@ -182,6 +195,14 @@ Public Class EarthworksTests
                         AcadStub.Input.Add(New Double() {100, 0})
                         Session.Click(g.Locate)
                         Assert.Contains("General earthworks", Entities("EWtable", "TEXT").Select(Function(t) t("1").Trim()))
+                        ' A picked border of two points does not close, so Apply gives no report, the second time too (not this Extents report).
+                        Global.Alrevan.My.MyProject.Forms.greport.Close()
+                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5})
+                        g.Modebox.SelectedIndex = 1
+                        Settle()
+                        g.reportbutton.PerformClick()
+                        g.reportbutton.PerformClick()
+                        Assert.False(Application.OpenForms.OfType(Of greport)().Any())
                     End Sub)
     End Sub
 
@@ -201,50 +222,6 @@ Public Class EarthworksTests
                         Dim n As Integer = Session.Unanswered.Count
                         g.reportbutton.PerformClick()
                         Assert.Equal({"Error message: " & message}, Session.Unanswered.Skip(n))
-                    End Sub)
-    End Sub
-
-    ''' <summary>Delete takes the selected point off the picked border: (19,19) picked among the square (5,5)-(15,15) and deleted, Apply gives the square's cut and fill (12.5 each).</summary>
-    <Fact>
-    Public Sub GeneralDeleteTakesTheSelectedPointOffTheBorder()
-        Session.Run(Sub()
-                        Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
-                        Session.Execute(500)
-                        Dim g As EwgenA = Session.Panel(Of EwgenA)()
-                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Click(g.Eraseg)
-                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5}, New Double() {19, 19}, New Double() {15, 15}, New Double() {5, 15})
-                        g.Modebox.SelectedIndex = 1
-                        Settle()
-                        g.Coorlist.SelectedIndex = 2
-                        Session.Click(g.Delete)
-                        Assert.Equal(4, g.Coorlist.Items.Count)
-                        g.reportbutton.PerformClick()
-                        Dim v() As Double = CStr(Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items(7)).Split("|"c).Skip(2).Take(4).Select(Function(t) Val(t)).ToArray()
-                        Assert.Equal(12.5, v(0), 0.2)
-                        Assert.Equal(12.5, v(1), 0.2)
-                        Assert.Equal(50.0, v(2), 1.0)
-                        Assert.Equal(50.0, v(3), 1.0)
-                    End Sub)
-    End Sub
-
-    ''' <summary>A picked border of two points does not close, so Apply gives no report, the second time too (not the earlier Extents report).</summary>
-    <Fact>
-    Public Sub GeneralTwoPointBorderGivesNoReport()
-        Session.Run(Sub()
-                        Surfaces(101, {0, 0, 100}, {30, 0, 100}, {30, 30, 100}, {0, 30, 100})
-                        Session.Execute(500)
-                        Dim g As EwgenA = Session.Panel(Of EwgenA)()
-                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Click(g.Eraseg)
-                        g.reportbutton.PerformClick()
-                        Global.Alrevan.My.MyProject.Forms.greport.Close()
-                        AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5})
-                        g.Modebox.SelectedIndex = 1
-                        Settle()
-                        g.reportbutton.PerformClick()
-                        g.reportbutton.PerformClick()
-                        Assert.False(Application.OpenForms.OfType(Of greport)().Any())
                     End Sub)
     End Sub
 End Class
