@@ -9,7 +9,7 @@ Partial Friend Class Pipes_horizontalA
 	Public Sub Combo1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Combo1.SelectedIndexChanged
         Dim n As GeneralParameters.Parameters
         Dim plfogram As String
-        Dim cptype As GlobalEnums.PipelineType
+        Static cptype As GlobalEnums.PipelineType
         Dim i, k, l, ntria As Short
         Dim iprec, Nm As Integer
         Dim rsData, rs1 As DAO.Recordset
@@ -193,9 +193,10 @@ Partial Friend Class Pipes_horizontalA
                     rs1 = db.OpenRecordset()
                     ' If the name has no pipes_id, the handler ends here and also skips the tail
                     ' at Continue_pip_20.
-                    If rs1.RecordCount = 0 Then Exit Sub
+                    If rs1.RecordCount = 0 Then rs1.Close() : Exit Sub
                     rs1.MoveFirst()
                     Nm = rs1.Fields("pipes_id").Value
+                    rs1.Close()
 
                     ' Nm is an Integer read from pipes_id, so plain concatenation yields a numeric
                     ' literal.
@@ -204,7 +205,7 @@ Partial Friend Class Pipes_horizontalA
                     rsData = db1.OpenRecordset()
                     ' An empty cable table jumps to Na_mi_to_ksekinisw, which adds the new-manhole
                     ' row and exits without the tail at Continue_pip_20.
-                    If rsData.RecordCount = 0 Then GoTo Na_mi_to_ksekinisw
+                    If rsData.RecordCount = 0 Then rsData.Close() : GoTo Na_mi_to_ksekinisw
                     ' A DAO recordset's RecordCount only counts the rows visited so far. The
                     ' cursor therefore goes to the last row first to get the full count, then
                     ' returns to the first row for the loop.
@@ -275,6 +276,7 @@ Partial Friend Class Pipes_horizontalA
                         If i < ntria Then rsData.MoveNext()
                     Next i
 
+                    rsData.Close()
                     l = 2
 
                     ' Leaves a blank row at the end for a new entry when the last row already has
@@ -319,14 +321,15 @@ Partial Friend Class Pipes_horizontalA
                         db = pipes.pipesdb.CreateQueryDef("", "PARAMETERS [pname] Text ( 255 ); select distinct pipes_id from pipes_list WHERE pipes_name=[pname]")
                         db.Parameters("pname").Value = pipesname
                         rs1 = db.OpenRecordset()
-                        If rs1.RecordCount = 0 Then Exit Sub
+                        If rs1.RecordCount = 0 Then rs1.Close() : Exit Sub
                         rs1.MoveFirst()
                         Nm = rs1.Fields("pipes_id").Value
+                        rs1.Close()
 
                         db1 = pipes.pipesdb.CreateQueryDef("", "select * FROM cables WHERE pipes_id=" & Nm)
 
                         rsData = db1.OpenRecordset()
-                        If rsData.RecordCount = 0 Then Exit Sub
+                        If rsData.RecordCount = 0 Then rsData.Close() : Exit Sub
 
                         For i = 2 To ManholesGrid.Rows - 1
                             ManholesGrid.RemoveItem(2)
@@ -375,6 +378,7 @@ Partial Friend Class Pipes_horizontalA
                             End If
                         Next i
 
+                        rsData.Close()
                         l = 2
 
                     End If
@@ -386,7 +390,9 @@ Partial Friend Class Pipes_horizontalA
 
             Case Else
 
-                If cptype = GlobalEnums.PipelineType.Cables Then
+                ' GridRoad holds the left cable pipeline's own points only in the Centerline view
+                ' (Combo2 index 0); the other views saved them when they were chosen.
+                If cptype = GlobalEnums.PipelineType.Cables And Combo2.SelectedIndex = 0 Then
                     'move form from cable holes to present form
                     UpdateCablesIP(pipesname)
                 End If
@@ -505,7 +511,7 @@ Partial Friend Class Pipes_horizontalA
         db = pipes.pipesdb.CreateQueryDef("", "PARAMETERS [pname] Text ( 255 ); select distinct pipes_id from pipes_list WHERE pipes_name=[pname]")
         db.Parameters("pname").Value = pipesname
         rs1 = db.OpenRecordset()
-        If rs1.RecordCount = 0 Then Exit Sub
+        If rs1.RecordCount = 0 Then rs1.Close() : Exit Sub
         rs1.MoveFirst()
         Nm = rs1.Fields("pipes_id").Value
 
@@ -613,7 +619,9 @@ Partial Friend Class Pipes_horizontalA
                 If Not IsDBNull(rsData.Fields("manholes_st").Value) Then
                     listmanholes.set_TextMatrix(i, 2, GlobalStringFunctions.makestring(rsData.Fields("manholes_st").Value, False))
                 End If
-                listmanholes.set_TextMatrix(i, 6, rsData.Fields("ip").Value)
+                If Not IsDBNull(rsData.Fields("ip").Value) Then
+                    listmanholes.set_TextMatrix(i, 6, rsData.Fields("ip").Value)
+                End If
                 If Not IsDBNull(rsData.Fields("il_lt").Value) Then
                     listmanholes.set_TextMatrix(i, 7, rsData.Fields("il_lt").Value)
                 End If
@@ -634,7 +642,7 @@ Partial Friend Class Pipes_horizontalA
                     listmanholes.set_TextMatrix(i, 18, rsData.Fields("size").Value)
                 End If
 
-                If Not IsDBNull(rsData.Fields("diameter").Value) Then
+                If listmanholes.get_TextMatrix(i, 3) = "" And Not IsDBNull(rsData.Fields("diameter").Value) Then
                     listmanholes.set_TextMatrix(i, 3, rsData.Fields("diameter").Value)
                 End If
 
