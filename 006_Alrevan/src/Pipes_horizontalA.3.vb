@@ -114,7 +114,7 @@ Partial Friend Class Pipes_horizontalA
     End Sub
     Private Sub commanddelete_Click()
         ' Row 0 is the header row and is never deleted.
-        If listmanholes.row = 0 Or GridRoad.row = 0 Or listmanholes.row = 0 Then Exit Sub
+        If listmanholes.row = 0 Or GridRoad.row = 0 Or Cablemanholes.row = 0 Then Exit Sub
         If Combo2.SelectedIndex = 0 Then
             ' A row is removed only when the grid has more than two rows and the row is not the
             ' last one. The first and last rows are cleared in place instead, so the grid always
@@ -175,7 +175,7 @@ Partial Friend Class Pipes_horizontalA
     End Sub
 
     Private Sub ComputeCoords_Click()
-        ' Any runtime error in this routine goes to errortrap, which leaves without a message. Any
+        ' Any runtime error in this routine goes to errortrap, which shows the error and leaves. Any
         ' rows already sent to surfaceFrm stay there.
         On Error GoTo errortrap
         Dim coord_s As Integer
@@ -267,7 +267,7 @@ Partial Friend Class Pipes_horizontalA
         Dim answerMsgBox As MsgBoxResult
         answerMsgBox = MsgBox(convertstring("About to make changes in designed coordinates", Filelang.lang) & vbCrLf & convertstring("do you want to continue?", Filelang.lang), MsgBoxStyle.YesNo + MsgBoxStyle.Critical, AppVerName)
         If answerMsgBox = MsgBoxResult.No Then
-            rsDES.Close()
+            If Flagdb Then rsDES.Close()
             Exit Sub
         End If
         ' The design profile is read only when design rows exist. Flagdb then decides, both here
@@ -329,6 +329,7 @@ Partial Friend Class Pipes_horizontalA
         Next i
         Exit Sub
 errortrap:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
         Exit Sub
     End Sub
     Private Sub Exitbutton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Exitbutton.Click
@@ -415,14 +416,17 @@ errortrap:
                             End If
                         Next i2
                     End If
+                    rs2.Close()
                 Else
                     Combo1.SelectedIndex = 0
                 End If
             End If
-            ' This line runs only if nothing above threw, because the Catch block swallows every
+            rs.Close()
+            ' This line runs only if nothing above threw, because the Catch block reports every
             ' exception and skips it.
             modebox.SelectedIndex = 0
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, AppVerName)
         End Try
 
     End Sub
@@ -442,7 +446,7 @@ errortrap:
         Call generalParam.writeparameters(file_lang)
 
         ' A grid that holds only its header row has nothing to save.
-        If listmanholes.Rows = 1 Or Cablemanholes.Rows = 1 Then Exit Sub
+        If listmanholes.Rows = 1 Or Cablemanholes.Rows = 1 Then GoTo errortrap
         ' Only the grid for the current view is written back. Any index other than 0, 1 or 2 saves
         ' listmanholes as a drainage line.
         If Combo2.SelectedIndex = 0 Then
