@@ -38,6 +38,8 @@ Partial Friend Class Pipes_horizontalA
         Dim myarray4 As New List(Of GlobalStructures.ManholeAngles)
         Dim DistanceBetweenStations As Single, stationInterval As Single, FirstStationStr1 As String
         Dim workpipename As String
+        Dim openLayerFiles As New Dictionary(Of Short, String)
+        Dim endPending As New List(Of String)
 
         GlobalParams.generalParam.readparameters(out)
         AcadCommands.ResetAcadCommand()
@@ -260,19 +262,19 @@ for123:
                 ' Each file number keeps one role for every type: 1 layout, 2 manholes, 3 data, 4
                 ' names, 5 invert levels or water distances, 6 pipe names, 7 slope, 8 slope arrow.
                 ' Closing before opening lets the next pipeline reuse the number.
-                FileClose(1)
+                CloseLayerFile(1, fs3, openLayerFiles, endPending)
                 FileOpen(1, fs3, OpenMode.Append)
 
-                FileClose(2)
+                CloseLayerFile(2, fs2, openLayerFiles, endPending)
                 FileOpen(2, fs2, OpenMode.Append)
 
-                FileClose(3)
+                CloseLayerFile(3, fs1, openLayerFiles, endPending)
                 FileOpen(3, fs1, OpenMode.Append)
 
-                FileClose(4)
+                CloseLayerFile(4, fs4, openLayerFiles, endPending)
                 FileOpen(4, fs4, OpenMode.Append)
 
-                FileClose(6)
+                CloseLayerFile(6, fs6, openLayerFiles, endPending)
                 FileOpen(6, fs6, OpenMode.Append)
 
                 ' These flags record which file numbers have been opened, so the closing section
@@ -333,21 +335,21 @@ for123:
                             hide(ukip) = True
                         End If
 
-                        FileClose(1)
+                        CloseLayerFile(1, fs3, openLayerFiles, endPending)
                         FileOpen(1, fs3, OpenMode.Append)
-                        FileClose(2)
+                        CloseLayerFile(2, fs2, openLayerFiles, endPending)
                         FileOpen(2, fs2, OpenMode.Append)
-                        FileClose(3)
+                        CloseLayerFile(3, fs1, openLayerFiles, endPending)
                         FileOpen(3, fs1, OpenMode.Append)
-                        FileClose(4)
+                        CloseLayerFile(4, fs4, openLayerFiles, endPending)
                         FileOpen(4, fs4, OpenMode.Append)
-                        FileClose(5)
+                        CloseLayerFile(5, il1, openLayerFiles, endPending)
                         FileOpen(5, il1, OpenMode.Append)
-                        FileClose(6)
+                        CloseLayerFile(6, fs6, openLayerFiles, endPending)
                         FileOpen(6, fs6, OpenMode.Append)
-                        FileClose(7)
+                        CloseLayerFile(7, fs7, openLayerFiles, endPending)
                         FileOpen(7, fs7, OpenMode.Append)
-                        FileClose(8)
+                        CloseLayerFile(8, fs8, openLayerFiles, endPending)
                         FileOpen(8, fs8, OpenMode.Append)
 
                         pt3 = True : pt4 = True : pt2 = True : pt5 = True : pt7 = True
@@ -403,21 +405,21 @@ for123:
                             hide(ukip) = True
                         End If
 
-                        FileClose(1)
+                        CloseLayerFile(1, fs3, openLayerFiles, endPending)
                         FileOpen(1, fs3, OpenMode.Append)
-                        FileClose(2)
+                        CloseLayerFile(2, fs2, openLayerFiles, endPending)
                         FileOpen(2, fs2, OpenMode.Append)
-                        FileClose(3)
+                        CloseLayerFile(3, fs1, openLayerFiles, endPending)
                         FileOpen(3, fs1, OpenMode.Append)
-                        FileClose(4)
+                        CloseLayerFile(4, fs4, openLayerFiles, endPending)
                         FileOpen(4, fs4, OpenMode.Append)
-                        FileClose(5)
+                        CloseLayerFile(5, il1, openLayerFiles, endPending)
                         FileOpen(5, il1, OpenMode.Append)
-                        FileClose(6)
+                        CloseLayerFile(6, fs6, openLayerFiles, endPending)
                         FileOpen(6, fs6, OpenMode.Append)
-                        FileClose(7)
+                        CloseLayerFile(7, fs7, openLayerFiles, endPending)
                         FileOpen(7, fs7, OpenMode.Append)
-                        FileClose(8)
+                        CloseLayerFile(8, fs8, openLayerFiles, endPending)
                         FileOpen(8, fs8, OpenMode.Append)
 
                         pt3 = True : pt4 = True : pt2 = True : pt5 = True : pt7 = True
@@ -463,15 +465,15 @@ for123:
                             hide(ukip) = True
                         End If
 
-                        FileClose(1)
+                        CloseLayerFile(1, fs3, openLayerFiles, endPending)
                         FileOpen(1, fs3, OpenMode.Append)
-                        FileClose(2)
+                        CloseLayerFile(2, fs2, openLayerFiles, endPending)
                         FileOpen(2, fs2, OpenMode.Append)
-                        FileClose(3)
+                        CloseLayerFile(3, fs1, openLayerFiles, endPending)
                         FileOpen(3, fs1, OpenMode.Append)
-                        FileClose(4)
+                        CloseLayerFile(4, fs4, openLayerFiles, endPending)
                         FileOpen(4, fs4, OpenMode.Append)
-                        FileClose(5)
+                        CloseLayerFile(5, il1, openLayerFiles, endPending)
                         FileOpen(5, il1, OpenMode.Append)
 
                         pt3 = True : pt4 = True : pt2 = True : pt5 = True : il3 = True
@@ -665,6 +667,20 @@ see:
             FileClose(5)
         End If
 
+        ' Layer files of an earlier pipeline type that were not open at the end get the same
+        ' closing pairs appended here.
+        For Each pendingPath As String In endPending
+            If Not openLayerFiles.ContainsValue(pendingPath) Then
+                Dim pendingNum As Integer = FreeFile()
+                FileOpen(pendingNum, pendingPath, OpenMode.Append)
+                PrintLine(pendingNum, "0")
+                PrintLine(pendingNum, "ENDSEC")
+                PrintLine(pendingNum, "0")
+                PrintLine(pendingNum, "EOF")
+                FileClose(pendingNum)
+            End If
+        Next
+
         ' This is set only when the user chose No at the large design point prompt.
         If designPointsUpdate Then
             MODULE11.cil(MODULE11.LayersName("Designpointsnames")) = True
@@ -709,6 +725,13 @@ err123:
         My.Forms.ew.ProgressBar.Value = 0
         My.Forms.ew.ProgressBar.Visible = False
 
+    End Sub
+
+    Private Sub CloseLayerFile(ByVal fileNum As Short, ByVal newPath As String, ByVal openFiles As Dictionary(Of Short, String), ByVal pendingFiles As List(Of String))
+        Dim oldPath As String = Nothing
+        If openFiles.TryGetValue(fileNum, oldPath) AndAlso oldPath <> newPath AndAlso Not pendingFiles.Contains(oldPath) Then pendingFiles.Add(oldPath)
+        openFiles(fileNum) = newPath
+        FileClose(fileNum)
     End Sub
 
 #End Region
