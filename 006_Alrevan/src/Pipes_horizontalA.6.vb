@@ -26,7 +26,7 @@ Partial Friend Class Pipes_horizontalA
 		' Single quotes in the name are doubled so names like A'1 still match, as A''1 in the SQL.
 		rsPipe = pipesdb.CreateQueryDef("", "select * from pipes_list WHERE pipes_name='" & Replace(Me.pipesname, "'", "''") & "'")
 		rsShapes = rsPipe.OpenRecordset
-		If rsShapes.RecordCount = 0 Then Exit Sub
+		If rsShapes.RecordCount = 0 Then rsShapes.Close() : Exit Sub
 		rsShapes.MoveFirst()
 		pid = rsShapes.Fields("pipes_id").Value
 		If Not IsDBNull(rsShapes.Fields("pipes_type").Value) Then
@@ -35,12 +35,13 @@ Partial Friend Class Pipes_horizontalA
 			' A null pipes_type falls back to the type in the general parameters.
 			ptype = readparam.Piptype 'set to default
 		End If
+		rsShapes.Close()
 		' Pipes of type 3 are drawn through their cables_center points. All other types are drawn
 		' through their manholes in ascending station order.
 		If ptype = 3 Then 'คสล
 			rsPipe = pipesdb.CreateQueryDef("", "select * FROM cables_center WHERE pipes_id=" & pid)
 			rsShapes = rsPipe.OpenRecordset
-			If rsShapes.RecordCount = 0 Then Exit Sub
+			If rsShapes.RecordCount = 0 Then rsShapes.Close() : Exit Sub
 			' MoveLast before reading RecordCount makes DAO count every row, not only those
 			' visited so far.
 			rsShapes.MoveLast(0)
@@ -58,12 +59,13 @@ Partial Friend Class Pipes_horizontalA
 				End If
 				rsShapes.MoveNext()
 			Next i
+			rsShapes.Close()
 			If drawFlag Then showpolyline(centerx, centery, nShp, 0)
 		Else
 			rsPipe = pipesdb.CreateQueryDef("", "select * FROM manholes WHERE pipes_id=" & pid & " ORDER BY manholes_st ASC")
 
 			rsShapes = rsPipe.OpenRecordset
-			If rsShapes.RecordCount = 0 Then Exit Sub
+			If rsShapes.RecordCount = 0 Then rsShapes.Close() : Exit Sub
 			rsShapes.MoveLast(0)
 			rsShapes.MoveFirst()
 			nShp = rsShapes.RecordCount
@@ -78,12 +80,13 @@ Partial Friend Class Pipes_horizontalA
 				End If
 				rsShapes.MoveNext()
 			Next i
+			rsShapes.Close()
 			If drawFlag Then showpolyline(centerx, centery, nShp, 0)
 		End If
 
 		Exit Sub
 err_:
-
+		MsgBox(Err.Description)
 	End Sub
 	Public Sub RestorecablesIP(ByRef Name_Renamed As String)
 		Dim n As Object
@@ -144,6 +147,7 @@ err_:
 		Exit Sub
 
 err_:
+		MsgBox(Err.Description)
 	End Sub
 	Public Function UpdateCablesIP(ByRef Name_Renamed As String) As Short
 
@@ -159,10 +163,12 @@ err_:
 		' Returns 0 when the name is unknown, 1 after a save, and 0 if any error jumps to err_.
 		If s.RecordCount = 0 Then
 			UpdateCablesIP = 0
+			s.Close()
 			Exit Function
 		End If
 		s.MoveFirst()
 		pipeid = s.Fields("pipes_id").Value
+		s.Close()
 		Currentpipe = pipeid
 		tempQuerydef = pipesdb.CreateQueryDef("", "select * FROM cables_center WHERE pipes_id=" & pipeid)
 		rs2 = tempQuerydef.OpenRecordset
@@ -232,6 +238,7 @@ err_:
 		Exit Function
 
 err_:
+		If Not rs2 Is Nothing Then rs2.Close()
 	End Function
 	Private Sub rtPref_Leave( ByVal eventSender As System.Object,  ByVal eventArgs As System.EventArgs)
 
@@ -361,6 +368,7 @@ err_:
 									' pick.
 									Select Case UCase(strKey)
 										Case "C"
+											a = True
 
 										Case "A"
 											Complete_flag = True
