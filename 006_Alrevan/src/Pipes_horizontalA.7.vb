@@ -18,7 +18,7 @@ Partial Class Pipes_horizontalA
         Try
             Dim answer As Short
             GlobalParams.generalParam.readparameters(Params)
-            answer = MsgBox(convertstring("About to Reverse current Pipeline.", Params.lang) & vbCrLf & convertstring("All related coordinates names will be changed.", Params.lang), vbYesNo + vbCritical + vbQuestion, AppVerName)
+            answer = MsgBox(convertstring("About to Reverse current Pipeline.", Params.lang) & vbCrLf & convertstring("All related coordinates names will be changed.", Params.lang), vbYesNo + vbQuestion, AppVerName)
             ' MsgBox returns 6 for Yes, so any other answer leaves the grids, drawing points and
             ' database untouched.
             If answer = 6 Then
@@ -52,7 +52,7 @@ Partial Class Pipes_horizontalA
                         ' fill the first 10 characters of the entry.
                         fillPointsName(Dpontslist, pointstr, pt)
                         For i = 1 To GridRoad.Rows - 2
-                            For j = 0 To pt
+                            For j = 0 To pt - 1
                                 If (pointstr1(i)) = (pointstr(j)) Then
                                     Mid(surfaceFrm(j), 1, 10) = pointstr2(i) & Space(10 - Len(pointstr2(i)))
                                     Exit For
@@ -151,6 +151,7 @@ Partial Class Pipes_horizontalA
             If Not rst1 Is Nothing Then rst1.Close() : rst1 = Nothing
             If Not qryDef1 Is Nothing Then qryDef1.Close() : qryDef1 = Nothing
             isPipeReverse = False
+            MsgBox(ex.Message, vbCritical, AppVerName)
         End Try
     End Sub
 
@@ -269,7 +270,7 @@ cntx:
                 Next
             Else
 
-                For j = 1 To Dpontslist.Count - 1
+                For j = 0 To Dpontslist.Count - 1
                     For i = 1 To listmanholes.Rows - 1
                         If Not (listmanholes.get_TextMatrix(i, 0)) = "" Then
                             If ((UCase(Trim(listmanholes.get_TextMatrix(i, 0)))) = (UCase(Trim(Dpontslist.Item(j).name)))) Then
@@ -329,14 +330,22 @@ cntx:
                         Next
 
                     End If
+                    resrst.Close() : resrst = Nothing
+                    res.Close() : res = Nothing
                     gridrst.MoveNext()
                 Next
+                gridrst.Close() : gridrst = Nothing
+                grid.Close() : grid = Nothing
             End If
             ' This line is reached only when no error occurred; any error is swallowed and the
             ' layer setting is skipped.
             cil(LayersName("Designpointsnames")) = True
             Exit Sub
         Catch ex As Exception
+            If Not resrst Is Nothing Then resrst.Close() : resrst = Nothing
+            If Not res Is Nothing Then res.Close() : res = Nothing
+            If Not gridrst Is Nothing Then gridrst.Close() : gridrst = Nothing
+            If Not grid Is Nothing Then grid.Close() : grid = Nothing
         End Try
     End Sub
 
