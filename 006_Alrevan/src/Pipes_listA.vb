@@ -66,6 +66,7 @@ err_:
             ' Single quotes in the name are doubled for the SQL literal; the matched row supplies
             ' the pipes_id for every dependent table.
             Rs1 = pipesdb.OpenRecordset("select * from pipes_list where pipes_name ='" & Replace(delpipes(i).Name, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            If Rs1.EOF Then GoTo nextpipe
             ind = Rs1.Fields("pipes_id").Value
             [type] = delpipes(i).type
             Call pipesdb.Execute("Delete * from  manholes where pipes_id = " & CStr(ind) & "")
@@ -100,7 +101,7 @@ err_:
                             ' in front; labels ending in "+" are rebuilt as "k.j", e.g. k = 4 on
                             ' the third record gives "4.3".
                             If Strings.Right(RS.Fields("manholes").Value, 1) <> "+" Then
-                                RS.Fields("manholes").Value = k + Mid(RS.Fields("manholes").Value, 2, Len(RS.Fields("manholes").Value))
+                                RS.Fields("manholes").Value = Trim(Str(k)) & Mid(RS.Fields("manholes").Value, 2, Len(RS.Fields("manholes").Value))
                             Else
                                 RS.Fields("manholes").Value = Trim(Str(k)) & "." & Trim(Str(j))
                             End If
@@ -152,6 +153,7 @@ err_:
                     k = k + 1
                 Loop
             End If
+nextpipe:
         Next i
         Exit Sub
 err_:
@@ -227,7 +229,7 @@ err_:
             ReDim Preserve delpipes(numofdelpipes)
             delpipes(numofdelpipes).Name = i
             delpipes(numofdelpipes).type = no_
-            If listpipes.Rows = 2 Then
+            If listpipes.Rows = 2 AndAlso listpipes.TextMatrix(1, 0) = "" Then
                 ' Clear also wipes the fixed row, so the header is restored afterwards.
                 listpipes.Clear()
                 listpipes.Rows = 2
@@ -481,6 +483,7 @@ err_:
                 my_list2.Add("Rect.")
                 listpipes.ComboAddItem(3, my_list2)
 
+                my_list2.Clear()
                 For cont = 0 To 3
                     my_list2.Add(type_pipes(cont))
                 Next
@@ -635,6 +638,7 @@ err_:
         If RS.RecordCount = 0 Then
             RS.AddNew()
         Else
+            RS.MoveLast()
             RS.MoveFirst()
 
             z = 1
