@@ -106,6 +106,7 @@ printerror:
 
 
         End If
+        rs.Close()
         RoadSection.SectionsList.row = g
 Finish:
         Exit Sub
@@ -119,6 +120,7 @@ printerror:
         Dim y As Object
         ' Only the text before the first comma is used.
         n = InStr(1, Line, ",", CompareMethod.Text)
+        If n = 0 Then n = Len(Line) + 1
         X = VB.Left(Line, n - 1)
 
 
@@ -218,8 +220,8 @@ printerror:
             ' The Mid statement writes over fixed columns of the blank row and cuts off longer
             ' values, so these offsets must keep matching the border in str3.
             Mid(str4, 5, 7) = Int(rlots(j).LotId)
-            Mid(str4, 13, 12) = makestring(cutarea(j), False)
-            Mid(str4, 25, 13) = makestring(CutVol(j), False)
+            Mid(str4, 13, 11) = makestring(cutarea(j), False)
+            Mid(str4, 25, 12) = makestring(CutVol(j), False)
             Mid(str4, 38, 12) = makestring(fillarea(j), False)
             Mid(str4, 51, 13) = makestring(FillVol(j), False)
             PrintLine(rfile, str4)
