@@ -22,6 +22,8 @@ Partial Module ROADS
         Dim rst As DAO.Recordset
         rst = db.OpenRecordset("select distinct road from roadslist")
         If rst.RecordCount > 0 Then
+            rst.MoveLast()
+            rst.MoveFirst()
 
             ptry = CType(rst.Fields.Item("road").Value, String)
 
@@ -42,6 +44,8 @@ Partial Module ROADS
             rst = Nothing
             rst = db.OpenRecordset("select distinct name from wallslist")
             If rst.RecordCount > 0 Then
+                rst.MoveLast()
+                rst.MoveFirst()
 
                 For i = 0 To rst.RecordCount - 1
 
@@ -57,6 +61,7 @@ Partial Module ROADS
         End If
         rst.Close()
         db.Close()
+        db = Nothing
 
         db = ws.OpenDatabase(trueProjectPath + ".pip")
 
@@ -64,6 +69,8 @@ Partial Module ROADS
         ' exist. The drawings are still copied from source.
         rst = db.OpenRecordset("select distinct pipes_id from pipes_list")
         If rst.RecordCount > 0 Then
+            rst.MoveLast()
+            rst.MoveFirst()
             For i = 0 To rst.RecordCount - 1
 
 
@@ -83,7 +90,7 @@ Partial Module ROADS
         Exit Function
 ' Any error stops the copying and closes the database. DbOpen ends False on both paths.
 aa:
-        db.Close()
+        If Not db Is Nothing Then db.Close()
         db = Nothing
         ws = Nothing
 
