@@ -204,13 +204,15 @@ Partial Module ROADS
 ' point and grow by 50 here, then Resume retries the failing line, so the read loop never sizes
 ' them in advance.
 VectorError:
-        If Err.Number = 9 Then
+        If Err.Number = 9 AndAlso CntPut > UBound(long1) Then
 
             ReDim Preserve long1(CntPut + 50)
             ReDim Preserve lat1(CntPut + 50)
             ReDim Preserve PutHgat(CntPut + 50)
             Resume
         End If
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        FileClose(5)
         percent = 0
         ProgressBarFinish()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -305,7 +307,7 @@ ErrHandler:
         If Trim(RoadSection.station2.Text) <> "" Then
 
             ' Delete then insert keeps one Berma row per station.
-            db.Execute("delete * from  " & BermaTable & "  where st= '" & Replace(ConvertPoint(RoadSection.station2.Text), "'", "''") & "'")
+            db.Execute("delete * from  " & BermaTable & "  where st= '" & Replace(Trim(ConvertPoint(RoadSection.station2.Text)), "'", "''") & "'")
             rr = db.OpenRecordset("select * from  " & BermaTable & "  ")
             rr.AddNew()
             rr.Fields("st").Value = Trim(ConvertPoint(RoadSection.station2.Text))
@@ -342,6 +344,7 @@ Err1:
 
         ' The tml array is 1-based, and index 0 is left unused.
         If RR1.RecordCount > 0 Then
+            RR1.MoveLast()
             numtml = RR1.RecordCount
             ReDim tml(numtml)
             RR1.MoveFirst()
@@ -352,6 +355,8 @@ Err1:
                 ' SetTemplates wrote.
                 RR2 = db.OpenRecordset("select *  from RoadMaterialsTemplates where nametml ='" & Replace(tml(i).tmlname, "'", "''") & "' order by matid", DAO.RecordsetTypeEnum.dbOpenDynaset)
                 If (RR2.RecordCount > 0) Then
+                    RR2.MoveLast()
+                    RR2.MoveFirst()
                     tml(i).numofmaterials = RR2.RecordCount
                     ReDim tml(i).Materials(tml(i).numofmaterials)
                     For j = 1 To tml(i).numofmaterials
@@ -370,6 +375,7 @@ Err1:
         Exit Sub
 ErrorHandler1:
         Call Err()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
         Exit Sub
     End Sub
     Public Sub SetTemplates(ByRef tml() As TemplLay, ByRef numtml As Short, ByRef MatArr() As String, ByRef ColorMat() As Integer, ByRef numofmat As Short)
@@ -381,6 +387,7 @@ ErrorHandler1:
         If RR1.RecordCount > 0 Then
             db.Execute("delete * from RoadMaterialsTemplates")
         End If
+        RR1.Close()
         If numtml > 0 Then
             RR1 = db.OpenRecordset("RoadMaterialsTemplates", DAO.RecordsetTypeEnum.dbOpenTable)
             For i = 1 To numtml
@@ -406,6 +413,7 @@ ErrorHandler1:
         If RR1.RecordCount > 0 Then
             db.Execute("delete *from RoadMaterials")
         End If
+        RR1.Close()
         If numofmat > 0 Then
             RR1 = db.OpenRecordset("RoadMaterials", DAO.RecordsetTypeEnum.dbOpenTable)
             For i = 1 To numofmat
@@ -422,6 +430,7 @@ ErrorHandler1:
         Exit Sub
 ErrorHandler1:
         Call Err()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
         Exit Sub
     End Sub
     Public Sub FillStrLay(ByRef tml() As TemplLay, ByRef numoftml As Short)
