@@ -10,6 +10,7 @@ On Error GoTo err_
     ss = db.OpenRecordset("select *  from Roadmaterials order by mid", DAO.RecordsetTypeEnum.dbOpenDynaset)
     ' With no rows, num and both arrays keep whatever the caller passed in.
     If ss.RecordCount > 0 Then
+        ss.MoveLast()
         num = ss.RecordCount
         ' Arrays are 1-based: slot 0 is left unused, so with 5 rows Materials gets 6 slots and
         ' rows fill 1 to 5.
@@ -23,11 +24,12 @@ On Error GoTo err_
             If Not IsDBNull(ss.Fields("color").Value) Then Colors(strr) = ss.Fields("color").Value
             ss.MoveNext()
         Next
-        ss.Close()
-        ss = Nothing
     End If
+    ss.Close()
+    ss = Nothing
 	Exit Sub
 err_:
+	If Not IsNothing(ss) Then ss.Close()
 	Err.Raise(440)
 
 End Sub
@@ -42,6 +44,8 @@ On Error GoTo err_
     If ss.RecordCount > 0 Then
         db.Execute("delete * from RoadMaterials")
     End If
+    ss.Close()
+    ss = Nothing
     ss = db.OpenRecordset("RoadMaterials", DAO.RecordsetTypeEnum.dbOpenTable)
     ' Materials and Colors must hold index num, because index 0 is never written.
     For strr = 1 To num
@@ -57,7 +61,9 @@ On Error GoTo err_
 	
 	Exit Sub
 
-err_: Err.Raise(440)
+err_:
+	If Not IsNothing(ss) Then ss.Close()
+	Err.Raise(440)
 End Sub
 
 Public Sub GetBerma(ByRef st As Single, ByRef Xberma() As Single, ByRef Hberma() As Single, ByRef SLberma() As Single)
@@ -79,6 +85,7 @@ Public Sub GetBerma(ByRef st As Single, ByRef Xberma() As Single, ByRef Hberma()
 	
 	
 	If ss.RecordCount = 0 Then
+		ss.Close()
 		Exit Sub
 	End If
 	Dim stringeval As String
@@ -178,6 +185,7 @@ Public Sub GetBerma(ByRef st As Single, ByRef Xberma() As Single, ByRef Hberma()
 	Else
 		SLberma(4) = 0
 	End If
+	ss.Close()
 	Exit Sub
 err_: 
 Logger.LogInfo("cross get berma err" & Err.Description)
@@ -244,6 +252,7 @@ On Error GoTo err_
     ss = db.OpenRecordset("select DISTINCT * from  " & TableName1 & " WHERE st= trim$('" & Replace(ConvertPoint(RoadSection.station2.Text), "'", "''") & "'); ")
 	If ss.RecordCount = 0 Then
 		RoadSection.Berma1.Redraw = True
+		ss.Close()
 		Exit Sub
 	End If
 	Dim stringeval As String
@@ -389,6 +398,7 @@ On Error GoTo err_
 			.Text = ""
 		End If
 	End With
+	ss.Close()
 	RoadSection.Berma1.Redraw = True
 	
 	Exit Sub
@@ -431,6 +441,7 @@ Public Sub GetUtil(ByVal strr As String, ByVal St5 As Single, ByRef u1 As RoadSe
 	Else
 		u1.Initialize()
 		ss.MoveNext()
+		ss.MoveLast()
 		ss.MoveFirst()
 		For j = 1 To ss.RecordCount
 			' Rows with a null st are skipped without taking a slot in u1.
@@ -500,7 +511,7 @@ err_:
     If Err.Number = 3078 Then
         Call CreateUtil(Globalvalue)
     End If
-    ss.Close()
+    If Not IsNothing(ss) Then ss.Close()
 	Resume Next
 	
 End Sub
