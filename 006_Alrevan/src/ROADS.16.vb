@@ -122,13 +122,14 @@ ErrHandler:
             End If
 
         Next
+        rs2.Close()
 
         Exit Sub
 ErrHandler:
         ' DAO error 3078 means the table or query was not found; CreateUtil is called with
-        ' Globalvalue and execution resumes after the failing statement.
+        ' strr and execution resumes after the failing statement.
         If Err.Number = 3078 Then
-            CreateUtil(Globalvalue)
+            CreateUtil(strr)
         End If
         Resume Next
         Dim z As Object = 0
@@ -176,10 +177,10 @@ ErrHandler:
 
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-        ' Returns early when a table named Globalvalue & "Typical" exists, compared
+        ' Returns early when a table named strr & "Typical" exists, compared
         ' case-insensitively.
         For for_index = 0 To db.TableDefs.Count - 1
-            If UCase(db.TableDefs.Item(for_index).Name) = UCase(Globalvalue & "Typical") Then
+            If UCase(db.TableDefs.Item(for_index).Name) = UCase(strr & "Typical") Then
 
                 Exit Function
             End If
