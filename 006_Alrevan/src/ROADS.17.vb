@@ -180,9 +180,10 @@ LVKLASSEItSe_EXISTUJE:
 
         Exit Function
 updateterr:
-        ' The cursor is cleared on failure as well. The error is not raised to the caller.
+        ' The cursor is cleared on failure as well. The error is then shown to the user.
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         result = 0
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Function
 
 End Module
