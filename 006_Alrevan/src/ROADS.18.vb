@@ -44,6 +44,10 @@ Partial Module ROADS
         spacex = Space(100)
         Dim Rs2 As DAO.Recordset
         Rs2 = db.OpenRecordset("select distinct * from " & table & " where CDBL(st)='" & Replace(CStr(PortVal(Rs.Fields("st").Value)), "'", "''") & "' order by indexput")
+        If Not Rs2.EOF Then
+            Rs2.MoveLast()
+            Rs2.MoveFirst()
+        End If
         For x = 1 To Rs2.RecordCount
             Select Case str2
                 Case "exist1"
@@ -91,6 +95,7 @@ skip:
             End If
             spacex = Space(100)
         Next x
+        Rs2.Close()
         Exit Sub
 LINE1:
         Resume Next
