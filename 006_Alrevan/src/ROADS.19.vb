@@ -77,9 +77,10 @@ Partial Module ROADS
             Dim c As Single
             c = RL2.Fields(4).Value
         End If
+        RL2.Close()
         Dim tableB As String
         tableB = Trim(Globalvalue) & "basin1"
-        db.Execute("delete * from " & tableB & " where offset=Null ;")
+        db.Execute("delete * from " & tableB & " where offset Is Null ;")
 
         Dim Basin As DAO.Recordset = db.OpenRecordset("select * from " & tableB & " order by indexput")
         tableB = Trim(Globalvalue) & "STRUCTURE1"
@@ -152,17 +153,18 @@ Partial Module ROADS
                 i = 0
             End If
             ' Key code 27 is Escape; a negative result means it is down. Rows processed so far
-            ' already have updatesect cleared, but basin1 and structure1 are not rewritten.
+            ' already have updatesect cleared, and basin1 and structure1 are still rewritten below.
             If GetAsyncKeyState(27) < 0 Then
                 Call printstatus("<Cancel>", -1)
                 System.Windows.Forms.Cursor.Current = Cursors.Default
                 ew.ProgressBar.Value = 100
                 ProgressBarFinish()
-                Exit Function
+                Exit For
             End If
             ' Only rows with a station and updatesect True are processed; all other rows are
             ' skipped without being written.
             If Not IsDBNull(RL.Fields("st").Value) And Not IsDBNull(RL.Fields("updatesect").Value) And RL.Fields("updatesect").Value = True Then
+                Err.Clear()
                 If RL.Fields("st").Value = 6900 Then CurrentAt = CurrentAt
                 dofSTRUC += 1
                 percent = percent + percentstep3
@@ -210,9 +212,11 @@ Partial Module ROADS
                 Next
 
 
-                ' Only stations whose structure or metuch entry is full are recomputed; the others
-                ' only get their updatesect flag cleared below.
-                If (foundkelim And Struc(kelimnum).Full) Or (foundpatash And metuch(patashnum).Full) Then
+                ' A station missing from metuch takes its empty last slot, as a station with no
+                ' design. Only stations found in kiam whose structure or metuch entry is full are
+                ' recomputed; the others only get their updatesect flag cleared below.
+                If Not foundpatash Then patashnum = UBound(metuch)
+                If foundkamata And ((foundkelim And Struc(kelimnum).Full) Or (foundpatash And metuch(patashnum).Full)) Then
 
                     ' vsmacro still holds the roadslist row of this road.
                     If vsmacro.Fields("EnableGuardRails").Value Then
@@ -283,6 +287,8 @@ Partial Module ROADS
                         RS1.Close()
                         RS1 = Nothing
                     Else
+                        RS1.Close()
+                        RS1 = Nothing
                         closingss = True
                         closedright = True
                     End If
@@ -400,6 +406,8 @@ Partial Module ROADS
                         RS1.Close()
                         RS1 = Nothing
                     Else
+                        RS1.Close()
+                        RS1 = Nothing
                         closingss = True
                         closedright = True
                     End If
@@ -625,8 +633,9 @@ Partial Module ROADS
                 End If
                 Dim updatddhnames As Boolean = False
                 ' The False value is concatenated into the SQL as the text False, which Jet reads
-                ' as a boolean; the flag is cleared whether or not the station was recomputed.
-                db.Execute("update " & Globalvalue & "names set updatesect =" & updatddhnames & " where st='" & RL.Fields("st").Value & "'")
+                ' as a boolean; the flag is cleared whether or not the station was recomputed,
+                ' unless an error was raised while processing it.
+                If Err.Number = 0 Then db.Execute("update " & Globalvalue & "names set updatesect =" & updatddhnames & " where st='" & RL.Fields("st").Value & "'")
             End If
 
             RL.MoveNext()
@@ -659,6 +668,8 @@ Partial Module ROADS
         RL = Nothing
         Basin.Close()
         Basin = Nothing
+        vsmacro.Close()
+        vsmacro = Nothing
         percent = 0
 
         If dosntload("longtduList") And Not dosntload("Roadsection") And SenDER3 = "Crossections" Then
@@ -679,6 +690,7 @@ RohiError:
         Dim errnam As Object
         errnam = Err.Number
         If Err.Number = 91 Then
+            If vsmacro IsNot Nothing Then vsmacro.Close()
             Exit Function
         Else
             Resume Next
