@@ -48,9 +48,9 @@ Partial Module ROADS
                 guard.heightsdef.slopes(i) = D.Fields("Slope").Value
                 D.MoveNext()
             Next i
-            D.Close()
-            D = Nothing
         End If
+        D.Close()
+        D = Nothing
         Exit Sub
 
 Err_:
@@ -75,9 +75,10 @@ Err_:
             End If
         End If
 
+        D.Close()
         D = db.OpenRecordset(Road & "GuardRails", DAO.RecordsetTypeEnum.dbOpenTable)
-        ' One row is written per height, each repeating the shared settings; with no heights a
-        ' single row without height or slope is written.
+        ' One row is written per height, each repeating the shared settings; with no heights the
+        ' row added below is never updated, so the station keeps no guard rail.
         If guard.heightsdef.numH > 0 Then
             For d1 = 1 To guard.heightsdef.numH
                 D.AddNew()
@@ -165,6 +166,7 @@ Err_:
             End If
         Loop
         If L = 0 Then
+            FileClose(F)
             GetRoadBorder = False
             Exit Function
         End If
@@ -227,12 +229,15 @@ Err_:
         GetRoadBorder = True
         Exit Function
 Err_:
-        ' Error 9 (subscript out of range) grows RBorder by 100, and Resume Next goes on after the
-        ' failing statement without retrying it.
+        ' Error 9 (subscript out of range) from a section past the counted ones adds one slot to
+        ' SectMap, and Resume retries the failing statement.
         If Err.Number = 9 Then
             'is that array = initialized
-            ReDim Preserve RBorder(sttag2 + 100)
-            Resume Next
+            If sttag1 > UBound(SectMap) Then
+                ReDim Preserve SectMap(sttag1)
+                SectMap(sttag1).Initialize()
+                Resume
+            End If
         End If
         GetRoadBorder = False
 
@@ -301,6 +306,7 @@ Err_:
             ReDim Preserve RBorder(l + 100)
             Resume
         End If
+        If F <> 0 Then FileClose(F)
         GetRouteBorder = False
 
     End Function
@@ -315,6 +321,8 @@ Err_:
         rs = db.OpenRecordset(strsql)
         ' count(road) counts only rows whose road is not null, and any error returns 0.
         checkCountRoadsInDB = rs.Fields(0).Value
+        rs.Close()
+        rs = Nothing
         Exit Function
 
 Err_:
@@ -355,7 +363,7 @@ Err_:
         Fld3.AllowZeroLength = True
         Fld4.AllowZeroLength = True
 
-        ' The defaults are strings because every field appended here is a text field.
+        ' The defaults are strings because the fields they are set on are text fields.
         Fld5.DefaultValue = "-2"
         Fld6.DefaultValue = "3.6"
         Fld7.DefaultValue = "200"
@@ -367,6 +375,7 @@ Err_:
         NEWTABLE.Fields.Append(Fld5)
         NEWTABLE.Fields.Append(Fld6)
         NEWTABLE.Fields.Append(Fld7)
+        NEWTABLE.Fields.Append(tempor)
         db.TableDefs.Append(NEWTABLE)
     End Sub
 
@@ -392,6 +401,8 @@ Err_:
 
         ' With numRL = 0 the old rows for this road are already deleted and nothing is written.
         If numRL = 0 Then
+            D.Close()
+            D = Nothing
             Exit Function
         End If
 
@@ -443,7 +454,7 @@ Err_:
                     IndexTab += 1
                 Else
                     ' A profile value that falls between two stations also gets a marker row.
-                    If TRoadElevation(station) < lgRL(IndexTab) And TRoadElevation(station + 1) > lgRL(IndexTab) Then
+                    If station < TStationCount AndAlso TRoadElevation(station) < lgRL(IndexTab) AndAlso TRoadElevation(station + 1) > lgRL(IndexTab) Then
                         ' new station
                         If gRL(IndexTab) = 0 And (newstation = False) Then ' new station
                             i += 1
@@ -463,7 +474,7 @@ Err_:
                     End If
                 End If
             End If
-        Loop Until station > TStationCount
+        Loop Until station > TStationCount Or IndexTab > UBound(lgRL) Or IndexTab > UBound(gRL)
 
         D.Close()
         D = Nothing
@@ -471,6 +482,7 @@ Err_:
 Err_:
         D.Close()
         D = Nothing
+        Err.Raise(Err.Number)
     End Function
 
 
