@@ -99,7 +99,7 @@ Partial Module ROADS
                     End If
                 End If
             End If
-            If DontChangeOff <> 1 Then
+            If DontChangeOff <> 1 AndAlso foundl <> 0 Then
                 If j <> 0 Then
                     ' Same pattern as the elevation: shift the outer points by the offset change,
                     ' then set this point to j.
@@ -125,9 +125,9 @@ Partial Module ROADS
                     End If
                     db.Execute("update " & Db1 & " set [offset]=" & j & " where st ='" & St1 & "' and indexput = " & Segment & " + 41 ")
                 End If
-                ' A left match ends the work, so Segment 0 never snaps both sides.
-                If foundl Then Exit Sub
             End If
+            ' A left match ends the work, so Segment 0 never snaps both sides.
+            If foundl Then Exit Sub
         End If
         If Segment >= 0 Then
             OnCenterLine3(cb, cc, ce, cf, cg, ch, St1, 0, A, B, d)
