@@ -110,6 +110,7 @@ ByVal Flg4 As Boolean, Optional ByVal newstation As String = "")
             fq = 1
             GoTo loop111
         End If
+        tempString = Left(aaa, 82)
         GoTo 55
 readnext:
         tempString = ""
@@ -288,6 +289,7 @@ loop111:
         If Not EOF(3) Then GoTo readnext
 
         ' Reopened so the grid is rebuilt from what was stored.
+        au.Close()
         au = ROADS.db.OpenRecordset(Globalvalue & "names")
         If au.RecordCount <> 0 Then au.MoveFirst()
         With RoadSection
@@ -347,6 +349,7 @@ loop111:
         aw.Close()
         aw = Nothing
         ba = ROADS.db.OpenRecordset("roadslist", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        ba.MoveLast()
         ba.MoveFirst()
         ' Walks roadslist to the row of the road selected on the form before saving fx and fv.
         For gg = 0 To ba.RecordCount
