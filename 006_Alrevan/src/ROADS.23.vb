@@ -112,6 +112,7 @@ Partial Module ROADS
                         End If
                     End If
 
+                    xName.Close()
                     If usestation Then
                         xName = db.OpenRecordset("select * from " & Globalvalue & "names where st='" & cstation / 100 & "' order by indexput") 'FiLL Empty Names
                     Else
@@ -182,6 +183,7 @@ Partial Module ROADS
 
             End If
         End While
+        xName.Close()
 
         ' This flushes the last station, which no station change triggered.
         For JJ = 80 To 0 Step -1
@@ -268,7 +270,7 @@ Partial Module ROADS
         xGetSec.Close() : xGetSec = Nothing
 
         roadR = db.OpenRecordset("roadslist", DAO.RecordsetTypeEnum.dbOpenDynaset)
-        roadR.MoveFirst()
+        roadR.MoveLast() : roadR.MoveFirst()
 
         For roadNo = 0 To roadR.RecordCount
             If roadR.Fields("RoadName").Value = Trim(RoadNames((RoadSection.Roadselect.Text))) Then Exit For
@@ -316,6 +318,7 @@ wlk:    errCode = errLast : errCode = Err.Number : errCode = 0 : Resume Next
             qd.Parameters("pRoad").Value = If(Road, "")
             qd.Execute()
         End If
+        rs.Close() : rs = Nothing
 
         rs = db.OpenRecordset(TableName, DAO.RecordsetTypeEnum.dbOpenDynaset)
 
@@ -335,8 +338,10 @@ wlk:    errCode = errLast : errCode = Err.Number : errCode = 0 : Resume Next
                 rs.Update()
             Next
         End If
+        rs.Close() : rs = Nothing
         Exit Sub
-wlk:    Err()
+wlk:    MsgBox(Err.Description, MsgBoxStyle.Critical, "Error message")
+        If rs IsNot Nothing Then rs.Close()
     End Sub
 
 End Module
