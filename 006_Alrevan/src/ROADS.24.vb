@@ -21,7 +21,7 @@ Partial Module ROADS
 
         ' The arrays are sized from RecordCount and filled from index 1, so slot 0 stays unused.
         If cl.RecordCount > 0 Then
-            cl.MoveNext()
+            cl.MoveLast()
             cl.MoveFirst()
             ReDim xIP(cl.RecordCount)
             ReDim yIP(cl.RecordCount)
@@ -48,9 +48,14 @@ Partial Module ROADS
             Next
 
         End If
+        cl.Close()
+        cl = Nothing
         Exit Sub
 error_Renamed:
         Err()
+        If Not cl Is Nothing Then cl.Close()
+        cl = Nothing
+        nIP = 0
 
     End Sub
     Public Function Getcl(ByRef X() As Double, ByRef Y() As Double, ByRef r() As Single, ByRef nIP As Short, ByVal RoadName As String) As Boolean
@@ -60,6 +65,7 @@ error_Renamed:
 
         On Error GoTo err_
         ws = Nothing
+        If DbOpen AndAlso Not db Is Nothing Then db.Close()
         db = Nothing
         ws = DAODBEngine_definst.Workspaces(0)
 
@@ -69,18 +75,22 @@ error_Renamed:
         DbOpen = True
 
         cl = db.OpenRecordset("select distinct road,roadname from roadslist where road='" & Replace(RoadName, "'", "''") & "' ")
-        ' If no roadslist row matches, Globalvalue keeps its earlier value, and that road's centre
-        ' line is read.
+        ' If no roadslist row matches, Globalvalue keeps its earlier value and False is returned.
         If cl.RecordCount > 0 Then
             cl.MoveFirst()
             Globalvalue = cl.Fields(0).Value
             cl.Close()
             cl = Nothing
+        Else
+            cl.Close()
+            cl = Nothing
+            Exit Function
         End If
 
         SqlText = Globalvalue
         cl = db.OpenRecordset("select distinct *  " & _
         "from CENTERLINES WHERE road='" & Replace(SqlText, "'", "''") & "' ORDER BY INDEXPUT")
+        cl.MoveLast()
         ReDim X(cl.RecordCount)
         ReDim Y(cl.RecordCount)
         ReDim r(cl.RecordCount)
@@ -100,6 +110,9 @@ error_Renamed:
                 ' Leaving at EOF keeps i at the number of points read instead of one past it.
                 If cl.EOF Then Exit For
                 i = i + 1
+            Else
+                cl.MoveNext()
+                If cl.EOF AndAlso i > 1 Then i = i - 1
             End If
         Next j
 
@@ -110,6 +123,8 @@ error_Renamed:
         Exit Function
 err_:
         i = 0
+        If Not cl Is Nothing Then cl.Close()
+        cl = Nothing
 
 
     End Function
@@ -300,6 +315,7 @@ err_:
 
         Exit Function
 err_:
+        Ob5.Redraw = True
     End Function
     Public Sub GetLength(ByRef dist2 As Label)
         Dim dir1, dir2 As Double
@@ -339,7 +355,7 @@ err_:
 
                 Resume Next
             Case Else
-
+                dist2.Text = "0"
         End Select
 
     End Sub
@@ -361,6 +377,8 @@ err_:
         End If
 
 
+        Cline.MoveLast()
+        Cline.MoveFirst()
         ReDim X(Cline.RecordCount)
         ReDim Y(Cline.RecordCount)
         ReDim clo(Cline.RecordCount)
@@ -381,6 +399,9 @@ err_:
                 If Cline.EOF Then Exit For
                 j = j + 1
 
+            Else
+                Cline.MoveNext()
+                If Cline.EOF AndAlso j > 1 Then j = j - 1
             End If
         Next
 
@@ -408,7 +429,10 @@ err_:
 
                 Resume Next
             Case Else
-
+                If Not Cline Is Nothing Then Cline.Close()
+                Cline = Nothing
+                nIP = 0
+                Exit Sub
         End Select
         Resume Next
 
