@@ -25,6 +25,7 @@ Partial Module ROADS
         Dev.Rparcel = rs1.Fields("namer").Value
         Dev.RdelopH1 = rs1.Fields("DELER").Value
         Dev.RdelopH2 = rs1.Fields("EWELER").Value
+        rs1.Close()
         Exit Sub
 Err1:
         ' Error 3078 calls CreateUtil with Globalvalue, not with strr. Every error resumes at the
@@ -120,7 +121,7 @@ Err1:
         If FindDbTable(R2, "") Then RS2 = db.OpenRecordset("select * from " & R2 & "  where isNumeric(st)=true order by Csng(st) asc;")
         If FindDbTable(L2, "") Then RS5 = db.OpenRecordset("select * from " & L2 & " where isNumeric(st)=true order by Csng(st) asc;")
         If RS2 IsNot Nothing Then
-            RS2.MoveNext() : RS2.MoveFirst()
+            RS2.MoveLast() : RS2.MoveFirst()
             ' Each side moves the progress bar by 12 points in total; with 48 rows that is 0.25
             ' per row.
             RecordPer = 12 / RS2.RecordCount
@@ -151,7 +152,7 @@ Err1:
             End If
         End If
         If RS5 IsNot Nothing Then
-            RS5.MoveNext() : RS5.MoveFirst()
+            RS5.MoveLast() : RS5.MoveFirst()
             RecordPer = 12 / RS5.RecordCount
             sngPer = ew.ProgressBar.Value
             If numL <= 1 Then
@@ -172,11 +173,13 @@ Err1:
                 Next
             End If
         End If
-        ' When a side's reload is skipped because its count was above 1, its flag stays False, so
-        ' the count is still reset to 0 here.
-        If Ok5 = False Then numL = 0
+        ' A count above 1 is kept as it is. Otherwise a side with no nonzero invert ends with a
+        ' count of 0.
+        If Ok5 = False And numL <= 1 Then numL = 0
 
-        If ok2 = False Then numR = 0
+        If ok2 = False And numR <= 1 Then numR = 0
+        If RS2 IsNot Nothing Then RS2.Close()
+        If RS5 IsNot Nothing Then RS5.Close()
         Exit Function
 
 Err1:
@@ -214,7 +217,7 @@ Err1:
                 If MODULE11.language = 2 Then
                     db.Execute("delete * from  " & TABL & " where trim(st)='" & Replace(Trim(ConvertPoint(RoadSection.station2.Text)), "'", "''") & "'")
                 Else
-                    db.Execute("delete * from  " & TABL & " where trim(st)='" & Val(RoadSection.station2.Text) & "'")
+                    db.Execute("delete * from  " & TABL & " where trim(st)='" & Replace(ConvertPoint(Trim(RoadSection.station2.Text)), "'", "''") & "'")
                 End If
             End If
             RS1 = db.OpenRecordset(TABL, DAO.RecordsetTypeEnum.dbOpenDynaset)
@@ -370,7 +373,7 @@ ERR9:
         End If
 
         S9 = Globalvalue & TABL3
-        db.Execute("delete * from  " & S9 & "  where st=Null ;")
+        db.Execute("delete * from  " & S9 & "  where st Is Null ;")
         If RoadSection.station2.Text <> "" Then
             ' With language 2 the station is matched as text. Otherwise it is matched by Val, so
             ' "120" and "120.0" match.
@@ -383,13 +386,13 @@ ERR9:
         End If
 
         ' The old rows are already deleted, so an empty grid removes the station's rows.
-        If CNTM = 1 And CNTM2 = 1 Then Exit Sub
+        If CNTM = 1 And CNTM2 = 1 Then ob1.row = iK : ob1.Redraw = True : Exit Sub
 
         RS1 = db.OpenRecordset(S9, DAO.RecordsetTypeEnum.dbOpenDynaset)
 
         Dim klz As Short
         If CNTM <> 1 Then
-            For kl = 1 To UBound(L1)
+            For kl = 1 To CNTM - 1
                 If L1(kl) <> 0 Then
 
                     RS1.AddNew()
