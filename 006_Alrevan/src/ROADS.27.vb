@@ -22,12 +22,13 @@ Partial Module ROADS
         If Not IsDBNull((dbchl1.Fields("INVERT").Value)) Then invL = dbchl1.Fields("INVERT").Value
         If RoadSection.station2.Text <> "" Then
             If language = 2 Then
-                ' A row is matched by its exact st text in this branch and by val(st) in the
-                ' other. A row stored in a different text form is not removed.
-                db.Execute("delete * from  " & Nomtab & "  where st='" & Replace(ConvertPoint(RoadSection.station2.Text), "'", "''") & "'")
+                ' A row is matched by the same cDBL(st) test as the lookup above in this branch
+                ' and by val(st) in the other.
+                db.Execute("delete * from  " & Nomtab & "  where cDBL(st)= ('" & Replace(CStr(PortVal(RoadSection.station2)), "'", "''") & "')")
             Else
                 db.Execute("delete * from  " & Nomtab & "  where val(st)= val('" & Replace(RoadSection.station2.Text, "'", "''") & "')")
             End If
+            dbchl1.Close()
             'Open the recordset
             dbchl1 = db.OpenRecordset(Nomtab, DAO.RecordsetTypeEnum.dbOpenDynaset)
             ' The old row is gone, so fields not set here (dH and offs when ChGrL is unchecked)
@@ -85,6 +86,7 @@ Partial Module ROADS
             dbchl1.Fields("thick").Value = CDbl(ConvertPoint(RoadSection.ThickL.Text))
             dbchl1.Fields("theight").Value = CDbl(ConvertPoint(RoadSection.HL.Text))
             dbchl1.Update()
+            dbchl1.Close()
         End If
         Exit Sub
 ' Error 9 leaves at once without calling Update. Error 438 and every other error continue with the
@@ -121,10 +123,11 @@ Err_Update:
         If Not IsDBNull((dbchR1.Fields("INVERT").Value)) Then invR = dbchR1.Fields("INVERT").Value
         If RoadSection.station2.Text <> "" Then
             If language = 2 Then
-                db.Execute("delete * from  " & Nomtab & "  where st= '" & Replace(ConvertPoint(RoadSection.station2.Text), "'", "''") & "'")
+                db.Execute("delete * from  " & Nomtab & "  where trim(st)= '" & Replace(Trim(ConvertPoint(RoadSection.station2.Text)), "'", "''") & "'")
             Else
                 db.Execute("delete * from  " & Nomtab & "  where val(st)= val('" & Replace(RoadSection.station2.Text, "'", "''") & "')")
             End If
+            dbchR1.Close()
             dbchR1 = db.OpenRecordset(Nomtab, DAO.RecordsetTypeEnum.dbOpenDynaset)
             dbchR1.AddNew()
             dbchR1.Fields("st").Value = ConvertPoint(Trim(RoadSection.station2.Text))
@@ -175,6 +178,7 @@ Err_Update:
             dbchR1.Fields("thick").Value = CDbl(ConvertPoint(RoadSection.ThickR.Text))
             dbchR1.Fields("theight").Value = CDbl(ConvertPoint(RoadSection.HR.Text))
             dbchR1.Update()
+            dbchR1.Close()
         End If
         Exit Sub
 Err_Update:
