@@ -448,6 +448,7 @@ Err_Layout:
                     End With
 
                     FileClose(1)
+                    OnScreen = False
                     GoTo L2
                 End If
             End While
@@ -515,6 +516,9 @@ Err_Layout:
             End With
 
             OnScreen = False
+        Finally
+            If Recs1 IsNot Nothing Then Recs1.Close()
+            If qd IsNot Nothing Then qd.Close()
         End Try
 
 L2:
