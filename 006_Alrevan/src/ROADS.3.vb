@@ -264,7 +264,7 @@ cancErr:
     ''' </summary>
     Function GetExistTB(ByRef clobalRD As String, ByRef stN As Single) As Short
         On Error GoTo msgerr
-        db.Execute("delete * FROM " & clobalRD & " where elevation= Null ;")
+        db.Execute("delete * FROM " & clobalRD & " where elevation Is Null ;")
 
         Dim rs1 As DAO.Recordset
         If language = 2 Then
@@ -363,6 +363,7 @@ msgerr:
             ' This table name is built from Globalvalue, not from Road as in the RptStructure = 3
             ' case.
             str = Globalvalue & "Structure1"
+            Rsb1.Close()
             rsb1 = db.OpenRecordset("select distinct * from " & str & " where trim(st)= '" & Trim(st3) & "' " & "order by indexput", DAO.RecordsetTypeEnum.dbOpenSnapshot)
             If Rsb1.RecordCount <> 0 Then
                 Clear(xh2)
@@ -380,6 +381,7 @@ msgerr:
         End If
         If params.RptStructure = 3 Then
             str = Road & "Structure1"
+            Rsb1.Close()
             rsb1 = db.OpenRecordset("select distinct * from " & str & " where trim(st)= '" & Trim(st3) & "' " & "order by indexput", DAO.RecordsetTypeEnum.dbOpenSnapshot)
             If Rsb1.RecordCount <> 0 Then
                 Clear(xh2)
