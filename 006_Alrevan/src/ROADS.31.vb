@@ -13,14 +13,14 @@ Partial Module ROADS
         ' In this mode UpdateRelate writes the grid. The station rows and side slopes below are
         ' not touched.
         If EleDH = 1 And CSele Then
-            db.Execute("delete * from  " & Name1 & "  where st=Null ;")
+            db.Execute("delete * from  " & Name1 & "  where st is Null ;")
             UpdateRelate(RoadSection.Structure_Renamed, "Structure1")
             Exit Sub
         End If
-        db.Execute("delete * from  " & Name1 & "  where st=Null ;")
+        db.Execute("delete * from  " & Name1 & "  where st is Null ;")
         ' The station's old rows are removed first, so the loop replaces them instead of adding
         ' duplicates.
-        If RoadSection.station2.Text <> "" Then db.Execute("delete * from  " & Name1 & "  where trim(st)='" & Replace(Trim(RoadSection.station2.Text), "'", "''") & "'")
+        If RoadSection.station2.Text <> "" Then db.Execute("delete * from  " & Name1 & "  where trim(st)='" & Replace(ConvertPoint(Trim(RoadSection.station2.Text)), "'", "''") & "'")
         Tb = db.OpenRecordset(Name1, DAO.RecordsetTypeEnum.dbOpenDynaset)
         For i = 1 To (RoadSection.Structure_Renamed.Rows - 1)
             RoadSection.Structure_Renamed.row = i
@@ -49,6 +49,7 @@ Partial Module ROADS
                 End With
             End If
         Next
+        Tb.Close()
         Name1 = Globalvalue & "names"
         Tb = db.OpenRecordset(Name1, DAO.RecordsetTypeEnum.dbOpenDynaset)
         ' The station is matched numerically, using PortVal when language is 2 and Val otherwise.
@@ -115,8 +116,10 @@ doNo: If Err.Number = 13 Then
                 End With
             End If
         Next
+        Tb.Close() : Tb = Nothing
         Exit Sub
-doNo: dummy = 0
+doNo: If Not Tb Is Nothing Then Tb.Close()
+        dummy = 0
     End Sub
     ''' <summary>
     ''' Writes one line per station: tab, "|", five spaces, the station padded to 17 characters,
@@ -219,7 +222,7 @@ err_:
                 ' The length stops two characters before "R", which drops the "|", but the padding
                 ' spaces are kept.
                 strSlopeL(iresult) = Mid(tmp, posStationL + 1, posStationR - posStationL - 2)
-                strSlopeR(iresult) = Mid(tmp, posStationR + 6)
+                strSlopeR(iresult) = Mid(tmp, posStationR + 5)
 
                 iresult = iresult + 1
             End If
@@ -227,6 +230,8 @@ err_:
         ' The count of parsed lines plus two is returned, so three data lines give 5.
         iresult = iresult + 2 '''numero de archivos que tiene el arreglo, station,slopeL,slopeR,id y coordenadas de las estructuras
 ExitHandler:
+        On Error Resume Next
+        If Not tsIOF Is Nothing Then tsIOF.Close()
         ReadFullSuperElev = iresult
         Exit Function
 ErrorHandler:
