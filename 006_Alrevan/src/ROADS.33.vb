@@ -133,7 +133,7 @@ err1:
                 With ob1
                     .row = row1
                     .Col = 1
-                    If (.Text <> 0) And (.Text <> "") Then
+                    If (.Text <> "") AndAlso (.Text <> 0) Then
                         .Col = 8
                         If .Text = "" Then
                             .row = row1 - 1
@@ -187,7 +187,7 @@ err1:
                 With ob1
                     .row = row1
                     .Col = 1
-                    If (.Text <> 0) And (.Text <> "") Then
+                    If (.Text <> "") AndAlso (.Text <> 0) Then
                         .Col = 8
                         If .Text = "" Then
                             .row = row1 + 1
@@ -244,6 +244,7 @@ err1:
     ''' </summary>
     Public Sub checkifroadexist(ByVal myroad As String)
         Dim par1 As Parameters
+        Dim dbClosed As Boolean
         On Error GoTo here
         ws = DAODBEngine_definst.Workspaces(0)
         db = ws.OpenDatabase(project & ".rod")
@@ -263,6 +264,7 @@ err1:
         DbOpen = False
         ws.Close()
         ws = Nothing
+        dbClosed = True
         ' Stored as one less than curroadind returns, so 3 becomes 2.
         CurrentRoad = curroadind() - 1
         currentroadname = curroad()
@@ -283,5 +285,12 @@ err1:
             End If
         End If
 here:
+        If Not dbClosed Then
+            If Not db Is Nothing Then db.Close()
+            db = Nothing
+            DbOpen = False
+            If Not ws Is Nothing Then ws.Close()
+            ws = Nothing
+        End If
     End Sub
 End Module
