@@ -216,7 +216,7 @@ err:
             ' the slot.
             If xs(ii) <> 0 Or ele5(ii) <> 0 Then
 
-                If xs(ii) = -5000.55 Then
+                If xs(ii) = -5000.55F Then
 
                 Else
 
@@ -228,7 +228,7 @@ err:
 
                     ' An elevation of -5000.55 or -5000 leaves the elevation field unset, while
                     ' the x is still written.
-                    If ele5(ii) <> -5000.55 And ele5(ii) <> -5000 Then
+                    If ele5(ii) <> -5000.55F And ele5(ii) <> -5000 Then
                         rs_STATIONS.Fields(2).Value = makeC(ele5(ii))
                     End If
 
@@ -531,10 +531,11 @@ err:
         rs_roadslist = db.OpenRecordset("SELECT DISTINCT * FROM ROADSLIST ")
         ' On an empty ROADSLIST this move raises an error, and the handler leaves the function
         ' with nothing rebuilt.
-        rs_roadslist.MoveNext()
+        rs_roadslist.MoveLast()
         rs_roadslist.MoveFirst()
         For i = 0 To rs_roadslist.RecordCount - 1
             rs_longexist = db.OpenRecordset("SELECT  distinct * FROM LONGEXIST where ROAD ='" & Replace(rs_roadslist.Fields("Road").Value & "", "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            If Not rs_longexist.EOF Then rs_longexist.MoveLast()
 
             ' Only roads flagged Changed with a LONGEXIST RecordCount above 1 are rebuilt. Changed
             ' is not reset here, so the same roads are rebuilt on every call.
@@ -572,6 +573,7 @@ err:
                 ' comes in between, the handler just exits and the road is left with no LONGEXIST
                 ' rows.
                 db.Execute("DELETE * FROM LONGEXIST WHERE ROAD='" & Replace(rs_roadslist.Fields("Road").Value & "", "'", "''") & "'")
+                rs_longexist.Close()
                 rs_longexist = db.OpenRecordset("SELECT  * FROM LONGEXIST", DAO.RecordsetTypeEnum.dbOpenDynaset)
                 ' xland2 and ELEVATION3 are read from index 1 to lastnod, and INDEXPUT follows the
                 ' same numbering.
@@ -585,6 +587,7 @@ err:
                 Next ii
             End If
 
+            rs_longexist.Close()
             rs_roadslist.MoveNext()
 
         Next i
