@@ -85,9 +85,13 @@ Partial Module ROADS
         Exit Sub
 Err_:
         Select Case Err.Number
-            ' Error 9 leaves at once, before the cursor row is restored and before redraw is
-            ' turned back on.
+            ' Error 9 closes the recordset, restores the cursor row and turns redraw back on,
+            ' then leaves.
             Case 9
+                If Not F Is Nothing Then F.Close()
+                F = Nothing
+                ob1.row = rw
+                ob1.Redraw = True
                 Exit Sub
         End Select
         ' Any other error skips the failing statement and the loop carries on, so one bad cell
@@ -109,14 +113,16 @@ Err_:
         Else
             ' Outside language 2, the numeric value of st is compared, so padding or trailing
             ' zeros in the stored station text do not stop a match.
-            F = db.OpenRecordset("SELECT distinct *  FROM " & l & " WHERE  val(st)='" & Val(St5) & "'")
+            F = db.OpenRecordset("SELECT distinct *  FROM " & l & " WHERE  val(st)=" & Str(Val(St5)))
         End If
         ' A nonzero count is enough here, because only existence is tested, not how many rows
         ' there are.
         If F.RecordCount <> 0 Then
+            F.Close()
             CheckGround = True
             Exit Function
         End If
+        F.Close()
         Exit Function
 err_l:
         CheckGround = False
