@@ -207,10 +207,11 @@ Partial Module ROADS
         writetoDB()
 
         Exit Function
-' Any error ends the load partway through. Fields set before it keep their values, nothing is
-' reported, and writetoDB is not called.
+' Any error ends the load partway through. Fields set before it keep their values, writetoDB is
+' not called, and the error is raised again to the caller.
 ErrCheck:
         i = 0
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
     ''' <summary>
