@@ -102,7 +102,8 @@ Err_Renamed:
         rOrigine = ob1.row
         ob1.Redraw = False
         Dim sel(), dH(), selB(), dhB() As Single
-        Dim col(), rr(), colb(), rrb(), rx, ry As Short
+        Dim rr(), rrb(), rx, ry As Short
+        Dim col(), colb() As String
         Dim s As Short, DH_Renamed As Single
         Dim S1 As Object
         s = 1
@@ -216,6 +217,7 @@ Err_Renamed:
         ob1.Redraw = True
         Exit Function
 Err_Renamed:
+        ob1.Redraw = True
         ERH(Err)
     End Function
 End Module
