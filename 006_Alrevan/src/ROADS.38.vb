@@ -125,6 +125,7 @@ Partial Module ROADS
         Exit Function
 ErrorHandler: ' Error-handling routine.
         ERH(Err)
+        ob1.Redraw = True
         Exit Function ' Exit to calling procedure.
     End Function
 
@@ -224,7 +225,7 @@ ErrorHandler: ' Error-handling routine.
         ColumnN = Col55 - 1
         Case55 = 15
         rs = db.OpenRecordset("select distinct * from roadslist WHERE roadname='" & Replace(Strings.Trim(RoadNames(RoadSection.Roadselect.Text)), "'", "''") & "'")
-        If rs.Fields("dese").Value = 0 Or IsDBNull(rs.Fields("dese").Value) = True Then
+        If IsDBNull(rs.Fields("dese").Value) = True OrElse rs.Fields("dese").Value = 0 Then
             deepI = 0
         Else
             If Not IsDBNull(rs.Fields("Tab").Value) Then
@@ -288,13 +289,17 @@ ErrorHandler: ' Error-handling routine.
 
 ErrorHandler: ' Error-handling routine.
         Select Case Err.Number ' Evaluate error number.
-            ' A missing file resumes at the next line; any other error ends the export without a
-            ' message.
+            ' A missing file resumes at the next line; any other error is reported, the recordset
+            ' is closed and the export ends.
             Case 53  ' "File not found" error.
                 Resume Next
 
             Case 32755 ' The user selected Cancel in the dialog.
                 FileClose()
+            Case Else
+                ERH(Err)
+                If Not rs Is Nothing Then rs.Close()
+                rs = Nothing
         End Select
     End Sub
 
@@ -349,11 +354,18 @@ ErrorHandler: ' Error-handling routine.
                 rs.Update(DAO.UpdateTypeEnum.dbUpdateRegular, False)
             Next JB
         End With
+        rs.Close()
+        rs = Nothing
         Exit Function
 
-' Errors are swallowed; rows added before the failure stay in the table.
+' An error while the rows are written is reported; rows added before the failure stay in the table.
 errorhand:
         sss = 0
+        If Not rs Is Nothing Then
+            ERH(Err)
+            rs.Close()
+        End If
+        rs = Nothing
     End Function
 
     Public Sub DitchEarthworks(ByRef Road As Object, ByRef St1 As Single, ByRef st2 As Single, ByRef MaxWidth As Single, ByRef LDitchEarth As Single, ByRef RDitchEarth As Single, ByRef Arealeft As Single, ByRef Arearight As Single, ByRef LdWidth As Single, ByRef RdWidth As Single, ByRef Larlast As Single, ByRef Rarlast As Single, ByRef Lwlast As Single, ByRef Rwlast As Single, ByRef lcut As Boolean, ByRef rcut As Boolean, ByRef lcutlast As Boolean, ByRef rcutlast As Boolean)
@@ -390,7 +402,7 @@ errorhand:
         Exit Sub
 
 errHand:
-        Err()
+        ERH(Err)
     End Sub
 
 
