@@ -122,6 +122,7 @@ Partial Module ROADS
         End If
         Array.Clear(rtmp, LBound(rtmp), (UBound(rtmp) - LBound(rtmp)) + 1)
         Array.Clear(gtmp, LBound(gtmp), (UBound(gtmp) - LBound(gtmp)) + 1)
+        rx = 0 : ry = 0 : uu = 0 : uu1 = 0
 
         OnSect(xg, g, xh(64), gy, 0)
         OnSect(xg, g, xh(66), hy, 0)
@@ -202,7 +203,7 @@ Partial Module ROADS
         End If
         Exit Sub
 ErrorHandler:
-        Err.Clear() : Resume
+        Err.Clear() : Exit Sub
 
 
     End Sub
@@ -218,7 +219,7 @@ ErrorHandler:
             Road = Globalvalue
         End If
 
-        db.Execute("delete * FROM " & str3 & " where elevation= Null ;")
+        db.Execute("delete * FROM " & str3 & " where elevation Is Null ;")
         ' Fresh arrays, so slots a row does not fill stay zero, which callers read as empty.
         g = Nothing
         xg = Nothing
@@ -241,6 +242,7 @@ ErrorHandler:
 
             Dim k As Short
             Dim t1 As String
+            rs2.MoveLast()
             rs2.MoveFirst()
             With rs2
                 ' Only structure and basin tables carry Cover and wallblock. Both names are
@@ -284,7 +286,7 @@ ErrorHandler:
                                 g(.Fields("INDEXPUT").Value - 1) = MyCsng(makeC(ConvertPoint(t1)))
                                 t1 = ""
                                 t1 = CStr(.Fields("offset").Value)
-                                xg(.Fields("INDEXPUT").Value - 1) = MyCsng(makeC(t1))
+                                xg(.Fields("INDEXPUT").Value - 1) = MyCsng(makeC(ConvertPoint(t1)))
                                 t1 = ""
                                 GetExist5 += 1
                             End If
