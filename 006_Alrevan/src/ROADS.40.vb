@@ -14,7 +14,7 @@ Partial Module ROADS
                        ByRef Cover() As Short, ByRef WALL() As String, ByRef slopes() As Single, ByRef Road As String) As Short
         On Error GoTo L0
         'surpressions
-        db.Execute("delete * FROM " + str3 + " where elevation= Null ;")
+        db.Execute("delete * FROM " + str3 + " where elevation is Null ;")
 
         ' Slots with no row stay zero, and FillGround skips slots whose offset and elevation are
         ' both zero.
@@ -33,6 +33,7 @@ Partial Module ROADS
         End If
 
         If rec99.RecordCount Then
+            rec99.MoveLast()
             rec99.MoveFirst()
             Dim j1 As Short
             With rec99
