@@ -53,13 +53,20 @@ Partial Module ROADS
         SaveDxfS.Filter = "DXF (*.dxf)|*.dxf"
         SaveDxfS.FilterIndex = 1
         SaveDxfS.FileName = lastFileName
-        If SaveDxfS.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
+        If SaveDxfS.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+            pipes.RangeFrom = 0
+            pipes.RangeTo = 0
+            rs.Close()
+            rs = Nothing
+            Return
+        End If
         lastFileName = SaveDxfS.FileName
         lastDirect = Left(lastFileName, Len(lastFileName) - GetDir(lastFileName) - 1)
         DxfFilename2 = cut_point(SaveDxfS.FileName)
-        ' Both names are checked because a numbered export starts writing at "_1". Answering No
+        ' The plain, "_1" and next numbered names are checked because a numbered export starts
+        ' writing at "_1" or after an existing number suffix. Answering No
         ' reopens the dialog.
-        If Dir(DxfFilename2 & ".dxf") <> "" Or Dir(DxfFilename2 & "_1.dxf") <> "" Then
+        If Dir(DxfFilename2 & ".dxf") <> "" Or Dir(DxfFilename2 & "_1.dxf") <> "" Or Dir(NextDxfName(DxfFilename2) & ".dxf") <> "" Then
             X6 = MsgBox(convertstring("Overwrite existing file?", R.lang), MsgBoxStyle.YesNo, convertstring("Warning!", R.lang))
             If X6 = MsgBoxResult.No Then GoTo Again1
         End If
@@ -137,9 +144,9 @@ Partial Module ROADS
                         If dwgA <> 0 Then
                             I = InStrRev(DxfFilename2, "_")
                             ' A suffix after the last underscore counts as a file number only if
-                            ' it is at most three characters long. So "road_2" becomes "road_3",
+                            ' it is numeric and at most three characters long. So "road_2" becomes "road_3",
                             ' but "my_road" becomes "my_road_1".
-                            If Len(DxfFilename2) - I > 3 Then I = 0
+                            If Len(DxfFilename2) - I > 3 Or Not IsNumeric(Mid(DxfFilename2, I + 1)) Then I = 0
                             If I = 0 Then
                                 DxfFilename2 = DxfFilename2 & "_" & "1"
                             Else
@@ -165,7 +172,7 @@ Partial Module ROADS
                     If VD = 0 And VE = 0 Then
                         If dwgA <> 0 Then
                             I = InStrRev(DxfFilename2, "_")
-                            If Len(DxfFilename2) - I > 3 Then I = 0
+                            If Len(DxfFilename2) - I > 3 Or Not IsNumeric(Mid(DxfFilename2, I + 1)) Then I = 0
                             If I = 0 Then
                                 DxfFilename2 = DxfFilename2 & "_" & "1"
                             Else
@@ -216,6 +223,11 @@ Partial Module ROADS
         End Select
         Resume Next
     End Sub
+    Private Function NextDxfName(ByVal Name As String) As String
+        Dim I As Integer = InStrRev(Name, "_")
+        If Len(Name) - I > 3 Or Not IsNumeric(Mid(Name, I + 1)) Then Return Name & "_1"
+        Return Left(Name, I) & ns1(CShort(Mid(Name, I + 1)) + 1)
+    End Function
     '-------------------------------------------------------------------------
     Public Function Convert_text2(ByRef Text5 As String) As String
         Dim N As Short
