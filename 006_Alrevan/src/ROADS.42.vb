@@ -885,7 +885,7 @@ Partial Module ROADS
 			fld = .CreateField("Segment", DAO.DataTypeEnum.dbText, 4)
 			fld1 = .CreateField("Leader", DAO.DataTypeEnum.dbInteger, 4)
 			fld3 = .CreateField("Conform", DAO.DataTypeEnum.dbInteger, 4)
-			fld3 = .CreateField("Side", DAO.DataTypeEnum.dbText, 5)
+			fld2 = .CreateField("Side", DAO.DataTypeEnum.dbText, 5)
 			fld.Required = False
 			fld1.Required = False
 			fld3.Required = False
