@@ -41,6 +41,10 @@ Partial Module ROADS
                     qdf.Fields.Append(qdf.CreateField("right16", DAO.DataTypeEnum.dbText, 10))
                     qdf.Fields.Append(qdf.CreateField("right17", DAO.DataTypeEnum.dbText, 10))
                     qdf.Fields.Append(qdf.CreateField("right18", DAO.DataTypeEnum.dbText, 10))
+                    For p = 11 To 18
+                        qdf.Fields("left" & p).AllowZeroLength = True
+                        qdf.Fields("right" & p).AllowZeroLength = True
+                    Next
                     ' Both exits here leave the attach table untouched. It is only rebuilt
                     ' together with a new Super table.
                     qdf = Nothing
