@@ -115,8 +115,9 @@ käyn:
             ' The station's old row is deleted before a new one is added, keeping one row per
             ' station. The station is passed as a parameter, so its text is never parsed as SQL.
             Dim qdf As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pSt Text; delete * from  " & uyt & "  where st= pSt")
-            qdf.Parameters("pSt").Value = roadsection.station2.Text
+            qdf.Parameters("pSt").Value = Trim(roadsection.station2.Text)
             qdf.Execute()
+            qdf.Close()
             rst = db.OpenRecordset("select * from  " & uyt & "  ")
             rst.AddNew()
             rst.Fields("st").Value = Trim(roadsection.station2.Text)
@@ -154,6 +155,7 @@ käyn:
                 rst.Fields("rfspace").Value = .Text
    
                 rst.Update(1, 0)
+                rst.Close()
              
             End With
         End If
@@ -190,6 +192,7 @@ exx:
             qdf.Execute()
         End If
         UpdateRelateTYP(roadsection.TpDes, "Tbasin1", roadsection.station3.Text)
+        roadsection.TpDes.Redraw = True
 
         Exit Sub
 
@@ -207,6 +210,7 @@ exx:
             CreateSectTp(Globalvalue, db)
             Resume
         Else
+            roadsection.TpDes.Redraw = True
             Exit Sub
         End If
 
