@@ -109,6 +109,7 @@ Partial Module ROADS
 err_:
         System.Windows.Forms.Cursor.Current = Cursors.Default
         retVal = 0
+        CreateEdgeSlopes = retVal
     End Function
     Public Sub UpdateTypicalS()
         Dim mySQL As String
@@ -135,11 +136,13 @@ ErrCaption:
             ' the same error repeats.
             Resume
         End If
-        ' Any error code not handled here ends the sub silently, with grid redraw left off.
+        ' Any error code not handled here is reported, and grid redraw is turned back on.
         If Err.Number = 3078 Then
             CreateSectTp(Globalvalue, db)
             Resume
         End If
+        RoadSection.TpStruc.Redraw = True
+        ERH(Err)
     End Sub
     Public Function Fillnums() As Object
         On Error GoTo ERH
