@@ -35,7 +35,7 @@ Partial Module ROADS
         qdRoads.Close()
         ' This returns the cursor to the first road before the loops read rows.
         If Not (rsRoads.RecordCount = 0) Then
-            rsRoads.MoveNext()
+            rsRoads.MoveLast()
             rsRoads.MoveFirst()
         End If
         ' A road's slot block is chosen by its row position in roadslist, not by its key:
@@ -92,12 +92,14 @@ Partial Module ROADS
                 Else
                     GlobalGas = 0
                 End If
+                pointCount = 0
                 If Not IsDBNull(rsRoads.Fields(0).Value) Then
                     ' Points are read in INDEXPUT order. Field 1 is the point id, 2 and 3 are x
                     ' and y, and 4 is the level.
                     qdRoad = db.CreateQueryDef("", "PARAMETERS RoadParam Text ( 255 ); select  * from Centerlines WHERE road=RoadParam ORDER BY INDEXPUT ")
                     qdRoad.Parameters("RoadParam").Value = Trim(rsRoads.Fields(0).Value)
                     rsRoad = qdRoad.OpenRecordset()
+                    If rsRoad.RecordCount > 0 Then rsRoad.MoveLast()
                     qdRoad.Close()
                     qdRoad = Nothing
                     cil(RoadsLayer + (roadNum * Rod_Lr) - Rod_Lr) = True
@@ -108,6 +110,7 @@ Partial Module ROADS
                     If rsRoad.RecordCount <= 1 Then
                         Dxftable(((RoadsLayer + (roadNum * Rod_Lr) - Rod_Lr)))
                         Dxftable(((RoadsLayer + (roadNum * Rod_Lr) - Rod_Lr + 1)))
+                        rsRoad.Close()
                         GoTo 55
                     ElseIf rsRoad.RecordCount > 0 Then
                         rsRoad.MoveFirst()
@@ -139,6 +142,7 @@ Partial Module ROADS
                             End If
                             rsRoad.MoveNext()
                         Next rowIndex
+                        rsRoad.Close()
                     End If
                 End If
                 GetScale(Globalvalue, generalParam, roadScale)
@@ -197,6 +201,7 @@ Partial Module ROADS
                     ' is not raised, and culvert files already started never get their ENDSEC/EOF
                     ' trailer.
                     If drawResult = 3 Then
+                        rsRoads.Close()
                         DrawRoaDxf = 3
                         Exit Function
                     End If
@@ -277,6 +282,7 @@ Partial Module ROADS
 55:
             rsRoads.MoveNext()
         Next roadNum
+        rsRoads.Close()
         ' After the loop roadNum is RecordCount + 1, so this is the last slot of the last road's
         ' block. For example, RoadsLayer = 100, Rod_Lr = 25 and 4 roads give 199. LayersNum is
         ' only raised, never lowered.
