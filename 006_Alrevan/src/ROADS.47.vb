@@ -5,9 +5,11 @@ Partial Module ROADS
         Dim start_index As Short
         Dim end_index As Short
         Try
-            start_index = globalLayersList.FirstOrDefault(Function(x) x.Key = "Centerline1").Value.Index
-            end_index = globalLayersList.FirstOrDefault(Function(x) x.Key = "Roads_Watershed1").Value.Index
+            start_index = globalLayersList("Centerline1").Index
+            end_index = globalLayersList("Roads_Watershed1").Index
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, AppVerName)
+            Exit Sub
 
         End Try
         Dim i As Short = start_index
