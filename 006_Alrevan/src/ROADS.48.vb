@@ -275,5 +275,16 @@ errorhand:
 errorhand:
         VB.Err()
         X = 0
+        Resume closeall
+closeall:
+        On Error Resume Next
+        Rsl.Close()
+        Rsc.Close()
+        c2.Close()
+        C1.Close()
+        a2.Close()
+        A1.Close()
+        L1.Close()
+        L2.Close()
     End Function
 End Module
