@@ -66,7 +66,9 @@ Partial Module ROADS
                 Else
                     RS = db.OpenRecordset("select distinct *  from " & str & " WHERE val(st)='" & Val(RoadSection.station2.Text) & "' ORDER BY INDEXPUT")
                 End If
-                If RS.RecordCount = 0 Then Exit Function
+                If RS.RecordCount = 0 Then RS.Close() : Exit Function
+                RS.MoveLast()
+                RS.MoveFirst()
                 For i = 0 To RS.RecordCount - 1
                     ' A row is filled only when offset or elevation is nonzero or the type field
                     ' equals 41, and INDEXPUT is not 0; other rows get only their cover and wall
@@ -106,14 +108,15 @@ Partial Module ROADS
                                     Case 9 : .Text = ("9-General")
                                 End Select
                             End If
-                            .Col = 5 : If Not IsDBNull(RS.Fields("wallblock").Value) Then
-                                If RS.Fields("wallblock").Value <> "/" Then .text = RS.Fields("wallblock").Value
-                            End If
-
+                            .Col = 5
                             If .row = 41 Then
                                 .Text = ("")
                             Else
                                 .Text = ("0-None")
+                            End If
+
+                            If Not IsDBNull(RS.Fields("wallblock").Value) Then
+                                If RS.Fields("wallblock").Value <> "/" Then .text = RS.Fields("wallblock").Value
                             End If
                         End If
                         ' This check is case-sensitive, unlike the ones above.
@@ -123,6 +126,7 @@ Partial Module ROADS
                     End If
                     RS.MoveNext()
                 Next
+                RS.Close()
             End If
         End With
         Exit Function
@@ -143,6 +147,8 @@ L:
                 db = ws.OpenDatabase(project & ".rod")
                 DbOpen = True
                 Resume
+            Case Else
+                MsgBox(Err.Description, MsgBoxStyle.Critical)
         End Select
     End Function
 
