@@ -23,7 +23,9 @@ Partial Module ROADS
                 qrs = qdf.OpenRecordset
                 qdf.Close()
                 qdf = Nothing
-                If qrs.RecordCount = 0 Then Exit Function
+                If qrs.RecordCount = 0 Then qrs.Close() : Exit Function
+                qrs.MoveLast()
+                qrs.MoveFirst()
                 For ii = 0 To qrs.RecordCount - 1
                     ' A row is written only when field 1 or field 2 is nonzero, or field 3 equals
                     ' 41.
@@ -42,13 +44,16 @@ Partial Module ROADS
                     End If
                     qrs.MoveNext()
                 Next
+                qrs.Close()
             Else
                 qrs = db.OpenRecordset("select distinct * " & _
                 " from " & sSql2 & " WHERE trim(st)='" & Replace(Trim(RoadSection.station3.Text), "'", "''") & "' ORDER BY INDEXPUT")
                 ' If station3 has no rows, station2 is tried before giving up.
-                If qrs.RecordCount = 0 Then qrs = db.OpenRecordset("select distinct * " & _
+                If qrs.RecordCount = 0 Then qrs.Close() : qrs = db.OpenRecordset("select distinct * " & _
                                     " from " & sSql2 & " WHERE trim(st)='" & Replace(Trim(RoadSection.station2.Text), "'", "''") & "' ORDER BY INDEXPUT")
-                If qrs.RecordCount = 0 Then Exit Function
+                If qrs.RecordCount = 0 Then qrs.Close() : Exit Function
+                qrs.MoveLast()
+                qrs.MoveFirst()
                 For ii = 0 To qrs.RecordCount - 1
                     ' For INDEXPUT 0, offset and elevation are not written and only column 3 is
                     ' selected, but the cover columns below still apply.
@@ -110,12 +115,11 @@ Partial Module ROADS
                         If str2 = "Tstructure1" Then
                             .Col = 8
                             If Not IsDBNull(qrs.Fields("Layer").Value) Then .Text = qrs.Fields("Layer").Value
-                        Else
-                            .Text = ""
                         End If
                     End If
                     qrs.MoveNext()
                 Next
+                qrs.Close()
             End If
         End With
         Exit Function
