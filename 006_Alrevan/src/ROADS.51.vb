@@ -49,16 +49,18 @@ Partial Module ROADS
         str1 = Globalvalue & str2
         ' Rows with a blank offset are deleted from the table itself, not just skipped, so loading
         ' a station also changes the database.
-        db.Execute("delete * from " & str1 & " WHERE offset=NULL ;")
+        db.Execute("delete * from " & str1 & " WHERE offset IS NULL ;")
         db.Execute("delete * from " & str1 & " WHERE offset='' ;")
         ' With language 2 the station is matched as trimmed text, with quotes doubled. Otherwise
         ' st and the station box are both compared by their numeric value.
         If language = 2 Then
-            rs = db.openrecordset("select distinct *  from " & str1 & " WHERE trim(st)='" & Replace(Trim(RoadSection.station2.Text), "'", "''") & "'  and indexput <=41 ORDER BY INDEXPUT")
+            rs = db.openrecordset("select distinct *  from " & str1 & " WHERE trim(st)='" & Replace(Trim(ConvertPoint(RoadSection.station2.Text)), "'", "''") & "'  and indexput <=41 ORDER BY INDEXPUT")
         Else
             rs = db.openrecordset("select distinct *  from " & str1 & " WHERE val(st)='" & Val(RoadSection.station2.Text) & "'  and indexput <=41 ORDER BY INDEXPUT")
         End If
         If rs.RecordCount <> 0 Then
+            rs.MoveLast()
+            rs.MoveFirst()
             prox = rs.RecordCount
             ' ReDim(n) gives indexes 0 to n. Only 1 to n are filled, and index 0 stays unused.
             ReDim proxre(prox)
@@ -117,6 +119,8 @@ Partial Module ROADS
             rs = db.openrecordset("select distinct *  from " & str1 & " WHERE val(st)='" & Val(RoadSection.station2.Text) & "' and indexput >=41 ORDER BY INDEXPUT DESC")
         End If
         If rs.RecordCount <> 0 Then
+            rs.MoveLast()
+            rs.MoveFirst()
             numst = rs.RecordCount
             ReDim rere(numst)
             ReDim refe(numst)
@@ -128,7 +132,7 @@ Partial Module ROADS
                 If language = 2 Then
                     If Not IsDBNull(rs.Fields("offset").Value) And Not IsDBNull(rs.Fields("Elevation").Value) Then
                         rere(numst2) = makeC(MyCsng(ConvertPoint(rs.Fields("offset").Value)))
-                        refe(numst2) = makeC(MyCsng(rs.Fields("Elevation").Value) - Val(RoadSection.Elevation1.Text))
+                        refe(numst2) = makeC(MyCsng(rs.Fields("Elevation").Value) - MyCsng(ConvertPoint(RoadSection.Elevation1.Text)))
                     End If
                 Else
                     If Not IsDBNull(rs.Fields("offset").Value) And Not IsDBNull(rs.Fields("Elevation").Value) Then
@@ -156,6 +160,8 @@ Partial Module ROADS
                 j = j + 1
             Next
         End If
+        rs.Close()
+        rs = Nothing
         ' With no rows on either side, the grid is left as it was.
         If cou = 0 And j = 0 Then
             Exit Function
@@ -341,6 +347,8 @@ mistake:
             Case 9
 
         End Select
+        If Not rs Is Nothing Then rs.Close()
+        ob1.Redraw = True
         Cursor.Current = Cursors.Default
         Exit Function
     End Function
