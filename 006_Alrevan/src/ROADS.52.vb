@@ -25,7 +25,7 @@ Partial Module ROADS
                             ' neighbour. For example, with h(nn)=102.5, neighbour 101.9 and
                             ' elevation 100, (102.5-100)-(101.9-100) gives 0.6.
                             Hconver = makeC(h(nn)) - ConvertPoint(RoadSection.Elevation1.Text) - _
-                            (makeC(h(i - 1)) - RoadSection.Elevation1.Text)
+                            (makeC(h(i - 1)) - ConvertPoint(RoadSection.Elevation1.Text))
                         End If
                         Exit For
                     End If
@@ -80,6 +80,7 @@ Partial Module ROADS
             .Fields!EWELER.Value = Dev.RdelopH2
             .Update()
         End With
+        rsib.Close()
 
 L01:
         Exit Sub
@@ -113,8 +114,8 @@ L0:
                 If nn = 40 Then
                     Hconver2 = MyCsng(h(nn)) - MyCsng(SecData.deselev)
                 Else
-                    For i = nn To -1
-                        If h(i + 1) <> 0 Or i + 1 = 0 Then
+                    For i = nn To UBound(h) - 1
+                        If h(i + 1) <> 0 Or i + 1 = UBound(h) Then
                             If MyCsng(h(i + 1)) = 0 Then
                                 Hconver2 = MyCsng(h(nn)) - MyCsng(SecData.deselev)
                             Else
@@ -143,8 +144,8 @@ L0:
                     If nn = 40 Then
                         Hconver2 = MyCsng(h(nn)) - MyCsng(SecData.deselev)
                     Else
-                        For i = nn To -1
-                            If h(i + 1) <> 0 Or i + 1 = 0 Then
+                        For i = nn To UBound(h) - 1
+                            If h(i + 1) <> 0 Or i + 1 = UBound(h) Then
                                 If MyCsng(h(i + 1)) = 0 Then
                                     Hconver2 = MyCsng(h(nn)) - MyCsng(SecData.deselev)
                                 Else
@@ -179,9 +180,9 @@ L0:
                     ' Index 40 returns its raw height with no neighbour subtracted.
                     Hconvern = MyCsng(h(nn))
                 Else
-                    For i = nn To -1
+                    For i = nn To UBound(h) - 1
 
-                        If h(i + 1) <> 0 Or i + 1 = 0 Then
+                        If h(i + 1) <> 0 Or i + 1 = UBound(h) Then
                             Hconvern = MyCsng(h(nn)) - MyCsng(h(i + 1))
 
                             Exit For
@@ -286,8 +287,11 @@ L0:
                 rsib.Fields!slpfr.Value = .Text
                 rsib.Update()
             End With
+            rsib.Close()
         End If
 L01:
+        RoadSection.Beside1.row = old_Renamed
+        RoadSection.Beside1.col = OldCol
         RoadSection.Beside1.Redraw = True
         Exit Sub
 L0:
