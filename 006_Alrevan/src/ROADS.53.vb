@@ -23,6 +23,7 @@ Partial Module ROADS
         ' same string form to match. Only the first returned row is read.
         rs = db.OpenRecordset("select DISTINCT * from  " & tb & " WHERE ST='" & st & "'; ")
         If rs.RecordCount = 0 Then
+            rs.Close()
             Exit Sub
         End If
 
@@ -109,6 +110,7 @@ Partial Module ROADS
             word = ""
         End If
 
+        rs.Close()
         Exit Sub
 ' Any failing read or conversion is logged, and execution resumes at the following statement. A
 ' single bad field does not stop the rest from loading.
@@ -196,6 +198,7 @@ L1:
         ' Redraw must be restored here because this exit bypasses the end of the sub.
         If rs.RecordCount = 0 Then
             RoadSection.Beside1.Redraw = True
+            rs.Close()
             Exit Sub
         End If
 
@@ -320,7 +323,7 @@ L1:
             End If
             .col = 2
             If Not IsDbNull(rs.Fields("wfr").Value) Then
-                If Not IsDBNull(rs.Fields("distcl").Value) Then
+                If Not IsDBNull(rs.Fields("wfr").Value) Then
                     word = rs.Fields("wfr").Value
                     If word <> "" Then .Text = GlobalStringFunctions.makestring(word, False)
                     word = ""
@@ -349,10 +352,12 @@ L1:
 
         RoadSection.Beside1.Redraw = True
 
+        rs.Close()
         Exit Sub
 ' Redraw is restored before resuming, so an error mid-fill still lets the grid repaint. Cells
 ' already written keep their values.
 L0:
+        Logger.LogInfo("beside grid err " & Err.Description)
         RoadSection.Beside1.Redraw = True
         Resume Next
 
