@@ -12,7 +12,7 @@ Partial Module ROADS
         ' Shortcut: with Save1 set, the same road and project as the last saved load, and more
         ' than one point, it returns True without querying, so the caller's arrays must still hold
         ' that earlier load.
-        If Save1 And ck = Globalvalue And nIP > 1 And cl = trueproject Then
+        If Save1 And ck = If(roadind = "", GlobalVAL, roadind) And nIP > 1 And cl = trueproject Then
             GEtRoadData = True
             Exit Function
         End If
@@ -35,15 +35,18 @@ Partial Module ROADS
         sqlwor = Nothing
         If Rslt.RecordCount = 0 Then
             GEtRoadData = False
+            Rslt.Close()
             Exit Function
         Else
             ' The cache keys are recorded only when Save1 is set and the query returned rows.
             If Save1 Then
                 cl = trueproject
-                ck = Globalvalue
+                ck = If(roadind = "", GlobalVAL, roadind)
             End If
         End If
         ' Arrays are 1-based. Index 0 is allocated but never filled.
+        Rslt.MoveLast()
+        Rslt.MoveFirst()
         ReDim ip(Rslt.RecordCount)
         ReDim X(Rslt.RecordCount)
         ReDim Y(Rslt.RecordCount)
@@ -102,6 +105,12 @@ Partial Module ROADS
                     Rslt.MoveNext()
                     If Rslt.EOF Then Exit For
                     findx = findx + 1
+                Else
+                    Rslt.MoveNext()
+                    If Rslt.EOF Then
+                        findx = findx - 1
+                        Exit For
+                    End If
                 End If
             Next k
         End If
@@ -116,12 +125,14 @@ Partial Module ROADS
         End If
         Exit Function
 errorhandler:
-        ' Every error, 3080 included, resumes at the next statement, so a field that fails to read
-        ' leaves its array element at zero.
+        ' Error 3080, and 3265 (no clot or clotout field in a table made before AddToDBClot), resume
+        ' at the next statement. Any other error returns False.
         Select Case Err.Number
-            Case 3080
+            Case 3080, 3265
                 Resume Next
             Case Else
+                GEtRoadData = False
+                Exit Function
 
         End Select
         Resume Next
@@ -148,6 +159,10 @@ errorhandler:
 		sqlwor.Close()
 		sqlwor = Nothing
 		
+		If Not Rslt.EOF Then
+			Rslt.MoveLast()
+			Rslt.MoveFirst()
+		End If
 		ReDim lh(Rslt.RecordCount)
 		ReDim h(Rslt.RecordCount)
 		ReDim r(Rslt.RecordCount)
@@ -162,6 +177,12 @@ errorhandler:
                 Rslt.MoveNext()
                 If Rslt.EOF Then Exit For
                 findx = findx + 1
+            Else
+                Rslt.MoveNext()
+                If Rslt.EOF Then
+                    findx = findx - 1
+                    Exit For
+                End If
             End If
         Next i
         nIP = findx
@@ -169,16 +190,16 @@ errorhandler:
         ' Fewer than two points are reported as none.
         If nIP <= 1 Then
             nIP = 0
-            Rslt.Close()
-            Rslt = Nothing
         End If
+        Rslt.Close()
+        Rslt = Nothing
         Exit Function
 errorhandler:
-        ' All errors are swallowed. nIP keeps whatever value it last had, 0 if the loop was never
-        ' reached.
+        ' All errors are swallowed and nIP is set to 0.
         Select Case Err.Number
             Case Else
                 errFlag = 0
+                nIP = 0
         End Select
     End Function
 
@@ -289,6 +310,7 @@ errorhandler:
             AddNewSection(kk6, arrstation, arrheight, kk5, rs)
 
             ' Reopened so the rows just added are read from the start.
+            rs1.Close()
             rs1 = db.OpenRecordset(Globalvalue & "names")
             If rs1.RecordCount <> 0 Then rs1.MoveFirst()
 
@@ -318,6 +340,7 @@ errorhandler:
             rs.Close()
             rs = Nothing
             rs2 = db.OpenRecordset("roadslist", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            rs2.MoveLast()
             rs2.MoveFirst()
             ' Positions rs2 on the roadslist row of the road selected on the form, whose fields 3
             ' and 4 get the limits.
@@ -352,6 +375,11 @@ errorhandler:
             rs2 = Nothing
             RoadSection.Right5.Text = minX
             RoadSection.Left5.Text = maxX
+        Else
+            rs1.Close()
+            rs1 = Nothing
+            rs.Close()
+            rs = Nothing
         End If
         Exit Function
 errorhandler:
