@@ -135,15 +135,17 @@ Partial Module ROADS
         ' MoveFirst on an empty DAO recordset raises an error, so it only runs when records exist.
         If recSect.RecordCount <> 0 Then recSect.MoveFirst()
 
-        db.Execute("delete  * FROM " & NewSectName & " where indexput=Null or offset=Null ;", Missing.Value)
+        db.Execute("delete  * FROM " & NewSectName & " where indexput is Null or offset is Null ;", Missing.Value)
         NewRecSect = db.OpenRecordset("SELECT  * FROM " & _
                    NewSectName & " where trim(st)='" & Trim(Replace(recSect.Fields("st").Value, "'", "''")) & "' order by indexput  ;",
                    DAO.RecordsetTypeEnum.dbOpenDynaset, Missing.Value, Missing.Value)
 
         ' The first station's target section has a single row with INDEXPUT 1, so nothing is
         ' interpolated.
+        If NewRecSect.RecordCount <> 0 Then NewRecSect.MoveLast()
         If NewRecSect.RecordCount = 1 Then
             If CShort(NewRecSect.Fields("INDEXPUT").Value) = 1 Then
+                recSect.Close() : NewRecSect.Close()
                 Exit Function
             End If
         End If
@@ -156,6 +158,7 @@ Partial Module ROADS
         ' counts the stations skipped on the way. j starts as Nothing, which adds as 0, and the
         ' search stops after 7000 tries.
         While (NewRecSect.RecordCount = 0 And recSect.EOF = False) And recSect.RecordCount <> 0
+            NewRecSect.Close()
             NewRecSect = db.OpenRecordset("SELECT   * FROM  " & _
             NewSectName & "  where trim(st)='" & Trim(Replace(recSect.Fields("st").Value, "'", "''")) & "'" & " " & _
             " order by indexput ",
@@ -167,12 +170,14 @@ Partial Module ROADS
 
             j = j + 1
             If j = 7000 Then
+                recSect.Close() : NewRecSect.Close()
                 Exit Function
             End If
 
         End While
         ' No station has a stored section, so there is nothing to interpolate from.
         If NewRecSect.RecordCount = 0 Then
+            recSect.Close() : NewRecSect.Close()
             Exit Function
         End If
         indexSect = 1
@@ -192,7 +197,12 @@ Partial Module ROADS
         percent = My.Forms.ew.ProgressBar.Value
         ' The station loop adds 20 percentage points to the bar in total. For example, 40 stations
         ' give 0.5 per station.
-        If recSect.RecordCount <> 0 Then inc = 20 / recSect.RecordCount
+        If recSect.RecordCount <> 0 Then
+            Dim bm As Object = recSect.Bookmark
+            recSect.MoveLast()
+            inc = 20 / recSect.RecordCount
+            recSect.Bookmark = bm
+        End If
         SectArray(Globalvalue, sCodes1, sValues1, scount1, True)
         ' Only numeric station names are read, ordered by csng(st), so 20 sorts before 100. Each
         ' station's rows are therefore contiguous, which the grouping below relies on.
@@ -250,6 +260,7 @@ Partial Module ROADS
             End If
             rsect.MoveNext()
         End While
+        rsect.Close()
 
         While recSect.EOF = False
             recSect.MoveNext()
@@ -331,6 +342,8 @@ Partial Module ROADS
 
                                 For bIndex = 0 To basinSects - 1
                                     NewSect = CSng(basina(bIndex))
+                                    Array.Clear(OrgRSection1, 0, OrgRSection1.Length)
+                                    Array.Clear(OrgLSection1, 0, OrgLSection1.Length)
                                     RoadLayout.polateSectD(gridH, Section, OrgLSection, ederOrgLSection, cent, Section2, OrgRSection, ederOrgRSection, NewSect, OrgLSection1, OrgRSection1, gridSlope2, down, errors1, up, errors123456, Codes, errors12345689)
 
                                     InterGetExist(exist, Centerx, Centery, NewSect, onlyoneSection(lyList(bIndex), 1), OrgLSection1, OrgRSection1, OrgCentx, OrgCenty)
@@ -400,6 +413,9 @@ Partial Module ROADS
                                     End If
 
                                     InterFill(gridH, Section, OrgLSection, ederOrgLSection, NewSect, OrgCentx, OrgCenty, gridSlope2, recSect, NewRecSect, tbl, onlyoneSection(lyList(bIndex), 1), errors1, errors, errors11, errors123456, errors12345689, False, False)
+
+                                    Array.Clear(OrgCentx, 0, OrgCentx.Length)
+                                    Array.Clear(OrgCenty, 0, OrgCenty.Length)
 
                                 Next
 
@@ -495,7 +511,7 @@ Partial Module ROADS
 
                                     ' The display is redrawn when the station just written is the
                                     ' row selected in the list.
-                                    If recSect.Fields("INDEXPUT").Value = My.Forms.RoadSection.SectionsList.Row Then
+                                    If CInt(lyList(bIndex)) = My.Forms.RoadSection.SectionsList.Row Then
                                         Call My.Forms.RoadSection.SectionsList_ClickEvent(Nothing, New System.EventArgs)
                                     End If
 
