@@ -53,9 +53,11 @@ Partial Module ROADS
                 rs.MoveNext()
             End While
         End If
+        rs.Close()
         Exit Function
 means:
         Err()
+        If Not rs Is Nothing Then rs.Close()
     End Function
     Public Function MakeCurrent2( _
     ByRef rs3 As SectionDes3, _
@@ -193,6 +195,7 @@ means:
         With rs3
             ' St1 is taken from the first record, so every record in rs3 is expected to share that
             ' station.
+            If .RecordCount = 0 Then Exit Function
             .MoveFirst()
             St1 = .Fields("st").Value
             If .RecordCount <> 0 And Not .EOF Then
