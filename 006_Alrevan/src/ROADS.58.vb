@@ -120,7 +120,7 @@ Partial Module ROADS
                 For d0 = 1 To NumOfRoads
                     'ελεγχος αν υπαρχει ράμπα
                     RampSLines(strsect(d0), 1, tlines, n5, zz)
-                    If zz Then Exit Sub
+                    If zz Then FileClose(3) : Exit Sub
                     If RampSect3(tlines, n5, xstart, ystart, xend, yend, roadL, zyl, bz, nzy, 0) Then
                         Dim r1 As RoadEXTRAC.Rline
                         r1 = tlines(1)
@@ -198,6 +198,7 @@ Partial Module ROADS
                 Dim kz, pl As Integer
                 kz = CInt(flen(1) * 100)
                 z = tfl(1)
+                qq = 0
                 For j = 2 To ff
                     pl = CInt(flen(j) * 100)
                     g = tfl(j)
@@ -481,7 +482,7 @@ Partial Module ROADS
         Exit Sub
 err_:
         d = 0
-        Resume
+        FileClose(3)
     End Sub
 
 End Module
