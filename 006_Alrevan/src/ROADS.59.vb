@@ -148,11 +148,15 @@ Partial Module ROADS
         Exit Function
 
 errorhandler:
-        ' A type mismatch resumes at the next statement. Any other error leaves the function with
-        ' the record work done so far.
+        ' A type mismatch resumes at the next statement. Any other error cancels the pending
+        ' record edit or add and is passed to the caller.
         If Err.Number = 13 Then
             Resume Next
         End If
+        Dim ex As Exception = Err.GetException()
+        If Not Rs Is Nothing AndAlso Rs.EditMode <> DAO.EditModeEnum.dbEditNone Then Rs.CancelUpdate()
+        If Not rs3 Is Nothing AndAlso rs3.EditMode <> DAO.EditModeEnum.dbEditNone Then rs3.CancelUpdate()
+        Throw ex
     End Function
     Function InterGetExist(ByRef Exist As Section(), ByRef xg As Single(), ByRef g As Single(),
         ByRef st As Single, ByRef RealH As Single, ByRef xh As Single(), ByRef h As Single(),

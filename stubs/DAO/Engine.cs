@@ -15,6 +15,7 @@ namespace DAO
     public enum DataTypeEnum { dbBoolean = 1, dbInteger = 3, dbLong = 4, dbSingle = 6, dbDouble = 7, dbText = 10, dbMemo = 12 }
     public enum RecordsetTypeEnum { dbOpenTable = 1, dbOpenDynaset = 2, dbOpenSnapshot = 4 }
     public enum UpdateTypeEnum { dbUpdateRegular = 1 }
+    public enum EditModeEnum { dbEditNone = 0, dbEditInProgress = 1, dbEditAdd = 2 }
     public enum DatabaseTypeEnum { dbVersion30 = 32 }
     public enum FieldAttributeEnum { dbAutoIncrField = 16 }
 

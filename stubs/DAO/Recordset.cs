@@ -185,6 +185,7 @@ namespace DAO
         }
 
         public void CancelUpdate() => buf = null;
+        public EditModeEnum EditMode => buf == null ? EditModeEnum.dbEditNone : adding ? EditModeEnum.dbEditAdd : EditModeEnum.dbEditInProgress;
 
         public void Delete()
         {
