@@ -79,7 +79,7 @@ Public Class RoadsTests
 
     ''' <summary>
     ''' Makes the CAD stand-in's drawing hold only the entities given ("L x1 y1 x2 y2 [layer]" lines,
-    ''' "A xc yc r a0 a1" arcs in degrees, "I x y" a point's block, "P layer x1 y1 x2 y2 ..." a closed
+    ''' "A xc yc r a0 a1" arcs in degrees, "C xc yc r" circles, "I x y" a point's block, "P layer x1 y1 x2 y2 ..." a closed
     ''' polyline, split by "|") and queues the answers ("x,y" a pick, else typed text).
     ''' </summary>
     Private Shared Sub Draw(ByVal entities As String, ByVal answers As String)
@@ -91,8 +91,9 @@ Public Class RoadsTests
         For Each e As String() In entities.Split("|"c).Select(Function(t) t.Split(" "c))
             g.AddRange(If(e(0) = "L", {"0", "LINE", "8", If(e.Length > 5, e(5), "0"), "10", e(1), "20", e(2), "11", e(3), "21", e(4)},
                        If(e(0) = "A", {"0", "ARC", "8", "0", "10", e(1), "20", e(2), "40", e(3), "50", e(4), "51", e(5)},
+                       If(e(0) = "C", {"0", "CIRCLE", "8", "0", "10", e(1), "20", e(2), "40", e(3)},
                        If(e(0) = "I", {"0", "INSERT", "8", "0", "2", "PT", "10", e(1), "20", e(2)},
-                          {"0", "LWPOLYLINE", "8", e(1), "70", "1"}.Concat(e.Skip(2).SelectMany(Function(v, i) {If(i Mod 2 = 0, "10", "20"), v})).ToArray()))))
+                          {"0", "LWPOLYLINE", "8", e(1), "70", "1"}.Concat(e.Skip(2).SelectMany(Function(v, i) {If(i Mod 2 = 0, "10", "20"), v})).ToArray())))))
         Next
         File.WriteAllLines(dxf, g.Concat({"0", "ENDSEC", "0", "EOF"}))
         doc.Import(dxf, New Double(2) {}, 1.0)
@@ -138,6 +139,7 @@ Public Class RoadsTests
     <InlineData(723, "L 0 0 50 0", "25,0|80,60|40", "ARC 50 40 40 270 33.69")>
     <InlineData(724, "A 0 0 100 200 300|A 30 0 50 0 360", "-50,-86.6|80,1|A", "ARC 0 0 100 200 299.05; POLYLINE 48.56 -87.42 -12.77 25.9; ARC 30 0 50 148.81 0")>
     <InlineData(732, "L 0 0 100 0|A 150 46 45 270 360", "50,0|195,46", "POLYLINE 0 0 133.6 0; POLYLINE 133.6 0 166.11 3.98; ARC 150 46 45 290.97 0")>
+    <InlineData(732, "L 0 0 100 0|C 150 46 45", "50,0|195,46", "POLYLINE 0 0 133.6 0; POLYLINE 133.6 0 166.11 3.98; ARC 150 46 45 290.97 0")>
     <InlineData(733, "A 0 0 50 180 270|A 200 0 50 180 270", "-50,1|150,1", "ARC 0 150 200 270 323.13")>
     Public Sub ToolFitsTheHandComputedSegments(ByVal id As Integer, ByVal entities As String, ByVal answers As String, ByVal expected As String)
         Session.Run(Sub()

@@ -287,7 +287,7 @@ nextobj:
                     ArcObj.r = obj1.Radius
                 Case UCase("circle")
                     ArcObj.ain = 0
-                    ArcObj.aout = 6.28
+                    ArcObj.aout = 2 * Math.PI
                     ArcObj.xc = obj1.center.X
                     ArcObj.yc = obj1.center.Y
                     ArcObj.r = obj1.Radius
@@ -381,7 +381,7 @@ nextobj:
                 Case UCase("acdbcircle")
                     pt1 = obj1.center
                     ArcObj.ain = 0
-                    ArcObj.aout = 6.28
+                    ArcObj.aout = 2 * Math.PI
                     ArcObj.xc = pt1(0)
                     ArcObj.yc = pt1(1)
                     ArcObj.r = obj1.Radius
@@ -404,13 +404,13 @@ nextobj:
 errH:
         Select Case Err.Number
             Case -2147352567
-                If GetAsyncKeyState(Keys.Escape) > 0 Then
+                If GetAsyncKeyState(Keys.Escape) <> 0 Then
                     HorzSegmentSelect = "exit"
                     Call printstatus("<Cancel>", -1)
                     Cursor.Current = Cursors.Default
                     Exit Function
                 Else
-                    Resume
+                    Resume Next
                 End If
             Case 91
                 Resume Next
