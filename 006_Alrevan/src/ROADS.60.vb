@@ -34,8 +34,10 @@ Partial Module ROADS
             rs = db.OpenRecordset("SELECT  * FROM  " & str3 & "  where val(st)='" & CStr(Val(CStr(St5))) & "' order by indexput", DAO.RecordsetTypeEnum.dbOpenDynaset)
         End If
         If rs.RecordCount = 0 Then
+            rs.Close()
             Exit Function
         Else
+            rs.MoveLast()
             rs.MoveFirst()
             Dim rs1 As Recordset
             rs1 = rs
@@ -189,6 +191,7 @@ Partial Module ROADS
 
             ' Only drops this reference; rs still refers to the same recordset.
             rs1 = Nothing
+            rs.Close()
         End If
         Exit Function
 ErrorHandler:
