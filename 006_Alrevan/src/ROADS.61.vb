@@ -207,7 +207,7 @@ error_renamed:
                     ' n moves past the matched B entry, so the next A element resumes scanning B
                     ' there.
                     n = i
-                    t = j
+                    t = j + 1
                     Exit For
                 Else
                     ReDim Preserve c(k)
@@ -224,7 +224,7 @@ error_renamed:
             Next i
         Next j
         'lw elhala elanya el next a3lya tbke.
-        If j - 1 = UBound(A) And CSng(B(i - 2).st) > CSng(A(t).st) Then
+        If t > UBound(A) Then
             ' The rest of B is appended as frozen entries.
             For n = i To UBound(B)
                 ReDim Preserve c(k)
@@ -237,7 +237,7 @@ error_renamed:
             Next n
         Else
             'ya3ny lw spot el B alya
-            If CSng(B(i - 2).st) <= CSng(A(t).st) Then
+            If t <= UBound(A) Then
                 ' The rest of A is appended as entries that are not frozen.
                 For j = t To UBound(A)
                     k = k + 1
@@ -320,6 +320,10 @@ error_renamed:
             Else
                 tab = Road & "structure1"
             End If
+            If Not rst Is Nothing Then
+                rst.Close()
+                rst = Nothing
+            End If
             rst = db.OpenRecordset("select distinct st from " & tab, DAO.RecordsetTypeEnum.dbOpenDynaset)
             If rst.RecordCount > 0 Then
                 ' DAO fills RecordCount for a dynaset only after moving to the last record, so
@@ -361,6 +365,7 @@ error_renamed:
 
         Exit Sub
 error_renamed:
+        If Not rst Is Nothing Then rst.Close()
         Err.Raise(Err.Number)
 
     End Sub
