@@ -53,8 +53,8 @@ Partial Module ROADS
         W19 = 1
 
         Dim tbl As TableDef
-        If db.TableDefs(Globalvalue & "STRUCTURE1").Fields.Count < 7 Then
-            tbl = db.TableDefs(Globalvalue & "STRUCTURE1")
+        If db.TableDefs(pref & "STRUCTURE1").Fields.Count < 7 Then
+            tbl = db.TableDefs(pref & "STRUCTURE1")
             tbl.Fields.Append(tbl.CreateField("layers", DAO.DataTypeEnum.dbText))
             tbl = Nothing
         End If
@@ -66,22 +66,22 @@ Partial Module ROADS
         Ly = db.OpenRecordset("SELECT * FROM  " & pref & "STRUCTURE1 where isNumeric(st)=true  ORDER BY csng(st) asc")
 
         If Ly.RecordCount <> 0 Then
-            Ly.MoveNext()
+            Ly.MoveLast()
             Ly.MoveFirst()
         End If
         If lbasin.RecordCount <> 0 Then
-            lbasin.MoveNext()
+            lbasin.MoveLast()
             lbasin.MoveFirst()
         End If
         If Lexist.RecordCount <> 0 Then
-            Lexist.MoveNext()
+            Lexist.MoveLast()
             Lexist.MoveFirst()
         End If
 
         oldval = 0
         i = 0
         If Lst.RecordCount <> 0 Then
-            Lst.MoveNext()
+            Lst.MoveLast()
             Lst.MoveFirst()
         End If
 
@@ -97,7 +97,7 @@ Partial Module ROADS
             End If
         End If
 
-        ' ReDim n gives n+1 elements. The loops below read up to index lhtach inclusive, and
+        ' ReDim n gives n+1 elements. The loops below read only the filled indices, and
         ' entries with Elevation 0 add no points.
         ReDim table(Lexist.RecordCount)
         ReDim table2(lbasin.RecordCount)
@@ -144,7 +144,7 @@ Partial Module ROADS
             End If
             table3(shtach).INDEXPUT = CShort(Ly.Fields("INDEXPUT").Value)
             ' An empty offset is stored as -5000 instead of a number.
-            If Ly.Fields("offset").Value = "" Then
+            If IsDBNull(Ly.Fields("offset").Value) OrElse Ly.Fields("offset").Value = "" Then
                 table3(shtach).offset = -5000
             Else
                 table3(shtach).offset = CSng(Ly.Fields("offset").Value)
@@ -176,7 +176,7 @@ Partial Module ROADS
             ' The sentinel differs from any real station, so the first row always opens section 0.
             st = -999999
             If yesR = False Then
-                For ind = 0 To lhtach
+                For ind = 0 To lhtach - 1
                     With table(ind)
 
                         ' Rows arrive sorted by st, so each new st value starts the next section.
@@ -214,7 +214,7 @@ Partial Module ROADS
             pk = -1
             st = -999999
             If yesR = False Then
-                For ind = 0 To rhtach
+                For ind = 0 To rhtach - 1
                     With table2(ind)
 
                         If st <> .st Then
@@ -251,7 +251,7 @@ Partial Module ROADS
             pk = -1
             st = -999999
             If yesR = False Then
-                For ind = 0 To shtach
+                For ind = 0 To shtach - 1
                     With table3(ind)
 
                         If st <> .st Then
@@ -310,17 +310,20 @@ Partial Module ROADS
         Lst = Nothing
 
         Dim qdRoad As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS [pRoad] Text ( 255 ); select distinct * from Roadslist where road=[pRoad]")
-        qdRoad.Parameters("pRoad").Value = ets
+        qdRoad.Parameters("pRoad").Value = pref
         Lexist = qdRoad.OpenRecordset()
         ' Only element 0 carries the road name.
         kiam(0).RoadName = Lexist.Fields("RoadName").Value
         metuch(0).RoadName = Lexist.Fields("RoadName").Value
         Struc(0).RoadName = Lexist.Fields("RoadName").Value
+        Lexist.Close()
+        qdRoad.Close()
+        Lexist = Nothing
         Dim s_ As Boolean
         ' Compares stations only when both arrays have more than one element. The first mismatch
         ' at the same index calls SortStrucDes to realign them.
         If UBound(metuch) <> 0 And UBound(Struc) <> 0 Then
-            For countStr = 0 To UBound(Struc)
+            For countStr = 0 To Math.Min(UBound(Struc), UBound(metuch))
                 If Struc(countStr).st <> metuch(countStr).st Then
                     s_ = True : Exit For
                 End If
@@ -338,6 +341,10 @@ err_:
             Case Else
         End Select
         code = 0
+        If Not Lexist Is Nothing Then Lexist.Close()
+        If Not lbasin Is Nothing Then lbasin.Close()
+        If Not Ly Is Nothing Then Ly.Close()
+        If Not Lst Is Nothing Then Lst.Close()
         Exit Function
 
     End Function
@@ -386,7 +393,7 @@ err_:
         lnstapk = 0
         rnstapk = 0
         If rs.RecordCount <> 0 Then
-            rs.MoveNext()
+            rs.MoveLast()
             rs.MoveFirst()
             ReDim Ld(rs.RecordCount)
             ReDim INVERT(rs.RecordCount)
@@ -404,10 +411,9 @@ err_:
                 rs.MoveNext()
             Next i
             getDataditchR2 = True
-            ' A trailing -5000 station is dropped. Slot RecordCount holds the last station only
-            ' when no row was skipped.
-            If Ld(rs.RecordCount) = -5000 Then
-                Ld(rs.RecordCount) = 0
+            ' A trailing -5000 station is dropped. Slot num holds the last station.
+            If Ld(num) = -5000 Then
+                Ld(num) = 0
                 num = num - 1
             End If
             ' num+1 elements keep index 0 unused and indices 1 to num filled.
@@ -416,6 +422,8 @@ err_:
             getDataditchR2 = False
 
         End If
+        rs.Close()
+        qdRoad.Close()
         Exit Function
 ey:
         ' On error 91 or 9, the arrays are grown to 20 slots past num and the failing statement is
