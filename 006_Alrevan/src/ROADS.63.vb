@@ -15,6 +15,10 @@ Partial Module ROADS
         ncc = Vvar.OpenRecordset
         Vvar.Close()
         Vvar = Nothing
+        If Not ncc.EOF Then
+            ncc.MoveLast()
+            ncc.MoveFirst()
+        End If
 
         ' Index 0 is left unused; profile points are stored from index 1.
         Dim CHP(ncc.RecordCount) As Single
@@ -29,6 +33,12 @@ Partial Module ROADS
                 ncc.MoveNext()
                 If ncc.EOF = True Then Exit For
                 intindex = intindex + 1
+            Else
+                ncc.MoveNext()
+                If ncc.EOF = True Then
+                    intindex = intindex - 1
+                    Exit For
+                End If
             End If
         Next
         ' stream is the number of points passed to OnLong2; with one point or fewer it is forced
@@ -36,9 +46,9 @@ Partial Module ROADS
         Dim stream As Short = intindex
         If stream <= 1 Then
             stream = 0
-            ncc.Close()
-            ncc = Nothing
         End If
+        ncc.Close()
+        ncc = Nothing
         With RoadSection.SectionsList
             .col = 2
             Dim Ss As Single
@@ -133,7 +143,7 @@ Kk:
                     Else
                         tangintB = True
                     End If
-                    If (tangintA = False) Or (tangintB = False) Then SORTRIGHT(Ob2, RR + 1)
+                    If (tangintA = False) Or (tangintB = False) Then SORTRIGHT(Ob2, RR)
                     Exit Function
                 Case 3 'right 2
                     SORTLEFT(Ob2, RR)
