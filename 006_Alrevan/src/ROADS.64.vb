@@ -198,7 +198,7 @@ ErrHandler:
 
                 If kiam5(ni).Cover(j) = 7 Or kiam5(ni).Cover(j) = 8 Then
                     If kiam5(ni).Elev(j) <> 0 Then
-                        OnSect(kiam5(ni).offset, kiam5(ni).Elev, PortVal(metuch5(ni).offset(j)), elev1, 0)
+                        OnSect(kiam5(ni).offset, kiam5(ni).Elev, PortVal(kiam5(ni).offset(j)), elev1, 0)
                         dz = PortVal(kiam5(ni).Elev(j)) - elev1
                         If (dz > 0 And kiam5(ni).Cover(j) = 7) Or (dz < 0 And kiam5(ni).Cover(j) = 8) Then
                             kiam5(ni).Elev(j) = 0
@@ -227,11 +227,12 @@ ErrHandler:
         Mid(heskemS.Value, 1, 10) = CStr(nwallA)
         Mid(heskemS.Value, 11, 10) = CStr(nwallB)
         ' Quotes in the road name are doubled so the SQL literal stays intact. Any error here
-        ' leaves the function silently.
+        ' is passed on to the caller.
         db.Execute("update roadslist set roadslist.wallinfo2 ='" & Mid(heskemS.Value, 1, 20) & "'" & " where road='" & Replace(SpecialValue, "'", "''") & "' ;")
 
         Exit Function
 3000:
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
 
