@@ -22,7 +22,8 @@ Partial Module ROADS
         Dim dh3 As Single
 
         On Error GoTo errors5
-        ' Flag stays 1 unless no rows match the station. Callers test it for an empty section.
+        ' Flag stays 1 unless no rows match the station or an error other than 3080 occurs.
+        ' Callers test it for an empty section.
         Flag = 1
         ' The output arrays are cleared first, so slots not named by any row read as zero instead
         ' of keeping the previous station's points.
@@ -59,6 +60,7 @@ Partial Module ROADS
         Dim dTOP As Object
         If ow.RecordCount <> 0 Then
             oww = ow
+            oww.MoveLast()
             oww.MoveFirst()
 
             For j = 0 To oww.RecordCount - 1
@@ -112,12 +114,14 @@ Partial Module ROADS
         exit5:
         Exit Function
         errors5:
-        ' Error 3080 resumes at the next statement. Any other error leaves with Flag and the
-        ' arrays as filled so far.
+        ' Error 3080 resumes at the next statement. Any other error closes the recordset and
+        ' leaves with Flag 0.
         Select Case Err.Number
             Case 3080
                 Resume Next
             Case Else
+                Flag = 0
+                If Not ow Is Nothing Then ow.Close()
                 GoTo exit5
         End Select
 
