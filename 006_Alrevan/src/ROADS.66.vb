@@ -61,7 +61,7 @@ Partial Module ROADS
         qu1 = Trim(Globalvalue) & "names"
 
         ' The flag is cleared before any work, so a later exit, such as mode 0 below, still leaves
-        ' it cleared until the profile changes again.
+        ' it cleared until the profile changes again, unless an unhandled error ends the update.
         If flagChange = False Then Exit Sub
         flagChange = False
 
@@ -76,6 +76,7 @@ Partial Module ROADS
             If rf.Fields("mode").Value = 0 Then
                 Exit Sub
             End If
+            Rs.MoveLast()
             H_Dim = Rs.RecordCount
             ' Station arrays are 1-based; index 0 is unused.
             ReDim STd(H_Dim)
@@ -196,9 +197,9 @@ Partial Module ROADS
             qu1 = Trim(Globalvalue) & "names"
             Rs = db.OpenRecordset("select  * from " & qu1 & " order by indexput", DAO.RecordsetTypeEnum.dbOpenDynaset)
             qu1 = Globalvalue & "structure1"
-            db.Execute("delete * from " & qu1 & " where offset=Null ;")
+            db.Execute("delete * from " & qu1 & " where offset is Null ;")
             qu1 = Globalvalue & "basin1"
-            db.Execute("delete  * FROM " & qu1 & " where offset=Null ;")
+            db.Execute("delete  * FROM " & qu1 & " where offset is Null ;")
 
             For i = 0 To 2
                 Select Case i
@@ -243,8 +244,10 @@ Partial Module ROADS
                             If flagUpdate Then
                                 k += 1
                                 flagUpdate = False
-                            Else
+                            ElseIf CSng(que.Fields("st").Value) < STd(k) Then
                                 que.MoveNext()
+                            Else
+                                k += 1
                             End If
                         End If
                     Else
@@ -252,6 +255,7 @@ Partial Module ROADS
                     End If
 
                 End While
+                que.Close()
 
             Next
             id = id + vf
@@ -276,6 +280,7 @@ ERRor_Handler:
             CreateWallDB()
             Resume Next
         End If
+        flagChange = True
         Cursor.Current = Cursors.Default
         MessageForm.Close()
     End Sub
@@ -295,6 +300,10 @@ ERRor_Handler:
         Dpg1 = queryDefTable.OpenRecordset
         queryDefTable.Close()
         queryDefTable = Nothing
+        If Not Dpg1.EOF Then
+            Dpg1.MoveLast()
+            Dpg1.MoveFirst()
+        End If
 
         ReDim TH1(Dpg1.RecordCount), Stcha1(Dpg1.RecordCount), Elev1(Dpg1.RecordCount)
 
@@ -308,11 +317,15 @@ ERRor_Handler:
                 Dpg1.MoveNext()
                 If Dpg1.EOF Then Exit For
                 id = id + 1
+            Else
+                Dpg1.MoveNext()
+                If Dpg1.EOF Then id = id - 1 : Exit For
             End If
         Next
         idmax = id
         ' Fewer than two profile points passes a count of 0 to OnLong2.
         If idmax > 1 Then
+            Dpg1.Close() : Dpg1 = Nothing
         Else : idmax = 0 : Dpg1.Close() : Dpg1 = Nothing
         End If
 
@@ -323,10 +336,11 @@ ERRor_Handler:
         Next
 
         Exit Function
-' Errors are swallowed, so desh keeps whatever had been filled.
+' Errors are passed on to the caller.
 ERRor_Handler:
         Dim vall As Object
         vall = 0
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Function
 
@@ -360,6 +374,7 @@ ERRor_Handler:
         Dpg1 = db.OpenRecordset("select distinct * from " & Ds & " where trim(st)='" & Trim(st3) & "' order by indexput", DAO.RecordsetTypeEnum.dbOpenSnapshot)
         If Dpg1.RecordCount Then
             With Dpg1
+                .MoveLast()
                 .MoveFirst()
                 For j = 0 To .RecordCount - 1
                     ' INDEXPUT is 1-based; xg and g need at least 81 entries for the copy loop
@@ -385,6 +400,7 @@ ERRor_Handler:
         Dpg = db.OpenRecordset("select distinct * from " & Ds & " where CDBL(st)='" & PortVal(st3) & "' order by indexput", DAO.RecordsetTypeEnum.dbOpenSnapshot)
         If Dpg.RecordCount Then
             With Dpg
+                .MoveLast()
                 .MoveFirst()
                 For j = 0 To .RecordCount - 1
                     GetSeCutOnly(Dpg, xg, g, Srim, idd, xh2, h2)
@@ -403,6 +419,7 @@ ERRor_Handler:
                 xh2 = Nothing
                 h2 = Nothing
                 With Dpg
+                    .MoveLast()
                     .MoveFirst()
                     For j = 0 To .RecordCount - 1
                         ' Structure cuts are given the copies xgold and Gold, not xg and g.
