@@ -148,6 +148,7 @@ liab:
             str2 = "structure1"
             db.Execute("delete  * from " + table + " where Offset Is Null ;")
 
+            If Not rst.EOF Then rst.MoveLast() : rst.MoveFirst()
             rcd = rst.RecordCount
             For J = 1 To rcd
                 table = Globalvalue & "exist1"
@@ -167,12 +168,14 @@ liab:
             db.Execute("delete  * from " + table + " where Offset Is Null ;")
             mystr = Globalvalue & "names"
             rst = db.OpenRecordset("select * from " + mystr + "   order by indexput ")
+            If Not rst.EOF Then rst.MoveLast() : rst.MoveFirst()
             rcd = rst.RecordCount
             For J = 1 To rcd
                 st1 = Space(100)
                 ' Single quotes are doubled so the station value stays inside the SQL literal.
                 rst1 = db.OpenRecordset("select distinct * from " & table & " where trim(st)='" & Replace(Trim(rst("st").Value), "'", "''") & "' order by indexput")
 
+                If Not rst1.EOF Then rst1.MoveLast() : rst1.MoveFirst()
                 BL = rst1.RecordCount
 
                 For I = 1 To BL
@@ -237,9 +240,11 @@ liab:
                     End If
                     st1 = Space(100)
                 Next I
+                rst1.Close()
                 rst.MoveNext()
             Next J
         End If
+        rst.Close()
         FileClose(3)
         Exit Function
 liab:
