@@ -16,10 +16,10 @@ Partial Module ROADS
         Dim INDEXPUT As Object
         Dim IP As Object
         Dim p As GeneralParameters.Parameters
+        Dim NamSet2 As Recordset
         Call GlobalParams.generalParam.readparameters(p)
         On Error GoTo EndSub
         If num > 0 Then
-            Dim NamSet2 As Recordset
             NamSet2 = db.OpenRecordset(Road & "names", RecordsetTypeEnum.dbOpenDynaset)
             ' The arrays are read from index 1 to num, so element 0 is never used.
             For INDEXPUT = 1 To num
@@ -108,13 +108,18 @@ Partial Module ROADS
                     db.Execute("delete * from " & Road & "Utilities where st ='" & eraseST(INDEXPUT) & "'")
                 Next
             End If
+            NamSet2.Close()
+            NamSet2 = Nothing
         End If
         Exit Sub
 
 EndSub:
-        ' Only error 3078 resumes at the next statement. Any other error ends the sub silently.
+        ' Only error 3078 resumes at the next statement. Any other error closes the names
+        ' recordset and is shown to the user.
         ' There is no transaction, so updates already executed stay.
         If Err.Number = 3078 Then Resume Next
+        If Not NamSet2 Is Nothing Then NamSet2.Close()
+        MsgBox(Err.Description)
     End Sub
 
 
@@ -166,7 +171,9 @@ EndSub:
                     End If
                 Next
             Next
+            set1.Close()
         Catch ex As Exception
+            Throw
         End Try
         Return c
     End Function
@@ -212,9 +219,12 @@ EndSub:
         RSET_SEL2.Close()
         RSET_SEL2 = Nothing
         Exit Sub
-' On any error the sub returns without closing the recordsets.
+' On any error the open recordsets are closed and the sub returns.
 error_Renamed:
         error_Renamed = 0
+        If Not RSET_SEL1 Is Nothing Then RSET_SEL1.Close()
+        If Not RSET_SEL Is Nothing Then RSET_SEL.Close()
+        If Not RSET_SEL2 Is Nothing Then RSET_SEL2.Close()
     End Sub
 
 
