@@ -278,8 +278,7 @@ RETURN_selection:
                         Else
                             If ObjType = UCase("circle") Then
                                 ArcObj.ain = 0
-                                ' 2 * 3.14 gives 6.28 radians, slightly under 2π (about 6.2832).
-                                ArcObj.aout = 2 * 3.14
+                                ArcObj.aout = 2 * Math.PI
                                 ArcObj.xc = objg.center.X
                                 ArcObj.yc = objg.center.Y
                                 ArcObj.r = objg.radius
@@ -383,7 +382,7 @@ RETURN_selection:
                     SPpoint2 = objg.center
 
                     ArcObj.ain = 0
-                    ArcObj.aout = 2 * 3.14
+                    ArcObj.aout = 2 * Math.PI
                     ArcObj.xc = SPpoint2(0)
                     ArcObj.yc = SPpoint2(1)
                     ArcObj.r = objg.radius
