@@ -36,7 +36,7 @@ Partial Module ROADS
 
 
         ' Any runtime error jumps to L1. The sub then ends without opening the dialog, and the
-        ' exception is only read into a local.
+        ' exception message is shown to the user.
         On Error GoTo L1
         Dim Parameters As GeneralParameters.Parameters
         ' Parameters.lang selects the language for every convertstring prompt below.
@@ -354,6 +354,7 @@ Partial Module ROADS
 L1:
         Dim ex As System.Exception 'memorize the exception
         ex = Err.GetException()
+        MsgBox(ex.Message, vbExclamation, AppVerName)
 
     End Sub
 
