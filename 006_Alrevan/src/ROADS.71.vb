@@ -33,6 +33,7 @@ Partial Module ROADS
             If rs55.RecordCount > 0 Then
                 ' ReDim gives RecordCount + 1 slots, 0 to RecordCount. If the names table is
                 ' empty, vollele keeps the results of the last run.
+                rs55.MoveLast()
                 ReDim vollele(rs55.RecordCount)
                 For I = 0 To UBound(vollele)
                     vollele(I).Initialize()
@@ -46,8 +47,10 @@ Partial Module ROADS
                 For IndexBT1 = 41 To 23 Step -1
                     ' Each pass reads only the layer in OldIndex, which moves by one at the end of
                     ' the pass.
+                    rs55.Close()
                     rs55 = db.OpenRecordset("select  distinct * from  " & str & " where indexput = " & OldIndex & " order by st")
                     If rs55.RecordCount <> 0 Then
+                        rs55.MoveLast()
                         ReDim VolleT(rs55.RecordCount)
                         rs55.MoveFirst()
                         For I = 1 To UBound(VolleT)
