@@ -85,6 +85,9 @@ Partial Module ROADS
                     f = f + 1
                     If f > 20000 Then
                         FileClose(3)
+                        j.Close()
+                        i.Close()
+                        Rec.Close()
                         Exit Sub
                     Else
                         GoTo 10
@@ -137,7 +140,7 @@ Partial Module ROADS
                 Rec.MoveFirst()
                 ' A design section updates the names row of the topo station with the same st. If
                 ' there is no such row, a new one is added.
-                Rec.FindFirst("CDBL(st)='" & CDbl(n) & "'")
+                Rec.FindFirst("CDBL(st)=" & Str(CDbl(n)))
                 If Not Rec.NoMatch Then
                     Rec.Edit()
                     Rec.Fields(3).Value = PortVal(Mid(sst, 1, 10))
@@ -163,6 +166,9 @@ Partial Module ROADS
                     f = f + 1
                     If f > 20000 Then
                         FileClose(3)
+                        j.Close()
+                        i.Close()
+                        Rec.Close()
                         Exit Sub
                     Else
                         GoTo 11
@@ -206,6 +212,9 @@ Partial Module ROADS
         FileClose(3)
         ArrangeNeg(Rec, Globalvalue & "EXIST1")
         ArrangeNeg(Rec, Globalvalue & "BASIN1")
+        j.Close()
+        i.Close()
+        Rec.Close()
         RoadSection.Right5.Text = MaxX
         RoadSection.Left5.Text = MinX
         DikurrAllFast()
@@ -337,7 +346,7 @@ Partial Module ROADS
             Case Is = True
                 TempQuery = db.CreateQueryDef("", "select distinct *  from " & ct1 & "  ORDER BY INDEXPUT")
             Case Is = False
-                TempQuery = db.CreateQueryDef("", "select distinct *  from " & ct1 & " WHERE HIDE1<>'*' ORDER BY INDEXPUT")
+                TempQuery = db.CreateQueryDef("", "select distinct *  from " & ct1 & " WHERE (HIDE1<>'*') or (HIDE1 is Null) ORDER BY INDEXPUT")
         End Select
 
         Dim tt1 As Object
@@ -356,9 +365,9 @@ Partial Module ROADS
             Next
             ' NsectW is set only when the filtered query returns rows; otherwise it stays 0.
             If Rec1.RecordCount > 0 Then NsectW = Rec1.RecordCount
-            Rec1.Close()
-            Rec1 = Nothing
         End If
+        Rec1.Close()
+        Rec1 = Nothing
         tt1.Close()
         tt1 = Nothing
 
