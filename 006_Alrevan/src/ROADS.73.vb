@@ -74,7 +74,7 @@ Partial Module ROADS
         If Not NoBorderFlag Then
             ' LeftNorm keeps two rows per station, row 2n - 1 for one edge and row 2n for the
             ' other. They sit beside tay row n, which holds the centreline x, y and station.
-            ' smesh1 advances by 2 on every pass to keep that pairing.
+            ' smesh1 advances by 2 with every station kept to keep that pairing.
             ReDim LeftNorm(UBound(rows3, 1) * 2, 2)
             ReDim tay(UBound(rows3, 1), 3)
             smesh1 = 1
@@ -83,7 +83,8 @@ Partial Module ROADS
 
             shula1 = 0
             theNorm = 1
-            ' shula1 stays 0 in this loop, so theNorm walks rows3 from 1 to its upper bound.
+            ' shula1 counts the stations not chosen (rows4 not 2), which are skipped, so tay and
+            ' LeftNorm hold only the chosen stations.
             Do Until theNorm + shula1 > UBound(rows3, 1)
                 If rows4(theNorm + shula1) = 2 Then
                     StRow = rows3(theNorm + shula1)
@@ -144,14 +145,16 @@ Partial Module ROADS
                         LeftNorm(smesh1 + 1, 2) = datar2
                         theNorm = theNorm + 1
                     End If
-
+                    RS1.Close()
+                    smesh1 = smesh1 + 2
+                Else
+                    shula1 = shula1 + 1
                 End If
-                smesh1 = smesh1 + 2
             Loop
         End If
 
         If Not NoBorderFlag Then
-            ' shula1 is still 0 here, so this is the upper bound of rows3.
+            ' The number of chosen stations kept in tay.
             ShulaOfPoint1 = UBound(rows3, 1) - shula1
         End If
 
@@ -170,7 +173,7 @@ Partial Module ROADS
             ' rows3 is shared outside this method. The ReDim replaces its contents with empty
             ' elements of the new size.
             ReDim rows3(shulaStart)
-            ShulaOfPoint1 = UBound(rows3, 1) - 1
+            ShulaOfPoint1 = UBound(rows3, 1)
             ReqDist = 0
 
             For shula1 = 1 To shulaStart
@@ -508,8 +511,8 @@ Partial Module ROADS
                     dista2 = tay(isLinem22, 1)
                     dista3 = tay(isLinem22, 2)
                 Else
-                    dista2 = tay(shula2 / 2, 1)
-                    dista3 = tay(shula2 / 2, 2)
+                    dista2 = tay((shula2 + 1) \ 2, 1)
+                    dista3 = tay((shula2 + 1) \ 2, 2)
                 End If
 
                 ' Turns the crossing point back into a station in PointXEnd.
@@ -607,7 +610,7 @@ Partial Module ROADS
                             dista2 = PointXMN
                             dista3 = PointYMN
                             shulaend = newShurA
-                            Kivun = is2
+                            Kivun = is2 + 1
                             CreateFrameBorder(dista2, dista3, dist11, dist22, (LineSnd + 1) * 4, INTERZ, LeftNorm, ShuraOfPoint1, shulaend, LenFrame, WidFrame, IS1, Dist4, NoBorderFlag)
 
                             Exit While
@@ -618,6 +621,7 @@ Partial Module ROADS
                             ' GudLine is set once the remaining road fits in one more frame. From
                             ' then on the first try is accepted without the edge tests.
                             If GudLine = True Then
+                                Kivun = Kivun + 1
                                 Exit While
                             End If
 
@@ -887,8 +891,8 @@ Partial Module ROADS
                     ' frame n's start and 2n its end.
                     LineSnd = LineSnd + 1
                     ReDim Preserve DistFrame(LineSnd * 2)
-                    ' The accepting Exit While exits that follow an edge comparison increment
-                    ' Kivun first, so Kivun - 1 is the step that was accepted. A try accepted at
+                    ' Every Exit While that accepts a try increments Kivun first, so Kivun - 1 is
+                    ' the step that was accepted. A try accepted at
                     ' step 2 leaves Kivun at 3 and records PointXEnd - 10 as the start station.
                     DistFrame(LineSnd * 2 - 1) = PointXEnd - 5 * (Kivun - 1)
                     ShuraOfPoint1 = shulaend
@@ -899,7 +903,7 @@ Partial Module ROADS
 
                     ' Searches from seven segments before the end bracket for where the new
                     ' frame's end side crosses the centreline. That point becomes the next start.
-                    For i3 = ShuraOfPoint1 - 7 To ShulaOfPoint1 - 1
+                    For i3 = Math.Max(1, ShuraOfPoint1 - 7) To ShulaOfPoint1 - 1
                         LineLine2(INTERZ(1, LineSnd * 4 - PoseftAv1), INTERZ(2, LineSnd * 4 - PoseftAv1), INTERZ(1, LineSnd * 4), INTERZ(2, LineSnd * 4), tay(i3, 1), tay(i3, 2), tay(i3 + 1, 1), tay(i3 + 1, 2), POintXF, POintYF, SifLine1)
 
                         If SifLine1 = 1 Then
@@ -918,7 +922,7 @@ Partial Module ROADS
                     End If
 
                     If SifLine1 = 0 Then
-                        For i3 = ShuraOfPoint1 - 7 To ShulaOfPoint1 - 1
+                        For i3 = Math.Max(1, ShuraOfPoint1 - 7) To ShulaOfPoint1 - 1
                             LineLine2(INTERZ(1, LineSnd * 4 - Poseftav), INTERZ(2, LineSnd * 4 - Poseftav), INTERZ(1, LineSnd * 4 - PoseftAv1), INTERZ(2, LineSnd * 4 - PoseftAv1), tay(i3, 1), tay(i3, 2), tay(i3 + 1, 1), tay(i3 + 1, 2), POintXF, POintYF, SifLine2)
 
                             If SifLine2 = 1 Then
