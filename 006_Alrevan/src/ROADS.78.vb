@@ -121,9 +121,9 @@ Partial Module ROADS
                             Sectdata.Dest.offset(i - 1) = ob1.Text
                             ' A row with no slope text, or with elevation 0, is read by its
                             ' elevation. Any other row keeps its slope in SlopeIND.
-                            If ob1.TextMatrix(ob1.row, 3) = "" Or ob1.TextMatrix(ob1.row, 2) = 0 Then
+                            If ob1.TextMatrix(ob1.row, 3) = "" OrElse (ob1.TextMatrix(ob1.row, 2) <> "" AndAlso ob1.TextMatrix(ob1.row, 2) = 0) Then
                                 ob1.Col = 2
-                                Sectdata.Dest.Elev(i - 1) = ob1.Text
+                                If ob1.Text <> "" Then Sectdata.Dest.Elev(i - 1) = ob1.Text
                             Else
                                 ob1.Col = 3
                                 If ob1.Text <> "" Then
@@ -133,7 +133,7 @@ Partial Module ROADS
                                 End If
                             End If
                             ob1.Col = 2
-                            Sectdata.Dest.Elev(i - 1) = ob1.Text
+                            If ob1.Text <> "" Then Sectdata.Dest.Elev(i - 1) = ob1.Text
 
 
                             Sectdata.Dest.INDEXPUT(i - 1) = ob1.row
@@ -156,15 +156,15 @@ Partial Module ROADS
                         If ob1.Text <> "" Then
                             Sectdata.struct.st = Trim(RoadSection.station2.Text)
                             Sectdata.struct.offset(i - 1) = ob1.Text
-                            If ob1.TextMatrix(ob1.row, 3) = "" Or ob1.TextMatrix(ob1.row, 2) = 0 Then
+                            If ob1.TextMatrix(ob1.row, 3) = "" OrElse (ob1.TextMatrix(ob1.row, 2) <> "" AndAlso ob1.TextMatrix(ob1.row, 2) = 0) Then
                                 ob1.Col = 2
-                                Sectdata.struct.Elev(i - 1) = ob1.Text
+                                If ob1.Text <> "" Then Sectdata.struct.Elev(i - 1) = ob1.Text
                             Else
                                 ob1.Col = 3
                                 If ob1.Text <> "" Then Sectdata.SlopeINS(i - 1) = Trim(ob1.Text)
                             End If
                             ob1.Col = 2
-                            Sectdata.struct.Elev(i - 1) = ob1.Text
+                            If ob1.Text <> "" Then Sectdata.struct.Elev(i - 1) = ob1.Text
                             Sectdata.struct.INDEXPUT(i - 1) = ob1.row
                             ob1.Col = 4
                             If ob1.Text <> "" Then Sectdata.struct.Cover(i - 1) = Left(Trim(ob1.Text), 1)
