@@ -17,7 +17,8 @@ Partial Module ROADS
 Exit Function
 
 errLine:
-
+        FileClose(31)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
 
