@@ -77,6 +77,7 @@ Partial Module ROADS
 					MODULE11.icadDoc.Utility.InitializeUserInput(120, "Pick side")
 					MODULE11.icadDoc.Utility.prompt("Pick side" & Chr(13) & Chr(10))
 					VVV = MODULE11.icadDoc.Utility.GetPoint
+					If EscPress() Then Exit Function
 					PickX = VVV(0) : PickY = VVV(1)
 				End If
 				RoadCenterLine.Line_Line_Curve(Res, LineA, LineB, Cltin, Rd, Cltout, scal, PickX, PickY, 0)
