@@ -7,8 +7,8 @@ Partial Module ROADS
     
 #Region "Load"
     Public Sub LoadFrom(ByRef lang As Short)
-        ' Any runtime error goes to err_. err_ shows no message and only resets the progress bar
-        ' and cursor.
+        ' Any runtime error goes to err_. err_ closes file 3, resets the progress bar and cursor,
+        ' and shows the error message.
         On Error GoTo err_
 
         Dim SecAll2 As New SectAll2
@@ -189,12 +189,14 @@ Partial Module ROADS
                         ' into temp5.tmp. That file is then rescanned for code "4" and for key
                         ' changes, as in the first pass.
                         SheetData = InStr(solo1 + 1, acadstr, Chr(10))
-                        PrintLine(3, Mid(acadstr, solo1 + 1, SheetData))
+                        If SheetData = 0 Then SheetData = Len(acadstr) + 1
+                        PrintLine(3, Mid(acadstr, solo1 + 1, SheetData - solo1 - 1))
                         solo1 = SheetData
                         If SheetData >= Len(acadstr) Then Exit For
                     Next c
                     FileClose(3)
                     FileOpen(3, AppPath & "\" & "temp5.tmp", OpenMode.Input)
+                    SheetData = ""
                     Do While EOF(3) = False
                         acadstr = LineInput(3)
                         If Trim(Left(acadstr, 3)) = "4" Then companyFound = True
@@ -231,7 +233,7 @@ Partial Module ROADS
                     If newt <> "" Then
                         newt = Trim(Str(MyCsng(newt) * 100))
                     Else
-                        newt = Trim(Str(MyCsng(FirstStation) * 100))
+                        newt = FirstStation
                     End If
                     If newt <> FirstStation Then
                         GetIdanSecNFast(sFileName, WHICHSECTION, companyFound, newt)
@@ -247,6 +249,7 @@ Partial Module ROADS
                 Dim d As New RoadWich
                 d.Which.BringToFront()
                 d.ShowDialog()
+                If W19 = -55 Then FileClose(3) : Exit Sub
                 WhichTable19(W19, Table1, table, grid)
                 Windows.Forms.Cursor.Current = Cursors.Default
                 answer2 = MsgBox(convertstring("About to erase all old", lang) & "  " & table & " " & convertstring("data", lang), 1, convertstring("Warning", lang))
@@ -357,7 +360,7 @@ Partial Module ROADS
             If newt <> "" Then
                 newt = Trim(Str(MyCsng(newt) * 100))
             Else
-                newt = Trim(Str(CSng(MyCsng(Trim(FirstStation))) * 100))
+                newt = Trim(FirstStation)
             End If
             If Trim(newt) <> Trim(FirstStation) Then
                 GetIdanSec(sFileName, Table1, WHICHSECTION, newt)
@@ -471,7 +474,9 @@ finish2:
         End If
         Exit Sub
 err_:   ProgressBarFinish()
+        FileClose(3)
         Cursor.Current = Cursors.Default
+        MsgBox(Err.Description, 16, convertstring("Error message", lang))
     End Sub
 
 #End Region
