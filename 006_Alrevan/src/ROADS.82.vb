@@ -162,6 +162,7 @@ Partial Module ROADS
             FileClose(10)
             FileOpen(10, AppPath & "\roadsDitchHeb.prt", OpenMode.Input)
         ElseIf ParamC.lang = 3 Then
+            lang = 2
             FileClose(8)
             FileOpen(8, AppPath & "\SPROADSEW5.PRT", OpenMode.Input)
             FileClose(9)
@@ -963,7 +964,7 @@ Partial Module ROADS
             FileClose(1)
             FileOpen(1, AppPath & "\temp", OpenMode.Output)
             '
-            If onv = 0 And vol = 0 Then
+            If onv = 0 And onh = 0 Then
                 PrintLine(1, "no ditches in road")
             Else
                 PrintLine(1)
@@ -1297,13 +1298,14 @@ Partial Module ROADS
         Call ProgressBarFinish()
         '
         AcadFunctions.percent = 0
-        FileClose(7)
+        FileClose(7, 8, 9, 10)
         loader = 11
         Exit Sub
 ' Error 9 is a subscript out of range. The section arrays carry 20 spare slots. When appended
 ' junction or bridge sections run past them, this handler grows the arrays by the same margin and
 ' Resume repeats the failing statement. With junctH 0 the main-table arrays grow; in the ditch
-' pass only wJ and Wd1 grow. Any other error ends the procedure here and is not raised again.
+' pass the section arrays, wJ and Wd1 grow. Any other error is shown in a message and ends the
+' procedure here; it is not raised again.
 err_:
         If Err.Number = 9 Then
             If junctH = 0 Then
@@ -1316,10 +1318,15 @@ err_:
                 ReDim Preserve StripF(nsectH + 2 + 18)
                 Resume
             End If
+            ReDim Preserve SectH(nsectH + 2 + 18)
+            ReDim Preserve ysect(nsectH + 2 + 18)
+            ReDim Preserve StripAr(nsectH + 2 + 18)
             ReDim Preserve wJ(nsectH + 2 + 18)
             ReDim Preserve Wd1(nsectH + 2 + 18)
             Resume
         End If
+        FileClose(1, 7, 8, 9, 10)
+        MsgBox(Err.Description)
         ErrCode = 0
     End Sub
 End Module
