@@ -37,6 +37,7 @@ Partial Module ROADS
         Dim RightTotal As String
 
         Dim i, numst As Short
+        Dim prevInd As Short
         Dim lefta() As Single
         Dim righta() As Single
         Dim numsect As Short
@@ -106,10 +107,15 @@ Partial Module ROADS
                 ' Interval length is the next station minus this one, e.g. 120 - 100 = 20, so a
                 ' station must follow each printed section.
                 MidStmtStr(dela, 24, 9, makestring(st(sectind(i) + 1) - st(sectind(i)), False))
-                If i > 1 Then
-                    lefta(i) = lefta(sectind(i) - 1) + Lditch(sectind(i))
-                    righta(i) = righta(sectind(i) - 1) + rditch(sectind(i))
+                ' Running totals go on from the section printed before, prevInd.
+                If numsect > 1 Then
+                    lefta(sectind(i)) = lefta(prevInd) + Lditch(sectind(i))
+                    righta(sectind(i)) = righta(prevInd) + rditch(sectind(i))
+                Else
+                    lefta(sectind(i)) = Lditch(sectind(i))
+                    righta(sectind(i)) = rditch(sectind(i))
                 End If
+                prevInd = sectind(i)
                 If lang = 1 Then
                     MidStmtStr(dela, 47, 9, makestring(Lditch(sectind(i)), False))
                     MidStmtStr(dela, 83, 9, makestring(rditch(sectind(i)), False))
@@ -143,13 +149,13 @@ Partial Module ROADS
             RoadRbt.DitchList.Items.Add(LeftTotal)
             dela = RightTotal
 
-            Totalleft = lefta(numsect - 1)
-            TotalRight = righta(numsect - 1)
-            MidStmtStr(dela, 59, 9, makestring(lefta(numsect - 1), False))
+            Totalleft = lefta(prevInd)
+            TotalRight = righta(prevInd)
+            MidStmtStr(dela, 59, 9, makestring(lefta(prevInd), False))
             If lang = 1 Then
-                MidStmtStr(dela, 94, 9, makestring(righta(numsect - 1), False))
+                MidStmtStr(dela, 94, 9, makestring(righta(prevInd), False))
             Else
-                MidStmtStr(dela, 92, 9, makestring(righta(numsect - 1), False))
+                MidStmtStr(dela, 92, 9, makestring(righta(prevInd), False))
             End If
             PrintLine(Name, dela)
             RoadRbt.DitchList.Items.Add(dela)
