@@ -30,6 +30,11 @@ Partial Module ROADS
                         Next k
                     End If
                 Next j
+                If subsects(i).Layers_Renamed(1).numofmaterials > 0 Then
+                    For k = 1 To subsects(i).Layers_Renamed(1).numofmaterials
+                        subsects(i).Layers_Renamed(1).thickness = subsects(i).Layers_Renamed(1).thickness + (subsects(i).Layers_Renamed(1).Materials(k).thick / 100)
+                    Next k
+                End If
             Next i
         End If
 
@@ -165,9 +170,12 @@ Partial Module ROADS
             Cursor.Current = Cursors.Default
         End If
         Exit Sub
-' Errors are cleared without notice; the caller cannot tell a partial run from a full one.
+' Errors are reported and cleared, and the progress bar and cursor are reset.
 err_:
+        MsgBox(Err.Description)
         Call Err.Clear()
+        ProgressBarFinish()
+        Cursor.Current = Cursors.Default
     End Sub
 
     Public Sub UpdateDesignGLinDB(ByRef Road As String, ByRef desst() As Section, ByRef numst As Short)
@@ -194,6 +202,7 @@ err_:
                     End With
                 End If
             Next jj
+            temprs.Close()
         Next hh
 
         Exit Sub
@@ -224,7 +233,10 @@ ERR_:
         temp = Nothing
         Exit Sub
 ERR_:
+        MsgBox(Err.Description)
         Err.Clear()
+        If Not temp Is Nothing Then temp.Close()
+        temp = Nothing
     End Sub
 
     Public Sub FillSubsects(ByRef subsects() As StrSubStations, ByRef nums As Short, ByRef Road As String, ByRef st() As Single, ByRef Names() As String)
@@ -252,8 +264,12 @@ ERR_:
                     If tempnames.RecordCount > 0 Then
                         tempnames.MoveFirst()
                         ' Slopes come from the first names row only.
-                        subsects(i).slopes.left_Renamed = tempnames.Fields("sslopelf").Value
-                        subsects(i).slopes.right_Renamed = tempnames.Fields("ssloperf").Value
+                        If Not IsDBNull(tempnames.Fields("sslopelf").Value) Then
+                            subsects(i).slopes.left_Renamed = tempnames.Fields("sslopelf").Value
+                        End If
+                        If Not IsDBNull(tempnames.Fields("ssloperf").Value) Then
+                            subsects(i).slopes.right_Renamed = tempnames.Fields("ssloperf").Value
+                        End If
                     End If
                     For j = 1 To temp.RecordCount
                         indexput = temp.Fields("INDEXPUT").Value
@@ -307,7 +323,19 @@ ERR_:
                 Next
             Next
         Catch ex As Exception
-
+            Try
+                If temp IsNot Nothing Then temp.Close()
+            Catch
+            End Try
+            Try
+                If tempnames IsNot Nothing Then tempnames.Close()
+            Catch
+            End Try
+            Try
+                If temp2 IsNot Nothing Then temp2.Close()
+            Catch
+            End Try
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Module
