@@ -117,8 +117,8 @@ Partial Module ROADS
                                 vol1(i).roadvol(k).acsquare = vol1(i).roadvol(k - 1).acsquare + vol1(i).roadvol(k - 1).square
                             Next k
                         End If
-                        vol1(i).total = vol1(i).roadvol(CInt(vol1(i).numst)).accumulated
                     End If
+                    vol1(i).total = vol1(i).roadvol(CInt(vol1(i).numst)).accumulated + vol1(i).roadvol(CInt(vol1(i).numst)).vol
                 End If
             Next i
         End If
@@ -134,12 +134,10 @@ error_Renamed:
         On Error GoTo errore
         Dim RecCLot As DAO.Recordset
         ' Doubling single quotes keeps a road name such as O'Brien inside the SQL literal.
-        RecCLot = db.OpenRecordset("SELECT * FROM CENTERLINES WHERE ROAD='" & Replace(Globalvalue, "'", "''") & "' AND CLOT <>"" OR CLOTOUT <> "";")
-        If RecCLot.RecordCount <> 0 Then
-            Return True
-        Else
-            Return False
-        End If
+        RecCLot = db.OpenRecordset("SELECT * FROM CENTERLINES WHERE ROAD='" & Replace(Globalvalue, "'", "''") & "' AND (CLOT <> '' OR CLOTOUT <> '');")
+        Dim hasClot As Boolean = RecCLot.RecordCount <> 0
+        RecCLot.Close()
+        Return hasClot
 ' On error the function falls through and returns the Boolean default, False.
 errore:
         Dim k = 0
@@ -219,10 +217,17 @@ errore:
                     testoRoad.Close()
                     testoRoad = Nothing
 
+                    If Not corrRod.EOF Then
+                        corrRod.MoveLast()
+                        corrRod.MoveFirst()
+                    End If
 
                     ' A centerline needs at least two points, so shorter roads are skipped while
                     ' the outer loop still advances the recordset.
-                    If (corrRod.RecordCount < 2) Then GoTo CicloAvanti
+                    If (corrRod.RecordCount < 2) Then
+                        corrRod.Close()
+                        GoTo CicloAvanti
+                    End If
 
                     If corrRod.RecordCount > 0 Then
                         corrRod.MoveFirst()
@@ -249,12 +254,13 @@ errore:
                                 Est(j) = corrRod.Fields(2).Value
                                 nord(j) = corrRod.Fields(3).Value
                                 If Not IsDBNull(corrRod.Fields(4).Value) Then portni(j) = PortVal(corrRod.Fields(4).Value)
-                                If Not IsDBNull(corrRod.Clot.Value) Then clot(j) = PortVal(corrRod.Clot.Value)
-                                If Not IsDBNull(corrRod.ClotOut.Value) Then scavo(j) = PortVal(corrRod.ClotOut.Value)
+                                If Not IsDBNull(corrRod.Fields("Clot").Value) Then clot(j) = PortVal(corrRod.Fields("Clot").Value)
+                                If Not IsDBNull(corrRod.Fields("ClotOut").Value) Then scavo(j) = PortVal(corrRod.Fields("ClotOut").Value)
 
                             End If
                             corrRod.MoveNext()
                         Next
+                        corrRod.Close()
 
 
                     End If
@@ -299,8 +305,11 @@ CicloAvanti:
 55:
             roadProgTable.MoveNext()
         Next Irecord
-' Errors end the export silently, and frames written so far stay on disk.
+        roadProgTable.Close()
+        Exit Sub
+' Errors are passed on to the caller, and frames written so far stay on disk.
 error_Renamed:
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 
