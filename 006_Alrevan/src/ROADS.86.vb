@@ -294,6 +294,7 @@ Partial Module ROADS
         Exit Function
 
 ErrL:
+        FileClose(3)
         CLDXFFrame = 0
 
     End Function
