@@ -17,7 +17,9 @@ Partial Module ROADS
             ' data, and creation skips straight to the Land table.
             If UCase(db.TableDefs.Item(i).Name) = UCase(strr & "Utilities") Then GoTo 1
         Next i
+        On Error Resume Next
         db.TableDefs.Delete(Trim(strr & "Utilities"))
+        On Error GoTo L1
         tdf = db.CreateTableDef(strr & "Utilities")
         fld1 = tdf.CreateField("st", DAO.DataTypeEnum.dbText, 20)
         fld2 = tdf.CreateField("name1", DAO.DataTypeEnum.dbText, 40)
@@ -122,7 +124,7 @@ L1:
         db.Execute("DELETE * FROM " & Tab1 & " WHERE ROAD ='" & Replace(Globalvalue, "'", "''") & "' ")
         rs2 = db.OpenRecordset("SELECT * FROM " & Tab1 & " WHERE ROAD = '" & Replace(Globalvalue, "'", "''") & "' ")
         ' With numRL = 0 the road ends up with no rows, which clears its profile.
-        If numRL = 0 Then Exit Function
+        If numRL = 0 Then rs2.Close() : Exit Function
         For x = 1 To numRL
             ' A point whose station and elevation are both zero is not saved. The arrays are read
             ' from index 1 to numRL.
@@ -139,6 +141,7 @@ L1:
                 rs2.Update()
             End If
         Next x
+        rs2.Close()
         Exit Function
 1:
         Resume Next
@@ -152,8 +155,8 @@ L1:
         lgRL = Nothing
         gRL = Nothing
         numRL = 0
-        If rs2.RecordCount = 0 Then Exit Function
-        rs2.MoveNext()
+        If rs2.RecordCount = 0 Then rs2.Close() : Exit Function
+        rs2.MoveLast()
         rs2.MoveFirst()
         ' Arrays get RecordCount + 1 slots, and index 0 is never filled.
         ReDim lgRL(rs2.RecordCount)
@@ -188,7 +191,7 @@ L1:
         gRL = Nothing
         numRL = 0
         If rs2.RecordCount = 0 Then Exit Function
-        rs2.MoveNext()
+        rs2.MoveLast()
         rs2.MoveFirst()
         ReDim lgRL(rs2.RecordCount)
         ReDim gRL(rs2.RecordCount)
