@@ -113,8 +113,8 @@ L0:
 		If word2 = True Then
 			Outstr2 = Outstr2 & ","
 		End If
-		' No unclosed side means no file and no dialog.
-		If Outstr1 = "" And Outstr2 = "" Then Exit Sub
+		' No unclosed side and no slope-strip problem means no file and no dialog.
+		If Outstr1 = "" And Outstr2 = "" And slopestrip = False Then Exit Sub
 		On Error GoTo L0
 		GlobalParams.generalParam.readparameters(myprm)
 		Dim repexist As Boolean = dosntload("greport")
@@ -216,6 +216,8 @@ L0:
 		Exit Sub
 L0:
 		j = 0
+		FileClose(7)
+		MsgBox(Err.Description)
 		Exit Sub
 L1:
 		j = 0
