@@ -101,7 +101,7 @@ Partial Module ROADS
                 My.Forms.RoadSection.SectionsList.col = 2
                 My.Forms.RoadSection.SectionsList.row = m
                 ' The last grid row is never cleared or rebuilt.
-                If l <> My.Forms.RoadSection.SectionsList.Rows - 1 Then
+                If m <> My.Forms.RoadSection.SectionsList.Rows - 1 Then
                     db.Execute("delete * from  " & az & " where CDBL(st)='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
                     db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
                     Call ClearSidesRow(W19, My.Forms.RoadSection.SectionsList.row)
@@ -147,7 +147,7 @@ Partial Module ROADS
             an = PortVal(My.Forms.RoadSection.Right5.Text)
             If m = k Then
                 My.Forms.RoadSection.SectionsList.col = 2
-                If m <> (f.rows - 1) Then
+                If m <> (My.Forms.RoadSection.SectionsList.Rows - 1) Then
                     ' ahx and ahy hold at most 81 points and are cleared per station, so a short
                     ' profile never keeps points from the station before.
                     Array.Clear(ahx, 0, ahx.Length)
@@ -170,8 +170,8 @@ Partial Module ROADS
 
             ElseIf m < k Then
                 For l = k To m Step -1
-                    f.row = l
-                    If l <> f.rows - 1 Then
+                    My.Forms.RoadSection.SectionsList.row = l
+                    If l <> My.Forms.RoadSection.SectionsList.Rows - 1 Then
                         Array.Clear(ahx, 0, ahx.Length)
                         Array.Clear(ahy, 0, ahy.Length)
                         My.Forms.RoadSection.SectionsList.col = 1
@@ -322,5 +322,7 @@ Partial Module ROADS
 L4:
         If de = 1 And Err.Number = 5 Then Resume Next
         Cursor.Current = Cursors.Default
+        ew.ProgressBar.Visible = False
+        MsgBox(Err.Description, vbOKOnly, convertstring("Warning", dc.lang))
     End Sub
 End Module
