@@ -148,9 +148,9 @@ Partial Module ROADS
                         .CutRight2.Text = ""
                         .FillLeft2.Text = ""
                         .FillRight2.Text = ""
-                        .StructInsertR.Rows = 1
-                        .StructInsertR.Rows = 82
-                        .StructInsertR.TopRow = 38
+                        .StructInsert.Rows = 1
+                        .StructInsert.Rows = 82
+                        .StructInsert.TopRow = 38
                         .cmbInsertLayersL.Items.Add("Structure")
                         .cmbInsertLayersL.SelectedIndex = 0
                     Case 3
@@ -234,6 +234,9 @@ ErRor_Renamed:
                 Gmin = 10
                 RoadSection.Pic.filename = AppPath & "\" & "long1.dxf"
                 RoadSection.Pic.Regen()
+                RoadSection.Exist.Redraw = True
+                RoadSection.Basin.Redraw = True
+                RoadSection.Structure_Renamed.Redraw = True
                 Exit Function
 		End Select
 		' The station is formatted by makestring and converted back, so st2 holds the station as
