@@ -72,6 +72,7 @@ Partial Module ROADS
         If Not IsDBNull(rs.Fields("center").Value) Then
             centerflag = rs.Fields("center").Value
         End If
+        rs.Close()
         ds = RoadSection.SectionsList.row
         Dim wc As New RoadWich
         wc.Which.BringToFront()
@@ -105,6 +106,7 @@ Partial Module ROADS
         If rs.RecordCount > 0 Then
             ans70 = MsgBox(MODULE11.convertstring("About to erase all", GParams.lang) & " " & str_Renamed & " " & MODULE11.convertstring("data", GParams.lang), MsgBoxStyle.OkCancel, MODULE11.convertstring("Warning", GParams.lang))
         End If
+        rs.Close()
         If ans70 = MsgBoxResult.Cancel Then
             System.Windows.Forms.Cursor.Current = Cursors.Default
             Exit Sub
@@ -297,9 +299,10 @@ Partial Module ROADS
         Exit Sub
 
 
-' Any error ends the run with no message. Progress and cursor are reset, and rows already written
+' Any error ends the run with a message. Progress and cursor are reset, and rows already written
 ' stay in the database.
 err_:
+        MsgBox(Err.Description, , MODULE11.convertstring("Warning", GParams.lang))
         AcadFunctions.percent = 0
         MODULE11.ProgressBarFinish()
         System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -407,15 +410,17 @@ err_:
         Else
             rightkoy = 20
         End If
+        rs.Close()
         str_Renamed = Globalvalue & "names"
         rsaf = db.OpenRecordset("SELECT  * from  " & str_Renamed & "  ")
         nt = 0
         ' With no section names the function stops before exist1 is cleared.
         If rsaf.RecordCount = 0 Then
+            rsaf.Close()
             System.Windows.Forms.Cursor.Current = Cursors.Default
             Exit Function
         End If
-        rsaf.MoveNext()
+        rsaf.MoveLast()
         rsaf.MoveFirst()
         With rsaf
             ' FLAG1 = 0 takes every row with a station value.
@@ -431,7 +436,7 @@ err_:
             Else
                 ' A nonzero FLAG1 also skips rows whose hide1 is "*".
                 For ij = 1 To .RecordCount
-                    If Not IsDBNull(.Fields("st").Value) And .Fields("hide1").Value <> "*" Then
+                    If Not IsDBNull(.Fields("st").Value) AndAlso (IsDBNull(.Fields("hide1").Value) OrElse .Fields("hide1").Value <> "*") Then
                         nt = nt + 1
                         ReDim Preserve vparr(nt)
                         vparr(nt) = .Fields("st").Value
@@ -440,6 +445,7 @@ err_:
                 Next ij
             End If
         End With
+        rsaf.Close()
         str_Renamed = Globalvalue & "exist1"
         ' exist1 is emptied before the surface is read. A cancel after this point leaves it partly
         ' filled.
@@ -520,6 +526,7 @@ err_:
             IfDitchExists = True
         Else : IfDitchExists = False
         End If
+        rsList.Close()
         Exit Function
 3:
     End Function
