@@ -131,7 +131,7 @@ TryAgain:
         Exit Sub
 err_:
         ' Error 53 (file not found) continues at the next statement. 32755 resets the cursor and
-        ' closes open files. Any other error ends the sub.
+        ' closes open files. Any other error resets the cursor, is reported and ends the sub.
         Select Case Err.Number
             Case 53
                 Resume Next
@@ -139,6 +139,10 @@ err_:
                 Cursor.Current = Cursors.Default
 
                 FileClose()
+
+            Case Else
+                Cursor.Current = Cursors.Default
+                MsgBox(Err.Description)
 
         End Select
     End Sub
@@ -236,7 +240,12 @@ err_:
         Rw = db.OpenRecordset("select  * from " & keyName & " order by indexput", RecordsetTypeEnum.dbOpenDynaset)
 
         ' An empty names table ends the run before any section is changed.
-        If Rw.RecordCount = 0 Then Exit Sub
+        If Rw.RecordCount = 0 Then
+            RoadSection.SectionsList.row = oldRow
+            RoadSection.SectionsList_ClickEvent(Nothing, New System.EventArgs())
+            Cursor.Current = Cursors.Default
+            Exit Sub
+        End If
 
         Rw.MoveFirst()
 
@@ -256,6 +265,11 @@ err_:
                         Diff = db.OpenRecordset("SELECT  * FROM " & name2 & " WHERE CDBL(st)='" & PortVal(ROWS3(i)) & "' order by indexput ", RecordsetTypeEnum.dbOpenDynaset)
                     Else
                         Diff = db.OpenRecordset("SELECT  * FROM " & name2 & " WHERE val(st)='" & Val(CStr(ROWS3(i))) & "' order by indexput ", RecordsetTypeEnum.dbOpenDynaset)
+                    End If
+
+                    If Diff.RecordCount > 0 Then
+                        Diff.MoveLast()
+                        Diff.MoveFirst()
                     End If
 
                     Dim nms As Short = Diff.RecordCount
@@ -282,10 +296,17 @@ err_:
                         Diff.MoveNext()
 
                     Next iii
+
+                    Diff.Close()
                 Else
 
 
                     line = db.OpenRecordset("select * from " & strname2 & " where st='" & ROWS3(i) & "' and typeL=" & typeL & " and nameL='" & Replace(nameL, "'", "''") & "' " & " order by indexput ", RecordsetTypeEnum.dbOpenDynaset)
+
+                    If line.RecordCount > 0 Then
+                        line.MoveLast()
+                        line.MoveFirst()
+                    End If
 
                     Dim nms As Short = line.RecordCount
 
@@ -366,12 +387,11 @@ err_:
         If W20 = 2 Then
             percent = 0
 
-            ' Defaults of -20 and 20 apply only when Left5 is empty. Right5 is filled only
-            ' together with Left5.
+            ' Defaults of -20 and 20 apply to whichever limit is empty.
             If RoadSection.Left5.Text = "" Then
                 RoadSection.Left5.Text = "-20"
-                If RoadSection.Right5.Text = "" Then RoadSection.Right5.Text = "20"
             End If
+            If RoadSection.Right5.Text = "" Then RoadSection.Right5.Text = "20"
 
             InterPolate5(1, 0, CInt(RoadSection.Left5.Text), CInt(RoadSection.Right5.Text))
 
@@ -449,7 +469,12 @@ err_:
         percent = 0
         Exit Sub
 err_:
-        ' Any error clears it and ends the sub after a refresh, skipping the remaining steps.
+        ' Any error resets the ditch flags and cursor, is reported and cleared, and ends the sub
+        ' after a refresh, skipping the remaining steps.
+        ChangeRDitchInCross = False
+        ChangeLDitchInCross = False
+        Cursor.Current = Cursors.Default
+        MsgBox(Err.Description)
         Err.Clear()
 
         RoadSection.Refresh()
