@@ -114,14 +114,19 @@ ContinueDeleteRoadLayers:
         rec1 = db.OpenRecordset("select * from " & slaytable & " order by indexput")
         If rec1.RecordCount > 0 Then
             IsTypicalEmpty = False
-            GoTo 100
+            GoTo 99
         Else
+            rec1.Close()
             rec1 = db.OpenRecordset("select * from " & blaytable & " order by indexput")
             If rec1.RecordCount > 0 Then
                 IsTypicalEmpty = False
-                GoTo 100
+                GoTo 99
             End If
         End If
+99:
+        rec1.Close()
+        ' A typical with rows keeps the database open for the extraction that follows.
+        If Not IsTypicalEmpty Then GoTo 100
         db.Close()
         db = Nothing
         DbOpen = False
@@ -137,6 +142,7 @@ ContinueDeleteRoadLayers:
 26:     ws = DAODBEngine_definst.Workspaces(0)
 27:     db = ws.OpenDatabase(project & ".rod")
 28:     rec1 = db.OpenRecordset("select distinct * from Roadslist order by indexput", RecordsetTypeEnum.dbOpenDynaset)
+        If rec1.RecordCount > 0 Then rec1.MoveLast()
 29:     ReDim Roadlist(rec1.RecordCount)
 30:     With rec1
 31:         .MoveFirst()
@@ -145,6 +151,11 @@ ContinueDeleteRoadLayers:
 34:             .MoveNext()
 35:         Next i
 36:     End With
+        rec1.Close()
+        db.Close()
+        db = Nothing
+        ws = Nothing
+        DbOpen = False
 37:     Exit Sub
 1:      Err()
 2:      Logger.LogInfo("FillRoadsList err in Noname.rod file =" & Err().Description)
@@ -156,6 +167,7 @@ ContinueDeleteRoadLayers:
 3:      ws = DAODBEngine_definst.Workspaces(0)
 4:      db = ws.OpenDatabase(project & ".rod")
 5:      rec1 = db.OpenRecordset("select distinct * from Roadslist order by indexput", RecordsetTypeEnum.dbOpenDynaset)
+        If rec1.RecordCount > 0 Then rec1.MoveLast()
 6:      ReDim roadind(rec1.RecordCount)
 7:      With rec1
 8:          .MoveFirst()
@@ -166,8 +178,10 @@ ContinueDeleteRoadLayers:
 18:             .MoveNext()
 19:         Next i
 20:     End With
+        rec1.Close()
 21:     Exit Sub
-1:  End Sub
+1:      Logger.LogInfo("fillroadsindex err in Noname.rod file =" & Err().Description)
+    End Sub
     Public Function Roadindname(ByRef Road As String) As String
         On Error GoTo 1
 
@@ -209,7 +223,7 @@ ContinueDeleteRoadLayers:
 15:     db = ws.OpenDatabase(project & ".rod")
 16:     If Not (Globalvalue = "") Then
 17:         rec1 = db.OpenRecordset("select *  from roadslist where road='" & Replace(Globalvalue, "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
-18:         curroad = rec1.Fields("RoadName").Value
+18:         If rec1.RecordCount > 0 Then curroad = rec1.Fields("RoadName").Value
 19:         db.Close()
 20:         db = Nothing
 21:         ws = Nothing
@@ -234,11 +248,13 @@ ContinueDeleteRoadLayers:
 48:     db = ws.OpenDatabase(project & ".rod")
 49:     If Not (currentroadname = "") Then
 50:         rec1 = db.OpenRecordset("select *  from roadslist where roadname='" & Replace(currentroadname, "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
+        If rec1.RecordCount > 0 Then
 51:         If Not IsDBNull(rec1.Fields("INDEXPUT").Value) Then
 52:             curroadind = rec1.Fields("INDEXPUT").Value
 53:         Else
 54:             curroadind = Mid(rec1.Fields("Road").Value, 2, Len(rec1.Fields("Road").Value) - 1)
 56:         End If
+        End If
 
 57:         db.Close()
 58:         db = Nothing
@@ -330,6 +346,8 @@ ContinueDeleteRoadLayers:
 19:         rec.Fields("side").Value = slopes(i).side
 20:         rec.Update()
 21:     Next i
+        rec.Close()
+        rec = Nothing
 22:     Exit Sub
 1:  End Sub
 
