@@ -129,9 +129,12 @@ trap:
 
         Lrecor = db.OpenRecordset("select distinct line from " & Road & "GetTopoLines", DAO.RecordsetTypeEnum.dbOpenDynaset)
         If Lrecor.RecordCount > 0 Then
+            Lrecor.MoveLast()
             num = Lrecor.RecordCount
+            Lrecor.MoveFirst()
             ReDim Lines(num)
             For i = 1 To num
+                If Not Recor Is Nothing Then Recor.Close()
                 Recor = db.OpenRecordset("select * from " & Road & "GetTopoLines where line = '" & Lrecor.Fields("Line").Value & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
                 ' A DAO dynaset's RecordCount only counts the whole set after MoveLast. MoveFirst
                 ' then returns to the start for reading.
@@ -185,6 +188,7 @@ trap:
         If num > 0 Then
             Recori = db.OpenRecordset("select * from " & Road & "GetTopoLines order by line", DAO.RecordsetTypeEnum.dbOpenDynaset)
             If Recori.RecordCount > 0 Then db.Execute("delete * from " & Road & "Gettopolines")
+            Recori.Close()
             Recori = db.OpenRecordset(Road & "GetTopoLines", DAO.RecordsetTypeEnum.dbOpenTable)
             For i = 1 To num
                 ' A line with no points writes no rows, so when the table is read back the lines
@@ -237,9 +241,9 @@ trap:
             Else
                 GetTopoByLayer = False
             End If
-            Rei.Close()
-            Rei = Nothing
         End If
+        Rei.Close()
+        Rei = Nothing
         Exit Function
 
 trap:
@@ -261,6 +265,7 @@ trap:
         qd.Parameters("pName").Value = namealt
         Rei = qd.OpenRecordset(DAO.RecordsetTypeEnum.dbOpenDynaset)
         If Rei.RecordCount > 0 Then
+            Rei.MoveLast()
             numst = Rei.RecordCount
             ReDim st(numst)
             ReDim h(numst)
