@@ -14,6 +14,8 @@ Partial Module ROADS
         If rsede.RecordCount > 0 Then
             Culverts.RoadId = RoadId
             rsede.MoveFirst()
+            rsede.MoveLast(0)
+            rsede.MoveFirst()
             Dim i As Int16
             For i = 1 To rsede.RecordCount
                 ' num counts up from the value passed in, while the array slot uses i. The name
@@ -29,10 +31,10 @@ Partial Module ROADS
                 If IsDBNull(rsede.Fields("RainDurance").Value) = False Then Culverts.CulvertsArray(i).RainDurance = rsede.Fields("RainDurance").Value
                 If IsDBNull(rsede.Fields("Rainfall").Value) = False Then Culverts.CulvertsArray(i).Rainfall = rsede.Fields("Rainfall").Value
                 If IsDBNull(rsede.Fields("diameter").Value) = False Then Culverts.CulvertsArray(i).diameter = rsede.Fields("diameter").Value
-                ' Dimension rows are matched by station alone, so two culverts at the same station
-                ' on one road receive the same dimension list. Appending "" turns a Null station
+                ' Dimension rows are matched by station and by the saved array position, so each
+                ' culvert receives only its own dimension list. Appending "" turns a Null station
                 ' into an empty string.
-                rsdim = db.OpenRecordset("select * from RoadCulverts where roadid = '" & Replace(RoadId, "'", "''") & "' and station  = '" & Replace(rsede.Fields("Station").Value & "", "'", "''") & "'")
+                rsdim = db.OpenRecordset("select * from RoadCulverts where roadid = '" & Replace(RoadId, "'", "''") & "' and station  = '" & Replace(rsede.Fields("Station").Value & "", "'", "''") & "' and indexput = " & rsede.Fields("indexput").Value)
                 If rsdim.RecordCount > 0 Then
                     rsdim.MoveFirst()
                     ' DAO counts only the rows visited so far. MoveLast makes RecordCount the full
@@ -47,20 +49,23 @@ Partial Module ROADS
                         rsdim.MoveNext()
                     Next
                 End If
+                rsdim.Close()
+                rsdim = Nothing
                 rsede.MoveNext()
             Next
         End If
         rsede.Close()
         rsede = Nothing
-        ' When the road has no rows, rsdim is still Nothing here. Close raises and the handler
-        ' ends the sub, after rsede was already closed.
-        rsdim.Close()
+        ' Each dimension recordset is closed inside the loop, so rsdim is normally Nothing here.
+        If rsdim IsNot Nothing Then rsdim.Close()
         rsdim = Nothing
         Exit Sub
-' The handler is empty, so any error returns quietly and Culverts keeps whatever was filled before
-' it.
+' The handler closes any open dimension recordset and passes the error on to the caller; Culverts
+' keeps whatever was filled before it.
 errores:
-
+        Dim loadError As Exception = Err.GetException()
+        If rsdim IsNot Nothing Then rsdim.Close()
+        Throw loadError
     End Sub
 
 
@@ -77,6 +82,7 @@ errores:
         End If
         If Culverts.num > 0 Then
             ' The whole table is opened only to append with AddNew; no row is read from it.
+            rsede.Close()
             rsede = db.OpenRecordset("select * from RoadCulverts")
 
             For i = 1 To Culverts.num
@@ -129,6 +135,7 @@ errores:
         rsede = Nothing
         Exit Sub
 errores:
+        MsgBox(Err.Description)
     End Sub
     ''' <summary>
     ''' This must run before CopyVar's arrays are read or written; until then they are Nothing.
