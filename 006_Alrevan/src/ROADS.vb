@@ -293,6 +293,7 @@ Partial Module ROADS
             QRoads = db.OpenRecordset("select * from RoadsList order by indexput", DAO.RecordsetTypeEnum.dbOpenDynaset)
             ' An empty list leaves ROADS and numR exactly as the caller passed them.
             If QRoads.RecordCount > 0 Then
+                QRoads.MoveLast()
                 QRoads.MoveFirst()
                 numR = QRoads.RecordCount
                 ' Slot 0 stays unused; names go in 1..numR.
@@ -302,10 +303,12 @@ Partial Module ROADS
                     QRoads.MoveNext()
                 Next i
             End If
+            QRoads.Close()
             Exit Sub
 ErrorHandler:
             ' The error is cleared here, so the caller gets whatever was filled before the failure
             ' with no sign of it.
+            If Not QRoads Is Nothing Then QRoads.Close()
             Err.Clear()
     End Sub
         '=====================================================================================================
@@ -528,14 +531,17 @@ ErrorHandler:
                         barHeight = barrs(dummy).height
                     End If
                 End If
+                Q.Close()
                 If Math.Abs(s(Segment) - Alpha) >= barHeight Then
                     Return True
                 Else
                     Return False
                 End If
             End If
+            Q.Close()
             Exit Function
 ErrorHandler:
+            If Not Q Is Nothing Then Q.Close()
             Err.Clear()
         End Function
 
@@ -601,14 +607,17 @@ ErrorHandler:
                 ' A rail is needed only when the vertical gap between s(Segment) and Alpha reaches
                 ' the height from the table. When no row exists for the station the result is
                 ' False, and the same holds for any error, since the handler clears it.
+                Q.Close()
                 If Math.Abs(s(Segment) - Alpha) >= tmpHeight Then
                     Return True
                 Else
                     Return False
                 End If
             End If
+            Q.Close()
             Exit Function
 ErrorHandler:
+            If Not Q Is Nothing Then Q.Close()
             Err.Clear()
         End Function
 
