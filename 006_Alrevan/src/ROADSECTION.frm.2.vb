@@ -834,6 +834,8 @@ Partial Friend Class RoadSection
                         ipos = ti
                     End If
                 Next ti
+                rd.Close()
+                qd.Close()
 
             Case Else
                 CommandBars1.LoadCommandBars("AlreVan", "AlreVan2004", "cross")
