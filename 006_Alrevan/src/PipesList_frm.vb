@@ -281,7 +281,7 @@ ErrorHandler:
             delpipes(numofdelpipes).Name = delname
             delpipes(numofdelpipes).type = deltype
             ' Clear also wipes the header row, so FormatString is applied again.
-            If listpipes.Rows = 2 Then
+            If listpipes.Rows = 2 AndAlso listpipes.TextMatrix(1, 0) = "" Then
                 listpipes.Clear()
                 listpipes.Rows = 2
                 listpipes.FormatString = "<Name         |<Type           |<Profile     |"
