@@ -92,6 +92,12 @@ Public Class PipesTests
                                            End Sub)
                         Session.Click(h.ToolPipes_Horizontal.Items("update"))
                         Assert.Contains(name, listed)
+                        ' A water pipeline after it: the sewage layer files, left for the water ones, still end with the closing pairs.
+                        Dim water As String = UniqueName("W")
+                        NewPipeline(water, "Water Supply")
+                        Layout(water, {"W1", "0", "0", "0"}, {"W2", "100", "80", "60"})
+                        Dim lines() As String = File.ReadAllLines(project & ".l" & LayersName("Sewage_manholes"))
+                        Assert.Equal({"0", "ENDSEC", "0", "EOF"}, lines.Skip(lines.Length - 4))
                     End Sub)
     End Sub
     <Fact>
