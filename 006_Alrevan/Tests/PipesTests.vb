@@ -391,7 +391,21 @@ Public Class PipesTests
     <Fact>
     Public Sub LayoutShowsThePipelineAndGivesThePickedStation()
         Session.Run(Sub()
+                        Dim c1 As String = UniqueName("C"), c2 As String = UniqueName("C")
+                        Dim c1id As String = NewPipeline(c1, "Cables")
+                        Dim c2id As String = NewPipeline(c2, "Cables")
+                        Session.Sql(".pip", "insert into cables_center (pipes_id, IP, center_x, center_y) values (" & c2id & ", 'B1', 5, 5), (" & c2id & ", 'B2', 6, 6)")
                         Dim h As Pipes_horizontalA = SewerM1M2M3(Nothing)
+                        Dim sewer As String = h.Combo1.Text
+                        ' Two cable pipelines chosen one after the other: the first is left without the sewer's manholes.
+                        h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(c1)
+                        h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(c2)
+                        Assert.Empty(Session.Rows(".pip", "select manholes_name from manholes where pipes_id = " & c1id))
+                        ' The first, chosen again in the Cables view and left: it does not take the second's centre line.
+                        h.Combo2.SelectedIndex = 1
+                        h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(c1)
+                        h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(sewer)
+                        Assert.Empty(Session.Rows(".pip", "select IP from cables_center where pipes_id = " & c1id))
                         Session.Click(h.ToolPipes_Horizontal.Items("Showe"))
                         Dim shown As Object = CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object).Last()
                         Assert.Equal({10.0, 10, 40, 50, 100, 130}, CType(shown.Coordinates, Double()))
