@@ -268,6 +268,12 @@ Public Class SectionsTests
                         Assert.StartsWith("r", code)
                         Assert.Equal({"0", "178.53", code}, Session.Rows(".rod", "select * from " & Globalvalue & "Tnames").Select(Function(r) {r(0), r(1), r(11)}).Single())
                         Assert.Equal({"5", "-0.1"}, Session.Rows(".rod", "select * from " & Globalvalue & "Tbasin1 where st = '" & code & "'").Select(Function(r) {r(1), r(2)}).Single())
+                        ' Applied again with a cover and a wall block on that point and a second point, the template comes back whole.
+                        s.TpDes.set_TextMatrix(46, 4, "1-Asphalt") : s.TpDes.set_TextMatrix(46, 5, "wall.dwg")
+                        s.TpDes.set_TextMatrix(47, 1, "2") : s.TpDes.set_TextMatrix(47, 2, "-0.2")
+                        s.Okbutton1.PerformClick()
+                        Assert.Equal({"5", "-0.1", "1-Asphalt", RoadSect.NewBlockPath("wall.dwg")}, {1, 2, 4, 5}.Select(Function(c) s.TpDes.get_TextMatrix(46, c)))
+                        Assert.Equal({"2", "-0.2"}, {s.TpDes.get_TextMatrix(47, 1), s.TpDes.get_TextMatrix(47, 2)})
                     End Sub)
     End Sub
     ''' <summary>
