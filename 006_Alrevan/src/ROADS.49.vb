@@ -55,11 +55,12 @@ Partial Module ROADS
                     RS.MoveNext()
                 Next
             Else
-                ' With language 2 the trimmed station text is matched as a parameter; otherwise
-                ' stations are compared by numeric value, so "10.50" and "10.5" match.
+                ' With language 2 the station, in the point form it is stored in, is matched as a
+                ' parameter; otherwise stations are compared by numeric value, so "10.50" and "10.5"
+                ' match.
                 If language = 2 Then
                     qdf = db.CreateQueryDef("", "PARAMETERS pSt Text ( 255 ); select distinct *  from " & str & " WHERE  trim(st)=[pSt] ORDER BY INDEXPUT")
-                    qdf.Parameters("pSt").Value = Trim(RoadSection.station2.Text)
+                    qdf.Parameters("pSt").Value = Trim(ConvertPoint(RoadSection.station2.Text))
                     RS = qdf.OpenRecordset
                     qdf.Close()
                     qdf = Nothing
