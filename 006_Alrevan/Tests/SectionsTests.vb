@@ -295,8 +295,11 @@ Public Class SectionsTests
     Public Sub ClearAndGetTopoRedoTheGroundOfOneSection()
         Session.Run(Sub()
                         Dim s As RoadSection = Sections("50", False)
+                        Session.Sql(".rod", "insert into " & Globalvalue & "basin1 (st, offset, elevation, indexput, Cover, wallblock) values ('50', '-10', '101', 30, '1', 'wall.dwg')")
                         s.SectionsList.row = 2
                         s.SectionsList_ClickEvent(s.SectionsList, EventArgs.Empty)
+                        ' The shown section's design point keeps its cover and its wall block.
+                        Assert.Equal({"1-Asphalt", "wall.dwg"}, {s.Basin.get_TextMatrix(30, 4), s.Basin.get_TextMatrix(30, 5)})
                         Session.Answer("warning", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Click(s.Toolbar1.Items("TopoClear"))
                         Assert.Empty(Levels("exist1", "50"))
