@@ -120,8 +120,10 @@ Partial Module ROADS
             ElseIf Index > 41 Then
                 RoadNames = New DBRoad_Names(db, Globalvalue)
                 For IndexBT1 = 42 To 59 Step 1
+                    rs55.Close()
                     rs55 = db.OpenRecordset("select  distinct * from  " & str & " where indexput = " & OldIndex & " order by st")
                     If rs55.RecordCount <> 0 Then
+                        rs55.MoveLast()
                         ReDim VolleT(rs55.RecordCount)
                         rs55.MoveFirst()
                         For I = 1 To UBound(VolleT)
@@ -180,6 +182,7 @@ Partial Module ROADS
             str = Globalvalue & "structure1"
             rs55 = db.OpenRecordset("select  distinct * from  " & Globalvalue & "names order by st")
             If rs55.RecordCount > 0 Then
+                rs55.MoveLast()
                 ReDim vollele(rs55.RecordCount)
                 For I = 0 To UBound(vollele)
                     vollele(I).Initialize()
@@ -189,8 +192,10 @@ Partial Module ROADS
             If Index < 41 Then
                 RoadNames = New DBRoad_Names(db, Globalvalue)
                 For IndexBT1 = 41 To 23 Step -1
+                    rs55.Close()
                     rs55 = db.OpenRecordset("select  distinct * from  " & str & " where indexput = " & OldIndex & " order by st")
                     If rs55.RecordCount <> 0 Then
+                        rs55.MoveLast()
                         ReDim VolleT(rs55.RecordCount)
                         rs55.MoveFirst()
                         For I = 1 To UBound(VolleT)
@@ -241,8 +246,10 @@ Partial Module ROADS
             ElseIf Index > 41 Then
                 RoadNames = New DBRoad_Names(db, Globalvalue)
                 For IndexBT1 = 42 To 59 Step 1
+                    rs55.Close()
                     rs55 = db.OpenRecordset("select  distinct * from  " & str & " where indexput = " & OldIndex & " order by st asc")
                     If rs55.RecordCount <> 0 Then
+                        rs55.MoveLast()
                         ReDim VolleT(rs55.RecordCount)
                         rs55.MoveFirst()
                         For I = 1 To UBound(VolleT)
