@@ -115,6 +115,7 @@ Partial Module ROADS
 					MODULE11.icadDoc.Utility.InitializeUserInput(120, "Pick side")
 					MODULE11.icadDoc.Utility.prompt("Pick side" & Chr(13) & Chr(10))
 					VVV = MODULE11.icadDoc.Utility.GetPoint
+					If EscPress() Then Exit Function
 					PickX = VVV(0) : PickY = VVV(1)
 				End If
 				RoadCenterLine.Line_Line_ReCurve(Res, LineA, LineB, Cltin, Rd, scal, PickX, PickY, 0)
@@ -143,6 +144,7 @@ Partial Module ROADS
 					MODULE11.icadDoc.Utility.InitializeUserInput(120, "Pick side")
 					MODULE11.icadDoc.Utility.prompt("Pick side" & Chr(13) & Chr(10))
 					VVV = MODULE11.icadDoc.Utility.GetPoint
+					If EscPress() Then Exit Function
 					PickX = VVV(0) : PickY = VVV(1)
 				End If
 				RoadCenterLine.Line_Line_Fit_Cloto_Rad(Res, LineA, LineB, Rd, scal, PickX, PickY)
@@ -173,6 +175,7 @@ Partial Module ROADS
 					MODULE11.icadDoc.Utility.InitializeUserInput(120, "Pick side")
 					MODULE11.icadDoc.Utility.prompt("Pick side" & Chr(13) & Chr(10))
 					VVV = MODULE11.icadDoc.Utility.GetPoint
+					If EscPress() Then Exit Function
 					PickX = VVV(0) : PickY = VVV(1)
 				End If
 				RoadCenterLine.Line_Line_Fit_Cloto_Len(Res, LineA, LineB, Cltin, Cltout, scal, PickX, PickY)
@@ -201,6 +204,7 @@ Partial Module ROADS
 					MODULE11.icadDoc.Utility.InitializeUserInput(120, "Pick side")
 					MODULE11.icadDoc.Utility.prompt("Pick side" & Chr(13) & Chr(10))
 					VVV = MODULE11.icadDoc.Utility.GetPoint
+					If EscPress() Then Exit Function
 					PickX = VVV(0) : PickY = VVV(1)
 				End If
 				RoadCenterLine.Line_Line_Fit_ReCloto(Res, LineA, LineB, Rd, scal, PickX, PickY)
