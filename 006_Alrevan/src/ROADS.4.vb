@@ -171,6 +171,10 @@ Partial Module ROADS
                     ' GetPoint returns a three-element coordinate array; only X and Y are
                     ' used.
                     uytyu = acadapp.ActiveDocument.Utility.GetPoint
+                    If EscPress Then
+                        HorzSegments = False
+                        Exit Function
+                    End If
                     en = uytyu(0)
                     el = uytyu(1)
                 End If
@@ -246,6 +250,10 @@ Partial Module ROADS
                     acadapp.ActiveDocument.Utility.prompt("Pick side" & vbCrLf)
 
                     uytyu = acadapp.ActiveDocument.Utility.GetPoint
+                    If EscPress Then
+                        HorzSegments = False
+                        Exit Function
+                    End If
                     en = uytyu(0)
                     el = uytyu(1)
                 End If
@@ -299,6 +307,10 @@ Partial Module ROADS
                     acadapp.ActiveDocument.Utility.prompt("Pick side" & vbCrLf)
 
                     uytyu = acadapp.ActiveDocument.Utility.GetPoint
+                    If EscPress Then
+                        HorzSegments = False
+                        Exit Function
+                    End If
                     en = uytyu(0)
                     el = uytyu(1)
                 End If
@@ -358,6 +370,10 @@ Partial Module ROADS
                     acadapp.ActiveDocument.Utility.prompt("Pick side" & vbCrLf)
 
                     uytyu = acadapp.ActiveDocument.Utility.GetPoint
+                    If EscPress Then
+                        HorzSegments = False
+                        Exit Function
+                    End If
                     en = uytyu(0)
                     el = uytyu(1)
                 End If
@@ -411,6 +427,10 @@ Partial Module ROADS
                     acadapp.ActiveDocument.Utility.prompt("Pick side" & vbCrLf)
 
                     uytyu = acadapp.ActiveDocument.Utility.GetPoint
+                    If EscPress Then
+                        HorzSegments = False
+                        Exit Function
+                    End If
                     en = uytyu(0)
                     el = uytyu(1)
                 End If
