@@ -416,7 +416,7 @@ ERR9:
         End If
 
         If CNTM2 <> 1 Then
-            For klz = 1 To UBound(L4)
+            For klz = 1 To CNTM2 - 1
                 If L4(klz) <> 0 Then
                     RS1.AddNew()
                     RS1.Fields.Item(0).Value = ConvertPoint(Trim(RoadSection.station2.Text))
