@@ -440,10 +440,11 @@ ERR9:
 
         Exit Sub
 ERR9:
-        ' Error 9 (subscript out of range) ends the routine without resuming. All other errors
-        ' resume at the next line.
+        ' Error 9 (subscript out of range) closes the recordset, restores the cursor row and turns
+        ' redraw back on, then ends the routine. All other errors resume at the next line.
         If Err.Number = 9 Then
-
+            If Not RS1 Is Nothing Then RS1.Close()
+            ob1.row = iK : ob1.Redraw = True
         Else
             Resume Next
         End If
