@@ -138,7 +138,7 @@ err1:
                         If .Text = "" Then
                             .row = row1 - 1
                             .Col = 1
-                            If (.Text <> 0) Then
+                            If (.Text = "") OrElse (.Text <> 0) Then
                                 bb = bb & " " & convertstring("No layer was chosen for segment:", par1.lang) & " '" & RoadLayout.ns1(row1 - 41) & "'"
                                 ' The progress bar is hidden and the cursor reset before the modal
                                 ' message, so the UI does not stay in a busy state while the
@@ -150,7 +150,7 @@ err1:
                                 Exit Function
                             End If
                             .Col = 2
-                            If (.Text <> 0) Then
+                            If (.Text = "") OrElse (.Text <> 0) Then
                                 If (.Text <> "") Then
                                     .Col = 8
                                     If .Text = "" Then
@@ -192,7 +192,7 @@ err1:
                         If .Text = "" Then
                             .row = row1 + 1
                             .Col = 1
-                            If (.Text <> 0) Then
+                            If (.Text = "") OrElse (.Text <> 0) Then
                                 bb = bb & " " & convertstring("No layer was chosen for segment:", par1.lang) & " '" & RoadLayout.ns1(row1 - 41) & "'"
                                 ew.ProgressBar.Visible = False
                                 Cursor.Current = Cursors.Default
@@ -201,7 +201,7 @@ err1:
                                 Exit Function
                             End If
                             .Col = 2
-                            If (.Text <> 0) Then
+                            If (.Text = "") OrElse (.Text <> 0) Then
                                 If (.Text <> "") Then
                                     .Col = 8
                                     If .Text = "" Then
