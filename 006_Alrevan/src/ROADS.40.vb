@@ -135,17 +135,17 @@ L0:
 
                     .Col = 1
                     '*** STATION
-                    If xs(J1) <> (-5000.55) And VB.UCase(Ob.Name) <> VB.UCase("Exist") And VB.UCase(Ob.Name) <> VB.UCase("ExistInsert") Then
+                    If xs(J1) <> (-5000.55F) And VB.UCase(Ob.Name) <> VB.UCase("Exist") And VB.UCase(Ob.Name) <> VB.UCase("ExistInsert") Then
                         .Text = makeC(Lconver(xs, J1, ele5))
                     Else
-                        If xs(J1) <> -5000.55 Then .Text = makeC(xs(J1))
+                        If xs(J1) <> -5000.55F Then .Text = makeC(xs(J1))
                     End If
                     .Col = 2
                     '*** ELEVATION
-                    If ele5(J1) <> (-5000.55) And VB.UCase(Ob.Name) <> VB.UCase("Exist") And VB.UCase(Ob.Name) <> VB.UCase("ExistInsert") Then
+                    If ele5(J1) <> (-5000.55F) And VB.UCase(Ob.Name) <> VB.UCase("Exist") And VB.UCase(Ob.Name) <> VB.UCase("ExistInsert") Then
                         .Text = makeC(Hconver(ele5, J1))
                     Else
-                        If ele5(J1) <> -5000.55 Then .Text = makeC(ele5(J1))
+                        If ele5(J1) <> -5000.55F Then .Text = makeC(ele5(J1))
                     End If
 
                 End If
