@@ -311,6 +311,7 @@ Public Class SectionsTests
     ''' <summary>
     ''' Extract takes a structure point's offset from the plan: the typical's point at slot 46 (right) on layer EDGE,
     ''' a line 5 m right of the road (y = -5) along stations 0 to 50, gives offset 5 at the profile's level (100, 101).
+    ''' With no layer chosen for that point, Extract names its segment (5) and extracts nothing.
     ''' </summary>
     <Fact>
     Public Sub ExtractTakesTheOffsetsFromTheLinesOfTheTypicalsLayers()
@@ -321,7 +322,12 @@ Public Class SectionsTests
                         Session.Execute(706)
                         Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
                         s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
-                        s.TpStruc.set_TextMatrix(46, 1, "4") : s.TpStruc.set_TextMatrix(46, 8, "EDGE")
+                        s.TpStruc.set_TextMatrix(46, 1, "4")
+                        s.Okbutton1.PerformClick()
+                        Session.Click(s.ToolStrip3.Items("Extractb"))
+                        Assert.EndsWith("No layer was chosen for segment: '5'", Session.Unanswered.Last())
+                        Assert.Empty(Session.Rows(".rod", "select st from " & Globalvalue & "structure1"))
+                        s.TpStruc.set_TextMatrix(46, 8, "EDGE")
                         s.Okbutton1.PerformClick()
                         Session.Answer("Select sections to change", Sub(f)
                                                                         Dim d As RoadSend = CType(f, RoadSend)
