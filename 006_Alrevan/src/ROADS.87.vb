@@ -68,7 +68,9 @@ Partial Module ROADS
                 Exit Sub
             End If
         Next i
+        On Error Resume Next
         db.TableDefs.Delete(Trim(strr & "Land"))
+        On Error GoTo L1
         tdf = db.CreateTableDef(strr & "Land")
         fld1 = tdf.CreateField("st", DAO.DataTypeEnum.dbText, 20)
         fld2 = tdf.CreateField("nameL", DAO.DataTypeEnum.dbText, 40)
@@ -190,7 +192,7 @@ L1:
         lgRL = Nothing
         gRL = Nothing
         numRL = 0
-        If rs2.RecordCount = 0 Then Exit Function
+        If rs2.RecordCount = 0 Then rs2.Close() : Exit Function
         rs2.MoveLast()
         rs2.MoveFirst()
         ReDim lgRL(rs2.RecordCount)
