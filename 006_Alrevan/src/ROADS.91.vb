@@ -328,6 +328,7 @@ err_:
                         line.MoveNext()
                     Next iii
 
+                    line.Close()
 
                 End If
 
