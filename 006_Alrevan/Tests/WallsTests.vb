@@ -187,6 +187,22 @@ Public Class WallsTests
                         Session.Answer("Report", Sub(f) f.Close())
                         Session.Click(c.ToolCulverts.Items("report"))
                         Assert.Contains(File.ReadAllLines(Session.ProjectFile(".erp")), Function(l) l.Contains("0.667") And l.EndsWith("1 x D80, 2 x D60"))
+                        ' A second culvert at the same station, area 50 du. (0.333 m3/s, one D60), keeps its own dimensions when the road's
+                        ' culverts are loaded again.
+                        c.CulvertsList.Rows = 4
+                        For k As Integer = 1 To 4
+                            c.CulvertsList.set_TextMatrix(2, k, {"50", "50", "60", "15"}(k - 1))
+                        Next
+                        c.cmdApplyCulverts.PerformClick()
+                        Dim loaded As ROADS.rCulverts
+                        loaded.Initialize()
+                        For k As Integer = 0 To 50
+                            loaded.CulvertsArray(k).Initialize()
+                        Next
+                        ROADS.GetRoadCulverts(ROADS.Globalvalue, loaded)
+                        Assert.Equal(2, CInt(loaded.num))
+                        Assert.Equal({"1 x D80", "2 x D60"}, loaded.CulvertsArray(1).Dimensions.Where(Function(d) d <> ""))
+                        Assert.Equal({"1 x D60"}, loaded.CulvertsArray(2).Dimensions.Where(Function(d) d <> ""))
                     End Sub)
     End Sub
 
