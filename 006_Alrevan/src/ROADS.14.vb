@@ -507,9 +507,9 @@ Public Sub GetUtil(ByVal strr As String, ByVal St5 As Single, ByRef u1 As RoadSe
 	
 err_: 
     ' Error 3078 means DAO could not find the table. The utilities table is then created from
-    ' Globalvalue, and execution continues at the next statement.
+    ' strr, and execution continues at the next statement.
     If Err.Number = 3078 Then
-        Call CreateUtil(Globalvalue)
+        Call CreateUtil(strr)
     End If
     If Not IsNothing(ss) Then ss.Close()
 	Resume Next
