@@ -86,9 +86,9 @@ L01:
         Exit Sub
 L0:
         ' DAO error 3078 means the table or query was not found, so the utility tables are created
-        ' for the current prefix.
+        ' for strr.
         If Err.Number = 3078 Then
-            CreateUtil(Globalvalue)
+            CreateUtil(strr)
         End If
 
         ' Execution continues with the statement after the one that failed.
