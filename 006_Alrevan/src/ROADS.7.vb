@@ -409,17 +409,15 @@ er:
         ' -2147352567 is the COM DISP_E_EXCEPTION code raised when the host rejects a call.
         Select Case Err.Number
             Case -2147352567
-                ' Greater than zero means Escape was pressed since the last poll but is not held
-                ' down now.
-                If GetAsyncKeyState(Keys.Escape) > 0 Then
+                ' Nonzero means Escape is held down or was pressed since the last poll.
+                If GetAsyncKeyState(Keys.Escape) <> 0 Then
                     HorzSegmentSelectold = "exit"
                     printstatus("<Cancel>", -1)
                     Cursor.Current = Cursors.Default
                     Exit Function
                 End If
-                ' Resume repeats the failing statement, so this error retries until it succeeds or
-                ' Escape is detected.
-                Resume
+                ' The failing statement is skipped.
+                Resume Next
             Case 91
                 Resume Next
             Case Else
