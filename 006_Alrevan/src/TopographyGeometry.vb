@@ -240,7 +240,7 @@ err_:
                     ' With Escape held, the command is cancelled and no point is rotated. Without
                     ' it, the routine also returns without rotating.
                     If Err.Number = -2147352567 Then
-                        If GetAsyncKeyState(Keys.Escape) > 0 Then
+                        If GetAsyncKeyState(Keys.Escape) <> 0 Then
                             Call printstatus("<Cancel>", -1)
                             AcadOpDoc.reversepoints.ListIndex = 0
                             Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -268,7 +268,7 @@ err_:
                         End Select
                     Else
                         If Err.Number = -2147352567 Then
-                            If GetAsyncKeyState(Keys.Escape) > 0 Then
+                            If GetAsyncKeyState(Keys.Escape) <> 0 Then
                                 Call printstatus("<Cancel>", -1)
                                 AcadOpDoc.reversepoints.ListIndex = 0
                                 Cursor.Current = System.Windows.Forms.Cursors.Default
