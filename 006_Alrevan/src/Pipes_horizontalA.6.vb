@@ -345,7 +345,7 @@ err_:
 								' cancels the command and resets modebox to its first entry. Any
 								' other cause just leaves the sub.
 								If Err.Number = -2147352567 Then
-									If GetAsyncKeyState(Keys.Escape) > 0 Then
+									If GetAsyncKeyState(Keys.Escape) <> 0 Then
 										printstatus("<Cancel>", CObj( - 1))
 										modebox.SelectedIndex = 0
 										System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -376,7 +376,7 @@ err_:
 
 								Else
 									If Err.Number = -2147352567 Then
-										If GetAsyncKeyState(Keys.Escape) > 0 Then
+										If GetAsyncKeyState(Keys.Escape) <> 0 Then
 											printstatus("<Cancel>", CObj( - 1))
 											modebox.SelectedIndex = 0
 											System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -406,7 +406,7 @@ err_:
 		' statement after the one that failed.
 		Select Case Err.Number
 			Case -2147352567
-				If GetAsyncKeyState(Keys.Escape) > 0 Then
+				If GetAsyncKeyState(Keys.Escape) <> 0 Then
 					printstatus("<Cancel>", CObj( - 1))
 					modebox.SelectedIndex = 0
 					System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
