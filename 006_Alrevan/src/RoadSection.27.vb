@@ -814,8 +814,9 @@ Partial Friend Class RoadSection
 		RsDes = sects.OpenRecordset
 		sects.Close()
 		sects = Nothing
+		If Not RsDes.EOF Then RsDes.MoveLast() : RsDes.MoveFirst()
 		' Profile arrays are 1-based and NLong counts the points read. Fewer than two points sets
-		' NLong to 0 and closes the recordset.
+		' NLong to 0.
 		ReDim LStat(RsDes.RecordCount)
 		ReDim LElev(RsDes.RecordCount)
 		ReDim LTT(RsDes.RecordCount)
@@ -834,14 +835,17 @@ Partial Friend Class RoadSection
 				RsDes.MoveNext()
 				If RsDes.EOF Then Exit For
 				j = j + 1
+			Else
+				RsDes.MoveNext()
+				If RsDes.EOF Then j = j - 1 : Exit For
 			End If
 		Next
 		NLong = j
 		If Not NLong > 1 Then
 			NLong = 0
-			RsDes.Close()
-			RsDes = Nothing
 		End If
+		RsDes.Close()
+		RsDes = Nothing
 
 		L0 = 0
 		ExtractMain(EntExc, ExBy, Right, Left, indD, flagexall)
