@@ -380,6 +380,8 @@ err_:
             rec = Nothing
             Exit Sub
         End If
+        rec.MoveLast()
+        rec.MoveFirst()
         ' Arrays are 1-based, sized RecordCount + 1, and index 0 is never filled.
         ReDim estration(rec.RecordCount), estrheights(rec.RecordCount), estrationtemp(rec.RecordCount), estrdia(rec.RecordCount), estrtype(rec.RecordCount)
         tempid1 = 1
@@ -415,13 +417,17 @@ err_:
                 rec.MoveNext()
                 If rec.EOF Then Exit For
                 tempid1 = tempid1 + 1
+            Else
+                rec.MoveNext()
+                If rec.EOF Then tempid1 = tempid1 - 1 : Exit For
             End If
         Next
         ' m is the number of profile points read; fewer than two means no profile to interpolate
         ' from.
         m = CShort(tempid1)
 
-        If m <= 1 Then m = False : rec.Close() : rec = Nothing
+        If m <= 1 Then m = False
+        rec.Close() : rec = Nothing
 
         With SectionsList
             .col = 1
