@@ -115,7 +115,7 @@ Partial Module ROADS
         End If
         ' Tab is 1 only when dese is nonzero and the Tab field has a value. It selects the
         ' wall-section printer.
-        If rs.Fields("dese").Value = 0 Or IsDBNull(rs.Fields("dese").Value) Then
+        If IsDBNull(rs.Fields("dese").Value) OrElse rs.Fields("dese").Value = 0 Then
             Tab = 0
         Else
             If Not IsDBNull(rs.Fields("Tab").Value) Then
