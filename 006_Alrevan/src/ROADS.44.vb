@@ -32,6 +32,10 @@ Partial Module ROADS
                         .Fields.Append(.CreateField("right16", DAO.DataTypeEnum.dbText, 10))
                         .Fields.Append(.CreateField("right17", DAO.DataTypeEnum.dbText, 10))
                         .Fields.Append(.CreateField("right18", DAO.DataTypeEnum.dbText, 10))
+                        For J As Short = 11 To 18
+                            .Fields("left" & J).AllowZeroLength = True
+                            .Fields("right" & J).AllowZeroLength = True
+                        Next
                     End With
                     Exit Function
                 Else
