@@ -18,6 +18,7 @@ Public Class RoadsTests
                         Assert.Equal("Road" & Mid(b(0), 2), b(1))
                         Assert.Equal({-20.0, 20.0}, Session.Rows(".rod", "select Left5, Right5 from roadslist where road = '" & a(0) & "'")(0).Select(Function(v) Val(v)))
                         Assert.Single(Session.Rows(".rod", "select name from sqlite_master where name = '" & a(0) & "names'"))
+                        Assert.Equal({"Segment", "Leader", "Conform", "Side"}, Session.Rows(".rod", "select name from pragma_table_info('" & a(0) & "SuperLeaders')").Select(Function(r) r(0)))
                         Dim list As EditCenterA = Session.Panel(Of EditCenterA)()
                         list.RoadsGrid.Row = Enumerable.Range(1, list.RoadsGrid.Rows - 1).First(Function(r) list.RoadsGrid.get_TextMatrix(r, 1) = a(0))
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
