@@ -225,7 +225,7 @@ Partial Module ROADS
     End Sub
     Private Function NextDxfName(ByVal Name As String) As String
         Dim I As Integer = InStrRev(Name, "_")
-        If Len(Name) - I > 3 Or Not IsNumeric(Mid(Name, I + 1)) Then Return Name & "_1"
+        If I = 0 Or Len(Name) - I > 3 Or Not IsNumeric(Mid(Name, I + 1)) Then Return Name & "_1"
         Return Left(Name, I) & ns1(CShort(Mid(Name, I + 1)) + 1)
     End Function
     '-------------------------------------------------------------------------

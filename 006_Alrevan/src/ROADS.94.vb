@@ -56,9 +56,6 @@ Partial Module ROADS
         End If
         rsede.Close()
         rsede = Nothing
-        ' Each dimension recordset is closed inside the loop, so rsdim is normally Nothing here.
-        If rsdim IsNot Nothing Then rsdim.Close()
-        rsdim = Nothing
         Exit Sub
 ' The handler closes any open dimension recordset and passes the error on to the caller; Culverts
 ' keeps whatever was filled before it.
