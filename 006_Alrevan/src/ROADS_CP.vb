@@ -63,12 +63,16 @@ Partial Module ROADS
                         checkz = True
                     End If
                 End If
+                Sets.Close() : Sets = Nothing
                 gradesets.MoveNext()
             Next
         End If
+        gradesets.Close() : gradesets = Nothing
         Exit Sub
 exitsub:
         Dim errormessage As ErrObject = Err()
+        If Not Sets Is Nothing Then Sets.Close()
+        If Not gradesets Is Nothing Then gradesets.Close()
 
     End Sub
 
@@ -266,14 +270,18 @@ exitsub:
                     Next j
 
                 End If
+                Sets.Close() : Sets = Nothing
 
                 LotList.MoveNext()
             Next i
 
         End If
+        LotList.Close() : LotList = Nothing
         Exit Sub
 
 exitsub:
+        If Not Sets Is Nothing Then Sets.Close()
+        If Not LotList Is Nothing Then LotList.Close()
     End Sub
     Sub SetRoadlots(ByRef Lots() As ROADS.RoadLots, ByRef numL As Short)
         On Error GoTo exitsub
@@ -320,8 +328,8 @@ exitsub:
         If mn > 0 Then
             Dim tablename As String : tablename = Road & "names"
             For k = 1 To mn
-                db.Execute("update " & tablename & " set closure = '" & Closure & "' where trim(st)=" & Stations(k))
-                db.Execute("update " & tablename & " set closureR = '" & Closure & "' where trim(st)=" & Stations(k))
+                db.Execute("update " & tablename & " set closure = '" & Closure & "' where trim(st)='" & Stations(k) & "'")
+                db.Execute("update " & tablename & " set closureR = '" & Closure & "' where trim(st)='" & Stations(k) & "'")
             Next k
 
             ' Row 0 is the grid header. Columns 12 and 13 mirror closure and closureR for every
