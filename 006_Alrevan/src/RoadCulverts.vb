@@ -167,6 +167,7 @@ L0: ErrorMsg()
 		End If
 
 		Dim j As Short
+        GlobalParams.generalParam.readparameters(temprp)
         If Roadselect.Items.Count > 0 Then
             Dim k As Short
             For k = 1 To Roadselect.Items.Count
@@ -250,7 +251,7 @@ L0: ErrorMsg()
         Dim temprp As GeneralParameters.Parameters
         GlobalParams.generalParam.readparameters(temprp)
 		temprp.CurrentRoad1 = Roadselect.SelectedIndex
-        Call SetRoadCulverts(Globalvalue, CurrentRoadCulverts)
+        If CurrentRoadCulverts.RoadId <> "" Or CulvertsList.Rows <= 2 Then Call SetRoadCulverts(Globalvalue, CurrentRoadCulverts)
 		If Coof.Text <> "" Then temprp.CulvertsCoof = CSng(Coof.Text)
 		If Freq.Text <> "" Then temprp.CulvertsFrequency = CSng(Freq.Text)
 		If ComputeFreq.CheckState = System.Windows.Forms.CheckState.Checked Then
