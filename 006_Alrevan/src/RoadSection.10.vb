@@ -243,6 +243,7 @@ L0:
         If ((GetAsyncKeyState(Keys.Up) < 0) Or (GetAsyncKeyState(Keys.Down) < 0) Or (GetAsyncKeyState(Keys.Right) < 0) Or (GetAsyncKeyState(Keys.Left) < 0)) And Basin.col = 4 Then Co.Visible = False
         If ((GetAsyncKeyState(Keys.Up) < 0) Or (GetAsyncKeyState(Keys.Down) < 0) Or (GetAsyncKeyState(Keys.Right) < 0) Or (GetAsyncKeyState(Keys.Left) < 0)) And Basin.col = 4 And Basin.row <> 41 Then
             DontSort = True
+            FLG1 = 1
             ' The first character of the cell is used as the combo index.
             If Basin.Text <> "" Then Co.SelectedIndex = MyCsng(VB.Left(Basin.Text, 1))
 
@@ -254,6 +255,7 @@ L0:
                 FLG1 = 1
 
                 If Basin.Text <> "" Then Co.SelectedIndex = MyCsng(VB.Left(Basin.Text, 1))
+                FLG1 = 0
                 Co.Left = Basin.Left + Basin.CellLeft - Co.Width / 4
                 Co.Width = Basin.CellWidth + Co.Width / 4
                 Co.BringToFront()
@@ -643,7 +645,7 @@ L0:
 
         Basin.col = 4
         Basin.row = GlRow
-        Basin.Text = Cost.Text
+        Basin.Text = CoSt1.Text
 
         Basin.row = GlRow
 
@@ -706,7 +708,7 @@ L0:
                         eworks.LastFileName = (OpenFileDialog1.FileName)
                         ' LastDirect is taken from the picked file, so the next dialog and any
                         ' cell holding "/" start in that folder.
-                        eworks.LastDirect = Microsoft.VisualBasic.Left(eworks.LastFileName, Len(eworks.LastFileName) - GetDir(eworks.LastFileName) - 1)
+                        If eworks.LastFileName <> "" Then eworks.LastDirect = Microsoft.VisualBasic.Left(eworks.LastFileName, Len(eworks.LastFileName) - GetDir(eworks.LastFileName) - 1)
 
                     Else
                         CostT.Text = ""
