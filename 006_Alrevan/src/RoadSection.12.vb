@@ -559,8 +559,8 @@ Partial Friend Class RoadSection
                 Dim myfactor
                 myfactor = 1440 / SideSlope.DeviceDpi
                 SideSlope.Left = Butto2 + 0.66
-                cmbInsertLayersL.Visible = False
-                ColorLayerL.Visible = False
+                cmbInsertLayersR.Visible = False
+                ColorLayerR.Visible = False
                 SideSlope.Visible = True
                 SideSlope.BringToFront()
                 Right8.Visible = True
@@ -603,7 +603,7 @@ Partial Friend Class RoadSection
                 FrGuard.Left = Buttons2.Left + 0
                 FrGuard.Top = Buttons2.Top + 0
                 FrBarrier.Visible = True
-                FrBarrier.Left = Butto2 + 7.33
+                FrBarrier.Left = Butto2 + swidth * 7.33
                 FrBarrier.Width = Me.ClientRectangle.Width / 2.9
 
 
