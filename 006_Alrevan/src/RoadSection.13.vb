@@ -129,8 +129,8 @@ ErroHandler:
                             ROADS.Fillnums()
 
                         End If
+                        .row = c
                     End If
-                    .row = c
             End Select
         End With
     End Sub
