@@ -11,7 +11,7 @@ Partial Friend Class RoadSection
     ''' same panel.
     ''' </summary>
     Public Sub RightT_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles RightT.SelectedIndexChanged
-        ' Any runtime error jumps to the end of the handler and is cleared. Controls changed
+        ' Any runtime error jumps to the end of the handler, is shown, and is cleared. Controls changed
         ' before the error keep their new state, and the remaining steps are skipped.
         On Error GoTo UpdateTable_Error
         Dim i As Short
@@ -593,6 +593,7 @@ Partial Friend Class RoadSection
         Exit Sub
 UpdateTable_Error:
         i1 = 5
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         Err.Clear()
     End Sub
     ''' <summary>
