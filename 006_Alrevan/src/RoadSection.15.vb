@@ -6,10 +6,10 @@ Partial Friend Class RoadSection
 	Inherits System.Windows.Forms.Form
 	
 	Private Sub SectionsList_RowColChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SectionsList.RowColChange
-		Dim Rs As Object
+		Dim Rs As GeneralParameters.Parameters
 		Dim Utility As Utilit
 		Dim Land As Develop
-		' Any error ends the handler with no message, so a failure partway leaves the screen
+		' Any error ends the handler with a message; a failure partway leaves the screen
 		' partly reloaded.
 		On Error GoTo L0
 		' Reload only when the Up or Down arrow is held, since GetAsyncKeyState is negative while
@@ -66,10 +66,11 @@ Partial Friend Class RoadSection
 				' Single quotes in the road name are doubled so the name stays one SQL string
 				' literal.
 				Rs5 = db.OpenRecordset("select  * from roadslist WHERE roadname='" & VB.Replace(VB.Trim(RoadNames(Roadselect.Text)), "'", "''") & "'")
-				If Rs5.Fields("dese").Value = 0 Then
+				If Not IsDBNull(Rs5.Fields("dese").Value) AndAlso Rs5.Fields("dese").Value = 0 Then
 					Drawsect()
 				Else
 					If IsDBNull(Rs5.Fields("dese").Value) Then
+						GlobalParams.generalParam.readparameters(Rs)
 						Rs5.Edit()
 						Rs5.Fields("dese").Value = Rs.DesOrE
 						Rs5.Update()
@@ -92,6 +93,7 @@ Partial Friend Class RoadSection
 						End If
 					End If
 				End If
+				Rs5.Close()
 			End If
 			SectionsList.col = Col
 			VScroll1.Value = 0
@@ -103,6 +105,7 @@ Partial Friend Class RoadSection
 		
 		Exit Sub
 L0:
+		MsgBox(Err.Description)
 	End Sub
 	Private Sub SectionsList_SelChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SectionsList.SelChange
 	End Sub
@@ -172,7 +175,7 @@ L0:
 		End Try
 	End Sub
 	Private Sub Structure_Renamed_EnterCell(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Structure_Renamed.EnterCell
-		If Structure_Renamed.col = 4 Then GlRow = Basin.row
+		If Structure_Renamed.col = 4 Then GlRow = Structure_Renamed.row
 	End Sub
 	Private Sub Structure_Renamed_KeyDownEvent(ByVal Sender As System.Object, ByVal EventArgs As SDFGrid.SDFlexGrid.KeyDownEventArgs) Handles Structure_Renamed.KeyDownEvent
 		' Every path reaches the Redraw = True at the end, since there is no Exit Sub here.
@@ -300,9 +303,11 @@ L0:
 						Structure_Renamed.row = GlRow
 						Cost.Visible = True
 						DontSort = True
-						Cost.Top = Structure_Renamed.Top + Structure_Renamed.CellTop
-						Cost.Left = Structure_Renamed.Left + Structure_Renamed.CellLeft - Cost.Width / 4
-						Cost.Width = Structure_Renamed.CellWidth + Cost.Width / 4
+						Dim GridScale As Single
+						GridScale = (1440 / Structure_Renamed.DeviceDpi)
+						Cost.Top = Structure_Renamed.Top + Structure_Renamed.CellTop / GridScale - 3
+						Cost.Left = Structure_Renamed.Left + Structure_Renamed.CellLeft / GridScale
+						Cost.Width = (Structure_Renamed.CellWidth / GridScale) - 19
 						System.Windows.Forms.SendKeys.Send("{Tab}")
 						Cost.BringToFront()
 					End If
