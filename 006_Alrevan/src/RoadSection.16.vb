@@ -112,7 +112,7 @@ Partial Friend Class RoadSection
                 If Structure_Renamed.Text <> "" Then Cost.SelectedIndex = CInt(MyCsng(VB.Left(Structure_Renamed.Text, 1)))
                 ' Left uses the old width before widening; a cell 80 wide with Cost 40 wide gives
                 ' a new width of 90.
-                Cost.Left = Structure_Renamed.Left + Structure_Renamed.CellLeft - Cost.Width
+                Cost.Left = Structure_Renamed.Left + Structure_Renamed.CellLeft - Cost.Width / 4
                 Cost.Width = CInt(Structure_Renamed.CellWidth + Cost.Width / 4)
                 Cost.BringToFront()
             End If
@@ -524,7 +524,7 @@ L0: Err.Clear()
                     .Focus()
                 Case 8
                     If .Col <> 0 Then
-                        If .Text <> "" Then
+                        If Trim(.Text) <> "" Then
                             ' Trimming before taking the length means trailing spaces go with the
                             ' last character: "12.5 " becomes "12.".
                             .Text = VB.Left(.Text, Len(Trim(.Text)) - 1)
@@ -689,6 +689,8 @@ L0: Err.Clear()
         Exit Sub
 L0:
         ErrFlag = 0
+        TypicalList.Redraw = True
+        MsgBox(Err.Description, , AppVerName)
 
     End Sub
 
