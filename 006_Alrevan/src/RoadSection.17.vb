@@ -32,7 +32,7 @@ Partial Friend Class RoadSection
 				TypicalList.col = cl
 				' Delete acts only when the cursor is in column 0.
 				If TypicalList.col = 0 Then
-					' From here on, errors are ignored.
+					' From here on, errors are ignored, except that a failed database delete is reported.
 					On Error Resume Next
 					TypicalList.Focus()
 					' When block is ticked the user must confirm first. Cancel leaves the list and
@@ -72,9 +72,12 @@ Partial Friend Class RoadSection
 						' The station key comes from column 11 of the section row. Doubling
 						' apostrophes keeps it inside the quoted SQL literal. Each table name is
 						' prefixed with Globalvalue.
+						Err.Clear()
 						db.Execute("delete * from  " & TABLE & " where  st='" & Replace(Trim(station3.Text), "'", "''") & "'; ")
+						If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, convertstring("Warning", params.lang)) : TypicalList_ClickEvent(TypicalList, New System.EventArgs()) : Exit Sub
 						TABLE = Globalvalue & "Tbasin1"
 						db.Execute("delete * from  " & TABLE & " where  st='" & Replace(Trim(station3.Text), "'", "''") & "'; ")
+						If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, convertstring("Warning", params.lang)) : TypicalList_ClickEvent(TypicalList, New System.EventArgs()) : Exit Sub
 						Clear1()
 						If Not (TypicalList.row = TypicalList.Rows - 1) And (TypicalList.row <> 0) Then
 							
@@ -175,7 +178,7 @@ k:
 				TypicalList.col = 0
 				station2.Text = TypicalList.Text
 				CurrentSect = station2.Text
-				Me.Text = "Typical sections - Section's number : " & c
+				Me.Text = "Typical sections - Section's number : " & CurrentSect
 				FillSidesTYP()
 				CurrentRow.Text = CStr(TypicalList.row)
 				Dim grid As Object
