@@ -456,14 +456,14 @@ Partial Friend Class RoadSection
         ' filled and recalculated.
         writetoDB()
         Exit Sub
-' Error 13 leaves the sub at once, so writetoDB is not reached and the fields already filled stay
-' on screen unsaved. Error 9 resumes at the next statement, so a subscript out of range skips only
-' the one assignment that failed. Any other error number also ends the sub without saving.
+' Error 9 resumes at the next statement, so a subscript out of range skips only the one
+' assignment that failed. Any other error number, including 13, is shown and ends the sub, so
+' writetoDB is not reached and the fields already filled stay on screen unsaved.
 errs:
-        If Err.Number = 13 Then Exit Sub
         If Err.Number = 9 Then
             Resume Next
         End If
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 #End Region
 End Class
