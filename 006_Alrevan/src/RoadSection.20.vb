@@ -39,8 +39,8 @@ Partial Friend Class RoadSection
                     For i = r2 To r1 Step -1
                         If i <> SectionsList.Rows - 1 Then
                             SectionsList.row = i
+                            DellBlock()
                         End If
-                        DellBlock()
                     Next i
                 Else
                     If r1 > r2 Then
