@@ -52,6 +52,8 @@ Partial Friend Class RoadSection
         ' literal.
         rs = db.OpenRecordset("select *  from roadslist where road=" & "'" & Replace(Globalvalue, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
         If Not IsDBNull(rs.Fields("center").Value) Then center = rs.Fields("center").Value
+        rs.Close()
+        rs = Nothing
 
         cnt = 0
 
@@ -243,6 +245,8 @@ Partial Friend Class RoadSection
 eer1123:
         Basin.Redraw = True
         Cursor.Current = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description)
+        If Not rs Is Nothing Then rs.Close()
         Exit Sub
 
     End Sub
@@ -277,6 +281,8 @@ eer1123:
         GlobalParams.generalParam.readparameters(param)
         rs = db.OpenRecordset("select *  from roadslist where road=" & "'" & Replace(Globalvalue, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
         If Not IsDBNull(rs.Fields("center").Value) Then center = rs.Fields("center").Value
+        rs.Close()
+        rs = Nothing
 
         ' Same layer rule as Get31: index 0 or -1 selects the main table, and boC = 1 marks a
         ' separate layer.
@@ -390,6 +396,8 @@ eer1123:
 ' Normal completion also reaches this label, so the cursor is reset on both paths.
 eer1:
         Cursor.Current = System.Windows.Forms.Cursors.Default
+        If Err.Number <> 0 Then MsgBox(Err.Description)
+        If Not rs Is Nothing Then rs.Close()
 
     End Sub
 
