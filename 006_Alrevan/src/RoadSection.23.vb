@@ -16,8 +16,8 @@ Partial Friend Class RoadSection
     ''' table reported by WhichTable2.
     ''' </summary>
     Sub Copy_Button22()
-        ' Any runtime error jumps to L0, which ends the copy without a message. Buffers filled
-        ' before the error keep their new values.
+        ' Any runtime error jumps to L0, which ends the copy and shows the error message. Buffers
+        ' filled before the error keep their new values.
         On Error GoTo L0
         Be2.Initialize()
         '-----------------------------------------------------
@@ -399,13 +399,12 @@ Partial Friend Class RoadSection
                             i = CShort(i + 1)
                         Next m
                     End With
-                    ' CSng raises an error on text it cannot convert, which sends control to L0
-                    ' and can leave Slope3 partly updated. Only table 0 sets Slope3, so tables 1
-                    ' and 2 leave the previous slopes in place.
-                    Slope3(0) = CSng(txtCLR.Text)
-                    Slope3(1) = CSng(txtFLR.Text)
-                    Slope3(2) = CSng(txtRCR.Text)
-                    Slope3(3) = CSng(txtRFR.Text)
+                    ' The slope boxes are read with MyCsng, as for the section tables. Only table 0
+                    ' sets Slope3, so tables 1 and 2 leave the previous slopes in place.
+                    Slope3(0) = MyCsng(txtCLR.Text)
+                    Slope3(1) = MyCsng(txtFLR.Text)
+                    Slope3(2) = MyCsng(txtRCR.Text)
+                    Slope3(3) = MyCsng(txtRFR.Text)
                 Case 1
 
                     With DesInsertR
@@ -463,9 +462,10 @@ Partial Friend Class RoadSection
 
         End If
         Exit Sub
-' Error exit: the copy stops where the error occurred, and nothing is reported to the user.
+' Error exit: the copy stops where the error occurred, and the error is reported to the user.
 L0:
         d = 0
+        MessageBox.Show(Err.Description)
 
     End Sub
 #End Region
