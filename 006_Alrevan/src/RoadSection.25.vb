@@ -9,8 +9,8 @@ Partial Friend Class RoadSection
 	''' stores the result. Cancel changes nothing.
 	''' </summary>
 	Public Sub TopoCLEAR111()
-		' Any failing statement is skipped and execution continues at the next one, so a failed
-		' delete or grid call still reaches Fillnums and writetoDB.
+		' A failing statement reports its error and leaves the sub, so a failed delete or grid
+		' call does not reach Fillnums and writetoDB.
 		On Error GoTo EndSub
 		Dim ExistText, DesText As String
 		Dim i As Object
@@ -263,7 +263,8 @@ Partial Friend Class RoadSection
 		End With
 		Exit Sub
 EndSub: 
-		Resume Next
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
+		Exit Sub
 		Back = 0
 	End Sub
 	''' <summary>
@@ -318,7 +319,7 @@ EndSub:
 		End If
 		Exit Sub
 EndSub: 
-		Resume Next
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 	End Sub
 	''' <summary>
@@ -373,14 +374,18 @@ Line2:
 		
 EndSub: 
 		' Error 53 (file not found) resumes at the next statement. Code 32755 restores the cursor,
-		' closes all files opened with FileOpen and leaves. Any other code leaves without
-		' resuming.
+		' closes all files opened with FileOpen and leaves. Any other code restores the cursor,
+		' reports the error and leaves.
 		Select Case Err.Number 
 			Case 53
 				Resume Next
 			Case 32755
 				System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 				FileClose()
+				Exit Sub
+			Case Else
+				System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+				MsgBox(Err.Description, MsgBoxStyle.Critical)
 				Exit Sub
 		End Select
 	End Sub
