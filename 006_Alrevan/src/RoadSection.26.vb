@@ -12,6 +12,9 @@ Partial Class RoadSection
         Dim AA
 
         Dim rr As Short
+        ' The block is the row range selected in TypicalList itself (the form's r1 and r2 follow
+        ' SectionsList).
+        Dim r1 As Short = TypicalList.row, r2 As Short = TypicalList.RowSel
         Dim zz
         Dim sst As String
         Dim Msg
@@ -27,20 +30,20 @@ Partial Class RoadSection
             If r1 = r2 Then
                 If r1 = TypicalList.Rows - 1 Then
                 Else
-                    zz = 0
+                    EraseRowEx(r1)
                 End If
                 TypicalList_ClickEvent(TypicalList, New System.EventArgs())
             Else
                 If r1 < r2 Then
                     For rr = r2 To r1 Step -1
-                        If Not rr = TypicalList.Rows - 1 Then TypicalList.Row = rr
+                        If Not rr = TypicalList.Rows - 1 Then EraseRowEx(rr)
                     Next
                 Else
                     If r1 > r2 Then
                         For rr = r1 To r2 Step -1
                             TypicalList.Row = rr
                             If Not rr = TypicalList.Rows - 1 Then
-                                AA = 0
+                                EraseRowEx(rr)
                             End If
                         Next
                     End If
@@ -84,6 +87,29 @@ Partial Class RoadSection
         End If
         TypicalList.Redraw = True
         TpStruc.Redraw = True
+    End Sub
+
+    ' Removes one section row: its structure and basin data go, and the grid row is removed
+    ' (row 0 is only blanked across columns 0 to 11).
+    Private Sub EraseRowEx(ByVal rr As Short)
+        Dim sst As String
+        Dim zz As String
+        Dim cc As Short
+        TypicalList.Row = rr
+        TypicalList.col = 11
+        sst = TypicalList.Text
+        zz = Globalvalue & "Tstructure1"
+        db.Execute("delete * from  " & zz & " where trim(st)='" & Replace(Trim(sst), "'", "''") & "' ;")
+        zz = Globalvalue & "Tbasin1"
+        db.Execute("delete * from  " & zz & " where trim(st)='" & Replace(Trim(sst), "'", "''") & "' ;")
+        If rr = 0 Then
+            For cc = 0 To 11
+                TypicalList.col = cc
+                TypicalList.Text = ""
+            Next
+        Else
+            TypicalList.RemoveItem(rr)
+        End If
     End Sub
 
     Sub EraseAllEx()
