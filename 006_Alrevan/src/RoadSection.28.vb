@@ -31,10 +31,10 @@ Partial Friend Class RoadSection
             TpStruc.Rows = 82
             ' Scrolling to row 38 brings the middle of the 81 rows into view.
             TpStruc.TopRow = 38
-            TYLCUT.Text = ""
-            TYLFIL.Text = ""
-            TYRCUT.Text = ""
-            TYRFILL.Text = ""
+            TYLCUT1.Text = ""
+            TYLFIL1.Text = ""
+            TYRCUT1.Text = ""
+            TYRFILL1.Text = ""
             Call FillNums1()
             ' writetoDB2 runs only after the grid and slope boxes are reset, so it sees the
             ' cleared state.
