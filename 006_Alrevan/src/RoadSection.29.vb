@@ -275,7 +275,7 @@ Partial Friend Class RoadSection
             If cmbInsertLayersR.SelectedItem = "Designed G.L." Then ColorLayerR.BackColor = ColorTranslator.FromOle(Color8.DL)
             SetColor1((Pic))
             WriteColoreS(Color8)
-            If cmbInsertLayersR.SelectedItem = "Existing G.L." Then ColorLayerR.BackColor = ColorTranslator.FromOle(Color8.DL)
+            If cmbInsertLayersR.SelectedItem = "Existing G.L." Then ColorLayerR.BackColor = ColorTranslator.FromOle(Color8.GL)
             Me.Pic.ZoomExtents()
             Pic.Regen()
         End If
@@ -544,6 +544,7 @@ ErrorHandler:
         ' When RecordCount is not above 1, the road counts as having no longitudinal design: NoDes
         ' is set, CSele is cleared and both elevation controls are hidden. Both branches set the
         ' same header, and only when the header cell is empty.
+        If Not rslong.EOF Then rslong.MoveLast()
         If Not rslong.RecordCount > 1 Then
             NoDes = True
             SectionsList.row = 0
