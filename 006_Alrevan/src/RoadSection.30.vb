@@ -249,11 +249,11 @@ Partial Class RoadSection
 	Private Sub FrSecEdL_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles FrSecEdL.KeyUp
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
-		' Only key codes 33 to 121 copy the text into DepthLC. Space (32), Backspace (8) and the
-		' main-keyboard period (Keys.OemPeriod, 190) fall outside. After such a key, DepthLC keeps
+		' Key codes 33 to 121, Backspace (8) and the main-keyboard period (Keys.OemPeriod, 190)
+		' copy the text into DepthLC. Space (32) falls outside. After it, DepthLC keeps
 		' its old text until a key in range is released. Delete (46) and the numpad digits (96 to
 		' 105) fall inside.
-		If KeyCode > 32 And KeyCode < 122 Then
+		If (KeyCode > 32 And KeyCode < 122) Or KeyCode = System.Windows.Forms.Keys.Back Or KeyCode = System.Windows.Forms.Keys.OemPeriod Then
 			DepthLC.Text = FrSecEdL.Text
 		End If
 	End Sub
@@ -317,7 +317,7 @@ Partial Class RoadSection
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
 		' The same key range rule as FrSecEdL_KeyUp applies, copying into DepthRC.
-		If KeyCode > 32 And KeyCode < 122 Then
+		If (KeyCode > 32 And KeyCode < 122) Or KeyCode = System.Windows.Forms.Keys.Back Or KeyCode = System.Windows.Forms.Keys.OemPeriod Then
 			DepthRC.Text = FrSecEdR.Text
 		End If
 	End Sub
