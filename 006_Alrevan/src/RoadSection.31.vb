@@ -198,7 +198,7 @@ Partial Class RoadSection
             ' existing-ground tab.
             If cmbInsertLayersL.SelectedIndex <> 0 And cmbInsertLayersL.SelectedIndex <> -1 And LeftT.SelectedIndex <> 0 Then
 
-                Select Case cmbInsertLayersL.SelectedIndex
+                Select Case LeftT.SelectedIndex
                     Case 1
                         updateallslopes(DesInsert)
                         DesInsert.Redraw = True
