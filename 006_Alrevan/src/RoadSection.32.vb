@@ -319,7 +319,7 @@ Partial Friend Class RoadSection
 				' picks layer 0 and the left tab moves one tab on.
 				ClickInsertL = 0
 				cmbInsertLayersR.SelectedIndex = ClickInsertL
-				LeftT.SelectedIndex = RightT.SelectedIndex + 1
+				LeftT.SelectedIndex = (RightT.SelectedIndex + 1) Mod LeftT.Items.Count
 			End If
 
 
@@ -395,7 +395,7 @@ EventExitSub:
 					If PreLayerNameR <> "" Then
 						getSlopeLayerScreen(SlopeExistL, 1)
 						With station2
-							PutSlopeLayerE(SlopeExistL, .Text, PreLayerName)
+							PutSlopeLayerE(SlopeExistL, .Text, PreLayerNameR)
 						End With
 						PreLayerNameR = GetItemString(Me.cmbInsertLayersR, Me.cmbInsertLayersR.SelectedIndex)
 					Else : PreLayerNameR = GetItemString(Me.cmbInsertLayersR, Me.cmbInsertLayersR.SelectedIndex)
@@ -507,15 +507,15 @@ EventExitSub:
 				GetSectLayers(Globalvalue, X1, station2.Text, cmbInsertLayersR.Text, Me.RightT.SelectedIndex)
 			End If
 			If Me.cmbInsertLayersR.SelectedIndex <> 0 And Me.cmbInsertLayersR.SelectedIndex <> -1 And Me.RightT.SelectedIndex <> 0 Then
-				Select Case Me.cmbInsertLayersR.SelectedIndex
+				Select Case Me.RightT.SelectedIndex
 					Case 1
-						updateallslopes(DesInsert)
-						updatebyslope(DesInsert, False)
-						DesInsert.Redraw = True
+						updateallslopes(DesInsertR)
+						updatebyslope(DesInsertR, False)
+						DesInsertR.Redraw = True
 					Case 2
-						updateallslopes(StructInsert)
-						updatebyslope(StructInsert, False)
-						StructInsert.Redraw = True
+						updateallslopes(StructInsertR)
+						updatebyslope(StructInsertR, False)
+						StructInsertR.Redraw = True
 				End Select
 			End If
 		End If
