@@ -199,6 +199,7 @@ L:
 
                         TypicalList.set_TextMatrix(rowIndex, 1, makestring(Station, False))
                         Call InsertRow(rowIndex, Station)
+                        IND = True
                         Exit For
                     End If
                 Next
@@ -392,10 +393,9 @@ L:
                 CornerBoxPicture.Left = Pic.Width + Pic.Left
                 HScroll1.Width = Pic.Width
             Case 2
-                ' This reduces to scy - Extract1.Width + 0.66 * swidth, so the panel follows scy,
-                ' not the client width. With scy = 1000, Width = 300, swidth = 10 it gives 706.6,
-                ' stored as 707.
-                Extract1.Left = Me.ClientRectangle.Width - Extract1.Width - (Me.ClientRectangle.Width - scy) + 0.66 * swidth
+                ' The panel follows the client width. With a client width of 1000, Width = 300,
+                ' swidth = 10 it gives 706.6, stored as 707.
+                Extract1.Left = Me.ClientRectangle.Width - Extract1.Width + 0.66 * swidth
                 Pic.Width = Extract1.Left - VScroll1.Width - 13.33 - nLeft
                 VScroll1.Left = Pic.Width + Pic.Left
                 CornerBoxPicture.Left = Pic.Width + Pic.Left
