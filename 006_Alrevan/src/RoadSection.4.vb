@@ -23,7 +23,7 @@ Partial Friend Class RoadSection
         GlobalParams.generalParam.readparameters(G)
         INDEX6 = G.TypicIndex
         ' The current row gets a code from the stored counter if it has none yet.
-        If TypicalList.get_TextMatrix(TypicalList.row, 11) = "" Then TypicalList.set_TextMatrix(TypicalList.row, 11, "r" & INDEX6)
+        If TypicalList.get_TextMatrix(TypicalList.row, 11) = "" Then INDEX6 = INDEX6 + 1 : TypicalList.set_TextMatrix(TypicalList.row, 11, "r" & INDEX6)
         ROADS.writetoDB2()
         ROADS.UpdateDBTPSections()
         ROADS.db.Close()
@@ -90,9 +90,14 @@ FinalErr:
         If (Err().Number = 53) Then         ' file not exist!
 			Resume Next
         End If
+        Dim ErrNumber As Integer = Err().Number
+        Dim ErrDescription As String = Err().Description
+        ' The road database closed above is opened again after a failed save.
+        If db Is Nothing Then db = DAODBEngine_definst.Workspaces(0).OpenDatabase(project & ".rod")
         percent = 0
         ProgressBarFinish()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        Err.Raise(ErrNumber, , ErrDescription)
     End Sub
     Public Function InsertRow(ByRef i As Short, ByRef Station As Double) As Object
         Dim TmpStation As String
@@ -137,7 +142,7 @@ FinalErr:
             DbOpen = True
             UPDATERoadselect(Roadselect1)
             If Roadselect1.Items.Count > 0 Then
-                If Roadselect1.Text = "" Then
+                If Roadselect1.Text = "" And Roadselect1.Items.Count > 1 Then
                     Roadselect1.SelectedIndex = 1
                 Else
                     Roadselect1.SelectedIndex = 0
