@@ -338,12 +338,12 @@ Partial Friend Class RoadSection
                             k = CShort(k + 1)
                         Next i
                     End With
-                    ' CType from text to Single throws on empty or non-numeric text. Only this
+                    ' The slope boxes are read with MyCsng, as for the section tables. Only this
                     ' grid copies slopes; the other two leave Slope3 as it was.
-                    Slope3(0) = CType(txtCL.Text, Single)
-                    Slope3(1) = CType(txtFL.Text, Single)
-                    Slope3(2) = CType(txtRC.Text, Single)
-                    Slope3(3) = CType(txtRF.Text, Single)
+                    Slope3(0) = MyCsng(txtCL.Text)
+                    Slope3(1) = MyCsng(txtFL.Text)
+                    Slope3(2) = MyCsng(txtRC.Text)
+                    Slope3(3) = MyCsng(txtRF.Text)
                 Case 1
                     With DesInsert
                         For i = 1 To .Rows - 1
