@@ -84,6 +84,7 @@ Partial Friend Class RoadSection
 
 		' A null centre field leaves center at 0.
 		If IsDBNull(prs.Fields("center").Value) = False Then center = CShort(prs.Fields("center").Value)
+		prs.Close()
 
 
 		' Index 0 and -1 mean no extra layer is chosen, so the target is the main grid found by
@@ -177,7 +178,7 @@ Partial Friend Class RoadSection
 					Call Throw5(x, Y, minx, maxx, LongIndex, PointStartS, indexput)
 					Call FillGround(DesInsert, x, Y)
 					Call PutSectLayers(Globalvalue, DesInsert, station2.Text, CStr(VB6.GetItemString(cmbInsertLayersL, cmbInsertLayersL.SelectedIndex)), 1)
-					Call GetSectLayers(Globalvalue, DesInsert, station2.Text, CStr(VB6.GetItemString(cmbInsertLayersL, cmbInsertLayersL.SelectedIndex)), 0)
+					Call GetSectLayers(Globalvalue, DesInsert, station2.Text, CStr(VB6.GetItemString(cmbInsertLayersL, cmbInsertLayersL.SelectedIndex)), 1)
 				Else
 					Basin.rows = 1
 					Basin.rows = 1 + 81
@@ -372,6 +373,7 @@ Err_:
 		' A null centre field leaves center1 at 0. In that case zngr(40) keeps the triangulated
 		' value.
 		If IsDBNull(prss.Fields("center").Value) = False Then center1 = CShort(prss.Fields("center").Value)
+		prss.Close()
 
 
 		WhLID = 0
@@ -624,6 +626,7 @@ ERR_:
 			Else
 				MsgBox("There are no cross sections in current road!", 0 + 0, AppVerName)
 			End If
+			prs9.Close()
 		End If
 		Exit Sub
 ERR_:
@@ -659,6 +662,7 @@ ERR_:
 			Else
 				MsgBox("There are no cross sections in current road!", 0 + 0, AppVerName)
 			End If
+			prs9.Close()
 		End If
 		Exit Sub
 ERR_:
