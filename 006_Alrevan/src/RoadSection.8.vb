@@ -485,9 +485,9 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		' Layer stays Nothing unless tab 0 is selected. CSng raises an exception for an empty or
-		' non-numeric box, and this handler has no error trap.
-		If Button = 2 Then
+		' Layer stays Nothing unless tab 0 is selected. An empty or non-numeric box sends
+		' nothing.
+		If Button = 2 AndAlso IsNumeric(txtCL.Text) Then
 			If LeftT.SelectedIndex = 0 Then Layer = cmbInsertLayersL.Text
             SendSlopeLayerForAll(txtCL, Layer, CSng(txtCL.Text))
 		End If
@@ -510,7 +510,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtCLR.Text) Then
 			If RightT.SelectedIndex = 0 Then Layer = cmbInsertLayersR.Text
             SendSlopeLayerForAll(txtCLR, Layer, CSng(txtCLR.Text))
 		End If
@@ -523,7 +523,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtFL.Text) Then
 			If LeftT.SelectedIndex = 0 Then Layer = cmbInsertLayersL.Text
             SendSlopeLayerForAll(txtFL, Layer, CSng(txtFL.Text))
 		End If
@@ -544,7 +544,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtFLR.Text) Then
 			If RightT.SelectedIndex = 0 Then Layer = cmbInsertLayersR.Text
             SendSlopeLayerForAll(txtFLR, Layer, CSng(txtFLR.Text))
 		End If
@@ -557,7 +557,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtRC.Text) Then
 			If LeftT.SelectedIndex = 0 Then Layer = cmbInsertLayersL.Text
             SendSlopeLayerForAll(txtRC, Layer, CSng(txtRC.Text))
 		End If
@@ -578,7 +578,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtRCR.Text) Then
 			If RightT.SelectedIndex = 0 Then Layer = cmbInsertLayersR.Text
             SendSlopeLayerForAll(txtRCR, Layer, CSng(txtRCR.Text))
 		End If
@@ -590,7 +590,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtRF.Text) Then
 			If LeftT.SelectedIndex = 0 Then Layer = cmbInsertLayersL.Text
             SendSlopeLayerForAll(txtRF, Layer, CSng(txtRF.Text))
 		End If
@@ -612,7 +612,7 @@ ErrLeaveCell:
         Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 
 		Dim Layer As String
-		If Button = 2 Then
+		If Button = 2 AndAlso IsNumeric(txtRFR.Text) Then
 			If RightT.SelectedIndex = 0 Then Layer = cmbInsertLayersR.Text
             SendSlopeLayerForAll(txtRFR, Layer, CSng(txtRFR.Text))
 		End If
@@ -677,6 +677,7 @@ ErrLeaveCell:
                 Dim rsc As New RoadScale
                 rsc.ShowDialog()
                 rsc.Activate()
+                rsc.Dispose()
 
 			Case 20
 				SetColor1(Pic)
@@ -691,8 +692,10 @@ ErrLeaveCell:
 			Case 21 'FIND SECTION NUMBER
 		End Select
 		Exit Sub
-' Any error ends the handler silently.
+' Any error restores the cursor, is reported and ends the handler.
 ExecuteError: 
+		Cursor.Current = Cursors.Default
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppVerName)
 	End Sub
 
     Public Sub SetLayersColors()
