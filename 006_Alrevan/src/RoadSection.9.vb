@@ -498,8 +498,8 @@ runerr:
             Case 2
                 On Error GoTo rerror
                 lc.Items.Clear()
-                Typical.Clear()
-                Modes.Clear()
+                If Typical IsNot Nothing Then Typical.Clear()
+                If Modes IsNot Nothing Then Modes.Clear()
                 ' From here on, a failing call is skipped and the loop moves on.
                 On Error Resume Next
                 Err.Clear()
@@ -578,7 +578,7 @@ rerror:
             ' Rows from 2 down with no end station are removed. Row 1 is kept even when empty.
             For index = TypicalList.Rows - 1 To 2 Step -1
                 If (TypicalList.TextMatrix(index, 2) = "") Then
-                    TypicalList.RemoveItem(index) : index -= 1
+                    TypicalList.RemoveItem(index)
                 End If
             Next index
             Dim locLine2 As String = "Click the location of the typical section on the centerline " & "or press <Enter> to finish:"
