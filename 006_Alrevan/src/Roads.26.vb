@@ -21,11 +21,11 @@ Partial Module ROADS
         Q = db.CreateQueryDef("", "select DISTINCT * from " & Tab1 & " where trim(st)=[pSt]")
         Q.Parameters("pSt").Value = Trim(St1)
         T = Q.OpenRecordset()
-        T.MoveFirst()
+        If Not T.EOF Then T.MoveFirst()
         ' Wall blocks and layers are read before the delete so they can be written back to the
         ' same slots. The existing-ground table has neither column.
         If UCase(Tab1) <> UCase(Globalvalue & "exist1") Then
-            For j = 1 To T.RecordCount
+            Do While Not T.EOF
                 If Not IsDBNull(T.wallblock.value) Then
                     A(T.Fields("INDEXPUT").Value - 1) = RoadSect.NewBlockPath(T.wallblock.value)
                 End If
@@ -35,8 +35,9 @@ Partial Module ROADS
                     End If
                 End If
                 T.MoveNext()
-            Next
+            Loop
         End If
+        T.Close()
 
         Q = db.CreateQueryDef("", "delete * from " & Tab1 & " where trim(st)=[pSt]")
         Q.Parameters("pSt").Value = Trim(St1)
@@ -68,6 +69,7 @@ Partial Module ROADS
                 End If
             Next R
         End With
+        T.Close()
 
         Exit Sub
 LocalErr:
@@ -217,6 +219,8 @@ LocalErr:
             T2.MoveFirst()
             db.Execute("delete * from " & Tabl & " where st='' ")
             T2.Close() : T2 = Nothing
+        Else
+            T2.Close() : T2 = Nothing
         End If
         If Not RoadSection.station2.Text = "" Then
             ' Quotes are doubled because the station is placed in the SQL text as a literal.
@@ -237,6 +241,7 @@ LocalErr:
                     T1.Update(1)
                 End If
             Next Index
+            T1.Close()
         End If
         RoadSection.Exist.Redraw = True
         Exit Sub
