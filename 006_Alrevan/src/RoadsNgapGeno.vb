@@ -35,7 +35,7 @@ Partial Module ROADS
         Structure2 = db.OpenRecordset("SELECT  * from  " & strbi & "  WHERe cover='6' ORDER BY INDEXPUT ")
         Dim flag As Boolean
         If Structure1.RecordCount <> 0 Then
-            Structure1.MoveNext()
+            Structure1.MoveLast()
             Structure1.MoveFirst()
             For m = 0 To Structure1.RecordCount - 1
                 'This section for dwg to dxf from Base De data
@@ -61,7 +61,7 @@ Partial Module ROADS
             Next m
         End If
         If Structure2.RecordCount <> 0 Then
-            Structure2.MoveNext()
+            Structure2.MoveLast()
             Structure2.MoveFirst()
             For m = 0 To Structure2.RecordCount - 1
                 'This section is for dwg to dxf from Base De data
@@ -84,6 +84,8 @@ Partial Module ROADS
                 Structure2.MoveNext()
             Next m
         End If
+        Structure1.Close()
+        Structure2.Close()
         Dim t As Integer, ltt As Short, z As Short
         Dim j As Integer
         Dim k As Integer
