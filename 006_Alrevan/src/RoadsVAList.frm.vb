@@ -475,7 +475,7 @@ Partial Friend Class VerticalAlignmentListA
 		
 		ObT.Redraw = True
 		
-		cv.Redraw = True
+		Longtdu.Design.Redraw = True
 		Cursor.Current = Cursors.Default
 		
 		RD1 = RoadNames(Roadselect.Text)
