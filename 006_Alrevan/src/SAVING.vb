@@ -181,8 +181,10 @@ TrianglePlanesSaveError:
         ew.ProgressBar.Value = percent
         UpdateLayersSettings(2, pipelinesLayersList)
         SetLayersSettings(layersScaleIndex, isLayerOn)
-' On any error the save jumps here and ends quietly, and the layer settings above are not saved.
+        Exit Sub
+' On any error the save jumps here, shows the error and ends, and the layer settings above are not saved.
 SaveError:
+        MsgBox(Err.Description)
     End Sub
 
     Public Sub saveCL()
@@ -222,6 +224,7 @@ SaveClerror:
             ReDim Preserve ip_s(mycontrol("Coorlist").ListCount + 100)
             Resume
         End If
+        FileClose(2, 3)
     End Sub
 
     Public Sub savetcoor()
@@ -386,12 +389,11 @@ SaveError:
                     PresenceLOL = True
                 End If
                 If PresenceCAR = False Then
-                    ' A missing file raises an error that jumps to generalerr and ends the save
-                    ' with no message, skipping the copy and the database reopen. The flag is set
-                    ' only after all three deletions succeed.
-                    Kill(trueproject & ".bor")
-                    Kill(trueproject & ".cap")
-                    Kill(trueproject & ".par")
+                    ' A missing file is skipped. The flag is set only after all three deletions
+                    ' succeed.
+                    If Dir(trueproject & ".bor") <> "" Then Kill(trueproject & ".bor")
+                    If Dir(trueproject & ".cap") <> "" Then Kill(trueproject & ".cap")
+                    If Dir(trueproject & ".par") <> "" Then Kill(trueproject & ".par")
                     PresenceCAR = True
                 End If
 
@@ -413,6 +415,7 @@ SaveError:
         End If
         Exit Sub
 generalerr:
-
+        Cursor.Current = Cursors.Default
+        MsgBox(Err.Description)
     End Sub
 End Module
