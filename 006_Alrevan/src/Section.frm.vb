@@ -24,7 +24,7 @@ On Error GoTo Errorhandler
 
         ' Single quotes are doubled so a road name containing an apostrophe stays inside the SQL
         ' string literal.
-        ADODB = db.OpenRecordset("select distinct * from roadslist WHERE roadname='" & Replace(Trim(RoadNames(Roadselect1.Text)), "'", "''") & "'")
+        ADODB = db.OpenRecordset("select * from roadslist WHERE roadname='" & Replace(Trim(RoadNames(Roadselect1.Text)), "'", "''") & "'")
 
         ' Only a project folder named "prototype" takes these values from the general parameters.
         ' Other projects read them from the road's "param" field.
@@ -76,9 +76,9 @@ Dim A1 As Object
 		b1 = Trim(Globalvalue) & "Tnames"
 		A1 = db.CreateQueryDef("", "select distinct *  from " & b1 & "  ORDER BY INDEXPUT")
 		c = A1.OpenRecordset
-        ' DAO counts only visited records, so stepping forward once lets RecordCount exceed 1 when
-        ' a second record exists.
-        If c.RecordCount > 0 Then c.MoveNext() : c.MoveFirst()
+        ' DAO counts only visited records, so moving to the last record makes RecordCount the full
+        ' number of records.
+        If c.RecordCount > 0 Then c.MoveLast() : c.MoveFirst()
 		A1.Close()
 		A1 = Nothing
 		AddTosmooth()
@@ -140,6 +140,8 @@ Dim cmbEx As String
 		If Not IsDBNull(ADODB.fields("ExtractLayer").value) Then
 			cmbEx = ADODB.fields("ExtractLayer").value
 		End If
+		ADODB.Close()
+		ADODB = Nothing
 		
 Dim index As Object
 		For index = 0 To lc.Items.Count - 1
