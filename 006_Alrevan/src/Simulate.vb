@@ -106,7 +106,11 @@ Er:
             Next
         Else
             TopoHeight = GetHeightDll3(ObjptrTopo, xi, yi)
-            TopoHeight = TopoHeight / 100 + lh
+            If TopoHeight <> False And Math.Abs(TopoHeight + 99999.99) >= 0.01 Then
+                TopoHeight = TopoHeight / 100 + lh
+            Else
+                TopoHeight = False
+            End If
         End If
 
         'find topo level from file
@@ -164,7 +168,7 @@ er:
         Dim nu As Double
         nu = Math.Round(TopoHeight, 2)
         ' The no-height value is returned unscaled so callers can still recognise it.
-        If CStr(nu) <> "-99999.99" Then
+        If Math.Abs(nu + 99999.99) >= 0.01 Then
             Return TopoHeight / 100 + lh
         Else
             Return TopoHeight
@@ -267,6 +271,7 @@ Er:
 
         Exit Sub
 Er:
+        If Err.Number <> 9 And Err.Number <> 91 Then Err.Clear() : Exit Sub
         ' Out-of-range writes land here. The arrays grow to ten slots past CoorCount and Resume
         ' retries the failing store, so callers may pass arrays sized only for the points they
         ' already hold.
@@ -340,7 +345,7 @@ Er:
         If rs.RecordCount = 0 Then
             Exit Sub
         End If
-        rs.MoveNext()
+        rs.MoveLast()
         rs.MoveFirst()
         Dim NumOfRecords As Short = rs.RecordCount
 
@@ -627,7 +632,7 @@ Er:
             Return SurfaceIndex
         End If
 
-        For i As Short = 0 To MultiSurfaceIndex - 1
+        For i As Short = 0 To UBound(ObjptrSurface)
             If ObjptrSurface(i).SurfaceName = SimulationSurfaces(SurfaceIndex).Name Then
                 Return i
             End If
