@@ -433,9 +433,8 @@ err_:
                     End If
                 Next j
             End If
-            ' This runs for every list entry, selected or not. Afterwards currbreak holds the last
-            ' line of the list, not the one shown in the grid.
-            currbreak = tbreak(i + 1).Clone()
+            ' Only the line shown in the grid, the first selected entry, is copied to currbreak.
+            If i = lineslist.SelectedIndex Then currbreak = tbreak(i + 1).Clone()
         Next i
         Select Case SenderCheck.CheckState
             Case CheckState.Unchecked
@@ -542,10 +541,13 @@ err_:
 err_:
         Select Case Err.Number
             Case 9
+                If x <> 0 Then Exit Sub
+                x = CoorGrid.Rows
                 ReDim Preserve currbreak.Coorx(x + 50)
                 ReDim Preserve currbreak.Coory(x + 50)
                 ReDim Preserve currbreak.CoorH(x + 50)
                 ReDim Preserve currbreak.CoorName(x + 50)
+                ReDim Preserve currbreak.Coorrad(x + 50)
                 Resume
             Case 30015
 
@@ -588,7 +590,7 @@ err_:
         xi = False
 
         If CoorGrid.get_TextMatrix(CoorGrid.Rows - 2, 0) = "" Then
-            CoorGrid.RemoveItem(CoorGrid.Rows)
+            CoorGrid.RemoveItem(CoorGrid.Rows - 1)
         End If
 
         If CoorGrid.row <= CoorGrid.Rows Then
@@ -661,9 +663,9 @@ err_:
 
                 End If
                 tempi = ChArray(i)
-                ' StarEnter means the entry may expand into several points. This test matches only
-                ' a lowercase "c:", while the branch below accepts either case.
-                If InStr(1, B, "-") Or VB.Left(B, 2) = "c:" Then StarEnter = True
+                ' StarEnter means the entry may expand into several points. This test, like the
+                ' branch below, accepts either case.
+                If InStr(1, B, "-") Or UCase(VB.Left(B, 2)) = "C:" Then StarEnter = True
                 If VB.Left(B, 1) = "*" Or VB.Right(B, 1) = "*" Then
                     analyzeSTAR(B, totalside, Mlist)
                 Else
@@ -1345,7 +1347,7 @@ err_:
                 ReDim tbreak(100)
                 lineslist.Items.Clear()
             End If
-            While Not EOF(2)
+            While Not EOF(2) Or Len(ANSWER2) <> 0
                 If Len(ANSWER2) <> 0 Then
 
                     ' A line shorter than the start of the line-number field cannot be parsed, so
@@ -1423,6 +1425,7 @@ err_:
                                     crname = PortVal((Mid(ANSWER2, parameters.nost, parameters.noend - parameters.nost + 1)))
                                 Else
                                     H = crname + 1
+                                    ANSWER2 = ""
                                 End If
                             Loop
 
@@ -1667,6 +1670,7 @@ err_:
 
 
                 Case 3
+                    aa = False
                     'new selection set.
                     RestoreACADWindow(0)
                     A1 = VB6.CopyArray(varray)
@@ -1970,14 +1974,14 @@ err_:
             End If
 
             ' Arrays are grown to at least indx+2 so that the insert position exists.
-            If currbreak.Coorx.Length < indx + 3 Then
-                ReDim Preserve currbreak.Coorx(indx + 2)
-                ReDim Preserve currbreak.Coory(indx + 2)
-                ReDim Preserve currbreak.CoorH(indx + 2)
-                ReDim Preserve currbreak.CoorName(indx + 2)
+            If currbreak.Coorx.Length < Math.Max(indx + 3, CoorGrid.Rows - 1) Then
+                ReDim Preserve currbreak.Coorx(Math.Max(indx + 2, CoorGrid.Rows - 2))
+                ReDim Preserve currbreak.Coory(Math.Max(indx + 2, CoorGrid.Rows - 2))
+                ReDim Preserve currbreak.CoorH(Math.Max(indx + 2, CoorGrid.Rows - 2))
+                ReDim Preserve currbreak.CoorName(Math.Max(indx + 2, CoorGrid.Rows - 2))
             End If
-            If indx > 0 Then
-                For i As Integer = CoorGrid.Rows - 1 To indx + 1 Step -1
+            If indx >= 0 Then
+                For i As Integer = CoorGrid.Rows - 2 To indx + 1 Step -1
                     currbreak.Coorx(i) = currbreak.Coorx(i - 1)
                     currbreak.Coory(i) = currbreak.Coory(i - 1)
                     currbreak.CoorH(i) = currbreak.CoorH(i - 1)
@@ -2127,11 +2131,11 @@ err_:
             ElseIf SaveFileDialog1.FilterIndex = 2 Then
                 Select Case SenderCheck.CheckState 'sender 0->topography, 1->Design
                     Case CheckState.Unchecked
-                        ' The extension is appended to the chosen name before savetbreak writes
+                        ' The chosen name is given this extension before savetbreak writes
                         ' it.
-                        SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".tbl"
+                        SaveFileDialog1.FileName = cut_point(SaveFileDialog1.FileName) & ".tbl"
                     Case CheckState.Checked
-                        SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".dbl"
+                        SaveFileDialog1.FileName = cut_point(SaveFileDialog1.FileName) & ".dbl"
                 End Select
                 savetbreak(0, SaveFileDialog1.FileName)
             End If
@@ -2196,8 +2200,7 @@ err_:
     End Sub
     ''' <summary>
     ''' Returns the highest number after a "dis" prefix, in any case, over all point names. Example:
-    ''' Dis5, dis12 and Disx give 12. A name shorter than three characters makes Mid raise, and the
-    ''' value found so far is returned.
+    ''' Dis5, dis12 and Disx give 12. A name of three characters or fewer is skipped.
     ''' </summary>
     Function FindLastDis() As Single
 
@@ -2209,7 +2212,7 @@ err_:
         For i = 1 To UBound(tbreak)
             For j = 1 To tbreak(i).numberofcoor
                 found = tbreak(i).CoorName(j)
-                If IsNumeric(Mid(found, 4, Len(found) - 3)) Then
+                If Len(found) > 3 AndAlso IsNumeric(Mid(found, 4, Len(found) - 3)) Then
                     If LCase(Mid(found, 1, 3)) = "dis" Then
                         If PortVal(Mid(found, 4, Len(found) - 3)) > FindLastDis Then FindLastDis = PortVal(Mid(found, 4, Len(found) - 3))
                     End If
@@ -2287,7 +2290,7 @@ code:
 
 
     ''' <summary>
-    ''' Adds deltaH to every point of the selected lines, including points that hold -5000 or 0 as
+    ''' Adds deltaH to every point of the selected lines, except points that hold -5000 or 0 as
     ''' no height. The selection is read from the Tbreakline instance.
     ''' </summary>
     Private Sub AddDHtoLines(ByRef deltaH As Single)
@@ -2299,7 +2302,7 @@ code:
                 If .lineslist.GetSelected(l - 1) Then
                     For k = 1 To tbreak(l).numberofcoor
 
-                        tbreak(l).CoorH(k) = tbreak(l).CoorH(k) + deltaH
+                        If tbreak(l).CoorH(k) <> -5000 And tbreak(l).CoorH(k) <> 0 Then tbreak(l).CoorH(k) = tbreak(l).CoorH(k) + deltaH
 
                     Next k
                 End If
