@@ -54,7 +54,7 @@ nextstep:
         FileClose(2)
         FileOpen(1, AppPath & "\tmp1", OpenMode.Input)
         'Open the "tmp1" file For reading.
-        FileOpen(2, project & ".tmp2", OpenMode.Append) 'So that it will be able to materialise the topo - only points that are outside or the polygon defined above (defined by their coordinates to be more acurate)
+        FileOpen(2, project & ".tmp2", OpenMode.Output) 'So that it will be able to materialise the topo - only points that are outside or the polygon defined above (defined by their coordinates to be more acurate)
         Do   'Writes the list of topographical points
             f = LineInput(1) ' tmp file is the topo list
             If Len(f) > 1 Then
@@ -64,7 +64,7 @@ nextstep:
                 vblTempArray = Nothing
 
                 If UBound(amarr) > 0 Then
-                    For u = 0 To UBound(amarr) - 1
+                    For u = 0 To UBound(amarr)
 
                         If amarr(u) <> "" Then
                             ReDim Preserve vblTempArray(j)
@@ -74,7 +74,7 @@ nextstep:
 
                     Next u
 
-                    If j > 1 Then
+                    If j > 2 Then
                         i3 = i3 + 1
                         ReDim Preserve CH2(i3)
                         CH2(i3).Name = vblTempArray(0)
@@ -117,6 +117,7 @@ nextstep:
             ' The hull of the new survey decides which old rows go.
             MakeConvexHull(CH2, i3, i, a1)
             If i > 0 Then
+                Coorlist.SelectedItems.Clear()
                 For i = 1 To n
                     'if point from inner data is within the outer boundary we must remove it
                     If SelectPoint(CDbl(CH1Copy(i).X), CDbl(CH1Copy(i).Y), a1) = False Then
@@ -326,9 +327,13 @@ txt:
             cil(LayersName("Topopointsnames")) = True
             PrintLine(2, (D))
 
-            ' Key code 27 is Esc. It stops the load before the collected rows reach Coorlist, and
-            ' tmp1 is not deleted.
+            ' Key code 27 is Esc. It stops the load; the rows read so far, already in Tpontslist and
+            ' the project file, are added to Coorlist, and tmp1 is not deleted.
             If GetAsyncKeyState(27) < 0 Then
+                FileClose(1)
+                FileClose(2)
+                Coorlist.Items.AddRange(t.ToArray())
+                t = Nothing
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
                 Exit Sub
@@ -345,6 +350,7 @@ txt:
         Coorlist.BeginUpdate()
         ' Rows are added in one batch inside Begin/EndUpdate, so the list redraws once.
         Coorlist.Items.AddRange(t.ToArray())
+        t = Nothing
         Coorlist.EndUpdate()
         Lines_show.Text = "1:" & Trim(Coorlist.Items.Count)
 
@@ -396,6 +402,10 @@ ErrorHandler:
         FileClose(2)
         FileClose(3)
         FileClose(1)
+        If t IsNot Nothing Then
+            Coorlist.Items.AddRange(t.ToArray())
+            t = Nothing
+        End If
         Select Case Err.Number
 
             Case 53
@@ -508,8 +518,7 @@ ErrorHandler:
             addtundo(4, 0, "")
         Else
 
-            ' With no selection Item(0) raises an error, and the sub ends through ErrorHandler
-            ' with the wait cursor and status text still showing.
+            ' With no selection Item(0) raises an error, and the sub ends through ErrorHandler.
             a = Coorlist.SelectedIndices.Item(0)
             If a > -1 Then
 
@@ -536,7 +545,7 @@ ErrorHandler:
 
             End If
         End If
-        CoorDealBuilder(Coorlist.Items(a))
+        If a < Coorlist.Items.Count Then CoorDealBuilder(Coorlist.Items(a))
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
         somefunc.printstatus((""), -1)
@@ -544,6 +553,9 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        somefunc.printstatus((""), -1)
+        MsgBox(ErrorToString(Err.Number), vbInformation, "Error message")
 
     End Sub
     Private Sub printbutton_Click()
