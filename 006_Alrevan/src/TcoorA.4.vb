@@ -85,7 +85,11 @@ again1:
                     d = TSECT1.cut_point(d) & ".Rgn"
                 End If
 
-                ' The overwrite check uses d after the Reg/Rgn extension change. Cancel reopens
+                If v = 8 And LCase(Strings.Right(d, 4)) <> ".gsi" Then
+                    d = d & ".gsi"
+                End If
+
+                ' The overwrite check uses d after the Reg/Rgn/gsi extension change. Cancel reopens
                 ' the dialog with l still 1.
                 If d <> "" And Dir$(d) <> "" Then
 
@@ -128,10 +132,6 @@ L0:
                 convertCivil.saveasTOPCON700(SaveFileDialog1.FileName, Coorlist, Tpontslist, Block_mode.CheckState)
 
             Case 8, 9, 10
-                If v = 8 Then
-                    d = d & ".gsi"
-                End If
-
                 Dim coorcount = 0
                 FileOpen(1, d, OpenMode.Output)
 
@@ -402,8 +402,8 @@ L0:
         GoTo L3
 
 ' While l is 1 (after the dialog, before L0), an error jumps straight to writing and skips the
-' overwrite question. Once l is 0, every error ends at L3, which only restores the cursor, so a
-' partly written file can remain.
+' overwrite question. Once l is 0, every error ends at L3, which restores the cursor; other than
+' 32755 the open file is closed and the error is shown, so a partly written file can remain.
 L1:
         If l = 1 Then
             Resume L0
@@ -412,6 +412,9 @@ L1:
         If Err.Number = 32755 Then
             Resume L3
         End If
+
+        FileClose()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, convertstring("Warning!", param.lang))
 
 L3:
         Cursor.Current = Cursors.Default
