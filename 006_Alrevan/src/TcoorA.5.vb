@@ -181,6 +181,7 @@ L0:
         Dim ditem(5) As String, itemindex As Short
         Dim c As ListViewItem
         Dim j As Short
+        Dim groupOpened As Boolean = False
 
 
         Try
@@ -188,6 +189,7 @@ L0:
             ' Action 3 opens a paste group and action 4 closes it. Undo uses this pair to reverse
             ' the whole paste in one step.
             addtundo(3, 0, "")
+            groupOpened = True
             If Coorlist.Items.Count = 1 Then
 
                 itemindex = 0
@@ -211,8 +213,13 @@ L0:
             Next
             Lines_show.Text = " 1:" & Trim(Coorlist.Items.Count)
             addtundo(4, 0, "")
+            groupOpened = False
         Catch ex As Exception
-
+            If groupOpened Then
+                addtundo(4, 0, "")
+                Lines_show.Text = " 1:" & Trim(Coorlist.Items.Count)
+            End If
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, AppVerName)
         End Try
     End Sub
     Private Sub undobutton_Click()
@@ -285,6 +292,7 @@ L1:
         Dim SecScaleForm As New secscales
         SecScaleForm.Text = "New coordinates system"
         SecScaleForm.ShowDialog()
+        SecScaleForm.Dispose()
         TcoorDcoorFunctions.SecScaleFormsender = 0
         Exit Sub
 L0:
