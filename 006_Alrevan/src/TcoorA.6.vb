@@ -294,6 +294,7 @@ L0:
                 Menu_Options_Selected = 300
                 frmOptions = New Options()
                 frmOptions.ShowDialog()
+                frmOptions.Dispose()
 
             Case "Plush" : plush_Click()
             Case "Print" : printbutton_Click()
@@ -329,7 +330,7 @@ L0:
                 ' The text offset shrinks with the DPI scale. DPI_Scale 72 gives 0 and 96 gives
                 ' -1.
                 Dim n As Short = 3 - GlobalParams.DPI_Scale / 24
-                Dim textFont As Font
+                Dim textFont As Font = Coorlist.Font
                 TextRenderer.DrawText(e.Graphics, e.SubItem.Text, textFont, New Drawing.Point(e.Bounds.Left + n, e.Bounds.Top + m), Color.Black)
             Else
                 e.DrawDefault = True
