@@ -408,7 +408,7 @@ Partial Public Class TcoorA
             Dim newText As String
             If selectionLength > 0 Then
                 ' Example: "1234.5", start 2, length 2 gives "12" & ".5" = "12.5".
-                newText = Strings.Left(text, selectionStart) & Strings.Right(text, Len(text) - selectionStart - selectionLength)
+                newText = Strings.Left(text, selectionStart) & Strings.Right(text, Math.Max(0, Len(text) - selectionStart - selectionLength))
             Else
                 ' Callers pass only Back or Delete.
                 Select Case KeyCode
@@ -428,7 +428,7 @@ Partial Public Class TcoorA
                         Else
                             ' Example: "1234", start 1 gives "" & "234" = "234".
                             newText = Strings.Left(text, selectionStart - 1) &
-                                      Strings.Right(text, Len(text) - selectionStart - selectionLength)
+                                      Strings.Right(text, Math.Max(0, Len(text) - selectionStart - selectionLength))
                         End If
                 End Select
             End If
@@ -439,8 +439,7 @@ Partial Public Class TcoorA
             MakeEditableString = newText
 
         Catch ex As Exception
-            ' Any exception, such as a negative length reaching Strings.Right, returns an empty
-            ' string, which the caller writes into the cell.
+            ' Any exception returns an empty string, which the caller writes into the cell.
             MakeEditableString = String.Empty
         End Try
     End Function
@@ -459,7 +458,7 @@ Partial Public Class TcoorA
             Else
                 ' Example: "12.5", start 2, length 0, "3" gives "12" & "3" & ".5" = "123.5".
                 newText = Strings.Left(text, selectionStart) & insertChar & _
-                          Strings.Right(text, (Len(text) - selectionStart - selectionLength))
+                          Strings.Right(text, Math.Max(0, Len(text) - selectionStart - selectionLength))
             End If
 
             ' A result over 11 characters leaves the text as it was, though its spaces are still
