@@ -80,14 +80,14 @@ Module TcoorDcoorFunctions
                 End If
             Next
         Else
-            ' With nothing selected this read raises, and the sub ends through getout.
-            i = mylist.SelectedIndices.Item(0)
+            ' With nothing selected no row is shifted.
+            If mylist.SelectedIndices.Count > 0 Then i = mylist.SelectedIndices.Item(0) Else i = -1
             If i > -1 Then
                 myark = mylist.Items.Item(i)
                 coor_find(myark)
                 If findh <> -5000.0# Then
                     findh = findh + newdh
-                    myark.SubItems(3).Text = CStr(findh)
+                    myark.SubItems(3).Text = makeC(findh)
                     'update data in list of tcoor/dcoor
                     '*************************************************************************************
                     MyTopo.updateRowToTDlist(mylist.Items(i), items, i)
@@ -453,7 +453,7 @@ getout: Fill_CoordinatesFromList = False
             End If
         Next
         'Calculate average distance from point average
-        AvgCoord = SumCoord / LastIndex
+        AvgCoord = SumCoord / (LastIndex + 1)
         'Calculate average height variation from average
         AvgHVariation = HTotalDiff / NumValidH
         'Freeze a listed point that is more than 8 times the average vertical or horizontal distance
@@ -566,7 +566,7 @@ Err_handler:
             End If
         Next
         'Calculate average distance from point average
-        AvgCoord = SumCoord / LastIndex
+        AvgCoord = SumCoord / (LastIndex + 1)
         'Calculate average height variation from average
         AvgHVariation = HTotalDiff / NumValidH
         'Freeze a listed point that is more than 8 times the average vertical or horizontal distance
@@ -612,6 +612,7 @@ Err_handler:
         myrec = mydb.OpenRecordset("select * from CoordSystem order by indexput")
 
         If myrec.RecordCount > 0 Then
+            myrec.MoveLast()
             num = myrec.RecordCount
             ReDim Names(num)
             ReDim X(num)
@@ -625,6 +626,8 @@ Err_handler:
             Next i
             myrec.Close()
             myrec = Nothing
+        Else
+            myrec.Close()
         End If
         mydb.Close()
         myws.Close()
@@ -634,7 +637,12 @@ Err_handler:
         Exit Sub
 ' Errors end the sub silently.
 error_Renamed:
+        Resume closeAll
+closeAll:
         On Error Resume Next
+        myrec.Close()
+        mydb.Close()
+        myws.Close()
     End Sub
 
     Public Sub SetCoordSystems(ByRef Names() As String, ByRef X() As Double, ByRef Y() As Double, ByRef num As Short)
