@@ -60,8 +60,10 @@ Module TopographyGeometry
 
 
         Exit Sub
-' Any error ends the routine silently, with nothing saved or flagged.
+' Any error ends the routine, with a message once the erase was confirmed, and anything not yet
+' done is not saved or flagged.
 err_:
+        If resall = 6 Then MsgBox(Err.Description)
 
     End Sub
     ''' <summary>
@@ -238,7 +240,7 @@ err_:
                 If Err.Number = 0 Then
                 Else
                     ' With Escape held, the command is cancelled and no point is rotated. Without
-                    ' it, the routine also returns without rotating.
+                    ' it, the routine returns without rotating unless the input is a keyword.
                     If Err.Number = -2147352567 Then
                         If GetAsyncKeyState(Keys.Escape) <> 0 Then
                             Call printstatus("<Cancel>", -1)
@@ -246,7 +248,7 @@ err_:
                             Cursor.Current = System.Windows.Forms.Cursors.Default
                             stopit = True
                             Exit Sub
-                        Else
+                        ElseIf Err.Description <> "User input is a keyword" Then
                             Return
                         End If
                         stopit = True
