@@ -79,7 +79,7 @@ Err_:
             For ch = 0 To Ucrd
                 If FreezeCoords(ch) Then
                     FreezeCount_T += 1
-                    LineStr = surfaceFrm(ch)
+                    LineStr = surfaceFrm(arr_CoorIndex(ch))
                     ' Lines already starting with <Fr.> are left as they are, so running the check
                     ' again adds no second prefix. Leading spaces are removed so the prefix starts
                     ' the line.
@@ -89,7 +89,7 @@ Err_:
                         Loop
                         LineStr = "<Fr.>" & LineStr
                     End If
-                    surfaceFrm(ch) = LineStr
+                    surfaceFrm(arr_CoorIndex(ch)) = LineStr
                 End If
             Next
         Else
@@ -139,14 +139,14 @@ Err_:
             For ch = 0 To Ucrd
                 If FreezeCoords(ch) Then
                     FreezeCount_D += 1
-                    LineStr = surfaceFrm(ch)
+                    LineStr = surfaceFrm(arr_CoorIndex(ch))
                     If Left(LineStr, 5) <> "<Fr.>" Then
                         Do Until Left(LineStr, 1) <> " "
                             LineStr = Right(LineStr, Len(LineStr) - 1)
                         Loop
                         LineStr = "<Fr.>" & LineStr
                     End If
-                    surfaceFrm(ch) = LineStr
+                    surfaceFrm(arr_CoorIndex(ch)) = LineStr
                 End If
             Next
         Else
@@ -449,6 +449,7 @@ Err1:
         Recset = PRJdbase.OpenRecordset("select * from CoordSystem order by indexput")
         With Recset
             If .RecordCount > 0 Then
+                .MoveLast()
                 num = .RecordCount
                 ReDim Names(num)
                 ReDim X(num)
@@ -471,6 +472,11 @@ Err1:
         Exit Sub
 Err_:
         Err.Clear()
+        Resume CloseDb
+CloseDb:
+        On Error Resume Next
+        If Not PRJdbase Is Nothing Then PRJdbase.Close()
+        If Not prjws Is Nothing Then prjws.Close()
     End Sub
 
     Public Sub SetCoordSystems(ByRef Names() As String, ByRef X() As Double, ByRef Y() As Double, ByRef num As Short)
@@ -516,12 +522,18 @@ Err_:
         prjws = Nothing
         Exit Sub
 Err_:
+        MsgBox(Err.Description, vbOKOnly, AppVerName)
         Err.Clear()
+        Resume CloseDb
+CloseDb:
+        On Error Resume Next
+        If Not PRJdbase Is Nothing Then PRJdbase.Close()
+        If Not prjws Is Nothing Then prjws.Close()
     End Sub
 
     ''' <summary>
     ''' Shifts every named topography point by dx and dy; design points are not moved. An exception
-    ''' ends the loop silently, leaving the earlier points already shifted.
+    ''' ends the loop with a message, leaving the earlier points already shifted.
     ''' </summary>
     Sub ConvertToNewCoordSystem(ByVal dx As Double, ByVal dy As Double)
         Dim i As Integer
@@ -537,7 +549,7 @@ Err_:
             Next i
             cil(LayersName("Topopointsnames")) = True
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, AppVerName)
         End Try
     End Sub
 
@@ -609,6 +621,7 @@ Err_:
             allFileString = Nothing
             Return pointsList
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, AppVerName)
             Return pointsList
         End Try
     End Function
@@ -682,7 +695,7 @@ Err_:
             End If
             System.IO.File.WriteAllLines(fname, L_string)
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, AppVerName)
         End Try
     End Sub
 
