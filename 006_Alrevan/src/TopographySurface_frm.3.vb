@@ -9,7 +9,7 @@ Partial Public Class TopographySurface_frm
 
     ''' <summary>
     ''' Dispatch goes by the clicked button's Name, so renaming a button silently disconnects it.
-    ''' Any exception from an action is swallowed here.
+    ''' Any exception from an action is reported here.
     ''' </summary>
     Private Sub ToolbarTopo_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolbarTopo.ItemClicked
         Try
@@ -63,6 +63,7 @@ Partial Public Class TopographySurface_frm
                     NewCoordinatesSystem()
             End Select
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -233,14 +234,14 @@ Partial Public Class TopographySurface_frm
             wlt = pg.coordinates
             If wlt <> "" Then SaveFileDialog1.InitialDirectory = wlt
             If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+            ky = SaveFileDialog1.FilterIndex
+            nm = SaveFileDialog1.FileName
+            lastFileName = nm
             If lastFileName <> "" Then
                 If Len(lastFileName) - GetDir(lastFileName) > 2 Then
                     lastDirect = Microsoft.VisualBasic.Strings.Left(lastFileName, Len(lastFileName) - GetDir(lastFileName) - 1)
                 End If
             End If
-            ky = SaveFileDialog1.FilterIndex
-            nm = SaveFileDialog1.FileName
-            lastFileName = nm
             ' FileClose with no arguments closes every file opened through FileOpen, so no earlier
             ' number is left open before an exporter writes.
             FileClose()
@@ -276,6 +277,8 @@ Partial Public Class TopographySurface_frm
             End Select
 
         Catch ex As Exception
+            Cursor.Current = Cursors.Default
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -363,6 +366,11 @@ Partial Public Class TopographySurface_frm
                 ' once, so the bar reaches 100.
                 fact = 100 / currentCoorList.Items.Count
                 AddRowToUndo(3, 0, "", currentSurface)
+                If currentSurface = GlobalEnums.SurfacesType.Topography Then
+                    undoco = tundoc
+                ElseIf currentSurface = GlobalEnums.SurfacesType.Design Then
+                    undoco = dundoc
+                End If
                 ' File 10 is closed before opening so a handle left open earlier cannot make
                 ' FileOpen fail.
                 FileClose(10)
@@ -416,16 +424,20 @@ Partial Public Class TopographySurface_frm
             Dim lineText As String
             Dim astr As String
 
-            If currentCoorList.FocusedItem.Index > -1 Then
-                MakeCoorlistLine(currentCoorList.FocusedItem, lineText)
+            If rowIndex > -1 Then
+                MakeCoorlistLine(currentCoorList.Items(rowIndex), lineText)
                 astr = lineText
             End If
 
-            If currentCoorList.FocusedItem.Index > -1 Then
-                AddRowToUndo(1, currentCoorList.FocusedItem.Index, astr, currentSurface)
+            If rowIndex > -1 Then
+                AddRowToUndo(1, rowIndex, astr, currentSurface)
             End If
             currentCoorList.Items.RemoveAt(rowIndex)
             RemoveRowTDlist(rowIndex, currentPointsList)
+            If currentCoorList.Items.Count = 0 Then
+                currentCoorList.Items.Add("")
+                AddRowToTDlist(currentCoorList.Items(0), currentPointsList)
+            End If
         End If
         ' The previous selection index is clamped to the last row when the list has become
         ' shorter.
@@ -444,6 +456,7 @@ if_er:
         percent = 0
         FileClose(10)
         ProgressBarFinish()
+        MsgBox(Err.Description)
     End Sub
 
 
