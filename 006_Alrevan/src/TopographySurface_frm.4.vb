@@ -176,6 +176,7 @@ error_:
         Dim surfacePath$ = ""
         Dim surfaceName$ = ""
         ReDim i1(1), i2(1), i3(1)
+        Dim groupOpen As Boolean = False
 
         If currentSurface = GlobalEnums.SurfacesType.Topography Then
             ' Topography reads the .cor/.tri pair and design reads .dor/.dri, both built from the
@@ -196,6 +197,7 @@ error_:
             ' EndAction and LastAction bracket the replacements so one undo restores every
             ' selected row together.
             AddRowToUndo(TypeOfAction.EndAction, , , currentSurface)
+            groupOpen = True
             For Li_ = 0 To currentCoorList.Items.Count - 1
                 If currentCoorList.Items(Li_).Selected Then
                     If Trim(currentCoorList.Items(Li_).Text) <> "" Then
@@ -218,6 +220,7 @@ error_:
                 End If
             Next
             AddRowToUndo(TypeOfAction.LastAction, , , currentSurface)
+            groupOpen = False
         Else
             ' If nothing is selected this throws, and localError ends the sub without changing any
             ' row.
@@ -243,7 +246,9 @@ error_:
         printstatus(ss)
         Exit Sub
 localError:
-
+        If groupOpen Then AddRowToUndo(TypeOfAction.LastAction, , , currentSurface)
+        Cursor.Current = Cursors.Default
+        printstatus("")
     End Sub
 
     Private Sub PasteCoorLine()
@@ -254,11 +259,13 @@ localError:
         ElseIf currentSurface = GlobalEnums.SurfacesType.Design Then
             cil(LayersName("Designpointsnames")) = True
         End If
+        Dim groupOpen As Boolean = False
         Try
             ' This clears the system clipboard only; lclipboard is left alone, so the same rows
             ' can be pasted again.
             My.Computer.Clipboard.Clear()
             AddRowToUndo(TypeOfAction.EndAction, , , currentSurface)
+            groupOpen = True
             Dim i As Short, j As Short
             ' With a single row there may be no focused item, so pasting starts at row 0.
             If currentCoorList.Items.Count = 1 Then
@@ -283,8 +290,10 @@ localError:
             Next
             SetCountRowsRange()
             AddRowToUndo(TypeOfAction.LastAction, , , currentSurface)
+            groupOpen = False
 
         Catch ex As Exception
+            If groupOpen Then AddRowToUndo(TypeOfAction.LastAction, , , currentSurface)
         End Try
     End Sub
 
@@ -426,8 +435,8 @@ err_:
         Exit Sub
 fileclose_:
         FileClose(10)
-        FileOpen(10, AppPath & "\tundo", OpenMode.Random, , , Len(uField))
-        Resume
+        FileOpen(10, caption, OpenMode.Random, , , Len(uField))
+        Resume Next
     End Sub
 
     Private Sub FindDialog()
@@ -500,12 +509,14 @@ fileclose_:
                 ' Escape stops the loop between rows; rows already swapped stay swapped, with
                 ' their undo records kept.
                 If GetAsyncKeyState(Keys.Escape) < 0 Then
+                    gSEEKCODE = False
+                    Cursor.Current = Cursors.Default
                     printstatus("")
                     Exit Sub
                 End If
             End If
         Next
-        MakeCoorDealFromListItem(currentCoorList.Items(currentCoorList.SelectedIndices(0)))
+        If currentCoorList.SelectedIndices.Count > 0 Then MakeCoorDealFromListItem(currentCoorList.Items(currentCoorList.SelectedIndices(0)))
         gSEEKCODE = False
         printstatus("")
         Cursor.Current = Cursors.Default
