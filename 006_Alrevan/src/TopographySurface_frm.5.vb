@@ -193,6 +193,7 @@ err_:
         Dim TopoNewCoorSystem_frm As New TopoNewCoorSystem
         TopoNewCoorSystem_frm.Text = "New coordinates system"
         TopoNewCoorSystem_frm.ShowDialog()
+        TopoNewCoorSystem_frm.Dispose()
         TopographySurface.SecScaleFormsender = 0
         Exit Sub
 err_:
