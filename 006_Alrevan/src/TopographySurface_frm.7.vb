@@ -273,8 +273,8 @@ Partial Public Class TopographySurface_frm
                                 RemovePointFromList(i)
 
                                 ' After RemoveAt, index i refers to the row that followed the
-                                ' erased one.
-                                MakeCoorDealFromListItem(currentCoorList.Items(i))
+                                ' erased one, or to the last row if the erased one was last.
+                                MakeCoorDealFromListItem(currentCoorList.Items(Math.Min(i, currentCoorList.Items.Count - 1)))
 
                         End Select
 
@@ -300,9 +300,10 @@ Partial Public Class TopographySurface_frm
                 currentCoorList.Items.Add("")
                 AddRowToTDlist(currentCoorList.Items(0), currentPointsList)
             End If
-            If indx - 1 > currentCoorList.Items.Count - 1 Then
-                currentCoorList.Items(indx).Selected = True
+            If indx > currentCoorList.Items.Count - 1 Then
+                indx = currentCoorList.Items.Count - 1
             End If
+            currentCoorList.Items(indx).Selected = True
         Catch ex As Exception
 
         End Try
@@ -356,7 +357,7 @@ Partial Public Class TopographySurface_frm
             Next
         Else
 
-            i = currentCoorList.SelectedIndices(0)
+            i = If(currentCoorList.SelectedIndices.Count > 0, currentCoorList.SelectedIndices(0), -1)
             If i > -1 Then
 
                 item = currentCoorList.Items(i)
@@ -408,7 +409,7 @@ er:
     Sub TransformationCoordinates(pointName As String, x1 As Double, y1 As Double, n3 As String, x3 As Double, y3 As Double, n2 As String, x2 As Double, y2 As Double, n4 As String, x4 As Double, y4 As Double, report As Boolean)
         On Error GoTo err
         Dim xnew, ynew As Double
-        Dim i As Short
+        Dim i As Integer
         Dim dx1, dy1 As Double
         Dim tempstr As String
         Dim np As Epoint
@@ -423,7 +424,7 @@ er:
         DeltaAzStr(x1, y1, x2, y2, x3, y3, x4, y4, dAz, dDs, dtr)
         Dim test As Boolean
 
-        For i = 0 To CShort(currentCoorList.Items.Count - 1)
+        For i = 0 To currentCoorList.Items.Count - 1
 
             CoorFindFromList(currentPointsList(i))
             If findx <> -5000.555 And findy <> -5000.555 Then
@@ -500,7 +501,7 @@ er:
         End Select
         Exit Sub
 err:
-        Resume
+        Resume Next
     End Sub
 
     Friend Sub AnalyzeCODEexpand(ByVal strng As String, ByVal tempcoor As Ebordertype, ByVal searchmode As Short)
