@@ -288,9 +288,11 @@ erro_Renamed:
 		
 		' All eight coordinate boxes must hold text, or neither list is converted.
 		If Op1x.Text = "" Or Op1y.Text = "" Or Op2x.Text = "" Or Op2y.Text = "" Then
+			printstatus("", -1)
 			Exit Sub
 		End If
 		If Np1x.Text = "" Or Np1y.Text = "" Or Np2x.Text = "" Or Np2y.Text = "" Then
+			printstatus("", -1)
 			Exit Sub
 		End If
 		
@@ -330,6 +332,7 @@ erro_Renamed:
 erro_Renamed: 
         ' A failure during conversion also clears the status line.
         printstatus("", -1)
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, convertstring("Warning!", param.lang))
 
     End Sub
 	
