@@ -266,11 +266,11 @@ Sub updatebreak(ByVal sender As Short)
     ew.ProgressBar.Visible = True
     Exit Sub
 auela:
-    Select Case Err.Number
-        Case 9, 91
-            ReDim Preserve nameslist(NamesCount + 100)
-            Resume
-    End Select
+    FileClose(1)
+    For k = 0 To 30
+        If usedlayers(k) Then FileClose(k + 1)
+    Next
+    g_AppLogger.Log("updatebreak: " & Err.Description, 1)
 
 End Sub
 Sub updateDesignplanes()
@@ -320,11 +320,7 @@ Sub updateDesignplanes()
     End If
     Exit Sub
 auela:
-    Select Case Err.Number
-        Case 9, 91
-            ReDim Preserve nameslist(NamesCount + 100)
-            Resume
-    End Select
+    g_AppLogger.Log("updateDesignplanes: " & Err.Description, 1)
 End Sub
 Sub updateDesignpoints()
     ' updates the design points files and DXF files.
@@ -374,6 +370,10 @@ Sub updateDesignpoints()
 
 
     Catch ex As Exception
+        For k As Integer = 0 To 2
+            isLayerOn(LayersName("Designpointsnames") + k) = 0
+        Next
+        g_AppLogger.Log("updateDesignpoints: " & ex.Message, 1)
     End Try
 
 End Sub
@@ -426,6 +426,10 @@ Sub updateTopopoints()
         End If
 
     Catch ex As Exception
+        For p1 = 0 To 2
+            isLayerOn(LayersName("Topopointsnames") + p1) = 0
+        Next
+        g_AppLogger.Log("updateTopopoints: " & ex.Message, 1)
     End Try
 
 
@@ -559,6 +563,7 @@ Sub updateTopoplanes()
         isLayerOn(LayersName("topodata")) = 1
 
     Catch ex As Exception
+        g_AppLogger.Log("updateTopoplanes: " & ex.Message, 1)
     End Try
 
 
@@ -621,6 +626,9 @@ Sub LoadLines(ByVal sender As Short)
     FileClose(1)
     Exit Sub
 auela:
+    FileClose(1)
+    tbreaknum = 0
+    g_AppLogger.Log("LoadLines: " & Err.Description, 1)
 End Sub
 
 End Module
