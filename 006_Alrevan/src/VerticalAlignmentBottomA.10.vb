@@ -64,6 +64,7 @@ Partial Class VerticalAlignmentBottomA
                                 t = .TextMatrix(x1, 6)
                             End If
                             .col = 4
+                            r = 0
                             If Math.Abs(S2 - S1) > 0 Then
                                 ' R = 2T / |S2 - S1|. Example: S1 = 0.02, S2 = -0.01 and 2T = 90
                                 ' give R = 3000.
@@ -466,10 +467,9 @@ trap:
                             Utilities.Text = ""
                         End If
                     Else
-                        ' At the last row, a blank row is inserted at Rows - 1 and the current
-                        ' cells are cleared instead of removing the row.
+                        ' At the last row, the current cells are cleared instead of removing
+                        ' the row.
                         If Utilities.row = Utilities.Rows - 1 Then
-                            Utilities.AddItem("", Utilities.Rows - 1)
                             Utilities.col = 1
                             Utilities.Text = ""
                             Utilities.col = 2
