@@ -149,6 +149,7 @@ Partial Friend Class VerticalAlignmentBottomA
                 Insert5 = False
                 Design.row = cr
                 Design.col = cc
+                Design.Redraw = True
             Case SDFGrid.KeyDownConstants.vbKeyBack
                 flagChange = True
                 FlagChange3 = 1
@@ -158,10 +159,10 @@ Partial Friend Class VerticalAlignmentBottomA
                     Design.col = 4
                 End If
                 FLAG5 = True
-            ' A typed key marks the table changed only when it lands in column 2. Keys in other
+            ' A typed key marks the table changed only when it lands in column 2 or 4. Keys in other
             ' columns set no flags here.
             Case 45 To 57, 65 To 95, 96 To 122, 37
-                If cc = 2 Then
+                If cc = 2 Or cc = 4 Then
                     flagChange = True
                     If Design.col = 4 Then Design.set_TextMatrix(Design.row, 6, "")
                     FlagChange3 = 1
@@ -424,6 +425,7 @@ L0:
             Insert5 = False
             Design.row = cr
             Design.col = cc
+            Design.Redraw = True
             Lastx1 = -5000.55
             Lasty1 = -5000.55
             If Lastx1 <> -5000.55 Then
@@ -764,9 +766,9 @@ L0:
     Private Sub Utilities_mnuInsertRowEvent(ByVal Sender As Object, ByVal e As System.EventArgs) Handles Utilities.mnuInsertRowEvent
         Try
             With Utilities
-                ' From the second-last row, a column-0 insert appends at the end and moves down to
+                ' From the last row, a column-0 insert appends at the end and moves down to
                 ' it. Elsewhere the row is inserted at the current index.
-                If Utilities.row = Utilities.Rows - 2 And .col = 0 Then
+                If Utilities.row = Utilities.Rows - 1 And .col = 0 Then
                     Utilities.AddItem("")
                     Utilities.row = Utilities.row + 1
                 ElseIf Utilities.col = 0 Then
