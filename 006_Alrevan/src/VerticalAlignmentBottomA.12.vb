@@ -86,6 +86,7 @@ last:
             'must take into consideration if selected row is last row
             Topo1.col = 1
             If Topo1.row = Topo1.Rows - 1 Then
+                Topo1.AddItem("")
                 Topo1.row = Topo1.row + 1
                 Call Fillnum10(Topo1)
             Else
@@ -801,15 +802,13 @@ err_:
         End Select
 
         Exit Sub
-' Every error resumes at the statement after the failing one, so a run of errors sets the progress
-' bar to 100 and finishes it each time. Error 9 (subscript out of range) skips the cursor reset.
+' Any error stops the action: the progress bar is finished, the cursor reset and the error shown.
 errExit:
         My.Forms.ew.ProgressBar.Value = 100
         Call ProgressBarFinish()
-        If Err.Number = 9 Then Resume Next
         Cursor.Current = Cursors.Default
 
-        Resume Next
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         myBox = 0
         flagalert = False
 
