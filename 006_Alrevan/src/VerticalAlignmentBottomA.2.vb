@@ -66,13 +66,14 @@ Partial Friend Class VerticalAlignmentBottomA
                     Longtdu.Topo.col = 2
                     ReDim Preserve Topoy(nele)
                     Topoy(nele) = CSng(Longtdu.Topo.Text)
-                    Longtdu.Topo.row = Longtdu.Topo.row + 1
                 End If
+                Longtdu.Topo.row = Longtdu.Topo.row + 1
             Next keyword
             Longtdu.Topo.Redraw = True
             ROADS.Doc1.Utility.InitializeUserInput(128, "")
             ' Esc makes GetPoint raise an error; under Resume Next that shows up in Err.Number and
             ' ends the loop.
+            Err.Clear()
             X = ROADS.Doc1.Utility.GetPoint(, "Pick Point/(Esc)nd:")
             If Err.Number Then
                 Skip = True
