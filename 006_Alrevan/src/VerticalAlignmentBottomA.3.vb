@@ -47,6 +47,7 @@ Partial Friend Class VerticalAlignmentBottomA
             Longtdu.Topo.Redraw = True
             Exita = False
             Do Until Exita
+                Err.Clear()
                 Doc1.utility.InitializeUserInput(128, "")
                 CENT = Doc1.utility.GetPoint(, "Pick Point/(Esc)nd:")
 
@@ -84,6 +85,7 @@ Partial Friend Class VerticalAlignmentBottomA
                         AsCon = .TextMatrix(.row, 2)
                         Dif1 = .TextMatrix(.row + 1, 1)
                         j5 = .TextMatrix(.row + 1, 2)
+                        If Err.Number <> 0 Then Continue Do
                         ' Turns the picked drawing Y back into grid units, which equals CENT(1) /
                         ' Scale_fact + Gmin. For example, Scale_fact 10, CENT(1) 50 and Gmin 200
                         ' give y = (50 + 2000) / 10 = 205.
@@ -101,6 +103,8 @@ Partial Friend Class VerticalAlignmentBottomA
 
                         ElseIf param.RT2 = 1 Then
                             i = .row
+                            x = Nothing
+                            kg = Nothing
                             .row = .row - 1
                             .col = 2
                             norm1 = CSng(.Text)
@@ -132,9 +136,9 @@ popo:
 koko:
                             .row = i
                             .col = 4
-                            ' When both slopes are equal, the division is skipped and column 4
-                            ' keeps its old value.
-                            If Math.Abs(kg - x) > 0 Then
+                            ' When both slopes are equal, or either slope could not be computed,
+                            ' the division is skipped and column 4 keeps its old value.
+                            If x IsNot Nothing AndAlso kg IsNot Nothing AndAlso Math.Abs(kg - x) > 0 Then
                                 rs = rd / Math.Abs(kg - x)
                                 If rs = 0 Then
                                     .Text = ""
