@@ -175,7 +175,7 @@ lop:
             Case 0
                 Bframe.BringToFront()
             Case 1
-                obluecur.ZOrder()
+                If obluecur IsNot Nothing Then obluecur.ZOrder()
             Case 2
                 ArcFrame.BringToFront()
         End Select
