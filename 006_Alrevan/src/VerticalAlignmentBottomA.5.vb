@@ -186,8 +186,11 @@ LocalError2:
         Cursor.Current = Cursors.Default
         Exit Sub
 err1:
-        ' On any error, the load is abandoned and only the cursor is restored.
+        ' On any error, the load is abandoned, the cursor and grid redraw are restored and the error is shown.
         Cursor.Current = Cursors.Default
+        Topo.Redraw = True
+        Design.Redraw = True
+        MsgBox(Err.Description)
 
     End Sub
 	
@@ -203,9 +206,9 @@ err1:
         Dim declag As Object
         On Error GoTo no
         If FLAG5 = True Then
-            declag.Redraw = False
+            sdflexBasin.Redraw = False
             FLAG5 = False
-            declag.Redraw = True
+            sdflexBasin.Redraw = True
         End If
 no:
     End Sub
