@@ -230,8 +230,8 @@ L0:
                             Case 0
                             Case 1
                                 .col = 1
-                                ' If CSng fails on non-numeric text, the handler resumes at the
-                                ' next statement and the value stays 0.
+                                ' If CSng fails on non-numeric text, the handler passes the
+                                ' error on to the caller.
                                 If .Text <> "" Then lg2(num2) = CSng(.Text)
                             Case 2
                                 .col = 2
@@ -344,7 +344,7 @@ L0:
         Exit Sub
 L0:
         c = Err.Description
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 
