@@ -87,6 +87,7 @@ Partial Friend Class VerticalAlignmentBottomA
                 'clean numbers from the grid
             End If
             Fillnum10(Me.sdflexExist)
+            rsWallElev.Close()
 
         End If
 
@@ -100,7 +101,7 @@ Partial Friend Class VerticalAlignmentBottomA
 
             rsWallBasin = db.OpenRecordset(sqlstmnt, DAO.RecordsetTypeEnum.dbOpenDynaset) '2 = Dynaset ;Write Table
 
-            rsWallBasin.MoveNext()
+            rsWallBasin.MoveLast(0)
 
 
             rsWallBasin.MoveFirst()
@@ -135,6 +136,7 @@ Partial Friend Class VerticalAlignmentBottomA
             g = Nothing
             'clean numbers from the grid
             Fillnum10(Me.sdflexBasin)
+            rsWallBasin.Close()
         End If
 
         If blWallData Then
@@ -145,6 +147,8 @@ Partial Friend Class VerticalAlignmentBottomA
             sqlstmnt = sqlstmnt & " order by indexput asc"
 
             rsWallData = db.OpenRecordset(sqlstmnt, DAO.RecordsetTypeEnum.dbOpenDynaset) '2 = Dynaset ;Write Table
+            rsWallData.MoveLast(0)
+            rsWallData.MoveFirst()
 
 
             g = Me.sdflexWallData
@@ -189,6 +193,7 @@ Partial Friend Class VerticalAlignmentBottomA
             g = Nothing
             'clean numbers from the grid
             Fillnum10(Me.sdflexWallData)
+            rsWallData.Close()
 
 
         End If
@@ -206,7 +211,7 @@ Partial Friend Class VerticalAlignmentBottomA
             sqlstmnt = sqlstmnt & " where road='" & Replace(Walls2.SpecialValue, "'", "''")
             sqlstmnt = sqlstmnt & "' order by indexput asc"
             rsElev = db.OpenRecordset(sqlstmnt, DAO.RecordsetTypeEnum.dbOpenDynaset) '2 = Dynaset ;Write Table
-            rsElev.MoveNext()
+            rsElev.MoveLast(0)
 
             rsElev.MoveFirst()
             g = Me.sdflexElevations
@@ -242,6 +247,7 @@ Partial Friend Class VerticalAlignmentBottomA
             g = Nothing
             'clean numbers from the grid
             Fillnum10(Me.sdflexElevations)
+            rsElev.Close()
 
         End If
 
@@ -310,7 +316,7 @@ ErrHandler:
 		End If
 		Call generalParam.readparameters(params)
 		' The grid is cleared and rows are deleted only when the table exists. Any error leaves
-		' the sub with nothing reported.
+		' the sub after showing a message.
 		If FindDbTable(strTableName, "") Then
 			
 			Select Case LCase(strTableName)
@@ -344,6 +350,7 @@ ErrHandler:
 		End If
 		Exit Sub
 errhandler: 
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 	End Sub
 
     Public Sub FillTable(ByVal iTableIndex As String, ByRef sngStations() As Single, ByRef sngElevations() As Single)
@@ -421,9 +428,12 @@ errhandler:
         Next i
         ' A trailing blank row is left after the saved rows for further entry.
         sdflex.Rows = sdflex.Rows + 1
+        rs.Close()
+        rs = Nothing
         sdflex = Nothing
         Exit Sub
 ErrHandler:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
         If Not rs Is Nothing Then
             rs.Close()
@@ -575,6 +585,7 @@ ErrHandler:
 
         Exit Sub
 errhandler:
+        AlternativeDes.Redraw = True
         Dim ErrorNumber As Object = 0
     End Sub
 	Private Sub AlternativeDes_Validating(ByVal Sender As Object, ByVal e As SDFGrid.SDFlexGrid.ValidateEventArgs) Handles AlternativeDes.Validating
