@@ -50,6 +50,8 @@ Partial Friend Class VerticalAlignmentListA
         RsT = Qy.OpenRecordset
         Qy.Close()
         Qy = Nothing
+        If Not rs1.EOF Then rs1.MoveLast() : rs1.MoveFirst()
+        If Not RsT.EOF Then RsT.MoveLast() : RsT.MoveFirst()
 
         With ObT
             ' Row 0 is the header, so data starts at row 1.
@@ -376,9 +378,9 @@ L0:     Err.Clear()
             End If
 
             If PresenceCAR = False Then
-                Kill(trueproject & ".bor")
-                Kill(trueproject & ".cap")
-                Kill(trueproject & ".par")
+                If VB.Dir(trueproject & ".bor") <> "" Then Kill(trueproject & ".bor")
+                If VB.Dir(trueproject & ".cap") <> "" Then Kill(trueproject & ".cap")
+                If VB.Dir(trueproject & ".par") <> "" Then Kill(trueproject & ".par")
 
 
                 PresenceCAR = True
