@@ -145,7 +145,7 @@ Partial Friend Class VerticalAlignmentListA
                         End If
                         If obd.TextMatrix(l, 1) = "" And Not (l = 1) Then
                             obd.RemoveItem(l)
-                            l = l + 1
+                            l = l - 1
 
                         End If
                         If l >= obd.rows - 1 Then
@@ -170,7 +170,7 @@ Partial Friend Class VerticalAlignmentListA
                         End If
                         If obd.TextMatrix(l, 1) = "" Then
                             obd.RemoveItem(l)
-                            l = l + 1
+                            l = l - 1
 
                         End If
                         If l >= obd.rows - 1 Then
@@ -192,7 +192,7 @@ Partial Friend Class VerticalAlignmentListA
                     End If
                     If obd.TextMatrix(l, 1) = "" And Not (l = 1) Then
                         obd.RemoveItem(l)
-                        l = l + 1
+                        l = l - 1
                     End If
                     If l >= obd.rows - 1 Then
                         Exit For
@@ -239,9 +239,9 @@ Partial Friend Class VerticalAlignmentListA
                     .Col = 2
                     ReDim Preserve posy2(m1)
                     posy2(m1) = .Text
-                    If .row + 1 < .rows Then
-                        .row = .row + 1
-                    End If
+                End If
+                If .row + 1 < .rows Then
+                    .row = .row + 1
                 End If
             Next k
         End With
@@ -293,7 +293,7 @@ Partial Friend Class VerticalAlignmentListA
 
             ' flagChange is set if any design cell in column 1 or 2 differs from the values taken
             ' before the redraw.
-            For m = 1 To wrongDesign.Rows - 1
+            For m = 1 To UBound(myrows)
                 If myrows(m) <> wrongDesign.TextMatrix(m, 1) Or myrows2(m) <> wrongDesign.TextMatrix(m, 2) Then flagChange = True
                 myrows2(m) = wrongDesign.TextMatrix(m, 2)
                 wrongDesign.row = m
