@@ -33,12 +33,12 @@ Partial Friend Class VerticalAlignmentListA
                             ' it.
                             If .TextMatrix(dd, 3) <> vbNullString And CSng(Dist1.Text) < CSng(.TextMatrix(dd, 1)) Then
                                 ll = .TextMatrix(dd, 3)
-                                .TextMatrix(dd, 1) = Dist1.Text
                                 ' Elevation is the previous row's elevation plus the grade
                                 ' (percent) times the shortened run; e.g. slope 2, previous
                                 ' station 100 at elevation 50, cut at 150 gives 2*(150-100)/100+50
                                 ' = 51.
                                 .TextMatrix(dd, 2) = makeC(ll * (CSng(Dist1.Text) - CSng(.TextMatrix(dd - 1, 1))) / 100 + CSng(.TextMatrix(dd - 1, 2)))
+                                .TextMatrix(dd, 1) = Dist1.Text
                                 FlagChange3 = 1
                                 If AcadVersion Then err_Renamed = Longtdu.AutoStarter()
                             End If
@@ -55,8 +55,8 @@ Partial Friend Class VerticalAlignmentListA
                             If dd = 1 Then Exit For
                             If .TextMatrix(dd, 3) <> vbNullString And CSng(Dist1.Text) < CSng(.TextMatrix(dd, 1)) Then
                                 ll = .TextMatrix(dd, 3)
-                                .TextMatrix(dd, 1) = Dist1.Text
                                 .TextMatrix(dd, 2) = makeC(ll * (CSng(Dist1.Text) - CSng(.TextMatrix(dd - 1, 1))) / 100 + CSng(.TextMatrix(dd - 1, 2)))
+                                .TextMatrix(dd, 1) = Dist1.Text
                                 FlagChange3 = 1
                                 If AcadVersion Then err_Renamed = Longtdu.AutoStarter()
                             End If
@@ -92,7 +92,7 @@ err_handle:
         AddAlternativeCLtoDB(dd, dp, dg, num, Globalvalue)
         Exit Sub
 err_handle:
-        ch = 0
+        Err.Raise(Err.Number)
     End Sub
     Public Sub CopyCenter()
         'copy center alternative slopes
@@ -274,6 +274,8 @@ err_handle:
             Longtdu.AlternativeDes.TextMatrix(1, 0) = 1
         End If
 
+        ' Generated before selection moves to the new entry.
+        Call BuildAutoAlternative()
         ' Keeps only one AutoDesign entry: an existing one is dropped and the new one goes to the
         ' end.
         For i = 0 To Sel3.Items.Count - 1
@@ -282,14 +284,19 @@ err_handle:
                 Exit For
             End If
         Next i
+        For i = 0 To templist.Items.Count - 1
+            If VB.GetItemString(templist, i) = "AutoDesign" Then
+                templist.Items.RemoveAt(i)
+                Exit For
+            End If
+        Next i
         Sel3.Items.Add(buff)
         templist.Items.Add(buff)
-        ' Generated before selection moves to the new entry.
-        Call BuildAutoAlternative()
         Sel3.SelectedIndex = Sel3.Items.Count - 1
         Exit Sub
 err_handle:
-        Err.Raise(Err.Number)
+        ' The toolbar's click handler has no handler of its own, so the error is shown here.
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppVerName)
     End Sub
     Private Sub NewAlternative()
         On Error GoTo err_handle
