@@ -96,6 +96,10 @@ Partial Friend Class VerticalAlignmentListA
             db = Nothing
             ws = DAODBEngine_definst.Workspaces(0)
             db = ws.OpenDatabase(project & ".rod")
+            If db Is Nothing Then
+                g_AppLogger.Log("LoadRoadsView open database error " & Err.Description, 1)
+                Exit Sub
+            End If
             DbOpen = True
             UPDATERoadselect(Roadselect)
             ' An empty road list gets a default road.
@@ -354,11 +358,11 @@ imer:
                 Next i
                 ' After the loop, i is UBound + 1, which is the number of names added.
                 g_AppLogger.Log("iNamesCount " & i, 1)
-                ' Only an index exactly equal to the new count is pulled back by one. Setting
+                ' An index at or past the new count is pulled back to the last wall. Setting
                 ' SelectedIndex below raises cmbWallSelect_SelectedIndexChanged, which redraws the
                 ' wall.
-                If CurrentWall = cmbWallSelect.Items.Count Then
-                    CurrentWall = CurrentWall - 1 'In case of having deleted a wall
+                If CurrentWall >= cmbWallSelect.Items.Count Then
+                    CurrentWall = cmbWallSelect.Items.Count - 1 'In case of having deleted a wall
                 End If
                 g_AppLogger.Log("Initwall before cmbWallSelect.ListIndex  ", 1)
                 cmbWallSelect.SelectedIndex = CurrentWall
