@@ -38,9 +38,9 @@ Partial Friend Class VerticalAlignmentListA
                 End If
             End If
 
-            ' From here on errors are skipped silently and not logged, so later steps run even if
+            ' From here on errors are logged by ERR1 and skipped, so later steps run even if
             ' opening the drawing failed.
-            On Error Resume Next
+            On Error GoTo ERR1
 
             Call RestoreACADWindow(10)
 
@@ -327,9 +327,10 @@ ERR1:
         Call ProgressBarFinish()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
-' Every error resumes at the next statement. Err 9 (subscript out of range) from short arrays
-' resumes directly, and the others reset the cursor first.
+' Every error is logged and resumes at the next statement. Err 9 (subscript out of range)
+' from short arrays resumes directly, and the others reset the cursor first.
 ERR1:
+        Call Logger.LogError("ShowWall error " & Err.Description)
         ew.ProgressBar.Value = 100
         Call ProgressBarFinish()
 
