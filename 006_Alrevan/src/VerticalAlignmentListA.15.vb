@@ -177,8 +177,7 @@ ErrF:
                             tabAll(i, 1) = C(c1)
                             c1 = c1 + 1
                         ElseIf IsNumeric(tabwall(c2, 0)) And Not IsNothing(tabwall(c2, 0)) Then
-                            tabAll(i, 0) = s(c1)
-                            tabAll(i, 1) = C(c1)
+                            tabAll(i, 0) = tabwall(c2, 0)
                             tabAll(i, 2) = tabwall(c2, 2)
                             tabAll(i, 3) = tabwall(c2, 3)
                             c2 = c2 + 1
@@ -188,9 +187,20 @@ ErrF:
                         End If
                     End If
                 Else
-                    ' Once either list is used up, the remaining polyline stations are appended
-                    ' and the loop ends.
-                    If c1 > UBound(s) Then Exit For
+                    ' Once either list is used up, the remaining stations of the other list are
+                    ' appended and the loop ends.
+                    If c1 > UBound(s) Then
+                        While UBound(tabwall) > 0 And c2 <= UBound(tabwall)
+                            If IsNumeric(tabwall(c2, 0)) And Not IsNothing(tabwall(c2, 0)) Then
+                                tabAll(i, 0) = tabwall(c2, 0)
+                                tabAll(i, 2) = tabwall(c2, 2)
+                                tabAll(i, 3) = tabwall(c2, 3)
+                                i = i + 1
+                            End If
+                            c2 = c2 + 1
+                        End While
+                        Exit For
+                    End If
                     While c1 <= UBound(s)
                         tabAll(i, 0) = s(c1)
                         tabAll(i, 1) = C(c1)
@@ -208,7 +218,7 @@ ErrF:
                 .Rows = i + 1
                 For i = 1 To .Rows - 1
                     .row = i
-                    If Not i > UBound(tabAll) Then
+                    If Not i - 1 > UBound(tabAll) Then
                         For j = 1 To 4
                             .col = j
                             Select Case j
@@ -326,15 +336,20 @@ errormsg:
                         ' Points are stored as x,y pairs, so an upper bound above 2 means at least
                         ' two points. Single-point runs are not drawn.
                         If UBound(eline) > 2 Then
-                            ni = 0
                             ReDim Preserve tabrod(nm)
                             tabrod(nm) = VB6.CopyArray(eline)
                             nm = nm + 1
-                            ReDim eline(0)
                         End If
+                        ni = 0
+                        ReDim eline(0)
                     End If
                 Next
-                For i = 0 To UBound(tabrod)
+                If ni > 2 Then
+                    ReDim Preserve tabrod(nm)
+                    tabrod(nm) = VB6.CopyArray(eline)
+                    nm = nm + 1
+                End If
+                For i = 0 To nm - 1
                     eline = tabrod(i)
                     Dim ob1 As Object
                     ob1 = Doc1.ModelSpace.AddLightWeightPolyline(eline)
@@ -342,6 +357,7 @@ errormsg:
                 Next
 
             Else
+                Rd1.Close()
                 Exit Sub
             End If
         End If
@@ -430,16 +446,22 @@ errormsg:
                     r1.Update()
                 End If
             Else
-                Wbas2 = 0
+                If IsLoad Then Wbas2 = 0
             End If
             r1.Close()
             r1 = Nothing
         Else
-            Wbas2 = 0
-            ' An older database without the column gets it added. The level is 0 until it is
-            ' saved.
+            If IsLoad Then Wbas2 = 0
+            ' An older database without the column gets it added. A load gives level 0; a save
+            ' stores the level in the new column.
             FLM = WT.CreateField("WallYMin", DAO.DataTypeEnum.dbInteger)
             WT.Fields.Append(FLM)
+            If Not IsLoad Then
+                Dim qdY As DAO.QueryDef = db.CreateQueryDef("", "PARAMETERS pY Short, pWall Text ( 255 ); update WallsList set WallYMin = [pY] where name = [pWall]")
+                qdY.Parameters("pY").Value = CShort(Wbas2)
+                qdY.Parameters("pWall").Value = SpecialValue
+                qdY.Execute()
+            End If
         End If
         ' Only a load sets the zero level; saves leave it unchanged.
         If IsLoad Then iYZeroLevel = Wbas2
