@@ -164,11 +164,13 @@ Partial Friend Class VerticalAlignmentListA
         ' wallinfo value.
         WallINFOS.Value = Space(50)
         If Len(rs.Fields.Item("wallinfo").Value) > 0 Then WallINFOS.Value = rs.Fields.Item("wallinfo").Value
+        rs.Close()
         rs = db.OpenRecordset("select * from  wallslist where name='" & Replace(SpecialValue, "'", "''") & "' ;")
         nwallA = 1
         nwallB = 0
         ' A null wallinfo for the wall leaves nwallB at 0.
         If Not IsDBNull(rs.Fields.Item("wallinfo").Value) Then nwallB = rs.Fields.Item("wallinfo").Value
+        rs.Close()
         GetWa(wallDAT, nwallA, nwallB, SpecialValue)
         ' The drawing routines get at least 2 points.
         If iCode < 2 Then iCode = 2
@@ -227,7 +229,6 @@ Partial Friend Class VerticalAlignmentListA
         Exit Sub
 ErrorHandler:
         Err()
-        Resume
         g_AppLogger.Log("UpdateWallData error" & Err.Description, 1)
     End Sub
     Private Sub UpdateWallParams()
@@ -258,7 +259,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         Err()
-        Resume
+        g_AppLogger.Log("UpdateWallParams error" & Err.Description, 1)
     End Sub
     ''' <summary>
     ''' A non-numeric minimum datum goes back to Min5 when the box loses focus.
