@@ -42,6 +42,7 @@ Partial Friend Class VerticalAlignmentListA
                     ' Dropping back to the header row clears every previous data row before
                     ' refilling.
                     .rows = 1
+                    If Not rs1.EOF Then rs1.MoveLast() : rs1.MoveFirst()
                     If rs1.RecordCount > 0 Then
                         For cc = 0 To rs1.RecordCount - 1
                             If Not IsDBNull(rs1.Fields(1).Value) Then
