@@ -23,8 +23,8 @@ Partial Friend Class VerticalAlignmentListA
         Dim res As Object
         GlobalParams.generalParam.readparameters(parameters)
 
-        ' Any error jumps to l1 and resumes at the next statement, so later steps still run after
-        ' a failed call.
+        ' Any error jumps to l1, which reports it and leaves the handler, so later steps do not
+        ' run after a failed call.
         On Error GoTo l1
 
         Select Case e.ClickedItem.Name
@@ -124,7 +124,8 @@ Partial Friend Class VerticalAlignmentListA
         Exit Sub
 l1:
         j = 0
-        Resume Next
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppVerName)
+        Exit Sub
 
     End Sub
 
