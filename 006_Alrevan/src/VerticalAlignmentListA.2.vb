@@ -276,7 +276,7 @@ try1:
                                 .col = 4
                                 .row = i
                                 ' Only rows that have both a previous and a next row get a value.
-                                If .Rows > 1 And .row <= .Rows - 2 Then
+                                If .Rows > 1 And .row >= 2 And .row <= .Rows - 2 Then
                                     .row = i - 1
                                     .col = 2
                                     SWTRL1 = CSng(.Text)
@@ -373,9 +373,13 @@ try1:
         End Select
         FileClose(3)
 ' L0 is reached after a normal close and on error. Error 13 (type mismatch) continues at the next
-' statement. Any other error skips FileClose, and file 3 stays open until the next FileClose(3).
+' statement. Any other error closes file 3 and shows the error message.
 L0:
         If Err.Number = 13 Then Resume Next
+        If Err.Number <> 0 Then
+            FileClose(3)
+            MsgBox(Err.Description, MsgBoxStyle.OkOnly, AppVerName)
+        End If
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
 #End Region 'Prop
