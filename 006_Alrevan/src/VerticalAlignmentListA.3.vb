@@ -11,10 +11,11 @@ Partial Friend Class VerticalAlignmentListA
         Dim tem As String
         Dim i As Short
         Dim pointer As Short
+        Dim errorCount As Short
         Dim [variant] As Object
         Dim dispatch As GeneralParameters.Parameters
         ' Any runtime error resumes at the next statement, so one bad line loses only the failing
-        ' field instead of aborting the import. The handler counts errors in pointer and gives up
+        ' field instead of aborting the import. The handler counts errors in errorCount and gives up
         ' when it reaches 1000.
         On Error GoTo Oops
         generalParam.readparameters(dispatch)
@@ -55,6 +56,8 @@ Partial Friend Class VerticalAlignmentListA
         FRoadWich.ShowDialog()
         ' A W23 of -55 returns here with no table cleared.
         If ROADS.W23 = -55 Then
+            FileClose(3)
+            Cursor.Current = Cursors.Default
             Exit Sub
         End If
 
@@ -169,7 +172,11 @@ Partial Friend Class VerticalAlignmentListA
                                     .Text = makestring(Strings.Left(tem, InStr(1, Trim(tem), vbTab) - 1), False)
                                 End If
                             End If
-                            pointer = 0
+                            If InStr(1, Trim(tem), Chr(32)) <> 0 Then
+                                pointer = InStr(1, Trim(tem), Chr(32))
+                            Else
+                                pointer = InStr(1, Trim(tem), vbTab)
+                            End If
                             .col = 2
                             [variant] = ReadUntilSpace(tem, pointer)
                             If [variant] = "-5000" Then
@@ -213,8 +220,10 @@ Partial Friend Class VerticalAlignmentListA
 Oops:
         Dim CodeError As Short
         CodeError = Err.Number
-        pointer = pointer + 1
-        If pointer = 1000 Then
+        errorCount = errorCount + 1
+        If errorCount = 1000 Then
+            FileClose(3)
+            Cursor.Current = Cursors.Default
             Exit Sub
         Else
             Resume Next
