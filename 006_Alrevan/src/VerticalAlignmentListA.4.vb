@@ -21,7 +21,7 @@ Partial Friend Class VerticalAlignmentListA
                 If .TextMatrix(n, 1) = "" And .TextMatrix(n, 2) = "" Then
                     .RemoveItem(n)
                 Else
-                    .row = .row - 1
+                    If .row > 0 Then .row = .row - 1
                 End If
             Next n
             .row = 1
@@ -75,6 +75,7 @@ Partial Friend Class VerticalAlignmentListA
         If DB1.RecordCount > 0 Then
             r = DB1.Fields("indexalt").Value
         Else
+            DB1.Close()
             DB1 = db.OpenRecordset("select distinct * from " & Globalvalue & "Verticalalternatives order by indexalt")
             If DB1.RecordCount > 0 Then
                 DB1.MoveLast()
@@ -113,9 +114,12 @@ Partial Friend Class VerticalAlignmentListA
                 DB2.Update(, False)
             Next i
         End With
+        DB2.Close()
+        DB2 = Nothing
 
         Exit Sub
 s0111:
+        MsgBox(Err.Description)
         Err.Clear()
     End Sub
     Private Sub AddAlternativeCLtoDB(ByRef Station() As Single, ByRef Elevation() As Single, ByRef TT() As Single, ByRef num As Short, ByRef Road As String)
@@ -195,7 +199,7 @@ s0111:
             DB1 = db.OpenRecordset("select  * from roadslist WHERE road='" & Replace(Globalvalue, "'", "''") & "'")
             DB1.Edit()
             ' Inside this branch Checked is True, so smooth is always written as 0. Unchecking
-            ' writes nothing.
+            ' writes nothing here: checking BySec unchecks Acc and BySec_CheckedChanged writes 1.
             Select Case eventSender.Checked
                 Case Not s
                     DB1.Fields("smooth").Value = 1
