@@ -193,10 +193,13 @@ Partial Friend Class VerticalAlignmentListA
 
 
 		Exit Sub
-' Resume Next means a failing step is skipped and the apply continues with the following line.
+' A failing step stops the apply, and its error is shown.
 LoadErr:
 		F = 0
-		Resume Next
+		Cursor.Current = System.Windows.Forms.Cursors.Default
+		ProgressBarFinish()
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+		Exit Sub
 	End Sub
 	Private Sub btnCloseWall_Click(eventSender As Object, eventArgs As EventArgs) Handles btnCloseWall.Click
 		Dim ParametersG As GeneralParameters.Parameters
