@@ -305,8 +305,9 @@ Partial Friend Class VerticalAlignmentListA
         Longtdu.Topo.Redraw = True
         Exit Function
 4:
-        ' Any error resumes at the statement after the one that failed.
-        Resume Next
+        ' Any error ends the build and reports failure.
+        ObT.Redraw = True
+        Return False
         VerticalElements = 0
     End Function
 
