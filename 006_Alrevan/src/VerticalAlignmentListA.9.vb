@@ -19,6 +19,7 @@ Partial Friend Class VerticalAlignmentListA
         Dim i As Short, L As Short
         Dim st() As Single, h() As Single, TT() As Single
         Dim numst As Short
+        Dim docLocked As Boolean
         ' Any error jumps to ErrHandler and is dropped, so the remaining steps of the switch are
         ' skipped without a message, including the okbutton replay.
         On Error GoTo ErrHandler
@@ -47,6 +48,7 @@ Partial Friend Class VerticalAlignmentListA
                         ' The erase is bracketed by two Lockyours calls on Doc1. The second call
                         ' must follow SendCommand in every branch.
                         Lockyours(0, 1, 1, Doc1)
+                        docLocked = True
                         If Acadversion = True Then
                             acadapp.ActiveDocument.SendCommand("erase" & vbCr & "all" & vbCr & vbCr)
                         Else
@@ -54,6 +56,7 @@ Partial Friend Class VerticalAlignmentListA
                         End If
 
                         Lockyours(0, 0, 0, Doc1)
+                        docLocked = False
 
                     End If
                 End If
@@ -100,6 +103,7 @@ Partial Friend Class VerticalAlignmentListA
 
                     Else
                         Lockyours(0, 1, 1, Doc1)
+                        docLocked = True
                         If Acadversion = True Then
                             acadapp.ActiveDocument.SendCommand("erase" & vbCr & "all" & vbCr & vbCr)
                         Else
@@ -107,6 +111,7 @@ Partial Friend Class VerticalAlignmentListA
                         End If
 
                         Lockyours(0, 0, 0, Doc1)
+                        docLocked = False
                     End If
                 End If
                 Include1.Visible = False
@@ -163,6 +168,7 @@ Partial Friend Class VerticalAlignmentListA
 
                     Else
                         Lockyours(0, 1, 1, Doc1)
+                        docLocked = True
                         If Acadversion = True Then
                             acadapp.ActiveDocument.SendCommand("erase" & vbCr & "all" & vbCr & vbCr)
                         Else
@@ -170,6 +176,7 @@ Partial Friend Class VerticalAlignmentListA
                         End If
 
                         Lockyours(0, 0, 0, Doc1)
+                        docLocked = False
                     End If
                 End If
                 Include1.Visible = False
@@ -217,6 +224,7 @@ Partial Friend Class VerticalAlignmentListA
 
                     Else
                         Lockyours(0, 1, 1, Doc1)
+                        docLocked = True
                         If Acadversion = True Then
                             acadapp.ActiveDocument.SendCommand("erase" & vbCr & "all" & vbCr & vbCr)
                         Else
@@ -224,6 +232,7 @@ Partial Friend Class VerticalAlignmentListA
                         End If
 
                         Lockyours(0, 0, 0, Doc1)
+                        docLocked = False
                     End If
                 End If
                 If GlobalGas = 1 Then
@@ -267,6 +276,7 @@ Partial Friend Class VerticalAlignmentListA
 
                     Else
                         Lockyours(0, 1, 1, Doc1)
+                        docLocked = True
                         If Acadversion = True Then
                             acadapp.ActiveDocument.SendCommand("erase" & vbCr & "all" & vbCr & vbCr)
                         Else
@@ -274,10 +284,13 @@ Partial Friend Class VerticalAlignmentListA
                         End If
 
                         Lockyours(0, 0, 0, Doc1)
+                        docLocked = False
                     End If
                 End If
 
                 Arranget(5, 0, Longtdu.Topo, Longtdu.AlternativeDes)
+                ObT = Longtdu.Topo
+                obd = Longtdu.AlternativeDes
                 Longtdu.AlternativeDes.Visible = True
                 Longtdu.Utilities.Visible = False
                 Longtdu.Topo1.Visible = False
@@ -312,6 +325,7 @@ Partial Friend Class VerticalAlignmentListA
         Exit Sub
 ErrHandler:
         ' Resume Next
+        If docLocked Then Lockyours(0, 0, 0, Doc1)
         T = 0
     End Sub
 
@@ -350,7 +364,7 @@ ErrHandler:
                     f = (H2a - H1a) / (s2 - s1)
                 End If
                 y = TT(i)
-                r(i) = y / System.Math.Abs(f - SL1)
+                If System.Math.Abs(f - SL1) <> 0 Then r(i) = y / System.Math.Abs(f - SL1)
             Next i
         End If
 
@@ -377,7 +391,7 @@ ErrHandler: Err.Clear()
             ' alternative.
             .Rows = 1
             For i = 1 To numst
-                .AddItem("", 0)
+                .AddItem("", i)
                 .set_TextMatrix(i, 0, CStr(i))
 
                 .set_TextMatrix(i, 1, CStr(st(i)))
@@ -394,7 +408,7 @@ ErrHandler: Err.Clear()
             updateallslopesLong(j)
             ' The blank row is added after the slope update, so that update sees only the filled
             ' stations.
-            .AddItem("", 0)
+            .AddItem("", .Rows)
         End With
         Exit Sub
 ErrHandler: Err.Clear()
