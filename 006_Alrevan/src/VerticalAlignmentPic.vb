@@ -316,7 +316,7 @@ skipErr:
                 If RoadsVAList.IsWallDfxLoaded Then
 
                     Longtdu.XV3.Text = makestring(Pic.IntToRealX(eventArgs.x))
-                    Longtdu.YV3.Text = makestring(Pic.IntToRealY(eventArgs.y) / 10 + Walls.Wbas2)
+                    If RoadsVAList.VerticalScale <> 0 Then Longtdu.YV3.Text = makestring(Pic.IntToRealY(eventArgs.y) / RoadsVAList.VerticalScale + Walls.Wbas2)
 
                     ' Without a vertical scale, no elevation can be shown, and dividing by zero is
                     ' avoided.
@@ -361,6 +361,8 @@ skipErr:
 
                 Longtdu.XV3.Text = makestring(Pic.IntToRealX(eventArgs.x))
                 Longtdu.YV3.Text = makestring(Pic.IntToRealY(eventArgs.y) / Longtdu.Scale_fact + Gmin)
+                x = Pic.IntToRealX(eventArgs.x)
+                y = Pic.IntToRealY(eventArgs.y) / Longtdu.Scale_fact + Gmin
                 If (Longtdu.Pick8 = True And Longtdu.Pick5 = False Or Longtdu.LoCate8 = True And Longtdu.LoCate5 = False Or Insert5 = True) And x <> -5000.55 Then
                     CoordCross.Text = "Station: "
                     CoordCross.Text = CoordCross.Text & makestring(Pic.IntToRealX(eventArgs.x)) & ", "
@@ -461,7 +463,7 @@ skipErr:
                         End If
                         lData = obd.TextMatrix(CountTime, 1)
                         If lData = "" Then
-                            obd.RemoveItem(CountTime) : CountTime = CountTime + 1
+                            obd.RemoveItem(CountTime) : CountTime = CountTime - 1
                         End If
                         If CountTime >= obd.rows - 1 Then Exit For
                     Next CountTime
