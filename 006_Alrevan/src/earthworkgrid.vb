@@ -8,6 +8,8 @@ Module earthworkgrid
 	Private e_w(,) As Integer
 	Private sca As Single
 	Private dH As Single
+	' The contour value kav labelled last on the current row; LinesDraw clears it on each row.
+	Private lastlabel As Object
 
     Public Function cross1(ByRef x1 As Object, ByRef y1 As Object, ByRef u As Object, ByRef v As Object, ByRef d As Object, ByRef alfa1 As Object, ByRef layer As String, Optional ByRef color As Short = 0) As Boolean
         Dim ul, vl, ur, vr, ulr As Object
@@ -458,9 +460,9 @@ makerotgridtexterr:
         NUMPAR = (Nx + 1) * (ny + 1)
 
 
-        ' Steps above 100 are reset to 20, and a Y step below 1 is raised to 1.
+        ' Steps above 100 are reset to 20, and a step below 1 is raised to 1.
         If b > 100 Then b = 20
-        If b < 1 Then b = Int(b)
+        If b < 1 Then b = 1
 
         Ewgrid.Controls("Xsteps").Text = makestring(b, False)
         If Ystep > 100 Then Ystep = 20
@@ -530,7 +532,7 @@ makerotgridtexterr:
                     isLayerOn(LayersName.Item("GridEWdataDesign")) = 0
                     isLayerOn(LayersName.Item("GridEWdataPositive")) = 0
                     isLayerOn(LayersName.Item("GridEWdataNegative")) = 0
-                    isLayerOn(LayersName.Item("GridEWvolumes")) = 1
+                    isLayerOn(LayersName.Item("GridEWvolumes")) = 0
                     cil(LayersName.Item("GridEW")) = True
                     cil(LayersName.Item("GridEWdataTopo")) = True
                     cil(LayersName.Item("GridEWdataDesign")) = True
@@ -662,6 +664,9 @@ makerotgridtexterr:
 
 CreateGridDxfError:
         m = Err.Number
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        If locsender = 0 Then FileClose(1, 2, 3, 4, 5, 7)
+        MsgBox(Err.Description, MsgBoxStyle.OkOnly, AppVerName)
 
 
     End Sub
@@ -1032,6 +1037,7 @@ grid_ReportErr:
                         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                         ' Cancel returns True, so the caller closes the layer files with the
                         ' entities written so far.
+                        FileClose(10)
                         creategrid = True
                         Exit Function
                     End If
@@ -1296,6 +1302,10 @@ grid_ReportErr:
 
                     ' The point lists take every node of the rotated grid, with no Inside2 test.
                     If dmethod = 0 Then
+                        ground = GroundA(x, y)
+                        If ground = -5000 Then
+                            ground = Level3(x, y, ptx, pty, ptz, tri1, tri2, tri3, 1)
+                        End If
                         design = DesLevel(x, y)
                     Else
                         ground = GroundA(x, y)
@@ -1688,9 +1698,8 @@ desLevelError:
                     Kill(project & lst)
                 End If
 
-
-                layr = layr + 1
             End If
+            layr = layr + 1
 
 
         Next
@@ -1712,6 +1721,10 @@ EarthworksContourCreateExit:
 
 1:
         EarthworksContourCreate = False
+        For i = 0 To 4
+            If locallayer(i).Unused = 0 Then FileClose(3 + i)
+        Next
+        If Elevation <> 0 Then FileClose(8)
         Resume EarthworksContourCreateExit
 
     End Function
@@ -1754,6 +1767,7 @@ EarthworksContourCreateExit:
         flag = True
 
         For row = 0 To ny - 1
+            lastlabel = Nothing
 
             y = (g(0, row) + parm) / dst1
             column = Int(y)
@@ -1916,7 +1930,6 @@ EarthworksContourCreateExit:
 
         Dim iy1 As Object
         Dim m As Object
-        Dim cut As Object
         Dim output_value, text As String
         Dim atp, dwr, intec As Object
         Dim x0, y0 As Object
@@ -2039,7 +2052,7 @@ EarthworksContourCreateExit:
 
 
                     If Elevation = 1 Then
-                        If xx = cut Then
+                        If lastlabel IsNot Nothing AndAlso xx = lastlabel Then
 
                         Else
                             dwr = x2 - x1
@@ -2091,7 +2104,7 @@ EarthworksContourCreateExit:
 
                             PrintLine(8, "7")
                             PrintLine(8, style)
-                            cut = xx
+                            lastlabel = xx
                         End If
                     End If
                 End If
