@@ -517,13 +517,14 @@ commanderror:
         no = 0
         ' Only this error number is handled. Escape cancels whatever command the drawing window is
         ' running, and the window is restored. Execution then resumes at the statement after the
-        ' one that failed. Any other error falls through to End Sub and is dropped with no
-        ' message.
+        ' one that failed. Any other error is shown to the user in a message box.
         If Err.Number = -2147418111 Then
             Doc1.SendCommand(Chr(&H1B))
 
             RestoreACADWindow(20)
             Resume Next
+        Else
+            MsgBox(Err.Description)
         End If
 
     End Sub
