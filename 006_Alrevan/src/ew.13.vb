@@ -108,9 +108,9 @@ Partial Friend Class ew
 
             ht = GetHeightDll3(ObjptrTopo, pn(0), pn(1), 1, 0, 10)
             ' -99999.99 is the no-hit value. It is compared as text because ht and hd are Single.
-            If CStr(ht) = "-99999.99" Then ht = RoadLongt.Level2B(pn(0), pn(1), 0)
+            If ht.ToString(System.Globalization.CultureInfo.InvariantCulture) = "-99999.99" Then ht = RoadLongt.Level2B(pn(0), pn(1), 0)
 
-            If CStr(ht) <> "-99999.99" Then
+            If ht.ToString(System.Globalization.CultureInfo.InvariantCulture) <> "-99999.99" Then
                 ' Scales a raw height and adds lh. For example, 1250 becomes 12.5 + lh.
                 ht = ht / 100 + lh
             End If
