@@ -32,6 +32,20 @@ reSaveAs:
         Dim true2project As String
         true2project = cut_point(SaveFileDialog1.FileName)
 
+        If SaveFileDialog1.FilterIndex = 2 Then
+            gMessageFormFlag = 45
+            Dim text2 As String = "The project might include associated DWG files which are in new ACAD DWG format." & vbLf
+            text2 = text2 + "Please choose the file type To save these files."
+            message = New MessageForm(text2)
+            message.ShowDialog()
+        End If
+
+        ' Either choice on the message form can end the save here, before anything is deleted,
+        ' closed or copied.
+        If (gMessageFormReturnedValue = GlobalEnums.ReturneMessageType.Cancel) Then
+            Exit Sub
+        End If
+
         If System.IO.File.Exists(true2project & ".prj") Then
             ' The built-in noname and prototype projects can never be overwritten; the dialog
             ' opens again.
@@ -61,19 +75,6 @@ reSaveAs:
         Next i
 
 skipit:
-        If SaveFileDialog1.FilterIndex = 2 Then
-            gMessageFormFlag = 45
-            Dim text2 As String = "The project might include associated DWG files which are in new ACAD DWG format." & vbLf
-            text2 = text2 + "Please choose the file type To save these files."
-            message = New MessageForm(text2)
-            message.ShowDialog()
-        End If
-
-        ' Either choice on the message form can end the save here, before anything is closed or
-        ' copied.
-        If (gMessageFormReturnedValue = GlobalEnums.ReturneMessageType.Cancel) Then
-            Exit Sub
-        End If
         ver = gMessageFormAcadSaveAsFormat
 
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -97,8 +98,8 @@ skipit:
 
         somefunc.printstatus("", -1)
         ip_s = Nothing
-        ' On a new name the L1 handler is still active up to here; from now on copy errors are
-        ' ignored and the save carries on.
+        ' On a new name the L1 handler is still active up to here; errors from closing files and
+        ' SaveVer are ignored, while a failed copy below ends the save.
         On Error Resume Next
         FileClose()
         ' SaveVer runs before any file is copied.
@@ -108,11 +109,12 @@ skipit:
             generalParam.SaveParametersToFormat2016(sett)
         End If
 
+        On Error GoTo L1
         Dim fleslist As String
         For Each fleslist In fileslist.Items
             If fleslist = "l2" Then Exit For
             If fleslist <> "bor" And fleslist <> "cap" And fleslist <> "Par" Then
-                FileCopy(project & "." & fleslist, true2project & "." & fleslist)
+                If Dir(project & "." & fleslist) <> "" Then FileCopy(project & "." & fleslist, true2project & "." & fleslist)
             End If
 
         Next fleslist
@@ -139,10 +141,11 @@ skipit:
             If (Dir(from2file & ".rcos" & Trim(Str(fror))) <> "") Then FileCopy((from2file & ".rcos") & Trim(Str(fror)), rcos)
         Next fror
 
-        ' .pas is copied only when the list copy above did not already create it.
-        If Dir(true2project & ".pas") = "" Then FileCopy(project & ".pas", true2project & ".pas")
+        ' .pas is copied only when it exists and the list copy above did not already create it.
+        If Dir(true2project & ".pas") = "" And Dir(project & ".pas") <> "" Then FileCopy(project & ".pas", true2project & ".pas")
 
         saveACAD14dwg(true2project, ver)
+        On Error Resume Next
 
         ' The window and settings switch to the new name only after every copy has been done.
         trueproject = true2project
@@ -165,6 +168,7 @@ skipit:
         Exit Sub
 L1:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        If Err.Number <> 0 Then MsgBox(ErrorToString(Err.Number), MsgBoxStyle.Information, convertstring("Error Message", sett.lang))
     End Sub
     ''' <summary>
     ''' Arguments are in twips. At 15 twips per pixel, a span of 6000 twips gives a 400-pixel panel
@@ -243,9 +247,9 @@ L1:
             Dim SHELLIT As Object
 
             proj = true2project
-            ' Shell returns without waiting for the extractor, so the archive may still be
-            ' unpacking while the steps below run.
-            SHELLIT = Shell((AppPath & "\powerarc.exe -e """) & true2project & ".lha""", AppWinStyle.Hide)
+            ' Shell waits for the extractor, so the archive is fully unpacked before the steps
+            ' below run.
+            SHELLIT = Shell((AppPath & "\powerarc.exe -e """) & true2project & ".lha""", AppWinStyle.Hide, True)
 
             true2project = proj
 
@@ -268,7 +272,8 @@ L1:
                 End If
             End If
 
-            ' From here an error jumps to L1, which exits on error 5 and otherwise drops the last
+            ' From here an error jumps to L1, which exits on error 5 or on a read past the end of
+            ' the file (62), closing it, and otherwise drops the last
             ' 3 characters of the name and retries the failing line, e.g. "C:\p\road001" becomes
             ' "C:\p\road".
             On Error GoTo L1
@@ -324,6 +329,7 @@ L100:
             If Err.Number = 32755 Then Exit Sub
             MsgBox(ErrorToString(Err.Number), MsgBoxStyle.Information, convertstring("Error Message", sett.lang)) : FileClose(1)
 L1:         If Err.Number = 5 Then Exit Sub
+            If Err.Number = 62 Then FileClose(1) : Exit Sub
             FileClose(1)
             true2project = VB.Left(true2project, Len(true2project) - 3)
             Resume
