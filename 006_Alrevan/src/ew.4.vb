@@ -636,7 +636,7 @@ Partial Friend Class ew
 			ControlPipelines.CommandBar.Controls(2).Enabled = False
 			ControlPipelines.CommandBar.Controls(3).Enabled = False
 			ControlGeomenry.Enabled = False
-			gcommonDialog.Enabled = False
+			If gcommonDialog IsNot Nothing Then gcommonDialog.Enabled = False
 			ToolBar.Controls(4).Enabled = False
 			ToolBar.Controls(5).Enabled = False
 			ToolBar.Controls(6).Enabled = False
@@ -664,7 +664,7 @@ Partial Friend Class ew
 		' The .par file is read with Input in a fixed order: di, dj, Nx, ny, lx, ly, lh. The
 		' default written in the handler has the same count of seven, so both must change
 		' together.
-		FileOpen(1, project & ".par", OpenMode.Input)
+9:		FileOpen(1, project & ".par", OpenMode.Input)
 		Input(1, di)
 		Input(1, dj)
 		Input(1, Nx)
@@ -722,14 +722,14 @@ Partial Friend Class ew
 Er:
 		Select Case i
 			' A missing or unreadable .par file is replaced with seven zeros, one for each value
-			' read below. Resume then re-runs the statement that raised.
+			' read below. Resume then restarts the read at the line label 9.
 			Case 1
 				FileClose(1)
 				FileOpen(1, project & ".par", OpenMode.Output)
 				PrintLine(1, "0,0,0,0,0,0,0")
 				FileClose(1)
 				Logger.LogInfo("ew error case 1 = " & Err.Description)
-				Resume
+				Resume 9
 			Case 2
 				Logger.LogInfo("Ew load problem with noname files err =" & Err.Description)
 			' Kill raises when the file does not exist. Each case resumes at the numbered line
@@ -745,6 +745,6 @@ Er:
 		End Select
 		Logger.LogInfo("ew error  = " & Err.Description)
 
-		Resume
+		Resume Next
 	End Sub
 End Class
