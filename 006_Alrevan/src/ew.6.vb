@@ -84,7 +84,14 @@ Partial Friend Class ew
                 End If
             Else
                 ' Cancel leaves with the current project kept.
-                If f = vbCancel Then Exit Sub
+                If f = vbCancel Then
+                    If Not DbOpen Then
+                        ws = DAODBEngine_definst.Workspaces(0)
+                        db = ws.OpenDatabase(project & ".rod")
+                        DbOpen = True
+                    End If
+                    Exit Sub
+                End If
             End If
         End If
 A:
@@ -285,13 +292,16 @@ Excep:
         Call ProgressBarFinish()
         Exit Sub
 
-' Only 3420 resumes. Any other error closes file number 1 and leaves without a message.
+' Only 53 and 3420 resume. Any other error shows a message, closes file number 1 and leaves.
 Excep:
         Select Case Err.Number
+            Case 53
+                Resume Next
             Case 3420
                 DbOpen = False
                 Resume Next
         End Select
+        MsgBox(ErrorToString(Err.Number), MsgBoxStyle.Information, "Error Message")
         FileClose(1)
     End Sub
 
@@ -366,12 +376,14 @@ Excep:
 
         gchange = False
         Exit Sub
-' Only error 53 resumes, so a missing file for Kill is skipped. Any other error leaves the sub
-' here, before gchange is cleared, and the project stays marked as changed.
+' Only error 53 resumes, so a missing file for Kill is skipped. Any other error shows a message
+' and leaves the sub here, before gchange is cleared, and the project stays marked as changed.
 Excep:
         Select Case Err.Number
             Case 53 '53 should not occur
                 Resume Next
+            Case Else
+                MsgBox(ErrorToString(Err.Number), MsgBoxStyle.Information, "Error Message")
         End Select
     End Sub
 
