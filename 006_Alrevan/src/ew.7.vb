@@ -145,6 +145,8 @@ Partial Friend Class ew
                                 Try
                                     CtlAutoCAD1.NewDocument(AppPath & "\Codes\" & documentname & ".dwt")
                                 Catch ex As Exception
+                                    Logger.LogError("New sub template error = " & ex.Message)
+                                    CtlAutoCAD1.NewDocument("acad.dwt")
                                 End Try
                             Else
                                 CtlAutoCAD1.NewDocument("acad.dwt")
@@ -200,6 +202,7 @@ Partial Friend Class ew
             ' FileClose with no argument closes every open file number after any failure while the
             ' new project is created.
             FileClose()
+            Logger.LogError("New sub error = " & ex.Message)
         End Try
     End Sub
     Public Sub open_sub()
