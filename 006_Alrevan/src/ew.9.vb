@@ -103,6 +103,7 @@ Partial Friend Class ew
         PanesRight.Options = PaneOptions.PaneNoHideable
         Exit Sub
 CatchZero:
+        MsgBox(Err.Description)
         Err.Clear()
     End Sub
     Private Sub mnuGeometry_Ladder_Table()
@@ -232,6 +233,7 @@ CatchZero:
 
             PipesSectionsAcad_frm.CtlAutoCAD1.Focus()
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub mnuRoads_Vertical_Alignment()
@@ -319,8 +321,8 @@ CatchZero:
         Exit Sub
 err_mnuRoads_Vertical_Alignment:
         iiii = 0
+        MsgBox(Err.Description)
         Err.Clear()
-        Resume Next
     End Sub
     ''' <summary>
     ''' Lays out the vertical-alignment picture inside the rectangle passed in. Pic is sized first
@@ -478,6 +480,7 @@ err_mnuRoads_Vertical_Alignment:
         PanesRight.Options = PaneOptions.PaneNoHideable
         Exit Sub
 err_:
+        MsgBox(Err.Description)
         Err.Clear()
     End Sub
 
