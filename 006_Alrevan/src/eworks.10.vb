@@ -157,7 +157,7 @@ Partial Module eworks
             ' The first row adds 2 percent in total, spread over its cells. Later rows share 73
             ' percent: a 100-high area with yst = 10 adds 73 / 11, about 6.6, per row. percent is
             ' not reset here.
-            pressbutton = 2 / ((xend - xpos) / xst)
+            pressbutton = 2 / Math.Max(1, (xend - xpos) / xst)
             For xpos = xpos To xend Step xst
                 percent = percent + pressbutton
                 ew.ProgressBar.Value = CInt(percent)
@@ -442,7 +442,7 @@ Partial Module eworks
         End If
         If j Then
             o = Math.Abs(((h(1) + h(2) + h(3) + h(4)) * A * B) / 4)
-            fill = (Zo * x * y / 3)
+            fill = (Zo * x * y / 6)
             cut = o + Math.Abs(fill)
             If Zo < 0 Then
                 temp1 = fill : uhi = cut
