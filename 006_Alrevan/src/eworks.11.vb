@@ -160,12 +160,8 @@ Partial Module eworks
         Exit Sub
 
 errorhandler:
-        If Err.Number = 9 Then
-            ReDim Preserve GridTextArr(ibo)
-            Resume
-        End If
-        ' Any other error ends the sub silently, and CutVol and FillVol keep whatever was last
-        ' assigned.
+        ' Any error, a subscript error too, ends the sub silently, and CutVol and FillVol keep
+        ' whatever was last assigned.
         res = 0
     End Sub
 End Module
