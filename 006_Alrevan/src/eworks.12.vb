@@ -117,7 +117,7 @@ Partial Module eworks
             z(l) = ztopo
             ' Volumes use the design height shifted by dH, while the corner labels below show
             ' zdesign unshifted.
-            aa(l) = zdesign + dH
+            If zdesign = -5000 Then aa(l) = -5000 Else aa(l) = zdesign + dH
 
             ' Labels stack upward starting d above the corner and move by d1 after each one
             ' drawn.
@@ -304,6 +304,7 @@ Partial Module eworks
 
 error_:
         f = 0
+        FileClose(10)
     End Sub
 
 
