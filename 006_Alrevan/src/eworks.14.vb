@@ -57,6 +57,7 @@ Partial Module eworks
                 FileOpen(2, project & ".erp", OpenMode.Input)
                 Do While Not EOF(2)
                     tablc = tablc + 1
+                    If tablc > UBound(tabl) Then ReDim Preserve tabl(tablc + 30)
                     tabl(tablc) = LineInput(2)
                 Loop
 
@@ -71,6 +72,7 @@ Partial Module eworks
                 FileOpen(2, project & ".rd1", OpenMode.Input)
                 Do While Not EOF(2)
                     tablc = tablc + 1
+                    If tablc > UBound(tabl) Then ReDim Preserve tabl(tablc + 30)
                     tabl(tablc) = LineInput(2)
                 Loop
 
@@ -89,6 +91,7 @@ Partial Module eworks
                 tabl(tablc) = ""
                 Do While Not EOF(2)
                     tablc = tablc + 1
+                    If tablc > UBound(tabl) Then ReDim Preserve tabl(tablc + 30)
                     tabl(tablc) = LineInput(2)
                     ' Every line of the .rd2 report is indented by two columns.
                     tabl(tablc) = "  " & tabl(tablc)
@@ -104,6 +107,7 @@ Partial Module eworks
                 FileOpen(2, project & ".erp", OpenMode.Input)
                 Do While Not EOF(2)
                     tablc = tablc + 1
+                    If tablc > UBound(tabl) Then ReDim Preserve tabl(tablc + 30)
                     tabl(tablc) = LineInput(2)
                 Loop
 
@@ -167,7 +171,7 @@ Partial Module eworks
                             If r <> 3 And r <> 4 And InStr(1, tabl(r), "מחוץ לתחום הטופוגרפיה") <> 0 Then
                                 makegridtext(tabX, y, "  |" & Area & "|", "LAYER" & tests)
                                 makegridtext(tabX + 34.9 * d1, y, "מחוץ לתחום הטופוגרפיה", "LAYER" & tests)
-                                makegridtext(tabX + 34.9 * d1, y, ",AlreVanTablesStyleName                                                        " & Name & "|", "LAYER" & tests)
+                                makegridtext(tabX + 34.9 * d1, y, Space(23) & "                                                        " & Name & "|", "LAYER" & tests, , "ALREVANTABLESSTYLE")
                             ElseIf r <> 3 And r <> 4 Then
                                 makegridtext(tabX, y, tabl(r), "LAYER" & tests)
                             End If
@@ -222,6 +226,8 @@ Partial Module eworks
                     End If
                 Next r
         End Select
+onlydxf_End:
+        On Error Resume Next
         ' Group code 0 with ENDSEC closes the current DXF section, and 0 with EOF ends the file.
         PrintLine(1, "0")
         PrintLine(1, "ENDSEC")
@@ -243,6 +249,9 @@ onlydxf_Error:
             Case 9, 91
                 ReDim Preserve tabl(tablc + 30)
                 Resume
+            Case Else
+                FileClose(2)
+                Resume onlydxf_End
         End Select
     End Sub
 
