@@ -149,6 +149,7 @@ Partial Module eworks
                     Mid(tabl(tablc), 10, 20) = New String("-"c, 20)
                 End If
                 If uy# = 0 Then Mid(tabl(tablc - 2), 2, 22) = Space(22)
+                u = firstrow
                 If prrr.lang = 1 Then
                     Mid(tabl(u + 2), 40, 8) = Ewgen.Controls("Xsteps").Text
                     Mid(tabl(u + 2), 47, 2) = "*"
@@ -326,7 +327,7 @@ Partial Module eworks
                 tablc += 1
                 tabl(tablc) = st(j)
             Next
-            Mid(tabl(u + 2), 22, 20) = Space(20)
+            Mid(tabl(firstrow + 2), 22, 20) = Space(20)
             f = tablc
             For j = 31 To 39
                 tablc += 1
@@ -420,8 +421,9 @@ Partial Module eworks
         Exit Sub
 vw_err:
         Select Case Err.Number
-            ' Errors 9 and 91 grow the arrays and retry the failing statement. Any other error
-            ' ends the sub without further output.
+            ' Errors 9 and 91 grow the arrays and retry the failing statement, unless tabl already
+            ' holds row tablc (the error is in another array). Any other error ends the sub without
+            ' further output.
             Case 9, 91
                 If funmode = 2 Then
                     'הוספת תאים במערך
@@ -429,7 +431,7 @@ vw_err:
                     ReDim Preserve apl(sousx + 50)
                     Resume
                 End If
-                If gbnum = 0 Then Exit Sub
+                If gbnum = 0 OrElse (tabl IsNot Nothing AndAlso tablc <= UBound(tabl)) Then Exit Sub
 
                 ReDim Preserve tabl(tablc + 20)
                 ReDim Preserve asousi(i + 20)
