@@ -18,8 +18,7 @@ Partial Module eworks
         Dim GCode(,) As Short
         Dim i1, i2, k1, k2 As Short
 
-        ' Any runtime error jumps to EndLine and returns silently, leaving the output arguments as
-        ' they were when it happened.
+        ' Any runtime error jumps to EndLine and is passed on to the caller.
         On Error GoTo EndLine
 
         Dim rArea As Double
@@ -49,6 +48,7 @@ Partial Module eworks
         Exit Sub
 
 EndLine:
+        Throw Err.GetException()
 
     End Sub
 
@@ -140,7 +140,8 @@ EndLine:
             ACADrefresh("")
 
         Catch ex As Exception
-
+            FileClose(1)
+            Throw
         End Try
 
     End Sub
@@ -251,11 +252,16 @@ EndLine:
 
 ErrorLine:
         ' Error 9 (subscript out of range) or 91 (tabl is Nothing) grows tabl by 30 slots. Resume
-        ' then retries the failing statement. Any other error ends the routine silently.
+        ' then retries the failing statement. Any other error is shown in a message, and files 1
+        ' and 2 are closed.
         Select Case Err.Number
             Case 9, 91
                 ReDim Preserve tabl(tablc + 30)
                 Resume
+            Case Else
+                MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
+                FileClose(1)
+                FileClose(2)
         End Select
 
     End Sub
