@@ -139,6 +139,11 @@ Partial Class ew
         AcadFunctions.saveACAD14dwg(trueproject, GlobalEnums.AcadVersionSaveAs.None)
         ROADS.SaveVer(project, trueproject)
         SAVING.savedata()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Information, convertstring("Error Message", nn.lang))
+            somefunc.printstatus("", 0)
+            Exit Sub
+        End If
 
         somefunc.printstatus("  " & convertstring("Add to zip...", nn.lang), 11)
 
@@ -164,9 +169,10 @@ Partial Class ew
         projFile = trueproject
 
         ' For a trueproject of "c:\jobs\road1", the archive is "c:\jobs\road1.zip" and the staging
-        ' folder is "c:\jobs\zip".
+        ' folder is a new randomly named folder in "c:\jobs".
         msg = projPath & "\" & bak & ".zip"
-        destpath = projPath & "\" & "zip"
+        destpath = projPath & "\" & Path.GetRandomFileName()
+        Err.Clear()
         ' ZipFile.CreateFromDirectory throws if the archive already exists, so the old one is
         ' removed first.
         If Dir(msg) <> "" Then File.Delete(msg)
@@ -175,9 +181,16 @@ Partial Class ew
         CopyAllFiles(projPath, destpath, bak)
 
         ZipFile.CreateFromDirectory(destpath, msg)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Information, convertstring("Error Message", nn.lang))
+            If Dir(msg) <> "" Then File.Delete(msg)
+            Directory.Delete(destpath, True)
+            somefunc.printstatus("", 0)
+            Exit Sub
+        End If
 
-        ' The whole staging folder is removed recursively. Anything that was already in a "zip"
-        ' folder beside the project goes with it.
+        ' The whole staging folder is removed recursively. It holds only the files copied for
+        ' this archive.
         Directory.Delete(destpath, True)
         MsgBox(convertstring("Operation is complete.", nn.lang) & Chr(13) & Chr(13) & " " & convertstring("Archive was saved at", nn.lang) & "- " & trueproject & ".zip", MsgBoxStyle.Information, AppVerName)
         Dim r As Process
@@ -190,8 +203,7 @@ Partial Class ew
     Public Sub CopyAllFiles(sourcepath As String, destpath As String, filename As String)
 
 
-        ' Any failure ends the copy without a report. Files already copied stay in destpath and
-        ' are still zipped.
+        ' Any failure ends the copy and is passed on to the caller.
         Try
             If Not Directory.Exists(destpath) Then
                 ' Crea el directorio de destino
@@ -212,6 +224,7 @@ Partial Class ew
                 End If
             Next
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -233,6 +246,7 @@ Partial Class ew
         Dim projPath, projFile, file1, destpath, filepath As String
         Dim pos As Short
         Dim result As Object
+        Dim opening As Boolean
         Dim nn As GeneralParameters.Parameters
 
         On Error Resume Next
@@ -270,10 +284,13 @@ SelectZip:
 
         GoTo SelectZip
 noerror:
-        ' Extraction goes into the archive's own folder. ExtractToDirectory stops with an
-        ' IOException at the first file that already exists, and Resume Next then carries on with
-        ' the files extracted so far.
-        ZipFile.ExtractToDirectory(lastFileName, destpath)
+        ' Extraction goes into the archive's own folder, overwriting files that already exist.
+        ' Any failure ends the operation with a message.
+        ExtractZipOverwrite(lastFileName, destpath)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Information, convertstring("Error Message", nn.lang))
+            Exit Sub
+        End If
 
         Call GlobalParams.generalParam.readparameters(nn)
 
@@ -325,6 +342,7 @@ noerror:
 
         End If
 
+        opening = True
         lastFileName = file1 & ".prj"
         lastDirect = Strings.Left(lastFileName, Len(lastFileName) - GetDir(lastFileName) - 1)
         Call writesetting(file1)
@@ -355,12 +373,26 @@ L1:
         End Select
         ' Error 5 ends the handler after its message. This is what happens when no .prj is found:
         ' Dir returns "" and Left is asked for a length of -1.
-        If Err.Number = 5 Then Exit Sub
+        If Err.Number = 5 Or opening Or Len(file1) <= 3 Then Exit Sub
         FileClose(1)
         file1 = Strings.Left(file1, Len(file1) - 3)
         ' Resume re-runs the statement that failed, now with file1 shortened by three characters.
         ' Each further pass through L1 shortens it by three more.
         Resume
+    End Sub
+
+    Private Sub ExtractZipOverwrite(zipPath As String, destpath As String)
+        Dim root As String = Path.GetFullPath(destpath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        Using archive As ZipArchive = ZipFile.OpenRead(zipPath)
+            For Each entry As ZipArchiveEntry In archive.Entries
+                Dim target As String = Path.GetFullPath(Path.Combine(destpath, entry.FullName))
+                ' As in ExtractToDirectory: an entry that would land outside destpath is refused, and
+                ' the folders an entry names are made.
+                If Not target.StartsWith(root, StringComparison.OrdinalIgnoreCase) Then Throw New IOException(entry.FullName)
+                Directory.CreateDirectory(Path.GetDirectoryName(target))
+                If entry.Name <> "" Then entry.ExtractToFile(target, True)
+            Next
+        End Using
     End Sub
 
 
@@ -486,9 +518,9 @@ L0:
             'that can be handled by Acrobat Reader.
             retval = ShellExecute(0, "Open", HelpFile, vbNullString, "", 1)
 
-            ' Any result other than 42 is treated as failure, and the file is then handed to
+            ' A result of 32 or less is treated as failure, and the file is then handed to
             ' AcroRd32.exe as its argument.
-            If Not (retval = 42) Then
+            If retval <= 32 Then
 
                 'Use ShellExecute to launch Acrobat Reader, 
                 'passing the filename of the Acrobat help file.
