@@ -22,7 +22,7 @@ Partial Module eworks
             Else                                             'fills and cuts exist
                 ' The lone vertex is the one whose height differs in sign from both others; the
                 ' zero line crosses its two sides, cutting off a small triangle.
-                If (h1 * h2 < 0) And (h1 * h3 < 0) Then     'crossing is on h1 to  h2 and  h1 to h3 sides
+                If (h1 * h2 < 0) And (h1 * h3 <= 0) Then     'crossing is on h1 to  h2 and  h1 to h3 sides
                     xa(1) = x1 : ya(1) = y1
                     xa(2) = inter(h1, x1, h2, x2, 0) : ya(2) = inter(h1, y1, h2, y2, 0)
                     xa(3) = inter(h1, x1, h3, x3, 0) : ya(3) = inter(h1, y1, h3, y3, 0)
