@@ -498,6 +498,8 @@ errDescription:
                 ReDim Preserve tabl(tablc + 30)
                 ReDim Preserve volalveyc(UBound(volalveyc) + 1)
                 Resume
+            Case Else
+                FileClose(3)
         End Select
     End Sub
 
