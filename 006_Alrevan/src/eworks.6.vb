@@ -164,13 +164,17 @@ Partial Module eworks
         End If
         ACADrefresh("") 'refresh layer
         Exit Sub
-' On error 9, tabl grows by 30 and the failing line is retried. Any other error leaves the sub
-' without closing the layer file.
+' On error 9, tabl grows by 30 and the failing line is retried. On error 5, a short row is left
+' as it is and the next line runs. Any other error closes the layer file and leaves the sub.
 lx:
         Select Case Err.Number
             Case 9
                 ReDim Preserve tabl(tablc + 30)
                 Resume
+            Case 5
+                Resume Next
+            Case Else
+                FileClose(1)
         End Select
 
     End Sub
@@ -235,6 +239,7 @@ lx:
 ex_gp:
         ' cut, fill and the areas were zeroed at the start and are set only on success, so on
         ' failure they stay 0.
+        If debugn <> 0 Then FileClose(debugn)
         cutfillplanes = False
     End Function
 
