@@ -32,6 +32,8 @@ Partial Module eworks
                     cil(LayersName.Item("GeneralEWdataTopo") + 1) = True
                     cil(LayersName.Item("GeneralEWdataTopo") + 2) = True
                     cil(LayersName.Item("GeneralEWdataTopo") + 3) = True
+                    chb = LayersName.Item("GeneralEW")
+                    cht = LayersName.Item("GeneralEWdataTopo")
 100:                Kill(project + ".l" + Trim(Str(chb)))
 L0:
 110:                Kill(project + ".l" + Trim(Str(chb + 1)))
@@ -150,6 +152,7 @@ a0:
         If Erl() = 130 Then Resume L3
         If Erl() = 140 Then Resume L4
         If Erl() = 150 Then Resume L5
+        FileClose(1, pH, pV, hb, hV, hT)
         Exit Sub
     End Sub
 
