@@ -263,7 +263,7 @@ Partial Module eworks
     '
     Exit Sub
 err1:
-    Resume
+    FileClose()
     System.Windows.Forms.Cursor.Current = Cursors.Default
   End Sub
   Sub emakebordersVlines()
