@@ -108,6 +108,15 @@ Partial Module eworks
                     cil(l4) = True
                     cil(l5) = True
                     cil(l6) = True
+                    ' createareasdataB may have closed the files already; the refresh below still runs.
+                    On Error Resume Next
+                    For Each fnum As Integer In New Integer() {1, 2, 3, 4, 5, 8}
+                        PrintLine(fnum, "0")
+                        PrintLine(fnum, "ENDSEC")
+                        PrintLine(fnum, "0")
+                        PrintLine(fnum, "EOF")
+                    Next
+                    FileClose(1, 2, 3, 4, 5, 8)
                     Cursor.Current = Cursors.Default
                     ACADrefresh("")
                     Exit Function
