@@ -59,9 +59,9 @@ Partial Friend Class ew
         Loop
         Exit Function
 ' Any error stops the copy at the failing file. Files that come after it are not copied, and the
-' caller gets no sign of the failure.
+' error is raised again to the caller.
 end_Renamed:
-        Err.Clear()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         Exit Function
     End Function
 
@@ -149,11 +149,12 @@ end_Renamed:
 
         Exit Sub
 ErrorHandler:
-        ' Error 53 resumes with the next statement. Any other error falls out of the sub without a
-        ' message.
+        ' Error 53 resumes with the next statement. Any other error is shown in a message and
+        ' ends the sub.
         If Err.Number = 53 Then 'File not found
             Resume Next
         End If
+        MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
     End Sub
 
 
@@ -425,8 +426,10 @@ GoOn:
         End If
 
         Exit Sub
-' Any error ends the redraw silently, and the later steps are skipped.
+' Any error ends the redraw with a message, and the later steps are skipped.
 ErrorHandler:
+        FileClose(1)
+        MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
 
     End Sub
 
@@ -521,6 +524,9 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
+        Cursor.Current = Cursors.Default
+        printstatus("", 0)
+        MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
     End Sub
 
     Private Sub mnuFile_Configuration()
@@ -567,8 +573,8 @@ ErrorHandler:
 #End Region
 
 #Region "Error Handle"
-        ' The empty Catch swallows every exception, so a failure part way through leaves the panes
-        ' as far as they had got.
+        ' The Catch shows every exception in a message, and a failure part way through leaves the
+        ' panes as far as they had got.
         Try
 #End Region
 
@@ -611,6 +617,7 @@ ErrorHandler:
             PanesRight.Options = PaneOptions.PaneNoHideable
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, AppVerName)
         End Try
     End Sub
 #Region "Detailed Description"
