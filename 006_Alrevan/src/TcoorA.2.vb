@@ -41,9 +41,10 @@ Partial Public Class TcoorA
 			Case 2
 				If Coorlist.Items.Count - 1 >= linen Then
 					Coorlist.Items.RemoveAt(linen)
+					Call RemoveRowTDlist(linen, Tpontslist)
+					If linen > Coorlist.Items.Count - 1 Then linen = Coorlist.Items.Count - 1
 					Coorlist.Items.Item(linen).Selected = True
 					Coorlist.EnsureVisible(linen)
-					Call RemoveRowTDlist(linen, Tpontslist)
 					Call CoorDealBuilder(Coorlist.Items(linen))
 					cil(LayersName("Topopointsnames")) = True
 				End If
@@ -168,7 +169,7 @@ erx:
                     Coorlist.Items(Coorlist.Items.Count - 1).Selected = True
                     Coorlist.FocusedItem = Coorlist.Items(Coorlist.Items.Count - 1)
                     Coorlist.EnsureVisible(Coorlist.Items.Count - 1)
-                    Call CoorDealBuilder(Coorlist.Items(cur))
+                    Call CoorDealBuilder(Coorlist.Items(Coorlist.Items.Count - 1))
                 Else
                     If cur < Coorlist.Items.Count - 1 Then
                         Coorlist.Items(cur).Selected = False
@@ -348,7 +349,7 @@ there_err:
 		' MsgBox returns 2 for Cancel.
 		If response = 2 Then Exit Sub
 		Cursor.Current = Cursors.WaitCursor
-        Dim i As Short
+        Dim i As Integer
         printstatus(convertstring("Exchanging X,Y...", PrjParameters.lang), -1)
         gSEEKCODE = True
 
@@ -382,6 +383,8 @@ there_err:
                 ' Escape stops the loop. Rows already swapped stay swapped, each with its own undo
                 ' record.
                 If GetAsyncKeyState(System.Windows.Forms.Keys.Escape) < 0 Then
+                    gSEEKCODE = False
+                    Cursor.Current = Cursors.Default
                     printstatus("", -1)
                     Exit Sub
                 End If
