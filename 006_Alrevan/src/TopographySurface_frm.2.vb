@@ -153,6 +153,13 @@ Partial Public Class TopographySurface_frm
 				ToolBarIconsEnabled(True)
 			End If
 			'activate all events based on the new list.
+			RemoveHandler currentCoorList.MouseClick, AddressOf currentCoorList_MouseClick
+			RemoveHandler currentCoorList.Click, AddressOf currentCoorList_Click
+			RemoveHandler currentCoorList.Enter, AddressOf currentCoorList_Enter
+			RemoveHandler currentCoorList.KeyDown, AddressOf currentCoorList_KeyDown
+			RemoveHandler currentCoorList.MouseEnter, AddressOf currentCoorList_MouseEnter
+			RemoveHandler currentCoorList.RetrieveVirtualItem, AddressOf currentCoorList_RetrieveVirtualItem
+			RemoveHandler currentCoorList.DrawSubItem, AddressOf currentCoorList_DrawSubItem
 			AddHandler currentCoorList.MouseClick, AddressOf currentCoorList_MouseClick
 			AddHandler currentCoorList.Click, AddressOf currentCoorList_Click
 			AddHandler currentCoorList.Enter, AddressOf currentCoorList_Enter
@@ -319,7 +326,7 @@ L0:
 				' shifted right by fontShiftFactor and down by tex (2 px).
 				e.Graphics.FillRectangle(Brushes.Gray, e.Bounds)
 				Dim tex As Short
-				Dim subItemFont As Font
+				Dim subItemFont As Font = e.SubItem.Font
 				tex = 2
 				TextRenderer.DrawText(e.Graphics, e.SubItem.Text, subItemFont, New System.Drawing.Point(e.Bounds.Left + fontShiftFactor, e.Bounds.Top + tex), Color.Black)
 			Else
