@@ -533,8 +533,8 @@ Partial Public Class TopographySurface_frm
         FileClose(2)
 
         FileOpen(1, AppPath & "\tmp1", OpenMode.Input)
-        ' Append mode keeps anything already in .tmp2 ahead of the new lines.
-        FileOpen(2, project & ".tmp2", OpenMode.Append)
+        ' Output mode starts .tmp2 empty, so it holds only the lines of this run.
+        FileOpen(2, project & ".tmp2", OpenMode.Output)
 
         Do
 
@@ -611,7 +611,7 @@ Partial Public Class TopographySurface_frm
                 ' Existing points outside the outline of the imported points are marked by
                 ' selection and then removed below.
                 If SelectPoint(copyPointsArray(column).X, copyPointsArray(column).Y, filePolygon) = False Then
-                    currentCoorList.Items(CShort(copyPointsArray(column).Code)).Selected = True
+                    currentCoorList.Items(CInt(copyPointsArray(column).Code)).Selected = True
                 End If
             Next
 
@@ -666,7 +666,7 @@ ErrClose:
                     makeListitems(strng, currentCoorList.Items(linen))
 
                     MakeCoorDealFromListItem(currentCoorList.Items(linen))
-                    MyTopo.UpdateRowToTDlist(currentCoorList.Items(linen), MyTopo.Tpontslist, linen)
+                    MyTopo.UpdateRowToTDlist(currentCoorList.Items(linen), currentPointsList, linen)
                     cil(LayersName.Item("Topopointsnames")) = True
                 End If
             Case 1
@@ -676,7 +676,7 @@ ErrClose:
 
                 makeListitems(RTrim(strng), NewItem)
                 currentCoorList.Items.Insert(linen, NewItem)
-                MyTopo.InsertRowToTDlist(NewItem, linen, MyTopo.Tpontslist)
+                MyTopo.InsertRowToTDlist(NewItem, linen, currentPointsList)
                 currentCoorList.Items(linen).Selected = True
                 currentCoorList.EnsureVisible(linen)
 
@@ -686,9 +686,10 @@ ErrClose:
             Case 2
                 If Not currentCoorList.Items.Count - 1 < linen Then
                     currentCoorList.Items.RemoveAt(linen)
+                    MyTopo.RemoveRowTDlist((linen), currentPointsList)
+                    If linen > currentCoorList.Items.Count - 1 Then linen = currentCoorList.Items.Count - 1
                     currentCoorList.Items(linen).Selected = True
                     currentCoorList.EnsureVisible(linen)
-                    MyTopo.RemoveRowTDlist((linen), MyTopo.Tpontslist)
                     MakeCoorDealFromListItem(currentCoorList.Items(linen))
                     cil(LayersName.Item("Topopointsnames")) = True
                 End If
@@ -790,23 +791,23 @@ ErrClose:
         Try
 
             ' With no points, no item is supplied.
-            If IsNothing(MyTopo.Tpontslist) OrElse MyTopo.Tpontslist.Count = 0 Then Return
+            If IsNothing(currentPointsList) OrElse currentPointsList.Count = 0 Then Return
 
-            Dim newItem As ListViewItem = Nothing
+            Dim newItem As ListViewItem = New ListViewItem("")
 
-            If Not IsNothing(MyTopo.Tpontslist.Item(e.ItemIndex).name) Then
-                newItem = New ListViewItem(MyTopo.Tpontslist.Item(e.ItemIndex).name)
+            If Not IsNothing(currentPointsList.Item(e.ItemIndex).name) Then
+                newItem = New ListViewItem(currentPointsList.Item(e.ItemIndex).name)
             End If
 
-            Dim NewLineItem As New ListViewItem.ListViewSubItem(newItem, MyTopo.Tpontslist(e.ItemIndex).x)
+            Dim NewLineItem As New ListViewItem.ListViewSubItem(newItem, currentPointsList(e.ItemIndex).x)
             newItem.SubItems.Add(NewLineItem)
-            NewLineItem = New ListViewItem.ListViewSubItem(newItem, MyTopo.Tpontslist(e.ItemIndex).y)
+            NewLineItem = New ListViewItem.ListViewSubItem(newItem, currentPointsList(e.ItemIndex).y)
             newItem.SubItems.Add(NewLineItem)
-            NewLineItem = New ListViewItem.ListViewSubItem(newItem, MyTopo.Tpontslist(e.ItemIndex).z)
+            NewLineItem = New ListViewItem.ListViewSubItem(newItem, currentPointsList(e.ItemIndex).z)
             newItem.SubItems.Add(NewLineItem)
-            NewLineItem = New ListViewItem.ListViewSubItem(newItem, MyTopo.Tpontslist(e.ItemIndex).Code)
+            NewLineItem = New ListViewItem.ListViewSubItem(newItem, currentPointsList(e.ItemIndex).Code)
             newItem.SubItems.Add(NewLineItem)
-            NewLineItem = New ListViewItem.ListViewSubItem(newItem, MyTopo.Tpontslist(e.ItemIndex).angle)
+            NewLineItem = New ListViewItem.ListViewSubItem(newItem, currentPointsList(e.ItemIndex).angle)
             newItem.SubItems.Add(NewLineItem)
 
             e.Item = newItem
