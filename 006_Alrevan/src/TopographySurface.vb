@@ -307,11 +307,11 @@ Err1:
                 Do8 = Do8 + hDistSum
             End If
         Next
-        ' Mean distance divides by UBound, which is n-1, not n. Example: four points at (0,0),
+        ' Mean distance divides by the count n. Example: four points at (0,0),
         ' (2,0), (0,2) and (2,2) have their centre at (1,1) and are each 1.414 from it. The sum is
-        ' 5.657, so Meandist is 5.657/3 = 1.886 and a point is flagged only beyond 8 × 1.886 =
-        ' 15.09. With a single point this is 0/0 = NaN, and the > test below is never true.
-        Meandist = distSum / UBound(arr_CheckCoords)
+        ' 5.657, so Meandist is 5.657/4 = 1.414 and a point is flagged only beyond 8 × 1.414 =
+        ' 11.31. With a single point this is 0, and the > test below is never true.
+        Meandist = distSum / (UBound(arr_CheckCoords) + 1)
         ' Height spread is the mean absolute deviation over points that have a height. Example:
         ' heights 10, 12 and 14 give Meanh 12 and deviations 2, 0 and 2, so Meanhdiff is 1.333 and
         ' a height is flagged only when it differs from 12 by more than 10.67.
@@ -410,7 +410,7 @@ Err1:
                 Do8 = Do8 + hDistSum
             End If
         Next
-        Meandist = distSum / UBound(arr_CheckCoords)
+        Meandist = distSum / (UBound(arr_CheckCoords) + 1)
         Meanhdiff = Do8 / hcount
         For i = 0 To Do6
             x = arr_CheckCoords(i).X
