@@ -1828,7 +1828,7 @@ error1:
         Dim newString As String
         Try
             If selectionLength > 0 Then
-                newString = Strings.Left(text, selectionStart) + Strings.Right(text, Len(text) - selectionStart - selectionLength)
+                newString = Strings.Left(text, selectionStart) + Strings.Right(text, Math.Max(0, Len(text) - selectionStart - selectionLength))
             Else
                 Select Case KeyCode
                     Case System.Windows.Forms.Keys.Delete
@@ -1841,7 +1841,7 @@ error1:
                         If selectionStart = 0 Then
                             newString = text
                         Else
-                            newString = Strings.Left(text, selectionStart - 1) + Strings.Right(text, Len(text) - selectionStart - selectionLength)
+                            newString = Strings.Left(text, selectionStart - 1) + Strings.Right(text, Math.Max(0, Len(text) - selectionStart - selectionLength))
                         End If
                 End Select
             End If
@@ -1862,7 +1862,7 @@ error1:
             If selectionStart = 0 Then
                 newString = insertChar + text
             Else
-                newString = Strings.Left(text, selectionStart) + insertChar + Strings.Right(text, Len(text) - selectionStart - selectionLength)
+                newString = Strings.Left(text, selectionStart) + insertChar + Strings.Right(text, Math.Max(0, Len(text) - selectionStart - selectionLength))
             End If
             If newString.Length > 11 Then
                 newString = text
