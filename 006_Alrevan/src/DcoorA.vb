@@ -49,9 +49,10 @@ Friend Class DcoorA
             Case 2
                 If Coorlist.Items.Count - 1 >= linen Then
                     Coorlist.Items.RemoveAt(linen)
+                    MyTopo.RemoveRowTDlist(linen, Dpontslist)
+                    If linen > Coorlist.Items.Count - 1 Then linen = CShort(Coorlist.Items.Count - 1)
                     Coorlist.Items(linen).Selected = True
                     Coorlist.EnsureVisible(linen)
-                    MyTopo.RemoveRowTDlist(linen, Dpontslist)
                     TopographyGeometry.CoorDealBuilder(Coorlist.Items(linen))
                     cil(LayersName.Item("Designpointsnames")) = True
                 End If
@@ -114,7 +115,7 @@ error1:
 		If tt = 2 Then Exit Sub
 		Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 		
-        Dim i As Short
+        Dim i As Integer
 		Call somefunc.printstatus(convertstring("Exchanging X,Y...", fv.lang), -1)
 		gSEEKCODE = True
 		
@@ -124,7 +125,7 @@ error1:
             fv.send = 51
             GlobalParams.generalParam.writeparameters(fv)
         End If
-        For i = CShort(0) To CShort(Coorlist.Items.Count - 1)
+        For i = 0 To Coorlist.Items.Count - 1
             Call coor_find(Coorlist.Items.Item(i))
             If findx <> -5000.555 And findY <> -5000.555 Then
                 dept_str = makeC(findx)
@@ -161,6 +162,8 @@ error1:
                 ' Pressing Esc stops the exchange after the current row. Rows already processed
                 ' stay swapped.
                 If GetAsyncKeyState(27) < 0 Then
+                    gSEEKCODE = False
+                    Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
                     Call printstatus("", -1)
                     Exit Sub
                 End If
@@ -1338,7 +1341,7 @@ error1:
 					Coorlist.FocusedItem = Coorlist.Items.Item(Coorlist.Items.Count - 1)
 					
 					Coorlist.EnsureVisible(Coorlist.Items.Count - 1)
-					TopographyGeometry.CoorDealBuilder(Coorlist.Items.Item(lastSel))
+					TopographyGeometry.CoorDealBuilder(Coorlist.Items.Item(Coorlist.Items.Count - 1))
 				Else
 					If lastSel < Coorlist.Items.Count - 1 Then
 						Coorlist.Items.Item(lastSel).Selected = False
