@@ -1129,10 +1129,12 @@ error2:
 		
 		GoTo 500
 error2: 
-		' After 901, create_file is 0, so any later error falls through to 500 and ends the save
-		' without a message.
+		' After 901, create_file is 0, so any later error other than 32755 closes the file, shows
+		' its message and ends the save at 500.
 		If create_file = 1 Then Resume 901
 		If Err.Number = 32755 Then Resume 500
+		FileClose()
+		MsgBox(Err.Description, MsgBoxStyle.Critical, convertstring("Warning!", parrr.lang))
 500: 
 		Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 		Exit Sub
