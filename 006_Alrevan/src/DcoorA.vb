@@ -748,6 +748,7 @@ openDialog:
         Kill(AppPath & "\tmp1")
         Coorlist.BeginUpdate()
         Coorlist.Items.AddRange(newItemList.ToArray)
+        newItemList = Nothing
         Coorlist.EndUpdate()        '*** End the update.
         ' Above 6000 rows these five parameters are zeroed and saved.
         If Coorlist.Items.Count > 6000 Then
@@ -771,6 +772,10 @@ openDialog:
 
         Exit Sub
 error1:
+        If newItemList IsNot Nothing Then
+            Coorlist.Items.AddRange(newItemList.ToArray)
+            newItemList = Nothing
+        End If
         Select Case Err.Number
             Case 53
                 Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
@@ -888,12 +893,15 @@ error1:
             End If
         End If
         ' The edit boxes are refreshed from the first selected row after heights are added.
-        Call TopographyGeometry.CoorDealBuilder(Coorlist.Items(Coorlist.SelectedIndices(0)))
+        If Coorlist.SelectedIndices.Count > 0 Then Call TopographyGeometry.CoorDealBuilder(Coorlist.Items(Coorlist.SelectedIndices(0)))
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
         prn = ""
         Call printstatus(prn, -1)
         Exit Sub
 error2:
+        Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+        Call printstatus("", -1)
+        MsgBox(ErrorToString(Err.Number), MsgBoxStyle.Information, "Error message")
     End Sub
 
 	Private Sub printbutton_Click()
