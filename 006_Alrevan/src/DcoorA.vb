@@ -229,10 +229,12 @@ error1:
     Sub paste_button_click()
         Dim i, e As Short
         Dim newitm(5) As String
+        Dim groupOpened As Boolean = False
 
         Try
             My.Computer.Clipboard.Clear()
             Call adddundo(3, 0, "")
+            groupOpened = True
             If Coorlist.Items.Count = 1 Then
                 e = 0
             Else
@@ -254,8 +256,10 @@ error1:
             Next i
             Lines_show.Text = " 1:" & Trim(CStr(Coorlist.Items.Count))
             Call adddundo(4, 0, "")
+            groupOpened = False
         Catch ex As System.Exception
-
+            If groupOpened Then Call adddundo(4, 0, "")
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, AppVerName)
         End Try
     End Sub
 
