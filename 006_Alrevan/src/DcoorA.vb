@@ -1402,6 +1402,7 @@ error1:
 				Menu_Options_Selected = 400
 				frmOptions = New Options()
 				frmOptions.ShowDialog()
+				frmOptions.Dispose()
 			Case "Plush"
 				Call plush_Click()
 			Case "Print"
@@ -1450,7 +1451,7 @@ error1:
 				e.DrawDefault = True
 			Else
 				e.Graphics.FillRectangle(Brushes.Gray, e.Bounds)
-				Dim Font As System.Drawing.Font
+				Dim Font As System.Drawing.Font = Coorlist.Font
 				Dim _textSpace As Short = 2
 				Dim _textWidth As Short = CShort(3 - (GlobalParams.DPI_Scale / 24))
 				System.Windows.Forms.TextRenderer.DrawText(e.Graphics, e.SubItem.Text, Font, New System.Drawing.Point(e.Bounds.Left + _textWidth, e.Bounds.Top + _textSpace), Color.Black)
