@@ -309,16 +309,20 @@ L:
             Cursor.Current = Cursors.Default
         Else
 
-            If Coorlist.FocusedItem.Index > -1 Then
-                Call MakeCoorlistLine(Coorlist.FocusedItem, k)
+            If v > -1 Then
+                Call MakeCoorlistLine(Coorlist.Items(v), k)
             End If
-            If Coorlist.FocusedItem.Index > -1 Then
+            If v > -1 Then
                 ' Stored as an insert record, so replaying it puts the deleted line back at the
                 ' same index.
-                addtundo(1, Coorlist.FocusedItem.Index, k)
+                addtundo(1, v, k)
             End If
             Coorlist.Items.RemoveAt(v)
             RemoveRowTDlist(v, Tpontslist)
+            If Coorlist.Items.Count = 0 Then
+                Coorlist.Items.Add("")
+                Call AddRowToTDlist(Coorlist.Items(0), Tpontslist)
+            End If
         End If
         If v > Coorlist.Items.Count - 1 Then v = Coorlist.Items.Count - 1
         Coorlist.Items.Item(v).Selected = True
