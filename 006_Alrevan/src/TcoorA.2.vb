@@ -394,7 +394,7 @@ there_err:
                 End If
             End If
         Next i
-        Call CoorDealBuilder(Coorlist.Items(Coorlist.SelectedIndices(0)))
+        If Coorlist.SelectedIndices.Count > 0 Then Call CoorDealBuilder(Coorlist.Items(Coorlist.SelectedIndices(0)))
         gSEEKCODE = False
         printstatus("", -1)
         Cursor.Current = Cursors.Default
