@@ -426,15 +426,19 @@ error2:
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
         Else
-            If Coorlist.FocusedItem.Index > -1 Then
-                Call TopographyGeometry.MakeCoorlistLine(Coorlist.FocusedItem, deleteline)
+            If selectedindex > -1 Then
+                Call TopographyGeometry.MakeCoorlistLine(Coorlist.Items(selectedindex), deleteline)
                 temp_line = deleteline
             End If
-            If Coorlist.FocusedItem.Index > -1 Then
-                Call adddundo(1, Coorlist.FocusedItem.Index, temp_line)
+            If selectedindex > -1 Then
+                Call adddundo(1, selectedindex, temp_line)
             End If
-            Call removedesignpoint(Coorlist.FocusedItem.Index)
+            Call removedesignpoint(selectedindex)
             MyTopo.RemoveRowTDlist(selectedindex, Dpontslist)
+            If Coorlist.Items.Count = 0 Then
+                Coorlist.Items.Add("")
+                MyTopo.AddRowToTDlist(Coorlist.Items(0), Dpontslist)
+            End If
 
         End If
         If selectedindex >= Coorlist.Items.Count Then selectedindex = Coorlist.Items.Count - 1
