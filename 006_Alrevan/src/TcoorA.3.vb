@@ -458,6 +458,7 @@ ErrorHandler:
         Dim Xn() As Double
         Dim Yn() As Double
         Dim Zn() As Single
+        Dim groupOpen As Boolean = False
 
         On Error GoTo ErrorHandler
         generalParam.readparameters(answer)
@@ -485,6 +486,7 @@ ErrorHandler:
 
             ' Codes 3 and 4 wrap the per-row undo entries that use code 0.
             addtundo(3, 0, "")
+            groupOpen = True
 
             ' a is Short, so lists over 32767 rows overflow the counter and end in ErrorHandler.
             For a = 0 To Coorlist.Items.Count - 1
@@ -516,6 +518,7 @@ ErrorHandler:
             Next a
             cil(LayersName("Topopointsnames")) = True
             addtundo(4, 0, "")
+            groupOpen = False
         Else
 
             ' With no selection Item(0) raises an error, and the sub ends through ErrorHandler.
@@ -553,6 +556,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
+        If groupOpen Then addtundo(4, 0, "")
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         somefunc.printstatus((""), -1)
         MsgBox(ErrorToString(Err.Number), vbInformation, "Error message")
