@@ -262,7 +262,7 @@ L1:
         FileClose(10)
         FileOpen(10, AppPath & "\tundo", OpenMode.Random, , , Len(undof))
 
-        Resume
+        Resume Next
     End Sub
     Private Sub Command1_Click()
         TcoorDcoorFunctions.TD_dH(Coorlist, Block_mode, 0)
