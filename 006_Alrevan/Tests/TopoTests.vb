@@ -102,6 +102,38 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub CtrlYErasesTheSelectedRowOnceAfterTheListIsOpenedAgain()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30}, {40, 50, 60}, {70, 80, 90})
+                        Session.Execute(300)
+                        surfaceFrm.SelectedRowByIndex(2, False)
+                        Press(surfaceFrm.CoorListTopo, Keys.Control Or Keys.Y)
+                        Assert.Equal({"P1 10.000 20.000 30.000", "P3 70.000 80.000 90.000"}, Names())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BlockEraseIsUndoneAloneInOneStep()
+        Session.Run(Sub()
+                        TopoPoints({10, 20, 30}, {40, 50, 60}, {70, 80, 90})
+                        Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                        Toolbar("Exchange")
+                        surfaceFrm.Block_mode.CheckState = CheckState.Checked
+                        Try
+                            ' Row 0 is the blank row Clear all leaves.
+                            surfaceFrm.SelectedRowByIndex(2, False)
+                            surfaceFrm.SelectedRowByIndex(3, True)
+                            Toolbar("Erasee")
+                            Assert.Equal({"P1 20.000 10.000 30.000"}, Names())
+                            Toolbar("Undo")
+                            Assert.Equal({"P1 20.000 10.000 30.000", "P2 50.000 40.000 60.000", "P3 80.000 70.000 90.000"}, Names())
+                        Finally
+                            surfaceFrm.Block_mode.CheckState = CheckState.Unchecked
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HeightsComeFromTheSurfaceAndDHRaisesThem()
         Session.Run(Sub()
                         TopoPlane()
