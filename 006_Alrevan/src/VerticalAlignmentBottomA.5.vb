@@ -73,10 +73,8 @@ Partial Friend Class VerticalAlignmentBottomA
                             .Col = 2
                             ReDim Preserve ele(nele)
                             ele(nele) = CSng(.Text)
-                            ' .Row advances only on a filled row, so the first empty station cell
-                            ' stops collection. The remaining iterations re-read that same row.
-                            .Row = .Row + 1
                         End If
+                        If .Row + 1 < .rows Then .Row = .Row + 1
                     Next j
 				End If
 			End With
