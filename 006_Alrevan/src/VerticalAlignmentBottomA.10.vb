@@ -508,8 +508,7 @@ trap:
         If Utilities.col = 4 Then
             DATAPOINTS = 0
             ObT.row = 1
-            ' ObT.row advances only past a non-blank column 1, so after the first blank row every
-            ' later pass rereads that row. Only the leading run of filled rows reaches Px and Py.
+            ' Rows with a blank column 1 are skipped; the filled rows reach Px and Py.
             ' Both arrays are 1-based and index 0 is unused.
             For r = 1 To ObT.rows
                 ObT.Col = 1
@@ -520,8 +519,8 @@ trap:
                     ObT.Col = 2
                     ReDim Preserve Px(DATAPOINTS)
                     Px(DATAPOINTS) = ObT.Text
-                    ObT.row = ObT.row + 1
                 End If
+                If ObT.row + 1 < ObT.rows Then ObT.row = ObT.row + 1
             Next r
             For r = 1 To Utilities.Rows - 1
                 Single.TryParse(Utilities.TextMatrix(r, 4), ST)
@@ -544,8 +543,8 @@ trap:
                         ObT.Col = 2
                         ReDim Preserve Px(DATAPOINTS)
                         Px(DATAPOINTS) = ObT.Text
-                        ObT.row = ObT.row + 1
                     End If
+                    If ObT.row + 1 < ObT.rows Then ObT.row = ObT.row + 1
                 Next r
                 For r = 1 To Utilities.Rows - 1
                     Single.TryParse(Utilities.TextMatrix(r, 3), Elevation)
