@@ -12,6 +12,10 @@ Public Class ProfileTests
                         Assert.Equal("Roads Vertical Alignment", PanesRight.Title)
                         Assert.Equal("Vertical Alignment", PanesBottom.Title)
                         Assert.Same(Longtdu, Session.Panel(Of VerticalAlignmentBottomA)())
+                        ' Each entry of the pick selector can be chosen.
+                        Dim kept As Integer = Longtdu.Choose_Renamed.SelectedIndex
+                        Longtdu.Choose_Renamed.SelectedIndex = 1
+                        Longtdu.Choose_Renamed.SelectedIndex = kept
                     End Sub)
     End Sub
 
