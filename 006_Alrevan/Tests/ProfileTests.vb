@@ -231,6 +231,11 @@ Public Class ProfileTests
                         line.Delete()
                         Assert.Equal({"30.50", "UTILV", "97.000"}, Session.Rows(".rod", "select st, name1, elev from " & Globalvalue & "LongUtil").Single())
                         Assert.Equal("30.50", Longtdu.Utilities.get_TextMatrix(1, 1))
+                        ' Delete on the last row's number clears that row and adds none.
+                        Dim g As SDFGrid.SDFlexGrid = Longtdu.Utilities, n As Integer = g.Rows
+                        g.Row = n - 1 : g.Col = 0
+                        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(g, {New KeyEventArgs(Keys.Delete)})
+                        Assert.Equal(n, g.Rows)
                     End Sub)
     End Sub
 
