@@ -175,7 +175,7 @@ Partial Friend Class RoadSection
         ' dese 0 draws with the design road; otherwise a null dese is filled from the general
         ' parameter DesOrE, and a null Tab is written back as "110" before drawing the existing
         ' road.
-        If rec.Fields("dese").Value = 0 Then
+        If Not IsDBNull(rec.Fields("dese").Value) AndAlso rec.Fields("dese").Value = 0 Then
             Call Drawsect()
         Else
             If IsDBNull(rec.Fields("dese").Value) Then
@@ -199,6 +199,8 @@ Partial Friend Class RoadSection
                 End If
             End If
         End If
+        rec.Close()
+        rec = Nothing
 
         Dim LayerL1 As Object
         Dim LayerR1 As Object
@@ -235,7 +237,7 @@ err_:
         ' utility data, then Resume retries the statement that failed.
         If Err.Number = 438 Then
 
-            rec.Close()
+            If Not rec Is Nothing Then rec.Close()
             rec = Nothing
             Call CreateTypical(Globalvalue)
 
@@ -458,8 +460,8 @@ err_:
         SectionsList.row = ccc1
         Exit Sub
 err_:
-        Resume Next
         Call ERH(Err)
+        Resume Next
 
     End Sub
 
