@@ -560,7 +560,7 @@ er:
 			Else
 				ClickInsertR = 0
 				cmbInsertLayersR.SelectedIndex = ClickInsertR
-				RightT.SelectedIndex = LeftT.SelectedIndex + 1
+				RightT.SelectedIndex = (LeftT.SelectedIndex + 1) Mod RightT.Items.Count
 			End If
 
 		End If
