@@ -218,6 +218,7 @@ Partial Friend Class RoadSection
 ' is cleared.
 Err_: 
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+		If Err.Number <> 0 Then MsgBox(Err.Description)
 
 	End Sub
 
@@ -550,6 +551,7 @@ Err_:
 Err_: 
 
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+		If Err.Number <> 0 Then MsgBox(Err.Description)
 
 		Exit Sub
 
