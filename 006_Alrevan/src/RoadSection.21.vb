@@ -12,9 +12,8 @@ Inherits System.Windows.Forms.Form
 		Dim numarray(80) As Single
         Dim mumarray(80) As Single
         Dim ffff As GeneralParameters.Parameters
-        ' Any runtime error jumps to the handler, which resumes at the next statement. A failed
-        ' delete, grid reset or layer load is skipped silently, and the later steps still run,
-        ' including the save.
+        ' Any runtime error jumps to the handler, which reports it and leaves, so a failed delete,
+        ' grid reset or layer load does not reach the save.
         On Error GoTo Err_Renamed
         GlobalParams.generalParam.readparameters(ffff)
 
@@ -261,6 +260,6 @@ Inherits System.Windows.Forms.Form
 Err_Renamed: 
 		'UPGRADE_NOTE: Object des1 may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 		des1 = 0
-		Resume Next
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
 	End Sub
 End Class
