@@ -274,6 +274,19 @@ Public Class SectionsTests
                         s.Okbutton1.PerformClick()
                         Assert.Equal({"5", "-0.1", "1-Asphalt", RoadSect.NewBlockPath("wall.dwg")}, {1, 2, 4, 5}.Select(Function(c) s.TpDes.get_TextMatrix(46, c)))
                         Assert.Equal({"2", "-0.2"}, {s.TpDes.get_TextMatrix(47, 1), s.TpDes.get_TextMatrix(47, 2)})
+                        ' Clear on the structure empties the structure's own slope boxes, not the design's.
+                        s.TYLCUT.Text = "2" : s.TYLCUT1.Text = "1"
+                        Session.Answer("warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar1.Items("TopoClear"))
+                        Assert.Equal({"2", ""}, {s.TYLCUT.Text, s.TYLCUT1.Text})
+                        ' Erase with block ticked erases the typicals selected in the list, and their templates.
+                        s.block.Checked = True
+                        s.TypicalList.row = 1 : s.TypicalList.RowSel = 1
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar3.Items("Eraseb"))
+                        s.block.Checked = False
+                        Assert.Empty(Session.Rows(".rod", "select * from " & Globalvalue & "Tbasin1 where st = '" & code & "'"))
+                        Assert.NotEqual(code, s.TypicalList.get_TextMatrix(1, 11))
                     End Sub)
     End Sub
     ''' <summary>
