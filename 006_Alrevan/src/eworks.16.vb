@@ -168,8 +168,7 @@ EndLine:
         FileClose(1)
         FileOpen(1, project + ".l" + layerNum, OpenMode.Append)
 
-        ' Cleared so that growth in the handler starts from an empty table. Lines are stored from
-        ' index 1.
+        ' Cleared, then grown line by line before each read. Lines are stored from index 1.
         tabl = Nothing : tablc = 0
 
         If layersScaleIndex(LayersName("Reservoir_Table")) < 1 Then
@@ -183,6 +182,7 @@ EndLine:
 
         While Not EOF(2)
             tablc = tablc + 1
+            ReDim Preserve tabl(tablc)
             tabl(tablc) = LineInput(2)
         End While
 
