@@ -45,9 +45,12 @@ Public Class EarthworksTests
         Return total.Split("|"c).Skip(3).Take(6).Select(Function(v) Val(v)).ToArray()
     End Function
 
+    ' dH 0: the centre point lies on the design, and the two triangles through it that cross x = 50
+    ' split at it (each lone corner a pyramid, the rest by the mean of its four corners).
     <Theory>
     <InlineData("10", 0, 0, 10000, 100000)>
     <InlineData("-20", 10000, 200000, 0, 0)>
+    <InlineData("0", 5000, 11979.17, 5000, 11979.17)>
     Public Sub TrianglesGiveTheCutAndFillOfTheDesignRaisedByDH(ByVal dH As String, ByVal cutArea As Double, ByVal cut As Double, ByVal fillArea As Double, ByVal fill As Double)
         Session.Run(Sub()
                         Dim t() As Double = TrianglesTotal(dH)
