@@ -174,8 +174,14 @@ Public Class FileTests
     Public Sub AddToZipPacksTheProjectThatExtractFromZipOpens()
         Session.Run(Sub()
                         Dim name As String = NewProject()
+                        ' A folder named zip beside the project is the user's: packing leaves it as it was.
+                        Dim kept As String = Path.Combine(AppPath, "zip", "keep.txt")
+                        Directory.CreateDirectory(Path.GetDirectoryName(kept))
+                        File.WriteAllText(kept, "kept")
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Execute(105)
+                        Assert.True(File.Exists(kept))
+                        Directory.Delete(Path.GetDirectoryName(kept), True)
                         Dim other As String = Path.Combine(AppPath, "unzip")
                         Directory.CreateDirectory(other)
                         ' An archive named otherwise than its project: the project is the one .prj unpacked beside it.
