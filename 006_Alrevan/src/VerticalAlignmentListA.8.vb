@@ -150,12 +150,12 @@ Partial Friend Class VerticalAlignmentListA
         i1 = 0
 
 
-        ' Only consecutive filled rows from row 1 are read, because the row advances only on a
-        ' non-empty cell. Xd and LR are 1-based, with i1 entries.
+        ' Filled rows are read from row 1 on, past any empty row. Xd and LR are 1-based, with i1
+        ' entries.
         With ObT
 
             .row = 1
-            For I = 1 To .rows
+            For I = 1 To .rows - 1
 
                 .Col = 1
 
@@ -170,6 +170,8 @@ Partial Friend Class VerticalAlignmentListA
                     ReDim Preserve LR(i1)
 
                     LR(i1) = .Text
+                End If
+                If .row + 1 < .rows Then
                     .row = .row + 1
                 End If
 
