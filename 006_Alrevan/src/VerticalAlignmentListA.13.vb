@@ -169,11 +169,9 @@ Partial Friend Class VerticalAlignmentListA
         With Longtdu.Topo
             .row = 1
 
-            ' The row pointer moves only past non-empty cells. After the first empty row, later
-            ' passes re-read that same row, so only the leading filled rows are collected. Y1 and
-            ' X1 are 1-based, with slot 0 unused; for column-1 values 0, 20, 45 followed by a
-            ' blank row, n1 = 3 and Y1(3) = 45.
-            For Ir = 1 To .Rows
+            ' Filled rows are collected past any empty row. Y1 and X1 are 1-based, with slot 0
+            ' unused; for column-1 values 0, 20, 45 followed by a blank row, n1 = 3 and Y1(3) = 45.
+            For Ir = 1 To .Rows - 1
                 .col = 1
                 If .Text <> "" Then
                     n1 = n1 + 1
@@ -182,6 +180,8 @@ Partial Friend Class VerticalAlignmentListA
                     .col = 2
                     ReDim Preserve X1(n1)
                     X1(n1) = .Text
+                End If
+                If .row + 1 < .Rows Then
                     .row = .row + 1
                 End If
             Next Ir
