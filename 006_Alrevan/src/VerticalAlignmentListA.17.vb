@@ -116,6 +116,7 @@ Partial Friend Class VerticalAlignmentListA
                 Q1 = Nothing
                 With ROADS.ObT
                     .rows = 1
+                    If Not rs1.EOF Then rs1.MoveLast() : rs1.MoveFirst()
                     If rs1.RecordCount > 0 Then
                         For cc = 0 To rs1.RecordCount - 1
                             If Not IsDBNull(rs1.Fields(1).Value) Then
