@@ -360,9 +360,9 @@ L0:     Err.Clear()
                     End If
                 Next J
                 ' Entries from "l2" to the end of the list are deleted, and earlier entries are
-                ' kept. Kill on a missing file raises an error that ends the save through L0.
+                ' kept. A missing file is skipped.
                 For J = j1 To ew.fileslist.Items.Count - 1
-                    Kill(trueproject & "." & VB6.GetItemString(ew.fileslist, J))
+                    If VB.Dir(trueproject & "." & VB6.GetItemString(ew.fileslist, J)) <> "" Then Kill(trueproject & "." & VB6.GetItemString(ew.fileslist, J))
                 Next J
 
                 ' This is checked first because Kill raises an error when the pattern matches
