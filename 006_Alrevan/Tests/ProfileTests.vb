@@ -120,6 +120,20 @@ Public Class ProfileTests
                     End Sub)
     End Sub
 
+    ''' <summary>Erase design redraws the profile from the whole ground grid, past a row emptied by the user (station 50).</summary>
+    <Fact>
+    Public Sub EraseDesignRedrawsTheGroundPastAnEmptiedRow()
+        Session.Run(Sub()
+                        Profile()
+                        Dim t As SDFGrid.SDFlexGrid = Longtdu.Topo
+                        Dim r As Integer = Enumerable.Range(1, t.Rows - 1).First(Function(k) t.get_TextMatrix(k, 1) <> "" AndAlso Val(t.get_TextMatrix(k, 1)) = 50)
+                        t.set_TextMatrix(r, 1, "") : t.set_TextMatrix(r, 2, "")
+                        Session.Answer("warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(Longtdu.ToolbarDES.Items("DesClear"))
+                        Assert.Contains(Vertices(AppPath & "\long5.dxf", "LONGEXIST"), Function(p) Math.Abs(p(0) - 100) < 0.01)
+                    End Sub)
+    End Sub
+
     ''' <summary>PVIs (0, 100), (100, 102), (200, 100): grades +2% and -2%, a 100 m curve at the middle one.</summary>
     <Theory>
     <InlineData(25, 100.5)>
