@@ -1293,6 +1293,7 @@ grid_ReportErr:
                     If GetAsyncKeyState(27) < 0 Then
                         printstatus("<Cancel>", -1)
                         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                        FileClose(10)
                         creategrid = True
                         Exit Function
                     End If
