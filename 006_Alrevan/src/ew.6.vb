@@ -264,7 +264,14 @@ Excep:
                     Call ProgressBarFinish()
                 End If
             Else
-                If i = vbCancel Then Exit Sub
+                If i = vbCancel Then
+                    If Not DbOpen Then
+                        ws = DAODBEngine_definst.Workspaces(0)
+                        db = ws.OpenDatabase(project & ".rod")
+                        DbOpen = True
+                    End If
+                    Exit Sub
+                End If
             End If
         End If
         Call delete_all()
