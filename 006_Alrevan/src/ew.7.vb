@@ -160,6 +160,8 @@ Partial Friend Class ew
                                 Try
                                     CtlAutoCAD1.NewDocument(AppPath & "\Codes\" & documentname & ".dwt")
                                 Catch ex As Exception
+                                    Logger.LogError("New sub template error = " & ex.Message)
+                                    CtlAutoCAD1.NewDocument("acad.dwt")
                                 End Try
                             Else
                                 CtlAutoCAD1.NewDocument("acad.dwt")
@@ -173,6 +175,8 @@ Partial Friend Class ew
                                 Try
                                     CtlAutoCAD1.NewDocument(AppPath & "\Codes\" & documentname & ".dwt")
                                 Catch ex As Exception
+                                    Logger.LogError("New sub template error = " & ex.Message)
+                                    CtlAutoCAD1.NewDocument("acad.dwt")
                                 End Try
                             Else
                                 CtlAutoCAD1.NewDocument("acad.dwt")
@@ -185,6 +189,8 @@ Partial Friend Class ew
                         Try
                             CtlAutoCAD1.NewDocument(AppPath & "\Codes\" & documentname & ".dwt")
                         Catch ex As Exception
+                            Logger.LogError("New sub template error = " & ex.Message)
+                            CtlAutoCAD1.NewDocument("acad.dwt")
                         End Try
                     Else
                         CtlAutoCAD1.NewDocument("acad.dwt")
