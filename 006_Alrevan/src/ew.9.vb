@@ -119,6 +119,7 @@ CatchZero:
         PanesRight.Options = PaneOptions.PaneNoHideable
         Exit Sub
 CatchZero:
+        MsgBox(Err.Description)
         Err.Clear()
     End Sub
     Private Sub mnuGeometry_Dist_Offs_2_points()
@@ -133,6 +134,7 @@ CatchZero:
         PanesRight.Options = PaneOptions.PaneNoHideable
         Exit Sub
 CatchZero:
+        MsgBox(Err.Description)
         Err.Clear()
     End Sub
     Private Sub mnuGeomenry_Intersection_3_Angles()
