@@ -119,17 +119,17 @@ Partial Friend Class ew
             hd = GetHeightDll3(ObjptrRoad, pn(0), pn(1), 0, 0, 10)
             ' A zero counts as a miss, so the road, planes and design surfaces are tried in turn,
             ' then Level2B.
-            If hd = 0 Or CStr(hd) = "-99999.99" Then
+            If hd = 0 Or hd.ToString(System.Globalization.CultureInfo.InvariantCulture) = "-99999.99" Then
                 hd = GetHeightDll3(ObjptrPlanes, pn(0), pn(1), 0, 0, 10)
 
-                If hd = 0 Or CStr(hd) = "-99999.99" Then
+                If hd = 0 Or hd.ToString(System.Globalization.CultureInfo.InvariantCulture) = "-99999.99" Then
                     hd = GetHeightDll3(ObjptrDesign, pn(0), pn(1), 0, 0, 10)
-                    If hd = 0 Or CStr(hd) = "-99999.99" Then
+                    If hd = 0 Or hd.ToString(System.Globalization.CultureInfo.InvariantCulture) = "-99999.99" Then
                         hd = RoadLongt.Level2B(pn(0), pn(1), 1)
                     End If
 
                     ' This scaling is reached only when the road surface gave no height.
-                    If CStr(hd) <> "-99999.99" Then hd = hd / 100 + lh
+                    If hd.ToString(System.Globalization.CultureInfo.InvariantCulture) <> "-99999.99" Then hd = hd / 100 + lh
 
                     ' A design height within 0.06 of the terrain is shown as the terrain height.
                     If Math.Abs(hd - ht) < 0.06 Then hd = ht
@@ -146,7 +146,7 @@ Partial Friend Class ew
 
 
             ' With no design height at all, the terrain height is shown in its place.
-            If CStr(hd) = "-99999.99" Then hd = ht
+            If hd.ToString(System.Globalization.CultureInfo.InvariantCulture) = "-99999.99" Then hd = ht
 
             If hd > -90000 Then
                 sbStatusBar.Items(2).Text = "Height_D: " + makestring(hd, False)
