@@ -136,7 +136,7 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J050: a 20 by 20 grid of 10 m cells from (0,0) over a flat topography at 100 and design at 101: each cell fills 100.</summary>
+    ''' <summary>J050: a 20 by 20 grid of 10 m cells from (0,0) over a flat topography at 100 and design at 101: each cell fills 100; an X step of 0.5 is raised to 1.</summary>
     <Fact>
     Public Sub GridApplyReportsEachCellsCutAndFill()
         Session.Run(Sub()
@@ -156,10 +156,16 @@ Public Class EarthworksTests
                         Dim r As List(Of String) = Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of String).ToList()
                         Assert.Equal({100.0, 100.0, 100.0, 100.0}, r.Skip(7).Take(4).Select(Function(l) Val(l.Split("|"c)(4))))
                         Assert.Equal({0.0, 400.0}, r.First(Function(l) l.Contains("|Total")).Split("|"c).Skip(3).Take(2).Select(Function(v) Val(v)))
+                        ' A step below 1 is raised to 1: cells of 1 by 10 m, each filling 10.
+                        g.Xsteps.Text = "0.5"
+                        g.reportbutton.PerformClick()
+                        Assert.Equal("1.00", g.Xsteps.Text)
+                        r = Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of String).ToList()
+                        Assert.Equal({10.0, 10.0, 10.0, 10.0}, r.Skip(7).Take(4).Select(Function(l) Val(l.Split("|"c)(4))))
                     End Sub)
     End Sub
 
-    ''' <summary>J051: z = 100 + x / 10 under a flat design at 101, every 0.5: the cut/fill depth is 1 - x / 10.</summary>
+    ''' <summary>J051: z = 100 + x / 10 under a flat design at 101, every 0.5: the cut/fill depth is 1 - x / 10, the 0 contour labelled too.</summary>
     <Fact>
     Public Sub ContoursDrawTheLinesOfEqualCutAndFill()
         Session.Run(Sub()
@@ -176,6 +182,8 @@ Public Class EarthworksTests
                         Assert.Equal(10.0, x(0), 0.1)
                         Assert.Equal(15.0, x(-0.5), 0.1)
                         Assert.Contains("-0.50", Entities("EWcontoursH", "TEXT").Select(Function(l) l("1")))
+                        ' The contour of no cut and no fill is labelled too.
+                        Assert.Contains("0.00", Entities("EWcontoursH", "TEXT").Select(Function(l) l("1")))
                     End Sub)
     End Sub
 
