@@ -19,6 +19,7 @@ Partial Module ROADS
             db.Execute("delete * from roadbarriersoptions")
         End If
 
+        rs.Close()
         rs = db.OpenRecordset("roadbarriersoptions", DAO.RecordsetTypeEnum.dbOpenTable)
 
         ' INDEXPUT records each entry's array position so GetBarriersOptions can read entries back
@@ -37,6 +38,7 @@ Partial Module ROADS
         Exit Sub
 err_:
         ' Any failure is cleared silently, so the table may be left empty or only partly written.
+        If Not rs Is Nothing Then rs.Close()
         Err.Clear()
     End Sub
     Sub GetBarriersOptions(ByRef baropt() As BarrierOpt, ByRef num As Short)
@@ -48,6 +50,7 @@ err_:
         If rs.RecordCount > 0 Then
             ' The array is 1-based here: slot 0 is allocated but never filled, so UBound equals
             ' the number of records read.
+            rs.MoveLast()
             ReDim baropt(rs.RecordCount)
             rs.MoveFirst()
             For j = 1 To rs.RecordCount
@@ -205,7 +208,7 @@ lineinp:
                 Do While a <> "EOF"
                     ' Only the first three working-width rows are kept. A further line is skipped,
                     ' and control returns to the section checks with the line after it.
-                    If j > 3 Then
+                    If j >= 3 Then
                         a = LineInput(1)
 
                         GoTo lineinp
@@ -282,7 +285,7 @@ checkname:
 
         GetGuardRailScreen(guard, H)
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        Savename.FileName = Savename.FileName & ".txt"
+        Savename.FileName = cut_point(Savename.FileName) & ".txt"
 
         FileOpen(1, Savename.FileName, OpenMode.Output)
         ' This layout must stay in step with LoadGuardRailsFile. Values are joined with "/", so a
@@ -305,6 +308,9 @@ checkname:
         Exit Sub
 
 err_:
+        FileClose(1)
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.OkOnly, convertstring("Error message", params1.lang))
         Err.Clear()
     End Sub
     Public Sub GetUtilLayers(ByRef Layers() As String, ByRef strr As String, ByRef FOUND As Boolean)
@@ -321,6 +327,7 @@ err_:
         If rsU.RecordCount > 0 Then
 
             ' This array is filled from index 0 to RecordCount - 1, so the last slot stays empty.
+            rsU.MoveLast()
             ReDim Layers(rsU.RecordCount)
             rsU.MoveFirst()
             For i = 0 To rsU.RecordCount - 1
@@ -332,10 +339,11 @@ err_:
             FOUND = False
         End If
 
+        rsU.Close()
         Exit Sub
 err_:
         Err.Clear()
-        Resume
+        FOUND = False
     End Sub
     Public Sub SetBarrier(ByRef Road As String, ByRef bar As Barrier, Optional ByRef notcurrent As Boolean = False, Optional ByRef Station As Single = 0)
         On Error GoTo err_
@@ -355,6 +363,7 @@ err_:
                 db.Execute("delete * from " & Road & "barriers where section = '" & bar.st & "'")
             End If
         End If
+        rsbar.Close()
         rsbar = db.OpenRecordset(Road & "barriers", DAO.RecordsetTypeEnum.dbOpenTable)
         rsbar.AddNew()
         If notcurrent Then
