@@ -323,6 +323,7 @@ Er:
         Next
         Exit Sub
 Er:
+        If Err.Number <> 9 And Err.Number <> 91 Then Err.Clear() : Exit Sub
         ' Same growth-and-retry rule as for straight lines, with IsArcSegment grown alongside the
         ' coordinates.
         ReDim Preserve Coorx(CoorCount + 10)
