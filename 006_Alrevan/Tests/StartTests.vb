@@ -52,8 +52,11 @@ Public Class StartTests
                         w.TimerAutoSave.Tag = 0
                         tick()
                         Assert.False(File.Exists(name & ".dwg"))
+                        ' A project that lacks one of the files the save replaces is still copied.
+                        File.Delete(name & ".par")
                         tick()
                         Assert.True(File.Exists(name & ".dwg"))
+                        Assert.True(File.Exists(name & ".tco"))
                         p.autosave = False
                         GlobalParams.generalParam.writeparameters(p)
                         tick()
