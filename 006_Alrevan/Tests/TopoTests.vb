@@ -562,6 +562,14 @@ Public Class TopoTests
                                 Assert.Equal({10.0, 20, 100, 40, 60, 105}, { .Coorx(1), .Coory(1), .CoorH(1), .Coorx(2), .Coory(2), .CoorH(2)})
                             End With
                             Assert.Equal(1, tbreaknum)
+                            ' A last record that starts a line of its own is read too.
+                            File.AppendAllLines(f, {System.Text.RegularExpressions.Regex.Replace(File.ReadAllLines(f).Last(), "\d+(\s*)$", "9$1")})
+                            Session.Answer("Read from .Dis file", Sub(d) Session.ChooseFile(d, f))
+                            Session.Answer(AppVerName, Sub(d) d.DialogResult = DialogResult.No)
+                            Session.Answer(AppVerName, Sub(d) d.DialogResult = DialogResult.No)
+                            Session.Click(b.ToolTBreakBottom.Items("LoadL"))
+                            Assert.Equal(2, tbreaknum)
+                            Assert.Equal({40.0, 60}, {tbreak(2).Coorx(1), tbreak(2).Coory(1)})
                         Finally
                             DropLines(b)
                             File.Delete(f)
