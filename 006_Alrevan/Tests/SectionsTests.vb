@@ -259,9 +259,14 @@ Public Class SectionsTests
     Public Sub TypicalSectionApplyStoresTheTemplateUnderItsCode()
         Session.Run(Sub()
                         ProfileTests.Profile()
+                        ' A road without a stored dese gets the default written back when chosen.
+                        Session.Sql(".rod", "update roadslist set dese = null where indexput = (select max(indexput) from roadslist)")
                         Session.Execute(706)
                         Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
                         s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Assert.Equal(CStr(p.DesOrE), Session.Rows(".rod", "select dese from roadslist where road = '" & Globalvalue & "'").Single()(0))
                         s.TpDes.set_TextMatrix(46, 1, "5") : s.TpDes.set_TextMatrix(46, 2, "-0.1")
                         s.Okbutton1.PerformClick()
                         Dim code As String = s.TypicalList.get_TextMatrix(1, 11)
