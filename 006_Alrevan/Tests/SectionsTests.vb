@@ -242,6 +242,8 @@ Public Class SectionsTests
                         Dim rails As String() = row3()
                         Session.Answer("Save as text file", Sub(f) Session.ChooseFile(f, name))
                         Session.Click(s.ToolbarGuardrails.Items("Saveg"))
+                        ' The dialog's name already ends in .txt, and no second .txt is added.
+                        Assert.True(File.Exists(name & ".txt"))
                         Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Click(s.ToolbarGuardrails.Items("Eraseg"))
                         Assert.Equal({"", "", ""}, row3())
