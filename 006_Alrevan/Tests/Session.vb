@@ -211,6 +211,14 @@ Module Session
         Next
         bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlComboBox, 128, "Roadlist")
         field.SetValue(w, bar)
+        ' Then the hidden Road_Vertical bar (ten buttons) and the Horizontal Alignment bar, bars 3 and
+        ' 4, which the vertical alignment shows and hides.
+        bar = w.CommandBarsMain.Add("Road_Vertical", XtremeCommandBars.XTPBarPosition.xtpBarTop)
+        For i As Integer = 1 To 10
+            bar.Controls.Add(XtremeCommandBars.XTPControlType.xtpControlButton, 0, "")
+        Next
+        bar.Visible = False
+        w.CommandBarsMain.Add("Horizontal Alignment", XtremeCommandBars.XTPBarPosition.xtpBarTop)
     End Sub
 
     ''' <summary>Clicks a toolbar button as the user does: its Click and its toolbar's ItemClicked (Mono's PerformClick raises only the first).</summary>
