@@ -195,12 +195,11 @@ Partial Friend Class RoadSection
                         ' Otherwise rows could be reordered before the pick is written back to
                         ' GlRow.
                         DontSort = True
-                        Co.Top = Basin.Top + Basin.CellTop
-                        ' Left is computed from the combo's old width before Width is changed, so
-                        ' the order of these two lines matters. Example: Co.Width 80 and CellWidth
-                        ' 60 give Left = cell left − 20 and a new width of 80.
-                        Co.Left = Basin.Left + Basin.CellLeft - Co.Width / 4
-                        Co.Width = Basin.CellWidth + Co.Width / 4
+                        Dim GridScale As Single
+                        GridScale = (1440 / Basin.DeviceDpi)
+                        Co.Top = Basin.Top + Basin.CellTop / GridScale - 3
+                        Co.Left = Basin.Left + Basin.CellLeft / GridScale
+                        Co.Width = (Basin.CellWidth / GridScale) - 19
                         SendKeys.Send("{Tab}")
                         Co.BringToFront()
                     End If
