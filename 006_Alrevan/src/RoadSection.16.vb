@@ -320,12 +320,9 @@ L0: Err.Clear()
                         .Row = GlRow
                         CostT.Visible = True
                         DontSort = True
-                        CostT.Top = .Top + .CellTop
-                        ' Left is taken with the picker's old width before it is widened, so the
-                        ' right edge lands on the cell's right edge. A cell at 500, 200 wide, with
-                        ' picker width 120 gives Left 470, Width 230, right edge 700.
-                        CostT.Left = .Left + .CellLeft - CostT.Width / 4
-                        CostT.Width = .CellWidth + CostT.Width / 4
+                        CostT.Top = CInt(.Top + .CellTop / (1440 / .DeviceDpi) - 3)
+                        CostT.Left = CInt(.Left + .CellLeft / (1440 / .DeviceDpi))
+                        CostT.Width = CInt(.CellWidth / (1440 / .DeviceDpi) - 19)
                         SendKeys.Send("{Tab}")
                         CostT.BringToFront()
 
@@ -512,9 +509,9 @@ L0: Err.Clear()
                         .Row = GlRow
                         CostT.Visible = True
                         DontSort = True
-                        CostT.Top = .Top + .CellTop
-                        CostT.Left = .Left + .CellLeft - CostT.Width / 4
-                        CostT.Width = .CellWidth + CostT.Width / 4
+                        CostT.Top = CInt(.Top + .CellTop / (1440 / .DeviceDpi) - 3)
+                        CostT.Left = CInt(.Left + .CellLeft / (1440 / .DeviceDpi))
+                        CostT.Width = CInt(.CellWidth / (1440 / .DeviceDpi))
                         CostT.BringToFront()
                     End If
 
