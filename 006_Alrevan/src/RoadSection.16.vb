@@ -109,7 +109,9 @@ Partial Friend Class RoadSection
             DontSort = True
             If Structure_Renamed.Col = 4 Then
                 Cost.Top = Structure_Renamed.Top + Structure_Renamed.CellTop
+                FLG1 = 1
                 If Structure_Renamed.Text <> "" Then Cost.SelectedIndex = CInt(MyCsng(VB.Left(Structure_Renamed.Text, 1)))
+                FLG1 = 0
                 ' Left uses the old width before widening; a cell 80 wide with Cost 40 wide gives
                 ' a new width of 90.
                 Cost.Left = Structure_Renamed.Left + Structure_Renamed.CellLeft - Cost.Width / 4
@@ -360,7 +362,9 @@ L0: Err.Clear()
                 DontSort = True
                 If .Col = 4 Then
                     CostT.Top = .Top + .CellTop
+                    FLG1 = 1
                     CostT.SelectedIndex = CInt(MyCsng(VB.Left(.Text, 1)))
+                    FLG1 = 0
                     CostT.Left = .Left + .CellLeft - CostT.Width / 4
                     CostT.Width = .CellWidth + CostT.Width / 4
                     CostT.BringToFront()
@@ -547,7 +551,9 @@ L0: Err.Clear()
                 DontSort = True
                 If .Col = 4 Then
                     CostT.Top = .Top + .CellTop
+                    FLG1 = 1
                     CostT.SelectedIndex = CInt(MyCsng(VB.Left(.Text, 1)))
+                    FLG1 = 0
                     CostT.Left = .Left + .CellLeft - CostT.Width / 4
                     CostT.Width = .CellWidth + CostT.Width / 4
                     CostT.BringToFront()
