@@ -211,6 +211,13 @@ Public Class WallsTests
         Session.Run(Sub()
                         Dim c As RoadCulverts = Culverts()
                         Dim road As String = ROADS.Globalvalue
+                        ' Going into the road box (which stores the grid) and closing keeps the culvert.
+                        GetType(RoadCulverts).GetMethod("Roadselect_Enter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {c.Roadselect, EventArgs.Empty})
+                        c.Exitbutton.PerformClick()
+                        Assert.Single(Session.Rows(".rod", "select distinct Station from RoadCulverts where RoadId = '" & road & "'"))
+                        Session.Execute(734)
+                        c = Session.Panel(Of RoadCulverts)()
+                        Assert.Equal("50", c.CulvertsList.get_TextMatrix(1, 1))
                         Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Click(c.ToolCulverts.Items("deleteb"))
                         Assert.Equal(2, c.CulvertsList.Rows)
