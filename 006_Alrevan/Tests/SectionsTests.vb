@@ -201,6 +201,17 @@ Public Class SectionsTests
                                                        End Sub)
                         Session.Click(s.ToolStrip1.Items("InterP"))
                         Assert.Equal({"103.762", "104.605", "105.445"}, Levels("exist1", "50"))
+                        ' A block from row 2 (station 100) to the last row, erased while row 1 is current, leaves station 0 as it is.
+                        s.block.Checked = True
+                        For Each bound As String In {"r1", "r2"}
+                            GetType(RoadSection).GetField(bound, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(s, If(bound = "r1", 2S, CShort(s.SectionsList.Rows - 1)))
+                        Next
+                        s.SectionsList.row = 1
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar5.Items("Erase_button"))
+                        s.block.Checked = False
+                        Assert.Equal(3, Levels("exist1", "0").Length)
+                        Assert.Empty(Levels("exist1", "100"))
                     End Sub)
     End Sub
 
