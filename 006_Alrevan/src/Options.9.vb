@@ -455,7 +455,7 @@ Partial Public Class Options
             End If
             ' A stored zero draws the plain section. A non-null non-zero value draws with the Tab
             ' flags, and Tab falls back to "110" when null.
-            If rs1.Fields("dese").Value = 0 Then
+            If Not IsDBNull(rs1.Fields("dese").Value) AndAlso rs1.Fields("dese").Value = 0 Then
                 If LoadSection Then Drawsect()
             Else
                 If IsDBNull(rs1.Fields("dese").Value) Then
