@@ -40,10 +40,12 @@ Partial Friend Class RoadSection
 					If block.CheckState Then
 						answr = MsgBox(convertstring("About to erase all selected sections", params.lang), MsgBoxStyle.OkCancel, convertstring("Warning", params.lang))
 						If answr = MsgBoxResult.Cancel Then Exit Sub
+						' The block is the row range selected in TypicalList itself, as in EraseEx.
+						Dim r1 As Short = TypicalList.row, r2 As Short = TypicalList.RowSel
 						If r1 = r2 Then
 							If r1 = TypicalList.Rows - 1 Then
 							Else
-								answr = 0
+								EraseRowEx(r1)
 							End If
 							TypicalList_ClickEvent(TypicalList, New System.EventArgs())
 						Else
@@ -51,7 +53,7 @@ Partial Friend Class RoadSection
 								For INDEX = r2 To r1 Step -1
 									If INDEX = TypicalList.Rows - 1 Then
 									Else
-										TypicalList.row = INDEX
+										EraseRowEx(INDEX)
 									End If
 								Next 
 							ElseIf r1 > r2 Then 
@@ -59,7 +61,7 @@ Partial Friend Class RoadSection
 									TypicalList.row = INDEX
 									If INDEX = TypicalList.Rows - 1 Then
 									Else
-										answr = 0
+										EraseRowEx(INDEX)
 									End If
 								Next 
 							End If
