@@ -434,7 +434,6 @@ err_:
                 nIP = 0
                 Exit Sub
         End Select
-        Resume Next
 
 
     End Sub

@@ -135,7 +135,6 @@ errorhandler:
                 Exit Function
 
         End Select
-        Resume Next
 
     End Function
 
