@@ -38,7 +38,7 @@ Error_Renamed:
         'Can't call ShowErrorTrapMsg as this will cause a loop if opening the file fails
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Dim Retval2 As Short
-        Retval2 = nDisplayError("AddToErrorLog", "ErrLog.bas", ErrorToString(), err_Renamed)
+        MsgBox(ErrorToString() & vbCrLf & "AddToErrorLog - ErrLog.bas", MsgBoxStyle.Information, My.Application.Info.ProductName & " Information Message")
         Exit Function
     End Function
 
@@ -58,7 +58,7 @@ Error_Renamed:
         Exit Function
 Error_Renamed:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-        Retval2 = nDisplayError("nDisplayError", "ErrLog.bas", ErrorToString(), err_Renamed)
+        Retval2 = AddToErrorLog(err_Renamed, ErrorToString())
         Exit Function
 
     End Function
@@ -756,8 +756,8 @@ fault_report:
                     Input(BlockFileNum, color) : Input(BlockFileNum, LayerID)
                     Input(BlockFileNum, LineWeight)
                     Input(BlockFileNum, linetype)
-                    If Not LayerID Then LayerID = DimLayerID
-                    If Not color Then color = DimColor
+                    If LayerID = 1 Then LayerID = DimLayerID
+                    If color = 0 Then color = DimColor
                     LineRect.left_Renamed = x1
                     LineRect.Top = y1
                     LineRect.right_Renamed = x2
@@ -799,8 +799,8 @@ fault_report:
                     Input(BlockFileNum, color)
                     Input(BlockFileNum, FontName)
                     Input(BlockFileNum, FontScale)
-                    If Not LayerID Then LayerID = DimLayerID
-                    If Not color Then color = DimColor
+                    If LayerID = 1 Then LayerID = DimLayerID
+                    If color = 0 Then color = DimColor
                     p1.x = x1
                     p1.y = y1
 
@@ -831,8 +831,8 @@ fault_report:
                     Input(BlockFileNum, LayerID)
                     Input(BlockFileNum, color)
                     Input(BlockFileNum, linetype)
-                    If Not LayerID Then LayerID = DimLayerID
-                    If Not color Then color = DimColor
+                    If LayerID = 1 Then LayerID = DimLayerID
+                    If color = 0 Then color = DimColor
                     p1.x = x1
                     p1.y = y1
 
@@ -861,8 +861,8 @@ fault_report:
                     Input(BlockFileNum, x4) : Input(BlockFileNum, y4)
                     Input(BlockFileNum, LayerID)
                     Input(BlockFileNum, color)
-                    If Not LayerID Then LayerID = DimLayerID
-                    If Not color Then color = DimColor
+                    If LayerID = 1 Then LayerID = DimLayerID
+                    If color = 0 Then color = DimColor
                     p1.x = x1 : p1.y = y1
                     p2.x = x2 : p2.y = y2
                     p3.x = x3 : p3.y = y3
@@ -890,6 +890,51 @@ fault_report:
                     If Not nextentsflag Then
                         CheckExtents(x3, y3, x4, y4)
                     End If
+                Case 2
+                    'A polyline
+
+                    Input(BlockFileNum, x1) : Input(BlockFileNum, y1)
+                    Input(BlockFileNum, x2) : Input(BlockFileNum, y2)
+                    Input(BlockFileNum, color) : Input(BlockFileNum, LayerID)
+                    Input(BlockFileNum, LineWeight)
+                    If LayerID = 1 Then LayerID = DimLayerID
+                    If color = 0 Then color = DimColor
+
+                    FailType = 2
+                    nPolyCount = nPolyCount + 1
+                    nPolynlines(nPolyCount).EndPts.left_Renamed = x1 + x_offset
+                    nPolynlines(nPolyCount).EndPts.Top = y1 + y_offset
+                    nPolynlines(nPolyCount).EndPts.right_Renamed = x2 + x_offset
+                    nPolynlines(nPolyCount).EndPts.bottom = y2 + y_offset
+                    nPolynlines(nPolyCount).LayerID = LayerID
+                    nPolynlines(nPolyCount).EntityColor = color
+                    nPolynlines(nPolyCount).Linewidth = LineWeight
+                    FailType = 0
+
+                    nSeqID = nSeqID + 1
+                    nSequence(nSeqID).EntityType = 2
+                    nSequence(nSeqID).EntityID = nPolyCount
+
+                Case 6
+                    'A point
+
+                    Input(BlockFileNum, x1) : Input(BlockFileNum, y1)
+                    Input(BlockFileNum, LayerID)
+                    Input(BlockFileNum, color)
+                    If LayerID = 1 Then LayerID = DimLayerID
+                    If color = 0 Then color = DimColor
+
+                    FailType = 6
+                    nPointCount = nPointCount + 1
+                    npoints(nPointCount).CentrePt.x = x1 + x_offset
+                    npoints(nPointCount).CentrePt.y = y1 + y_offset
+                    npoints(nPointCount).LayerID = LayerID
+                    npoints(nPointCount).EntityColor = color
+                    FailType = 0
+
+                    nSeqID = nSeqID + 1
+                    nSequence(nSeqID).EntityType = 6
+                    nSequence(nSeqID).EntityID = nPointCount
             End Select
         End While
         FileClose(BlockFileNum)
@@ -1029,6 +1074,10 @@ lerror:
                 nFwdRefBlk(nFwdRefBlkCount).HostBlockName = nBlocks(nBlockCount).TmpFileName
                 nFwdRefBlk(nFwdRefBlkCount).InsertBlockName = InsBlockName
                 nFwdRefBlk(nFwdRefBlkCount).BlockLayerID = ngiBlockLayerID
+                If glBlockMode Then
+                    x_offset = x_offset - nBlocks(nBlockCount).InsertPt.x
+                    y_offset = y_offset - nBlocks(nBlockCount).InsertPt.y
+                End If
                 nFwdRefBlk(nFwdRefBlkCount).XOffSet = x_offset
                 nFwdRefBlk(nFwdRefBlkCount).YOffSet = y_offset
                 nFwdRefBlk(nFwdRefBlkCount).Rotation = rotation
@@ -1067,6 +1116,12 @@ lerror:
                     Exit For
                 End If
             Next
+
+            If Not FoundFile Then
+                FileClose(nCreateBlockFileNum)
+                DXFInsert = True
+                Exit Function
+            End If
 
             glBlockMode = True
         End If
@@ -1231,7 +1286,7 @@ lerror:
                         nSequence(nSeqID).EntityID = nStringCount
                     Else
                         WriteLine(nCreateBlockFileNum, CShort(3))
-                        WriteLine(nCreateBlockFileNum, x1, y1, txt.Value, height, rotation, HorzAlign, Underline, LayerID, color, FontName, FontScale)
+                        WriteLine(nCreateBlockFileNum, x1, y1, txt.Value, height, txtrotation + rotation, HorzAlign, Underline, LayerID, color, FontName, FontScale)
                     End If
                 Case 4
                     'A circle
@@ -2332,6 +2387,7 @@ lerror:
         If Not i Then
             'Put up error
             MsgBox(ngInFileName & "  " & convertstring("does not appear to be a DXF", Param.lang), MsgBoxStyle.Critical, convertstring("File Type Error", Param.lang))
+            FileClose(nInNum)
             Exit Function
         End If
         ngExtents.left_Renamed = 1.0E+30
@@ -2570,6 +2626,10 @@ fault_report:
         Exit Function
 
 lerror:
+        If Err.Number = 9 Then
+            ReDim Preserve nLayers(0 To nLayerCount + 1)
+            Resume
+        End If
         nSetLayerID = 1
     End Function
     '
@@ -2760,6 +2820,9 @@ fault_report:
             If GetAsyncKeyState(System.Windows.Forms.Keys.Escape) < 0 Then
                 somefunc.printstatus("<Cancel>", -1)
                 cancel_flag = True
+                DXFEngine.DeleteObject(nhRgn)
+                nhRgn = 0
+                System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                 Exit Function
             End If
             entid = nSequence(i).EntityID
@@ -2912,6 +2975,7 @@ fault_report:
 
         'We delete the region object for smaller memory handles
         DXFEngine.DeleteObject(nhRgn)
+        nhRgn = 0
         If PrintToWMF Then
             RetVal = CloseMetaFile(PrintToWMF)
         Else
@@ -2928,6 +2992,7 @@ fault_report:
 lerror:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         nZoom = 0
+        If nhRgn <> 0 Then DXFEngine.DeleteObject(nhRgn) : nhRgn = 0
         Select Case Err.Number
             Case 6
                 nZoom = 0
