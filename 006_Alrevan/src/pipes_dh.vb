@@ -180,9 +180,6 @@ Friend Class pipes_dh
                             ' The comma-joined "station,value" entry is the form the sewer-cable
                             ' branch of okbutton_Click splits on the first comma.
                             listground.Items.Add(makestring(PipesSectionsAcad_frm.listcables.get_TextMatrix(counterlistdesign, 1), False) & "," & makeC(PipesSectionsAcad_frm.listcables.get_TextMatrix(counterlistdesign, 2)))
-                            Item = New ListViewItem(makestring(PipesSectionsAcad_frm.listcables.get_TextMatrix(counterlistdesign, 1), False))
-                            Item.SubItems.Add(makeC(PipesSectionsAcad_frm.listcables.get_TextMatrix(counterlistdesign, 2)))
-                            listground.Items.Add(Item)
                         End If
                     Next
                 End If
@@ -248,7 +245,7 @@ ErrHandler:
         Dim ds1() As Single, DesignType() As String
         Dim ManLuminaire() As Single
 
-		' An error ends the handler silently. Grid cells changed before the error keep their new
+		' An error ends the handler with a message. Grid cells changed before the error keep their new
 		' values.
 		On Error GoTo ErrHandler
 		generalParam.readparameters(genParams)
@@ -360,6 +357,7 @@ ErrHandler:
 
         Exit Sub
 ErrHandler:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 	
     Private Sub TooldH_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles TooldH.ItemClicked
