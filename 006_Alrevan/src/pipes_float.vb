@@ -30,7 +30,7 @@ Friend Class pipes_float
         id = ricercapluvialidel.Fields("pipes_id").Value
         Dim rec As DAO.Recordset
         Dim defmanholes
-        defmanholes = pipesdb.CreateQueryDef("", "select * from manholes where pipes_id=" & id)
+        defmanholes = pipesdb.CreateQueryDef("", "select * from manholes where pipes_id=" & id & " ORDER BY manholes_st ASC")
         rec = defmanholes.OpenRecordset
         If rec.RecordCount = 0 Then Exit Sub
         rec.MoveLast()
@@ -122,8 +122,11 @@ errosub:
         End If
         chekmanobj = Nothing
         mancheckobj = Nothing
-' Also reached on success, since there is no Exit Sub above.
+        Exit Sub
+' Reached only when an error occurs.
 errore:
+        MsgBox(Err.Description)
+        pipesname = ""
         chekmanobj = Nothing
         mancheckobj = Nothing
     End Sub
@@ -183,7 +186,7 @@ errore:
         End If
         Exit Sub
 errore:
-        Resume
+        MsgBox(Err.Description)
     End Sub
 	
     Private Sub pipes_float_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
