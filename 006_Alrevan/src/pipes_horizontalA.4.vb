@@ -60,7 +60,7 @@ Partial Class Pipes_horizontalA
             Return
         End If
         If Combo1.Text = "" Then
-            VB.MsgBox(convertstring("You should add a pipeline to pipeline's list first", param.lang))
+            If modebox.SelectedIndex <> 0 Then VB.MsgBox(convertstring("You should add a pipeline to pipeline's list first", param.lang))
             modebox.SelectedIndex = 0
             Exit Sub
         End If
@@ -317,8 +317,8 @@ errHand:
             Dim p() As Double, s() As Double, st() As Single, index As Short
             CalcStation(id, p, s, st, index)
             Dim i As Object
-            For i = 2 To Cablemanholes.Rows - 2
-                If Cablemanholes.get_TextMatrix(i, 5) <> "" And IsNumeric(Cablemanholes.get_TextMatrix(i, 5)) Then
+            For i = 1 To Cablemanholes.Rows - 2
+                If Cablemanholes.get_TextMatrix(i, 5) <> "" And IsNumeric(Cablemanholes.get_TextMatrix(i, 5)) And IsNumeric(Cablemanholes.get_TextMatrix(i, 6)) Then
                     Dim x As Double, y As Double
                     x = Cablemanholes.get_TextMatrix(i, 5)
                     y = Cablemanholes.get_TextMatrix(i, 6)
@@ -360,19 +360,21 @@ errHand:
             Dim NomiPunti() As String
             Dim ln As Integer
             Call AcadFunctions.fillPointsName(Dpontslist, NomiPunti, ln)
-            For i = 1 To Cablemanholes.Rows - 2
-                For j = 0 To ln - 1
+            For j = 0 To ln - 1
+                For i = 1 To Cablemanholes.Rows - 2
                     If UCase(Trim(VB.Left(NomiPunti(j), 4))) = UCase(Trim(Cablemanholes.get_TextMatrix(i, 0))) Then
                         surfaceFrm.RemovePointFromList(j - del)
                         del = del + 1
+                        Exit For
                     End If
-                Next j
-            Next i
+                Next i
+            Next j
             ' The cable manholes are re-added with their current coordinates after any old entries
-            ' are removed. CDbl throws on a row with no numeric X or Y, and this method has no
-            ' error handler.
+            ' are removed. A row with no numeric X or Y is skipped.
             For i = 1 To Cablemanholes.Rows - 2
-                surfaceFrm.AddRowToList(Cablemanholes.get_TextMatrix(i, 0), CDbl(Cablemanholes.get_TextMatrix(i, 5)), CDbl(Cablemanholes.get_TextMatrix(i, 6)), -999.0F, "")
+                If IsNumeric(Cablemanholes.get_TextMatrix(i, 5)) And IsNumeric(Cablemanholes.get_TextMatrix(i, 6)) Then
+                    surfaceFrm.AddRowToList(Cablemanholes.get_TextMatrix(i, 0), CDbl(Cablemanholes.get_TextMatrix(i, 5)), CDbl(Cablemanholes.get_TextMatrix(i, 6)), -999.0F, "")
+                End If
             Next i
         End With
     End Sub
