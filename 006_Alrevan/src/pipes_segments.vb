@@ -112,9 +112,11 @@ L0:
                 rsdepths.Update()
             End If
         Next i
-' Reached on success and on any error, so the form closes either way.
-L0:
         Me.Close()
+        Exit Sub
+' Reached on any error; the form stays open so the grid is kept and saving can be tried again.
+L0:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
 	Private Sub ToolSegment_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _ToolSegment_Button1.Click, _ToolSegment_Button2.Click
