@@ -39,7 +39,9 @@ Friend Class secscales
                 SysList.SelectedIndex = 0
             End If
         End If
+        Exit Sub
 error1:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub okbutton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles okbutton.Click
@@ -54,7 +56,7 @@ error1:
                 TcoorDcoorFunctions.ConvertToNewCoordSystem(tcoor.Coorlist, dx(j), dy(j))
             End If
         Else
-            ' Minimized during the export; an error skips the restore below.
+            ' Minimized during the export; on an error the handler below restores it.
             DesignSectionPicture.WindowState = 1
             TSECT1.dxf_section(PortVal(sh.Text), PortVal(sl.Text))
             DesignSectionPicture.WindowState = 0
@@ -62,6 +64,8 @@ error1:
         Close()
         Exit Sub
 error1:
+        If TcoorDcoorFunctions.SecScaleFormsender <> 1 Then DesignSectionPicture.WindowState = 0
+        MsgBox(Err.Description)
     End Sub
 
 End Class
