@@ -352,6 +352,19 @@ Public Class PipesTests
                         d.okbutton.PerformClick()
                         Assert.Equal({"100.500", "", ""}, Enumerable.Range(1, 3).Select(Function(r) s.listmanholes.get_TextMatrix(r, 4)))
                         s.btnExit.PerformClick()
+                        ' A cables pipeline of manholes 1, 2, 3 at depth 2: all marked, dH 0.3 typed, each depth grows by it.
+                        s = Sections(Nothing, "Cables")
+                        s.listcables.Rows = 4
+                        For r As Integer = 1 To 3
+                            s.listcables.set_TextMatrix(r, 1, CStr(r)) : s.listcables.set_TextMatrix(r, 2, CStr(50 * (r - 1))) : s.listcables.set_TextMatrix(r, 5, "2")
+                        Next
+                        Session.Click(s.Toolbar_Vertical_Right.Items("DhBottom"))
+                        d = Global.Alrevan.My.MyProject.Forms.pipes_dh
+                        d.Text_dh.Text = "0.3"
+                        Session.Click(d.TooldH.Items("All"))
+                        d.okbutton.PerformClick()
+                        Assert.Equal({"2.300", "2.300", "2.300"}, Enumerable.Range(1, 3).Select(Function(r) s.listcables.get_TextMatrix(r, 5)))
+                        s.btnExit.PerformClick()
                     End Sub)
     End Sub
     <Fact>
