@@ -105,6 +105,8 @@ Public Class PipesTests
         Session.Run(Sub()
                         Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
+                        Dim cables As String = UniqueName("C")
+                        NewPipeline(cables, "Cables")
                         Dim h As Pipes_horizontalA = Layout(name)
                         AcadStub.Input.Clear()
                         AcadStub.Input.Add(New Double() {100, 100, 0}, New Double() {130, 140, 0}, New Double() {190, 220, 0})
@@ -115,6 +117,18 @@ Public Class PipesTests
                         Dim rows As List(Of String()) = Session.Rows(".pip", "select manholes_coor, manholes_st, manholes_x, manholes_y from manholes where pipes_id = " & id & " order by manholes_st")
                         Dim n As Integer = Val(Mid(rows(0)(0), 3))
                         Assert.Equal({"MN" & n & " 0 100 100", "MN" & n + 1 & " 50 130 140", "MN" & n + 2 & " 150 190 220"}, rows.Select(Function(r) String.Join(" ", r)))
+                        ' A cable line along (0,0)-(100,0): the first manhole picked in its empty Cables grid stays, with its station.
+                        h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(cables)
+                        h.GridRoad.Rows = 4
+                        h.GridRoad.set_TextMatrix(1, 0, "B1") : h.GridRoad.set_TextMatrix(1, 3, "0") : h.GridRoad.set_TextMatrix(1, 4, "0")
+                        h.GridRoad.set_TextMatrix(2, 0, "B2") : h.GridRoad.set_TextMatrix(2, 3, "100") : h.GridRoad.set_TextMatrix(2, 4, "0")
+                        h.Combo2.SelectedIndex = 1
+                        h.Insertion.CheckState = CheckState.Unchecked
+                        AcadStub.Input.Clear()
+                        AcadStub.Input.Add(New Double() {30, 4, 0})
+                        h.modeboxcab.SelectedIndex = 1
+                        EarthworksTests.Settle()
+                        Assert.Equal({"30.00", "30", "4"}, {2, 5, 6}.Select(Function(c) h.Cablemanholes.get_TextMatrix(1, c)))
                     End Sub)
     End Sub
     <Fact>
