@@ -363,6 +363,22 @@ Public Class TopoTests
                         s.PickLine.PerformClick()
                         Assert.Equal(5, s.Heights.Items.Count)
                         Assert.StartsWith("25.00  102.50", CStr(s.Heights.Items(1)))
+                        ' Into the drawing: a folder in the way of section.dxf fails the export with a message; the
+                        ' folder gone, OK again exports and closes the scales.
+                        Dim dxf As String = AppPath & "/section.dxf", message As String = Nothing
+                        Directory.CreateDirectory(dxf)
+                        Session.Answer(" Section scales", Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                      Session.Answer("Alrevan", Sub(m)
+                                                                                                                                    message = CStr(m.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m))
+                                                                                                                                    m.DialogResult = DialogResult.OK
+                                                                                                                                End Sub)
+                                                                                                      CType(f, secscales).okbutton.PerformClick()
+                                                                                                      Directory.Delete(dxf)
+                                                                                                      CType(f, secscales).okbutton.PerformClick()
+                                                                                                  End Sub)))
+                        s.ToDrawing.PerformClick()
+                        Assert.StartsWith("Access to the path", message)
+                        Assert.True(File.Exists(dxf))
                     End Sub)
     End Sub
 
