@@ -9,8 +9,6 @@ Partial Class RoadSection
 
         TypicalList.Focus()
 
-        Dim AA
-
         Dim rr As Short
         ' The block is the row range selected in TypicalList itself (the form's r1 and r2 follow
         ' SectionsList).

@@ -218,10 +218,8 @@ LocalErr:
             T2.MoveNext()
             T2.MoveFirst()
             db.Execute("delete * from " & Tabl & " where st='' ")
-            T2.Close() : T2 = Nothing
-        Else
-            T2.Close() : T2 = Nothing
         End If
+        T2.Close() : T2 = Nothing
         If Not RoadSection.station2.Text = "" Then
             ' Quotes are doubled because the station is placed in the SQL text as a literal.
             db.Execute("delete * from  " & Tabl & "  where trim(st)='" & Replace(Trim(RoadSection.station2.Text), "'", "''") & "' ")

@@ -624,11 +624,9 @@ Err_handler:
                 Y(i) = CDbl(myrec.Fields("dy").Value)
                 myrec.MoveNext()
             Next i
-            myrec.Close()
-            myrec = Nothing
-        Else
-            myrec.Close()
         End If
+        myrec.Close()
+        myrec = Nothing
         mydb.Close()
         myws.Close()
         mydb = Nothing

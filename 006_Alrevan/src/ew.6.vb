@@ -85,11 +85,7 @@ Partial Friend Class ew
             Else
                 ' Cancel leaves with the current project kept.
                 If f = vbCancel Then
-                    If Not DbOpen Then
-                        ws = DAODBEngine_definst.Workspaces(0)
-                        db = ws.OpenDatabase(project & ".rod")
-                        DbOpen = True
-                    End If
+                    If Not DbOpen Then OpenDb()
                     Exit Sub
                 End If
             End If
@@ -265,11 +261,7 @@ Excep:
                 End If
             Else
                 If i = vbCancel Then
-                    If Not DbOpen Then
-                        ws = DAODBEngine_definst.Workspaces(0)
-                        db = ws.OpenDatabase(project & ".rod")
-                        DbOpen = True
-                    End If
+                    If Not DbOpen Then OpenDb()
                     Exit Sub
                 End If
             End If

@@ -37,7 +37,6 @@ Module nDXFINVB
 Error_Renamed:
         'Can't call ShowErrorTrapMsg as this will cause a loop if opening the file fails
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-        Dim Retval2 As Short
         MsgBox(ErrorToString() & vbCrLf & "AddToErrorLog - ErrLog.bas", MsgBoxStyle.Information, My.Application.Info.ProductName & " Information Message")
         Exit Function
     End Function
