@@ -72,7 +72,7 @@ namespace AutoCADControl
         /// <summary>Creates the CAD application off the UI thread; a failure comes out of the await.</summary>
         private Task<dynamic> CreateAcadAsync(string progId)
         {
-            return Task.Run(() => (dynamic)Microsoft.VisualBasic.Interaction.CreateObject(progId));
+            return Task.Run(() => Microsoft.VisualBasic.Interaction.CreateObject(progId));
         }
 
         /// <summary>Closes the embedded CAD application and forgets it.</summary>

@@ -133,7 +133,7 @@ namespace AutoCADControl
                                     Logger.LogInfo("Acad_Handle = " + Acad_Handle.ToString());
                                     // Stores the owning process id of the main window so the next
                                     // start can kill a leftover instance.
-                                    WinAPI.GetWindowThreadProcessId((int)Acad_Handle, out acadMainProcessId);
+                                    WinAPI.GetWindowThreadProcessId(Acad_Handle, out acadMainProcessId);
                                     SetAcadProccessIdFromRegistry(acadMainProcessId.ToString(), AcadProccessType.Main);
                                     WinAPI.SetParent(Acad_Handle, (int)acadPicture.Handle.ToInt64());
                                     AcadApp.Visible = true;
@@ -193,8 +193,8 @@ namespace AutoCADControl
                     IcadDoc.SetVariable("tilemode", 1);
                     // FindWindow takes the first top-level window of this class, which is not
                     // necessarily the instance created above.
-                    Acad_Handle = (int)WinAPI.FindWindow("BricscadMainWindow", null);
-                    exstyle = (int)WinAPI.GetWindowLong(Acad_Handle, -16);
+                    Acad_Handle = WinAPI.FindWindow("BricscadMainWindow", null);
+                    exstyle = WinAPI.GetWindowLong(Acad_Handle, -16);
                     // XOR toggles the mask bits, so applying it to a window whose style already
                     // differs flips those bits back.
                     exstyle = exstyle ^ 13565952;
@@ -293,7 +293,7 @@ namespace AutoCADControl
                     // reparenting.
                     if (Acad_Handle != -1)
                     {
-                        WinAPI.GetWindowThreadProcessId((int)Acad_Handle, out acadMainProcessId);
+                        WinAPI.GetWindowThreadProcessId(Acad_Handle, out acadMainProcessId);
                         SetAcadProccessIdFromRegistry(acadMainProcessId.ToString(), AcadProccessType.Main);
                         WinAPI.SetParent(Acad_Handle, (int)acadPicture.Handle.ToInt64());
                         AcadApp.Visible = true;
