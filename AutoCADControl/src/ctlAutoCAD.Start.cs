@@ -194,11 +194,11 @@ namespace AutoCADControl
                     // FindWindow takes the first top-level window of this class, which is not
                     // necessarily the instance created above.
                     Acad_Handle = WinAPI.FindWindow("BricscadMainWindow", null);
-                    exstyle = WinAPI.GetWindowLong(Acad_Handle, -16);
+                    exstyle = WinAPI.GetWindowLong(Acad_Handle, WinAPI.GWL_STYLE);
                     // XOR toggles the mask bits, so applying it to a window whose style already
                     // differs flips those bits back.
-                    exstyle = exstyle ^ 13565952;
-                    WinAPI.SetWindowLong(Acad_Handle, -16, exstyle);
+                    exstyle = exstyle ^ WinAPI.WS_TILEDWINDOW;
+                    WinAPI.SetWindowLong(Acad_Handle, WinAPI.GWL_STYLE, exstyle);
                     WinAPI.SetParent(Acad_Handle, (int)acadPicture.Handle.ToInt64());
                     IcadApp.Visible = true;
                     return true;
