@@ -68,7 +68,7 @@ namespace AutoCADControl
                         // lookup or kill is only logged, and the start goes on.
                         acadMainProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Main);
                         if (acadMainProcessId != 0)
-                        KillIfNamed(acadMainProcessId, "acad");
+                            KillIfNamed(acadMainProcessId, "acad");
                     }
                     catch (Exception)
                     {
@@ -78,7 +78,7 @@ namespace AutoCADControl
                     {
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
-                        KillIfNamed(acadPipesProcessId, "acad");
+                            KillIfNamed(acadPipesProcessId, "acad");
                     }
                     catch (Exception)
                     {
@@ -243,7 +243,7 @@ namespace AutoCADControl
                     {
                         acadMainProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Main);
                         if (acadMainProcessId != 0)
-                        KillIfNamed(acadMainProcessId, "ZWCAD");
+                            KillIfNamed(acadMainProcessId, "ZWCAD");
                     }
                     catch (Exception)
                     {
@@ -253,7 +253,7 @@ namespace AutoCADControl
                     {
                         acadPipesProcessId = GetAcadProccessIdFromRegistry(AcadProccessType.Pipes);
                         if (acadPipesProcessId != 0)
-                        KillIfNamed(acadPipesProcessId, "ZWCAD");
+                            KillIfNamed(acadPipesProcessId, "ZWCAD");
                     }
                     catch (Exception)
                     {
