@@ -76,7 +76,7 @@ namespace IfcDabaBase
             var pipesList = new DBTablePipelinesPipesList(connection);
             var manholes = new DBTablePipelinesManholes(connection);
             var items = new List<PipelineItem>();
-            foreach (string id in pipesList.Select(TablePipesListField.PipesId).ToList())
+            foreach (string id in pipesList.Select(TablePipesListField.PipesId))
             {
                 PipesListItem line = pipesList.Find(TablePipesListField.PipesId, id);
                 int type;
