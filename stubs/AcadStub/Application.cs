@@ -1,5 +1,5 @@
-// Stand-in for the CAD application (AutoCAD, ZWCAD, BricsCAD and the IntelliCAD types) that part
-// 001 starts through VB's CreateObject by ProgId and that 001 and 006 call late bound. It is a
+// Stand-in for the CAD application (AutoCAD, ZWCAD, BricsCAD and the IntelliCAD types) that
+// AutoCADControl starts through VB's CreateObject by ProgId and that AutoCADControl and Alrevan call late bound. It is a
 // stand-in, not a CAD system: it keeps an in-memory drawing of what the calls add, answers picks
 // and prompts from Input's queue and writes the drawing as DXF text. Only the members called.
 using System;
@@ -27,7 +27,7 @@ namespace AcadStub
             throw new COMException("Key not found", unchecked((int)0x8002000B));
         }
 
-        // Spelt as 001's C# (case-sensitive) calls it; VB finds it under any case.
+        // Spelt as AutoCADControl's C# (case-sensitive) calls it; VB finds it under any case.
         public int count => Items.Count;
 
         public IEnumerator GetEnumerator() => Items.ToArray().GetEnumerator();
@@ -112,7 +112,7 @@ namespace AcadStub
         }
     }
 
-    // The application classes under the ProgIds that part 001 creates.
+    // The application classes under the ProgIds that AutoCADControl creates.
     [ComVisible(true), ProgId("AutoCAD.Application.24.3")] public class AcadApplication243 : AcadApplication { }
     [ComVisible(true), ProgId("AutoCAD.Application.24.2")] public class AcadApplication242 : AcadApplication { }
     [ComVisible(true), ProgId("AutoCAD.Application.24.1")] public class AcadApplication241 : AcadApplication { }
@@ -131,7 +131,7 @@ namespace AcadStub
 
 namespace IntelliCAD
 {
-    // The IntelliCAD types that 006 declares.
+    // The IntelliCAD types that Alrevan declares.
     public class Application : AcadStub.AcadApplication { }
 
     public interface IIcadLibrary

@@ -102,7 +102,7 @@ namespace AcadStub
     public class LayerBase
     {
         internal int colour = 7;
-        // Spelt as 001's C# calls it beside Color; VB binds to Color.
+        // Spelt as AutoCADControl's C# calls it beside Color; VB binds to Color.
         public int color { get => colour; set => colour = value; }
     }
 
@@ -188,7 +188,7 @@ namespace AcadStub
 
     public class SelectionSetBase : DynamicObject
     {
-        // Spelt as 001's C# calls it beside Select; VB binds to Select.
+        // Spelt as AutoCADControl's C# calls it beside Select; VB binds to Select.
         public void select(int mode, object point1 = null, object point2 = null, object filterType = null, object filterData = null)
             => ((SelectionSet)this).Select(mode, point1, point2, filterType, filterData);
     }
@@ -244,7 +244,7 @@ namespace AcadStub
             if (e != null && !items.Contains(e) && Filter.Match(e, filterType, filterData)) items.Add(e);
         }
 
-        // 001's C# reads items as set(i), which a COM set answers with its default member.
+        // AutoCADControl's C# reads items as set(i), which a COM set answers with its default member.
         public override bool TryInvoke(InvokeBinder binder, object[] args, out object result)
         {
             result = Item(args[0]);

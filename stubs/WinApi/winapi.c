@@ -1,5 +1,5 @@
 /* Stand-in for the Windows DLL functions (user32, gdi32, kernel32, shell32, ole32, netapi32)
- * that parts 001, 003 and 006 declare and call. It is a stand-in, not Windows: it answers as one
+ * that AutoCADControl, Wizard and Alrevan declare and call. It is a stand-in, not Windows: it answers as one
  * 96-dpi 1280x1024 screen would, window calls on handles succeed (positions and styles are
  * remembered per handle), drawing calls draw nothing, and the path and file calls do the real
  * work on the local file system ('\' read as '/', a drive letter dropped, as MONO_IOMAP does). */
