@@ -94,7 +94,7 @@ namespace XtremeCommandBars
         string caption;
         bool visible = true, enabled = true, isChecked;
         internal void Init(CommandBar bar, ToolStripItem item, int id, string text) { owner = bar; Item = item; Id = id; Caption = text; }
-        internal ToolStripItem First => (ToolStripItem)separator ?? Item;
+        internal ToolStripItem First => separator ?? Item;
         ToolStripComboBox Combo => Item as ToolStripComboBox;
         void ShowText() { if (Combo == null) Item.Text = caption == "" && Item is ToolStripButton ? Item.ToolTipText : caption; }
 
@@ -284,7 +284,7 @@ namespace AxXtremeCommandBars
         // The parent's size or a docked child changed: the client area may have changed.
         void OnHostLayout(object sender, LayoutEventArgs e)
         {
-            if (e.AffectedControl == null || e.AffectedControl == host || (e.AffectedControl as Control)?.Dock != DockStyle.None) RaiseResize();
+            if (e.AffectedControl == null || e.AffectedControl == host || e.AffectedControl.Dock != DockStyle.None) RaiseResize();
         }
 
         // Shown bars ask the program for each control's state when the application is idle.
