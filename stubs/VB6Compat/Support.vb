@@ -48,8 +48,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         ' Text of item Index of a ListBox or ComboBox.
         Public Function GetItemString(ByVal LB As Control, ByVal Index As Integer) As String
-            Dim lc = DirectCast(LB, ListControl)
-            Return lc.GetItemText(Items(LB)(Index))
+            Return DirectCast(LB, ListControl).GetItemText(Items(LB)(Index))
         End Function
 
         Public Sub SetItemString(ByVal LB As Control, ByVal Index As Integer, ByVal Item As String)
@@ -82,8 +81,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         End Function
 
         Public Function FontChangeBold(ByVal CurrentFont As Font, ByVal Bold As Boolean) As Font
-            Dim s = If(Bold, CurrentFont.Style Or FontStyle.Bold, CurrentFont.Style And Not FontStyle.Bold)
-            Return New Font(CurrentFont, s)
+            Return New Font(CurrentFont, If(Bold, CurrentFont.Style Or FontStyle.Bold, CurrentFont.Style And Not FontStyle.Bold))
         End Function
     End Module
 
