@@ -141,7 +141,7 @@ namespace DAO
         public Recordset OpenRecordset(string Name, object Type = null, object Options = null, object LockEdit = null)
         {
             bool table = JetSql.IsTableName(Name);
-            int type = DaoErr.Given(Type) ? Convert.ToInt32(Type) : table ? 1 : 2;
+            int type = DaoErr.Given(Type) ? Convert.ToInt32(Type) : table ? (int)RecordsetTypeEnum.dbOpenTable : (int)RecordsetTypeEnum.dbOpenDynaset;
             if (table) return new Recordset(this, "SELECT *, rowid AS __rid FROM [" + Name.Trim().Trim('[', ']') + "]", null, type, Name.Trim().Trim('[', ']'));
             var pars = new List<object>();
             return Recordset.FromSql(this, JetSql.Translate(Name, null, pars), pars, type);

@@ -151,7 +151,7 @@ namespace DAO
 
         readonly HashSet<int> changed = new HashSet<int>();
 
-        public void Update(int UpdateType = 1, bool Force = false)
+        public void Update(int UpdateType = (int)UpdateTypeEnum.dbUpdateRegular, bool Force = false)
         {
             Check();
             if (buf == null) throw DaoErr.E(3020, "Update or CancelUpdate without AddNew or Edit.");
