@@ -67,7 +67,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         End Function
 
         ' Modal = 1 shows the form as a dialog of OwnerForm; otherwise it is shown owned by OwnerForm.
-        Public Sub ShowForm(ByVal Form As Form, Optional ByVal Modal As Integer = 0, Optional ByVal OwnerForm As Form = Nothing)
+        Public Sub ShowForm(ByVal Form As Form, Optional ByVal Modal As Integer = FormShowConstants.Modeless, Optional ByVal OwnerForm As Form = Nothing)
             If Modal = FormShowConstants.Modal Then
                 Form.ShowDialog(OwnerForm)
             Else
