@@ -695,7 +695,7 @@ Public Class SDFlexGrid
     Protected Overrides Sub Repaint()
         If Not mRedraw OrElse vBar Is Nothing Then Return
         Dim allH = Enumerable.Range(0, Rows).Sum(Function(r) RowPx(r)), allW = Enumerable.Range(0, Cols).Sum(Function(c) ColPx(c))
-        SetBar(vBar, (mScrollBars And 2) <> 0 AndAlso allH > ClientSize.Height, mFixedRows, Rows - 1, mTopRow)
+        SetBar(vBar, (mScrollBars And ScrollBarsSettings.flexScrollBarVertical) <> 0 AndAlso allH > ClientSize.Height, mFixedRows, Rows - 1, mTopRow)
         SetBar(hBar, (mScrollBars And 1) <> 0 AndAlso allW > ClientSize.Width, mFixedCols, Cols - 1, mLeftCol)
         Invalidate()
     End Sub
