@@ -24,7 +24,7 @@ Public Class SDFlexGridTests
         ' Enter moves down a row, or adds a row on the last one.
         Private Sub Grid_KeyPressEvent(Sender As Object, e As SDFlexGrid.KeyPressEventArgs) Handles Grid.KeyPressEvent
             Log.Add("press " & e.KeyAscii)
-            If e.KeyAscii = 13 Then
+            If e.KeyAscii = KeyPressConstants.vbKeyReturn Then
                 If Grid.row < Grid.Rows - 1 Then Grid.row = Grid.row + 1 Else Grid.AddItem("", 0)
             End If
         End Sub
