@@ -59,7 +59,7 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J046/J184: z = 100 + x / 10 under a flat design at 101, the border picked as the square (5,5)-(15,15): cut and fill 12.5 each (on the grid's nodes), also when a picked point is deleted from it.</summary>
+    ''' <summary>z = 100 + x / 10 under a flat design at 101, the border picked as the square (5,5)-(15,15): cut and fill 12.5 each (on the grid's nodes), also when a picked point is deleted from it.</summary>
     <Fact>
     Public Sub GeneralApplyReportsTheCutAndFillInsideThePickedBorder()
         Session.Run(Sub()
@@ -103,7 +103,7 @@ Public Class EarthworksTests
     End Function
 
     ''' <summary>
-    ''' J048/J049: the square (5,5)-(15,15) typed as a topography (302) or design (402) plane, then its
+    ''' The square (5,5)-(15,15) typed as a topography (302) or design (402) plane, then its
     ''' Planes Earthworks table (502/503) over z = 100 + x / 10 and a flat design at 101.
     ''' </summary>
     <Theory>
@@ -136,7 +136,7 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J050: a 20 by 20 grid of 10 m cells from (0,0) over a flat topography at 100 and design at 101: each cell fills 100; an X step of 0.5 is raised to 1.</summary>
+    ''' <summary>A 20 by 20 grid of 10 m cells from (0,0) over a flat topography at 100 and design at 101: each cell fills 100; an X step of 0.5 is raised to 1.</summary>
     <Fact>
     Public Sub GridApplyReportsEachCellsCutAndFill()
         Session.Run(Sub()
@@ -165,7 +165,7 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J051: z = 100 + x / 10 under a flat design at 101, every 0.5: the cut/fill depth is 1 - x / 10, the 0 contour labelled too.</summary>
+    ''' <summary>z = 100 + x / 10 under a flat design at 101, every 0.5: the cut/fill depth is 1 - x / 10, the 0 contour labelled too.</summary>
     <Fact>
     Public Sub ContoursDrawTheLinesOfEqualCutAndFill()
         Session.Run(Sub()
@@ -187,7 +187,7 @@ Public Class EarthworksTests
                     End Sub)
     End Sub
 
-    ''' <summary>J185: Clear border brings back the Extents, so Apply covers the whole 30 by 30 surface, flat at 100 under a design at 101 (every node fills: fill 900 over 900 m2); Locate table draws the report on EWtable.</summary>
+    ''' <summary>Clear border brings back the Extents, so Apply covers the whole 30 by 30 surface, flat at 100 under a design at 101 (every node fills: fill 900 over 900 m2); Locate table draws the report on EWtable.</summary>
     <Fact>
     Public Sub GeneralClearBorderReportsTheExtentsAndLocatesTheTable()
         Session.Run(Sub()

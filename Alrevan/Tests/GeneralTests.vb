@@ -3,7 +3,7 @@ Imports Alrevan
 ''' <summary>The General menu: caption, coordinates frame, frames, reservoirs, project parameters, filtering.</summary>
 Public Class GeneralTests
 
-    ''' <summary>J052: the eight caption lines typed, OK: the project's .cap holds them.</summary>
+    ''' <summary>The eight caption lines typed, OK: the project's .cap holds them.</summary>
     <Fact>
     Public Sub CaptionOkWritesItsLinesToTheProjectsCap()
         Session.Run(Sub()
@@ -17,7 +17,7 @@ Public Class GeneralTests
                     End Sub)
     End Sub
 
-    ''' <summary>J053: the frame (0,0)-(200,100) every 100: its four sides, a cross (two lines) at each of the six grid points, and the grid's coordinates.</summary>
+    ''' <summary>The frame (0,0)-(200,100) every 100: its four sides, a cross (two lines) at each of the six grid points, and the grid's coordinates.</summary>
     <Fact>
     Public Sub CoordinatesFrameDrawsItsSidesCrossesAndCoordinates()
         Session.Run(Sub()
@@ -31,7 +31,7 @@ Public Class GeneralTests
                     End Sub)
     End Sub
 
-    ''' <summary>J054: Add places an A4 sheet (297 by 210 mm at the frame's scale) at the picked corner; Apply keeps it in the .bor.</summary>
+    ''' <summary>Add places an A4 sheet (297 by 210 mm at the frame's scale) at the picked corner; Apply keeps it in the .bor.</summary>
     <Fact>
     Public Sub FramesMakerAddsAnA4SheetAtThePickedCorner()
         Session.Run(Sub()
@@ -52,7 +52,7 @@ Public Class GeneralTests
                     End Sub)
     End Sub
 
-    ''' <summary>J055: a flat design at 100 inside a selected 10 by 10 polyline, levels 100 to 102: capacities 0, 100, 200 (on the grid's nodes).</summary>
+    ''' <summary>A flat design at 100 inside a selected 10 by 10 polyline, levels 100 to 102: capacities 0, 100, 200 (on the grid's nodes).</summary>
     <Fact>
     Public Sub ReservoirReportsTheCapacityAtEachLevel()
         Session.Run(Sub()
@@ -71,7 +71,7 @@ Public Class GeneralTests
                     End Sub)
     End Sub
 
-    ''' <summary>J056: the grid of the 20 by 20 topography: 401 nodes a side, its base level the lowest point + 250; 4 points in each surface.</summary>
+    ''' <summary>The grid of the 20 by 20 topography: 401 nodes a side, its base level the lowest point + 250; 4 points in each surface.</summary>
     <Fact>
     Public Sub ProjectParametersShowTheSurfacesGrid()
         Session.Run(Sub()
@@ -85,7 +85,7 @@ Public Class GeneralTests
                     End Sub)
     End Sub
 
-    ''' <summary>J057: the vertices of a polyline on the chosen layer become topography points; with the options' minimum distance 30, (30,40) goes (28.3 from the first point).</summary>
+    ''' <summary>The vertices of a polyline on the chosen layer become topography points; with the options' minimum distance 30, (30,40) goes (28.3 from the first point).</summary>
     <Theory>
     <InlineData("", "10,20 30,40 50,60")>
     <InlineData("30", "10,20 50,60")>
