@@ -1,5 +1,5 @@
 #!/usr/bin/env python3
-"""Prints blank placeholder <data> entries for a .resx (see notes: RESX recipe).
+"""Prints blank placeholder <data> entries for a .resx.
   resx_blank.py head                          -> the resx header (close the file with </root>)
   resx_blank.py bitmap NAME [W H]             -> white 24-bit Bitmap (default 16x16)
   resx_blank.py icon NAME                     -> white 16x16 Icon

@@ -8,7 +8,7 @@ Public Class EarthworksTests
         TopoTests.TopoPoints(topo)
         Session.Execute(301)
         Session.Panel(Of TcontoursA)().layer.PerformClick()
-        ' Opened twice: without a .dco file the first opening leaves the design list unbound (reported).
+        ' Opened twice: without a .dco file the first opening leaves the design list unbound.
         Session.Execute(400)
         Session.Execute(400)
         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
