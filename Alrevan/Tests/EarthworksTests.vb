@@ -6,17 +6,17 @@ Public Class EarthworksTests
     ''' <summary>The topography from its points (x, y, z) and a flat design at level over their outline, each built by its Contours command.</summary>
     Friend Shared Sub Surfaces(ByVal level As Single, ByVal ParamArray topo()() As Double)
         TopoTests.TopoPoints(topo)
-        Session.Execute(301)
+        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
         Session.Panel(Of TcontoursA)().layer.PerformClick()
         ' Opened twice: without a .dco file the first opening leaves the design list unbound.
-        Session.Execute(400)
-        Session.Execute(400)
+        Session.Execute(ID_DESIGN_COORDINATES)
+        Session.Execute(ID_DESIGN_COORDINATES)
         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
         Session.Click(surfaceFrm.ToolbarTopo.Items("Clearall"))
         For Each p() As Double In topo
             surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), level)
         Next
-        Session.Execute(401)
+        Session.Execute(ID_DESIGN_CONTOURS)
         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
         Session.Panel(Of DcontoursA)().btnApply.PerformClick()
     End Sub
@@ -37,7 +37,7 @@ Public Class EarthworksTests
     ''' </summary>
     Private Shared Function TrianglesTotal(ByVal dH As String) As Double()
         Surfaces(105, {0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
-        Session.Execute(501)
+        Session.Execute(ID_EARTHWORKS_TRIANGLES)
         Dim t As TrianglesA = Session.Panel(Of TrianglesA)()
         t.dH.Text = dH
         t.reportbutton.PerformClick()
@@ -64,7 +64,7 @@ Public Class EarthworksTests
     Public Sub GeneralApplyReportsTheCutAndFillInsideThePickedBorder()
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
-                        Session.Execute(500)
+                        Session.Execute(ID_EARTHWORKS_GENERAL)
                         Dim g As EwgenA = Session.Panel(Of EwgenA)()
                         ' Then picked again with (19,19) among its corners, and Delete takes that point off: the same report.
                         For Each picked As Double()() In {New Double()() {New Double() {5, 5}, New Double() {15, 5}, New Double() {15, 15}, New Double() {5, 15}},
@@ -113,7 +113,7 @@ Public Class EarthworksTests
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
                         Session.Execute(planes)
-                        Dim d As Object = If(planes = 302, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
+                        Dim d As Object = If(planes = ID_TOPOGRAPHY_PLANES, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
                         d.PlaneName.Text = "SQ"
                         d.NewPlane.PerformClick()
                         d.Coordeal.Text = "5 5,15 5,15 15,5 15"
@@ -130,7 +130,7 @@ Public Class EarthworksTests
                         Assert.Equal({100.0, 40.0}, {v(4), v(5)})
                         ' The plane goes again: a design plane would shape the next tests' designs.
                         Session.Execute(planes)
-                        d = If(planes = 302, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
+                        d = If(planes = ID_TOPOGRAPHY_PLANES, CObj(Session.Panel(Of TplanesA)()), Session.Panel(Of DplanesA)())
                         d.Planeslist.SelectedIndex = d.Planeslist.Items.IndexOf("SQ")
                         d.ErasePlane.PerformClick()
                     End Sub)
@@ -142,13 +142,13 @@ Public Class EarthworksTests
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {100, 0, 100}, {100, 100, 100}, {0, 100, 100})
                         ' The grid's report is an option of the earthworks (General earthworks' Options button).
-                        Session.Execute(500)
+                        Session.Execute(ID_EARTHWORKS_GENERAL)
                         Session.Answer(" Options", Sub(f)
                                                        DirectCast(GetType(Options).GetField("pageOptionsEarthworks", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), OptionsEarthworks).VolumesGrid.Checked = True
                                                        DirectCast(f, Options).cmd_ok.PerformClick()
                                                    End Sub)
                         Session.Click(Session.Panel(Of EwgenA)().Status)
-                        Session.Execute(504)
+                        Session.Execute(ID_EARTHWORKS_GRID)
                         Dim g As EwgridA = Session.Panel(Of EwgridA)()
                         g.BFX.Text = "0" : g.BFY.Text = "0" : g.BSX.Text = "20" : g.BSY.Text = "0" : g.ECX.Text = "20" : g.ECY.Text = "20"
                         g.Xsteps.Text = "10" : g.Ysteps.Text = "10"
@@ -170,7 +170,7 @@ Public Class EarthworksTests
     Public Sub ContoursDrawTheLinesOfEqualCutAndFill()
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
-                        Session.Execute(505)
+                        Session.Execute(ID_EARTHWORKS_CONTOURS)
                         Dim c As EcontoursA = Session.Panel(Of EcontoursA)()
                         c.Intervals.Text = "0.5"
                         c.Elevations.Checked = True
@@ -192,7 +192,7 @@ Public Class EarthworksTests
     Public Sub GeneralClearBorderReportsTheExtentsAndLocatesTheTable()
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {30, 0, 100}, {30, 30, 100}, {0, 30, 100})
-                        Session.Execute(500)
+                        Session.Execute(ID_EARTHWORKS_GENERAL)
                         Dim g As EwgenA = Session.Panel(Of EwgenA)()
                         AcadStub.Input.Add(New Double() {5, 5}, New Double() {15, 5}, New Double() {15, 15})
                         g.Modebox.SelectedIndex = 1
@@ -224,9 +224,9 @@ Public Class EarthworksTests
     Public Sub GridRefusesMissingStepsAndTooManyCells(ByVal steps As String, ByVal side As String, ByVal message As String)
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, 0, 100}, {20, 0, 100}, {0, 20, 100})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Panel(Of TcontoursA)().layer.PerformClick()
-                        Session.Execute(504)
+                        Session.Execute(ID_EARTHWORKS_GRID)
                         Dim g As EwgridA = Session.Panel(Of EwgridA)()
                         g.BFX.Text = "0" : g.BFY.Text = "0" : g.BSX.Text = side : g.BSY.Text = "0" : g.ECX.Text = side : g.ECY.Text = side
                         g.Xsteps.Text = steps : g.Ysteps.Text = steps

@@ -8,7 +8,7 @@ Public Class FileTests
         Dim name As String = Path.Combine(AppPath, "site" & Guid.NewGuid().ToString("N").Substring(0, 6))
         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
         ChooseFile("New project", name & ".prj")
-        Session.Execute(100)
+        Session.Execute(ID_FILE_NEW)
         Return name
     End Function
 
@@ -29,7 +29,7 @@ Public Class FileTests
     Friend Shared Sub OpenProject(ByVal name As String)
         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
         ChooseFile("Open project", name & ".prj")
-        Session.Execute(101)
+        Session.Execute(ID_FILE_OPEN)
     End Sub
 
 
@@ -41,7 +41,7 @@ Public Class FileTests
                         For Each open As Boolean In {False, True}
                             EarthworksTests.Surfaces(53, {0, 0, 50}, {60, 0, 50}, {60, 60, 50}, {0, 60, 50})
                             If open Then OpenProject(name) Else name = NewProject()
-                            Session.Execute(404)
+                            Session.Execute(ID_DESIGN_SECTION)
                             Dim s As TsectA = Session.Panel(Of TsectA)()
                             s.StepBox.Text = "30"
                             AcadStub.Input.Add(New Double() {0, 30, 0}, New Double() {60, 30, 0})
@@ -66,7 +66,7 @@ Public Class FileTests
                                            grid.set_TextMatrix(row, 3, "0")
                                            DirectCast(f, LayersSettings_frm).okbutton.PerformClick()
                                        End Sub)
-                        Session.Execute(114)
+                        Session.Execute(ID_LAYERSSETTINGS)
                         Assert.Equal({"ABC", "5", "0"}, Session.Rows(".prj", "select DxfName, Scale, Exist from Layers where Id = 1 and Name = 'Topocontours0'").Single())
                         Assert.Equal("ABC", layersNamesGlobal(LayersName("Topocontours0")))
                     End Sub)
@@ -79,7 +79,7 @@ Public Class FileTests
                                            DirectCast(f, Config).fromc.Text = "40000"
                                            DirectCast(f, Config).okbutton.PerformClick()
                                        End Sub)
-                        Session.Execute(113)
+                        Session.Execute(ID_FILE_CONFIGURATION)
                         Dim p As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(p)
                         Assert.Equal(40001, CInt(globalcounter))
@@ -93,7 +93,7 @@ Public Class FileTests
         Session.Run(Sub()
                         Dim name As String = NewProject()
                         File.WriteAllText(Session.ProjectFile(".cap"), "saved caption" & vbCrLf)
-                        Session.Execute(102)
+                        Session.Execute(ID_FILE_SAVE)
                         Assert.True(File.Exists(name & ".dwg"))
                         Assert.False(File.Exists(name & ".cap"))
                         Assert.Contains("saved caption", File.ReadAllText(name & ".car"))
@@ -113,14 +113,14 @@ Public Class FileTests
                         ChooseFile("Save as project", Path.Combine(AppPath, "prototype.prj"))
                         Session.Answer("Save", Sub(f) f.DialogResult = DialogResult.Yes)
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Execute(103)
+                        Session.Execute(ID_FILE_SAVE_AS)
                         Assert.Equal(current, trueproject.Replace("\", "/"))
                         ChooseFile("Save as project", name & ".prj", 1)
                         Session.Answer("", Sub(f)
                                                DirectCast(f, MessageForm).opt3.Checked = True
                                                DirectCast(f, MessageForm).cmdYes.PerformClick()
                                            End Sub)
-                        Session.Execute(103)
+                        Session.Execute(ID_FILE_SAVE_AS)
                         Assert.Equal(CInt(GlobalEnums.AcadVersionSaveAs.Acad2013), CInt(gMessageFormAcadSaveAsFormat))
                         Assert.Equal(name, trueproject.Replace("\", "/"))
                         Assert.True(File.Exists(name & ".dwg"))
@@ -132,7 +132,7 @@ Public Class FileTests
     Public Sub OpenPrototypeMakesThePrototypeTheProject()
         Session.Run(Sub()
                         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
-                        Session.Execute(106)
+                        Session.Execute(ID_FILE_PROTOTYPE)
                         Assert.Equal(AppPath & "\prototype", trueproject)
                         NewProject()
                     End Sub)
@@ -147,7 +147,7 @@ Public Class FileTests
                         OpenProject(second)
                         Assert.Equal("&2 " & first, ControlRecent(1).Caption)
                         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
-                        Session.Execute(2)
+                        Session.Execute(ID_FILE_RECENT2)
                         Assert.Equal(first, trueproject)
                         Assert.Equal("&1 " & first, ControlRecent(0).Caption)
                     End Sub)
@@ -161,7 +161,7 @@ Public Class FileTests
                         ChooseFile("Delete project", Path.Combine(AppPath, "prototype.prj"))
                         ChooseFile("Delete project", old & ".prj")
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Execute(104)
+                        Session.Execute(ID_FILE_DELETE)
                         Assert.True(File.Exists(Path.Combine(AppPath, "prototype.prj")))
                         Assert.False(File.Exists(old & ".prj"))
                         Assert.False(File.Exists(old & ".rod"))
@@ -179,7 +179,7 @@ Public Class FileTests
                         Directory.CreateDirectory(Path.GetDirectoryName(kept))
                         File.WriteAllText(kept, "kept")
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Execute(105)
+                        Session.Execute(ID_FILE_ADD_TO_ZIP)
                         Assert.True(File.Exists(kept))
                         Directory.Delete(Path.GetDirectoryName(kept), True)
                         Dim other As String = Path.Combine(AppPath, "unzip")
@@ -188,7 +188,7 @@ Public Class FileTests
                         File.Move(name & ".zip", Path.Combine(other, "x.zip"))
                         ChooseFile("Extract from zip", Path.Combine(other, "x.zip"))
                         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
-                        Session.Execute(108)
+                        Session.Execute(ID_FILE_EXTRACT_FROM_ZIP)
                         Assert.True(File.Exists(Path.Combine(other, Path.GetFileName(name) & ".prj")))
                         Assert.Equal(Path.Combine(other, Path.GetFileName(name)), trueproject.Replace("\", "/"))
                     End Sub)
@@ -198,10 +198,10 @@ Public Class FileTests
     Public Sub PickHeightShowsTheSurfaceHeightAtThePickedPoint()
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Panel(Of TcontoursA)().layer.PerformClick()
                         AcadStub.Input.Add(New Double() {25, 60, 0})
-                        Session.Execute(119)
+                        Session.Execute(ID_PICK_HEIGHT)
                         Assert.Equal("Height_T: 102.50", Global.Alrevan.My.MyProject.Forms.ew.sbStatusBar.Items(1).Text)
                     End Sub)
     End Sub
@@ -211,20 +211,20 @@ Public Class FileTests
         Session.Run(Sub()
                         NewProject()
                         TopoTests.TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Panel(Of TcontoursA)().layer.PerformClick()
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
-                        Session.Execute(117)
+                        Session.Execute(ID_REFRESH_ALL)
                         Assert.Equal(5, File.ReadAllLines(Session.ProjectFile(".tco")).Count(Function(l) l.Trim() <> ""))
                         Dim xml As String = Path.Combine(AppPath, "surface.xml")
                         ChooseFile("", xml)
-                        Session.Execute(136)
+                        Session.Execute(ID_FILE_EXPORT_TO_LANDXML)
                         Assert.Contains("<Faces", File.ReadAllText(xml))
                         ' A sewer whose round manholes carry their sizes as the sections form stores them ("*100").
                         Session.Sql(".pip", "insert into pipes_list (pipes_id, pipes_name, pipes_type) values (2, 'SX', 0)")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_x, manholes_y, manholes_st, il_lt, diameter, size) values " &
                                         "(2, 'A1', 100, 100, 0, '103', 200, '*100'), (2, 'A2', 130, 140, 50, '102.5', 200, '*100'), (2, 'A3', 130, 200, 110, '102', 200, '*125')")
-                        Session.Execute(135)
+                        Session.Execute(ID_FILE_EXPORT_TO_IFC)
                         Dim ifc As String = Path.Combine(AppPath, "project.ifc")
                         ChooseFile("", ifc)
                         Session.Panel(Of ExportToIfc_frm)().cmdExport.PerformClick()
@@ -243,7 +243,7 @@ Public Class FileTests
                         File.WriteAllText(name & ".lha", "")
                         ChooseFile("Restore project", name & ".lha")
                         Session.Answer("Attention!", Sub(f) f.DialogResult = DialogResult.No)
-                        Session.Execute(134)
+                        Session.Execute(ID_FILE_RESTORE)
                         Assert.Equal(name, trueproject)
                     End Sub)
     End Sub
@@ -253,9 +253,9 @@ Public Class FileTests
         Session.Run(Sub()
                         Dim bar As XtremeCommandBars.CommandBar = Global.Alrevan.My.MyProject.Forms.ew.CommandBarsMain(2)
                         Dim shown As Boolean = bar.Visible
-                        Session.Execute(200)
+                        Session.Execute(ID_VIEW_TOOLBAR_STANDARD)
                         Assert.Equal(Not shown, bar.Visible)
-                        Session.Execute(200)
+                        Session.Execute(ID_VIEW_TOOLBAR_STANDARD)
                         Assert.Equal(shown, bar.Visible)
                     End Sub)
     End Sub
@@ -272,10 +272,10 @@ Public Class FileTests
                         p.SaveBackupPath = backup
                         p.SaveBackupVerNum = 2
                         GlobalParams.generalParam.writeparameters(p)
-                        Session.Execute(102)
+                        Session.Execute(ID_FILE_SAVE)
                         Assert.Equal({"1_" & name & ".zip"}, Directory.GetFiles(backup).Select(Function(f) Path.GetFileName(f)).ToArray())
-                        Session.Execute(102)
-                        Session.Execute(102)
+                        Session.Execute(ID_FILE_SAVE)
+                        Session.Execute(ID_FILE_SAVE)
                         Assert.Equal({"1_" & name & ".zip", "2_" & name & ".zip"}, Directory.GetFiles(backup).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
                         p.SaveBackupProject = False
                         GlobalParams.generalParam.writeparameters(p)
@@ -290,10 +290,10 @@ Public Class FileTests
                         Dim tco As String = project & ".tco"
                         File.Delete(tco)
                         cil(LayersName("Topopointsnames")) = False
-                        Session.Execute(118)
+                        Session.Execute(ID_REFRESH)
                         Assert.False(File.Exists(tco))
                         cil(LayersName("Topopointsnames")) = True
-                        Session.Execute(118)
+                        Session.Execute(ID_REFRESH)
                         Assert.Equal(5, File.ReadAllLines(tco).Count(Function(l) l.Trim() <> ""))
                     End Sub)
     End Sub
@@ -311,8 +311,8 @@ Public Class FileTests
                                            grid.set_TextMatrix(row, 1, "PDATA")
                                            form.okbutton.PerformClick()
                                        End Sub)
-                        Session.Execute(114)
-                        Session.Execute(102)
+                        Session.Execute(ID_LAYERSSETTINGS)
+                        Session.Execute(ID_FILE_SAVE)
                         NewProject()
                         OpenProject(name)
                         Assert.Equal("PDATA", Session.Rows(".prj", "select DxfName from Layers where Id = 2 and Name = 'Data'").Single()(0))

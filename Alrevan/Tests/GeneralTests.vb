@@ -7,7 +7,7 @@ Public Class GeneralTests
     <Fact>
     Public Sub CaptionOkWritesItsLinesToTheProjectsCap()
         Session.Run(Sub()
-                        Session.Execute(600)
+                        Session.Execute(ID_GENERAL_CAPTION)
                         Dim c As Captionsform = Global.Alrevan.My.MyProject.Forms.Captionsform
                         For i As Integer = 0 To 7
                             c.Lines(i).Text = "L" & i
@@ -21,7 +21,7 @@ Public Class GeneralTests
     <Fact>
     Public Sub CoordinatesFrameDrawsItsSidesCrossesAndCoordinates()
         Session.Run(Sub()
-                        Session.Execute(601)
+                        Session.Execute(ID_GENERAL_COORDINATES_FRAME)
                         Dim b As BordcoraA = Session.Panel(Of BordcoraA)()
                         b.X1.Text = "200" : b.Y1.Text = "100" : b.X2.Text = "0" : b.Y2.Text = "0" : b.Steps.Text = "100"
                         b.Frameborder.Checked = True : b.Crosses.Checked = True
@@ -35,7 +35,7 @@ Public Class GeneralTests
     <Fact>
     Public Sub FramesMakerAddsAnA4SheetAtThePickedCorner()
         Session.Run(Sub()
-                        Session.Execute(602)
+                        Session.Execute(ID_GENERAL_FRAME_MAKER)
                         Dim f As FrmBorMakerA = Session.Panel(Of FrmBorMakerA)()
                         Dim n As Integer = f.borlist.Items.Count
                         AcadStub.Input.Add(New Double() {10, 20})
@@ -57,7 +57,7 @@ Public Class GeneralTests
     Public Sub ReservoirReportsTheCapacityAtEachLevel()
         Session.Run(Sub()
                         EarthworksTests.Surfaces(100, {0, 0, 99}, {20, 0, 99}, {20, 20, 99}, {0, 20, 99})
-                        Session.Execute(603)
+                        Session.Execute(ID_GENERAL_RESERVOIR)
                         Dim c As CapaA = Session.Panel(Of CapaA)()
                         AcadStub.Input.Add(acadapp.ActiveDocument.ModelSpace.AddLightWeightPolyline(New Double() {5, 5, 15, 5, 15, 15, 5, 15}))
                         c.Modebox.SelectedIndex = 1
@@ -76,7 +76,7 @@ Public Class GeneralTests
     Public Sub ProjectParametersShowTheSurfacesGrid()
         Session.Run(Sub()
                         EarthworksTests.Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})
-                        Session.Execute(604)
+                        Session.Execute(ID_GENERAL_PROJECT_PARAMETERS)
                         Dim v As List(Of String) = Session.Panel(Of PparamA)().Values.Items.Cast(Of String).ToList()
                         Assert.Contains("Grid nodes X    401", v)
                         Assert.Contains("Base level      350", v)
@@ -95,7 +95,7 @@ Public Class GeneralTests
                         acadapp.ActiveDocument.Layers.Add("SURV" & minDistance)
                         Dim pl As Object = acadapp.ActiveDocument.ModelSpace.AddLightWeightPolyline(New Double() {10, 20, 30, 40, 50, 60})
                         pl.Layer = "SURV" & minDistance
-                        Session.Execute(605)
+                        Session.Execute(ID_GENERAL_FILTERING)
                         Dim f As EditFiltA = Session.Panel(Of EditFiltA)()
                         f.Optionsbutton.PerformClick()
                         Dim o As EditFiltOptionsA = Session.Panel(Of EditFiltOptionsA)()

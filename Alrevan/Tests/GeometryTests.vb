@@ -72,7 +72,7 @@ Public Class GeometryTests
                         Dim data As String = Path.Combine(AppPath, "geometry.dis")
                         File.WriteAllLines(data, {"P1                  1.50", Obs("P2", "0000000", "0900000", 100),
                                                   Obs("N1", "0900000", "0900000", 50), Obs("N2", "1800000", "0800000", 100)})
-                        Session.Execute(1000)
+                        Session.Execute(ID_GEOMETRY_DISTOMATS_DATA)
                         Dim d As Distomat1 = Application.OpenForms.OfType(Of Distomat1)().First()
                         Session.Answer("Open", Sub(f) Session.ChooseFile(f, data))
                         d.Loadbutton.PerformClick()
@@ -95,7 +95,7 @@ Public Class GeometryTests
     Public Sub TransformationMovesThePointsOntoTheNewSystemAndClearClearsIt()
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {50, 0, -999})
-                        Session.Execute(1008)
+                        Session.Execute(ID_GEOMETRY_COORDINATES_TRANSFORMATION)
                         Dim t As TransformA = Session.Panel(Of TransformA)()
                         t.Topo.Checked = True
                         t.start1.Text = "P1" : t.end1.Text = "P2"
@@ -118,16 +118,16 @@ Public Class GeometryTests
                             Dim p As GeneralParameters.Parameters
                             GlobalParams.generalParam.readparameters(p)
                             Assert.Equal(0S, p.gunits)
-                            Assert.Contains("Point: X 100.000  Y 0.000", Compute(1017, "0,0|100|100").Result.Text)
+                            Assert.Contains("Point: X 100.000  Y 0.000", Compute(ID_GEOMETRY_LOCATE_POINT_BY_AZIMUTH, "0,0|100|100").Result.Text)
                         Finally
                             SetUnits(grads:=False)
                         End Try
-                        Assert.Contains("Point: X 70.711  Y 70.711", Compute(1017, "0,0|45|100").Result.Text)
+                        Assert.Contains("Point: X 70.711  Y 70.711", Compute(ID_GEOMETRY_LOCATE_POINT_BY_AZIMUTH, "0,0|45|100").Result.Text)
                     End Sub)
     End Sub
 
     Private Shared Sub SetUnits(ByVal grads As Boolean)
-        Session.Execute(1022)
+        Session.Execute(ID_GEOMETRY_GEOMETRY_PARAMETERS)
         Dim panel As GparamA = Session.Panel(Of GparamA)()
         panel.Grads.Checked = grads
         panel.Degrees.Checked = Not grads
@@ -137,16 +137,16 @@ Public Class GeometryTests
     <Fact>
     Public Sub WrongDataAndNoSolutionAreSaid()
         Session.Run(Sub()
-                        Assert.Equal("Missing or wrong data", Compute(1017, "0,0|x|100").Result.Text)
-                        Assert.Equal("No solution", Compute(1015, "0,0|100,0|0,10|100,10").Result.Text)
-                        Assert.Equal("No solution", Compute(1003, "0,0|100,0|40").Result.Text)
+                        Assert.Equal("Missing or wrong data", Compute(ID_GEOMETRY_LOCATE_POINT_BY_AZIMUTH, "0,0|x|100").Result.Text)
+                        Assert.Equal("No solution", Compute(ID_GEOMETRY_INTERSECTION_LINE_LINE, "0,0|100,0|0,10|100,10").Result.Text)
+                        Assert.Equal("No solution", Compute(ID_GEOMETRY_ARC_2_POINTS, "0,0|100,0|40").Result.Text)
                     End Sub)
     End Sub
 
     <Fact>
     Public Sub AddPutsTheResultIntoTheTopographyPoints()
         Session.Run(Sub()
-                        Compute(1017, "0,0|90|100").addbutton.PerformClick()
+                        Compute(ID_GEOMETRY_LOCATE_POINT_BY_AZIMUTH, "0,0|90|100").addbutton.PerformClick()
                         Dim p As MyTopo.TDpoints = MyTopo.Tpontslist.Last()
                         Assert.Equal({"100.000", "0.000"}, {p.x, p.y})
                     End Sub)
@@ -159,7 +159,7 @@ Public Class GeometryTests
                         Dim data As String = Path.Combine(AppPath, "long.sdr")
                         File.WriteAllLines(data, {"00NMSDR33", "02TP" & "ST1".PadRight(16) & "0".PadRight(16) & "1.50".PadRight(32) & "1.50",
                                                   "03NM1.50", SdrObs("P2", 100), SdrObs("BOUNDARY0105", 50), SdrObs("P4", 25)})
-                        Session.Execute(1000)
+                        Session.Execute(ID_GEOMETRY_DISTOMATS_DATA)
                         Dim d As Distomat1 = Application.OpenForms.OfType(Of Distomat1)().First()
                         d.LoadFile(data)
                         File.Delete(data)

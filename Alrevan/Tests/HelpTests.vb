@@ -12,7 +12,7 @@ Public Class HelpTests
                                                If TypeOf f Is frmAbout Then title = DirectCast(f, frmAbout).lbl_Title.Text : version = DirectCast(f, frmAbout).lbl_Sub_Version.Text
                                                f.Close()
                                            End Sub)
-                        Session.Execute(1102)
+                        Session.Execute(ID_HELP_ABOUT)
                         Assert.Equal("AlreVan 10.4\Standard", title)
                         ' Major.Minor.build date of the program that runs (under the tests, the test runner).
                         Assert.Matches("^Version \d+\.\d+\.\d{8}$", version)
@@ -31,7 +31,7 @@ Public Class HelpTests
                                                                DirectCast(f, LicenseSettings).NetPath.Text = lic
                                                                DirectCast(f, LicenseSettings).okbutton.PerformClick()
                                                            End Sub)
-                        Session.Execute(1600)
+                        Session.Execute(ID_LICENSE_SETTINGS)
                         Assert.Equal("True", Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\AlreVan\License\Network", "Network", Nothing))
                         Assert.Equal(lic, Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\AlreVan\License\Network Path", "Network Path", Nothing))
                         Assert.Equal(lic, FindCivilLicPath(False))
@@ -41,7 +41,7 @@ Public Class HelpTests
                                                                DirectCast(f, LicenseSettings).Local.PerformClick()
                                                                DirectCast(f, LicenseSettings).okbutton.PerformClick()
                                                            End Sub)
-                        Session.Execute(1600)
+                        Session.Execute(ID_LICENSE_SETTINGS)
                         Assert.Equal(lic, shown)
                     End Sub)
     End Sub

@@ -11,7 +11,7 @@ Public Class OptionsTests
     <Fact>
     Public Sub TopographyGridIntervalIsStoredAtLeastTenAndShownAgain()
         Session.Run(Sub()
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Answer(" Options", Sub(f)
                                                        Dim interdef As CheckBox = Session.Controls(f).OfType(Of CheckBox).FirstOrDefault(Function(c) c.Text = "Default grid interval")
                                                        If interdef Is Nothing OrElse Box(f, "Grid interval:") Is Nothing Then Return
@@ -38,7 +38,7 @@ Public Class OptionsTests
     <InlineData("", 35.0F)>
     Public Sub WallsMaximumDistanceFromTheRoadIsStoredAndBlankIs35(ByVal typed As String, ByVal stored As Single)
         Session.Run(Sub()
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Answer(" Options", Sub(f)
                                                        DirectCast(f, Options).TabStrip1.Item(5).Selected = True
                                                        If Box(f, "Maximum distance from the road:") Is Nothing Then f.Close() : Return
@@ -58,7 +58,7 @@ Public Class OptionsTests
         Session.Run(Sub()
                         Session.Sql(".prj", "delete from CoordSystem")
                         Session.Sql(".prj", "insert into CoordSystem values ('A', '1', '2', 1), ('B', '3', '4', 2), ('C', '5', '6', 3)")
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Answer(" Options", Sub(f)
                                                        ' The page is a form of its own, kept in a private field of the dialog.
                                                        Dim page As Object = f.GetType().GetField("pageOptionsTopo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)

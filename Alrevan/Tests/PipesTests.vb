@@ -6,7 +6,7 @@ Public Class PipesTests
 
     ''' <summary>Adds a pipeline of the type through the Pipelines List pane; gives its id.</summary>
     Private Shared Function NewPipeline(ByVal name As String, ByVal type As String) As String
-        Session.Execute(900)
+        Session.Execute(ID_PIPELINES_PIPELINES_LIST)
         Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
         Dim row As Integer = Enumerable.Range(1, list.listpipes.Rows - 1).First(Function(r) list.listpipes.TextMatrix(r, 0) = "")
         If row = list.listpipes.Rows - 1 Then list.listpipes.AddItem("")
@@ -39,7 +39,7 @@ Public Class PipesTests
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, ground, il_lt, slope, diameter) values " &
                                         "(" & id & ", 'M2', 50, 102.5, '99.5', 1, 200), (" & id & ", 'M1', 0, 102, '100', null, 200)")
-                        Session.Execute(904)
+                        Session.Execute(ID_PIPELINES_REPORTS)
                         Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
                         For i As Integer = 0 To r.listPipes.Items.Count - 1
                             r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
@@ -52,7 +52,7 @@ Public Class PipesTests
     End Sub
     ''' <summary>The Layout pane on the pipeline: the manholes (name, station, x, y) typed in its grid, then Apply.</summary>
     Private Shared Function Layout(ByVal name As String, ByVal ParamArray manholes()() As String) As Pipes_horizontalA
-        Session.Execute(901)
+        Session.Execute(ID_PIPELINES_LAYOUT)
         Dim h As Pipes_horizontalA = Session.Panel(Of Pipes_horizontalA)()
         h.Combo1.SelectedIndex = h.Combo1.Items.IndexOf(name)
         h.listmanholes.Rows = manholes.Length + 2
@@ -137,7 +137,7 @@ Public Class PipesTests
                         Dim name As String = UniqueName("W")
                         Dim id As String = NewPipeline(name, "Water Supply")
                         Session.Sql(".pip", "update pipes_list set DistBetweenStations = 25 where pipes_id = " & id)
-                        Session.Execute(400)
+                        Session.Execute(ID_DESIGN_COORDINATES)
                         Dim h As Pipes_horizontalA = Layout(name, {"W1", "0", "0", "0"}, {"W2", "100", "80", "60"})
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.Yes)
                         Session.Click(h.ToolPipes_Horizontal.Items("Compute"))
@@ -155,7 +155,7 @@ Public Class PipesTests
                         acadapp.ActiveDocument.Layers.Add("UTIL")
                         Dim line As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {50, -10, 97}, New Double() {50, 10, 97})
                         line.Layer = "UTIL"
-                        Session.Execute(902)
+                        Session.Execute(ID_PIPELINES_CROSSINGS)
                         Dim c As Pipes_crossingsA = Session.Panel(Of Pipes_crossingsA)()
                         c.Combo1.SelectedIndex = c.Combo1.Items.IndexOf(name)
                         c.Filterbutton.PerformClick()
@@ -186,7 +186,7 @@ Public Class PipesTests
         Dim s As PipesSectionsAcad_frm = Global.Alrevan.My.MyProject.Forms.PipesSectionsAcad_frm
         ' The form reads the pipelines when it opens: one left open by a failed test is left by its Exit first.
         If isPipesSectionsFormLoad Then s.btnExit.PerformClick()
-        Session.Execute(903)
+        Session.Execute(ID_PIPELINES_SECTIONS)
         ' The form's timer waits for its own CAD, then enables the form and shows the pipeline it had.
         Dim limit As Date = Now.AddSeconds(10)
         Do While s.AutocadLoadTimer.Enabled And Now < limit
@@ -250,12 +250,12 @@ Public Class PipesTests
         Session.Run(Sub()
                         Dim s As PipesSectionsAcad_frm = Sections(Nothing)
                         Session.Answer(" Sections DXF output", Sub(f) DirectCast(f, PipesDXF).okbutton.PerformClick())
-                        Session.Execute(1233)
+                        Session.Execute(ID_GENERAL_Dxfout_pipe)
                         Dim lines() As String = File.ReadAllLines(project & "_sections.dxf")
                         Dim texts As List(Of String) = Enumerable.Range(0, lines.Length - 1).Where(Function(i) lines(i) = "1").Select(Function(i) lines(i + 1)).ToList()
                         Assert.Equal("Datum 98.00|Ground|102.30|101.80|101.00|Invert|100.000|Depth|2.30|Slope (%)|Station|0.00|50.00|100.00|Name|M1|M2|M3", String.Join("|", texts))
                         Session.Answer(" Print sections", Sub(f) DirectCast(f, PipesDXF).okbutton.PerformClick())
-                        Session.Execute(1232)
+                        Session.Execute(ID_GENERAL_Print_pipe)
                         Assert.Contains("_plot" & vbCr, CType(s.docPs.Commands, IEnumerable(Of String)))
                         s.btnExit.PerformClick()
                     End Sub)
@@ -266,7 +266,7 @@ Public Class PipesTests
                         Dim id As String = NewPipeline(UniqueName("D"), "Drainage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, manholes_material) values " &
                                         "(" & id & ", 'M1', 0, 300, 'PVC'), (" & id & ", 'M2', 50, 200, 'PVC'), (" & id & ", 'M3', 150, 200, 'PVC'), (" & id & ", 'M4', 170, null, 'PVC')")
-                        Session.Execute(904)
+                        Session.Execute(ID_PIPELINES_REPORTS)
                         Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
                         r.cmbType.SelectedIndex = 1
                         r.cmbReport.SelectedIndex = 2
@@ -279,7 +279,7 @@ Public Class PipesTests
     <Fact>
     Public Sub UnitsControlKeepsTheUnitOfEachTypesSizes()
         Session.Run(Sub()
-                        Session.Execute(900)
+                        Session.Execute(ID_PIPELINES_PIPELINES_LIST)
                         ' Cables, wall thickness: the last row.
                         Session.Answer(" Units control", Sub(f)
                                                              Dim u As PipesListUnitsControl = DirectCast(f, PipesListUnitsControl)
@@ -309,7 +309,7 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                         ' Pipes of 200 in PVC, set after the form (leaving it writes its grid back).
                         Session.Sql(".pip", "update manholes set diameter = 200, manholes_material = 'PVC' where pipes_id = " & id)
-                        Session.Execute(904)
+                        Session.Execute(ID_PIPELINES_REPORTS)
                         Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
                         For i As Integer = 0 To r.listPipes.Items.Count - 1
                             r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
@@ -387,7 +387,7 @@ Public Class PipesTests
                         Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
-                        Session.Execute(900)
+                        Session.Execute(ID_PIPELINES_PIPELINES_LIST)
                         Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
                         Dim kept As Integer = list.listpipes.Rows - 3
                         list.listpipes.Row = Enumerable.Range(1, list.listpipes.Rows - 1).First(Function(r) list.listpipes.TextMatrix(r, 0) = name)
@@ -470,7 +470,7 @@ Public Class PipesTests
                         Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
-                        Session.Execute(900)
+                        Session.Execute(ID_PIPELINES_PIPELINES_LIST)
                         Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
                         list.listpipes.Row = 1
                         Session.Answer("Search pipeline", Sub(f)
@@ -518,7 +518,7 @@ Public Class PipesTests
                         s.listmanholes.Row = 2 : s.listmanholes.Col = 7
                         s.listmanholes.set_TextMatrix(2, 7, "-1")
                         s.listmanholes.Col = 1
-                        Session.Execute(1231)
+                        Session.Execute(ID_GENERAL_Saveproject_pipe)
                         s.btnExit.PerformClick()
                         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & trueproject & ".pip"), q As New Mono.Data.Sqlite.SqliteCommand("select il_lt from manholes where pipes_id = " & id & " and manholes_name = 'M2'", c)
                             c.Open()
@@ -625,7 +625,7 @@ Public Class PipesTests
                         Dim name As String = UniqueName("S")
                         Dim id As String = NewPipeline(name, "Sewage")
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st) values (" & id & ", 'M1', 0)")
-                        Session.Execute(900)
+                        Session.Execute(ID_PIPELINES_PIPELINES_LIST)
                         Dim list As PipesList_frm = Session.Panel(Of PipesList_frm)()
                         list.listpipes.Row = Enumerable.Range(1, list.listpipes.Rows - 1).First(Function(r) list.listpipes.TextMatrix(r, 0) = cables)
                         Session.Answer("", Sub(f) f.DialogResult = DialogResult.OK)

@@ -7,7 +7,7 @@ Public Class ProfileTests
     Public Sub VerticalAlignmentOpensTheRoadsProfilePanes()
         Session.Run(Sub()
                         RoadsTests.Alignment("").okbutton.PerformClick()
-                        Session.Execute(703)
+                        Session.Execute(ID_ROADS_VERTICAL_ALIGNMENT)
                         Assert.Same(RoadsVAList, Session.Panel(Of VerticalAlignmentListA)())
                         Assert.Equal("Roads Vertical Alignment", PanesRight.Title)
                         Assert.Equal("Vertical Alignment", PanesBottom.Title)
@@ -25,10 +25,10 @@ Public Class ProfileTests
     ''' </summary>
     Friend Shared Function Profile() As SDFGrid.SDFlexGrid
         TopoTests.TopoPoints({0, -100, 100}, {300, -100, 130}, {300, 200, 130}, {0, 200, 100})
-        Session.Execute(301)
+        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
         Session.Panel(Of TcontoursA)().layer.PerformClick()
         RoadsTests.Alignment("").okbutton.PerformClick()
-        Session.Execute(703)
+        Session.Execute(ID_ROADS_VERTICAL_ALIGNMENT)
         Dim d As SDFGrid.SDFlexGrid = Longtdu.Design
         d.Rows = 5
         For Each p() As String In {New String() {"1", "0", "100", ""}, New String() {"2", "100", "102", "100"}, New String() {"3", "178.54", "100.4292", ""}}
@@ -70,12 +70,12 @@ Public Class ProfileTests
                         Profile()
                         Dim dxf As String = project & "_" & Globalvalue & "_ver.dxf"
                         Session.Answer(" Vertical alignment DXF", Sub(f) CType(f, RoadScale).okbutton.PerformClick())
-                        Session.Execute(1202)
+                        Session.Execute(ID_GENERAL_Dxfout_long)
                         Assert.Equal(45.0, Vertices(dxf, "LONGEXIST").First(Function(p) p(0) = 25)(1), 3)
                         Assert.Equal(35.0, Vertices(dxf, "LONGDESIGN").First(Function(p) p(0) = 100)(1), 3)
                         Assert.Empty(Vertices(dxf, "LONGFRAME"))
                         Session.Answer(" Print to scale", Sub(f) CType(f, RoadScale).okbutton.PerformClick())
-                        Session.Execute(1203)
+                        Session.Execute(ID_GENERAL_Frames_long)
                         Assert.Equal(4, Vertices(dxf, "LONGFRAME").Count)
                     End Sub)
     End Sub
@@ -186,10 +186,10 @@ Public Class ProfileTests
     Public Sub OffsetsSampleTheGroundBesideTheCentreLine()
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, -100, 90}, {300, -100, 90}, {300, 200, 120}, {0, 200, 120})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Panel(Of TcontoursA)().layer.PerformClick()
                         RoadsTests.Alignment("").okbutton.PerformClick()
-                        Session.Execute(703)
+                        Session.Execute(ID_ROADS_VERTICAL_ALIGNMENT)
                         Dim kept() As String = {RoadsVAList.Lef1.Text, RoadsVAList.Ret1.Text}
                         RoadsVAList.Lef1.Text = "10" : RoadsVAList.Ret1.Text = "10"
                         Session.Click(RoadsVAList.Toolbar1.Items("GOffset"))
@@ -262,7 +262,7 @@ Public Class ProfileTests
     Public Sub WallInitSetsTheWallAboveAndUnderTheGround()
         Session.Run(Sub()
                         Dim w() As String = WallsTests.NewWall()
-                        Session.Execute(802)
+                        Session.Execute(ID_WALLS_VERTICAL_ALIGNMENT)
                         RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
                         Dim g As SDFGrid.SDFlexGrid = Longtdu.sdflexExist
                         g.Rows = 4
@@ -295,17 +295,17 @@ Public Class ProfileTests
                         SectionsTests.Sections("100", False)
                         Dim road As String = Globalvalue
                         Dim w() As String = WallsTests.WallLevels()
-                        Session.Execute(800)
+                        Session.Execute(ID_WALLS_WALLS_LIST)
                         Dim l As SDFGrid.SDFlexGrid = Session.Panel(Of WallsListA)().WallsGrid
                         l.set_TextMatrix(Enumerable.Range(1, l.Rows - 1).First(Function(k) l.get_TextMatrix(k, 1) = w(0)), 3, RoadUserName(road))
                         Session.Panel(Of WallsListA)().okbutton.PerformClick()
-                        Session.Execute(801)
+                        Session.Execute(ID_WALLS_HORIZONTAL_ALIGNMENT)
                         Dim h As WallHorzA = Session.Panel(Of WallHorzA)()
                         h.Wallselect.SelectedIndex = h.Wallselect.Items.IndexOf(w(1))
                         h.IPGrid.Rows = 3
                         h.IPGrid.set_TextMatrix(1, 1, "45") : h.IPGrid.set_TextMatrix(1, 2, "5") : h.IPGrid.set_TextMatrix(2, 1, "55") : h.IPGrid.set_TextMatrix(2, 2, "5")
                         h.okbutton.PerformClick()
-                        Session.Execute(802)
+                        Session.Execute(ID_WALLS_VERTICAL_ALIGNMENT)
                         RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
                         Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Click(RoadsVAList.toolbarWallVert.Items("Update1"))
@@ -332,7 +332,7 @@ Public Class ProfileTests
                         Profile()
                         Dim p As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(p)
-                        Session.Execute(1201)
+                        Session.Execute(ID_GENERAL_Saveproject_long)
                         GlobalParams.generalParam.writeparameters(p)
                         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & name & ".rod"), q As New Mono.Data.Sqlite.SqliteCommand("select count(*) from longdes where road = '" & Globalvalue & "'", c)
                             c.Open()
@@ -346,7 +346,7 @@ Public Class ProfileTests
     Public Sub EraseEdgesDataDeletesOnlyTheRoadsEdgeProfiles()
         Session.Run(Sub()
                         RoadsTests.Alignment("").okbutton.PerformClick()
-                        Session.Execute(703)
+                        Session.Execute(ID_ROADS_VERTICAL_ALIGNMENT)
                         Dim r As String = Globalvalue
                         For Each t As String In {"LongDESR", "LongDESL"}
                             Session.Sql(".rod", "insert into " & t & " (road, st, elevation, indexput) values ('" & r & "', '0', '100', 1), ('zz', '0', '100', 1)")

@@ -5,7 +5,7 @@ Public Class RoadsTests
 
     ''' <summary>Adds a road through the Roads List pane; gives its id and name.</summary>
     Friend Shared Function NewRoad() As String()
-        Session.Execute(700)
+        Session.Execute(ID_ROADS_ROADS_LIST)
         Session.Panel(Of EditCenterA)().Newbutton.PerformClick()
         Return Session.Rows(".rod", "select road, RoadName from roadslist order by indexput").Last()
     End Function
@@ -32,7 +32,7 @@ Public Class RoadsTests
     ''' <summary>A new road with the IPs (0,0), (100,0) radius 50 with the clothoids given, (100,100), and the blank row the pane keeps last, computed in its pane.</summary>
     Friend Shared Function Alignment(ByVal clothoid As String) As CenterA
         Dim road() As String = NewRoad()
-        Session.Execute(701)
+        Session.Execute(ID_ROADS_HORIZONTAL_ALIGNMENT)
         Dim c As CenterA = Session.Panel(Of CenterA)()
         c.Roadselect.SelectedIndex = c.Roadselect.Items.IndexOf(road(1))
         c.IPGrid.Rows = 5
@@ -63,7 +63,7 @@ Public Class RoadsTests
     Public Sub StationAndOffsetToCoordinatesAndBackFromAPick()
         Session.Run(Sub()
                         Alignment("").okbutton.PerformClick()
-                        Session.Execute(702)
+                        Session.Execute(ID_ROADS_COORDINATES_COMPUTATIONS)
                         Dim s As RStaCompA = Session.Panel(Of RStaCompA)()
                         s.Roadselect.SelectedIndex = s.Roadselect.Items.Count - 1
                         s.CoordGrid.Rows = 2
@@ -155,7 +155,7 @@ Public Class RoadsTests
     <InlineData("L 0 0 190 0|L 200 10 200 300", "90,0|200,100|0|0|0", "No radius or no selected arc")>
     Public Sub LineLineCurveTellsWhyNoCurveFits(ByVal entities As String, ByVal answers As String, ByVal message As String)
         Session.Run(Sub()
-                        Assert.Equal("", Tool(710, entities, answers))
+                        Assert.Equal("", Tool(ID_ROADS_SEGMENTS_LINE_LINE_CURVES, entities, answers))
                         Assert.EndsWith(message, Session.Unanswered.Last())
                     End Sub)
     End Sub
@@ -166,7 +166,7 @@ Public Class RoadsTests
         Session.Run(Sub()
                         Dim road() As String = NewRoad()
                         Session.Sql(".rod", "insert into longdes (road, st, elevation, tt, indexput) values ('" & road(0) & "', '0', '100', '0', 1), ('" & road(0) & "', '200', '110', '0', 2), ('" & road(0) & "', '400', '100', '0', 3)")
-                        Session.Execute(726)
+                        Session.Execute(ID_ROADS_VISIBILITY)
                         Dim v As RoadVisibility = Application.OpenForms.OfType(Of RoadVisibility)().Single()
                         v.Roadselect.SelectedIndex = v.Roadselect.Items.IndexOf(road(1))
                         v.OptBox(1).Text = "1.05"
@@ -183,7 +183,7 @@ Public Class RoadsTests
     Public Sub BridgesAndTunnelsAreStoredWithTheirStations()
         Session.Run(Sub()
                         Dim road() As String = NewRoad()
-                        Session.Execute(730)
+                        Session.Execute(ID_ROADS_BRIDGES_TONNELS)
                         Dim b As RoadBridgesTonnelsA = Session.Panel(Of RoadBridgesTonnelsA)()
                         b.Roadselect.SelectedIndex = b.Roadselect.Items.IndexOf(road(1))
                         b.BridgesGrid.Rows = 4
@@ -209,7 +209,7 @@ Public Class RoadsTests
     Public Sub JunctionsAreFoundWhereARoadStartsOnTheChosenOne()
         Session.Run(Sub()
                         Dim main() As String = Straight(1000, 0, 1200, 0), side() As String = Straight(1100, 0, 1100, 100)
-                        Session.Execute(761)
+                        Session.Execute(ID_CIVIL_JUCTIONS_DEFINITION)
                         Dim j As JunctionsList = Session.Panel(Of JunctionsList)()
                         j.Roadselect.SelectedIndex = j.Roadselect.Items.IndexOf(main(1))
                         j.Findbutton.PerformClick()
@@ -224,7 +224,7 @@ Public Class RoadsTests
     Public Sub RotateBySingleLineTurnsThePickedBlocksAlongIt()
         Session.Run(Sub()
                         Draw("L 0 0 100 100|I 50 40", "20,20|50,40")
-                        Session.Execute(133)
+                        Session.Execute(ID_REVERSE_BY_LINE)
                         Assert.Equal(45.0, CDbl(Block().Rotation) * 180 / Math.PI, 6)
                     End Sub)
     End Sub
@@ -234,7 +234,7 @@ Public Class RoadsTests
     Public Sub RotateByLayerTurnsBlocksToTheNearestLineOfTheLayer()
         Session.Run(Sub()
                         Draw("L 100 100 0 0 L1|L 0 50 100 50 L2|I 50 45", "")
-                        Session.Execute(132)
+                        Session.Execute(ID_REVERSE_BY_LAYER)
                         Dim u As RoadUtil = Application.OpenForms.OfType(Of RoadUtil)().Single()
                         u.LayerList.SelectedIndex = u.LayerList.Items.IndexOf("L1")
                         u.okbutton.PerformClick()
@@ -255,13 +255,13 @@ Public Class RoadsTests
                         Dim road() As String = NewRoad()
                         Dim combo As Object = GetType(ew).GetField("ToolBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Global.Alrevan.My.MyProject.Forms.ew).Controls(12)
                         combo.Text = road(1)
-                        Session.Execute(128)
+                        Session.Execute(ID_ROADSLIST)
                         Dim p As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(p)
                         Assert.Equal(road(1), p.currentroadname)
                         Assert.Equal(CInt(Session.Rows(".rod", "select INDEXPUT from roadslist where road = '" & road(0) & "'").Single()(0)) - 1, CInt(p.CurrentRoad1))
                         ROADS.Globalvalue = ""
-                        Session.Execute(127)
+                        Session.Execute(ID_EXTRACT)
                         Assert.Equal(road(0), ROADS.Globalvalue)
                     End Sub)
     End Sub
@@ -272,7 +272,7 @@ Public Class RoadsTests
                         Session.Sql(".rod", "delete from RoadLots")
                         Session.Sql(".rod", "insert into RoadLots (LotId, pindex, Road1, Road2, X, Y, z) values (1, 1, 'r1', '', 0, 0, 0), (1, 2, 'r1', '', 10, 0, 0), (1, 3, 'r1', '', 0, 10, 0), " &
                                     "(2, 1, 'r2', '', 50, 0, 0), (2, 2, 'r2', '', 60, 0, 0), (2, 3, 'r2', '', 50, 10, 0)")
-                        Session.Execute(731)
+                        Session.Execute(ID_ROADS_LOTS)
                         Dim l As RoadsLots = Session.Panel(Of RoadsLots)()
                         Assert.Equal({"1", "2"}, l.Planeslist.Items.Cast(Of String)())
                         l.Planeslist.SelectedItem = "1"
@@ -308,7 +308,7 @@ Public Class RoadsTests
                         For Each p() As Integer In {New Integer() {1, 10, -18}, New Integer() {2, 42, -18}, New Integer() {3, 42, -42}, New Integer() {4, 10, -42}, New Integer() {5, 10, -18}}
                             Session.Sql(".rod", "insert into RoadLots (LotId, pindex, Road1, Road2, X, Y, z) values (1, " & p(0) & ", '" & r(r.Length - 2)(1) & "', '" & r.Last()(1) & "', " & p(1) & ", " & p(2) & ", 105)")
                         Next
-                        Session.Execute(731)
+                        Session.Execute(ID_ROADS_LOTS)
                         Session.Answer("Roads lots report", Sub(f) f.Close())
                         Dim l As RoadsLots = Session.Panel(Of RoadsLots)()
                         l.reportbutton.PerformClick()

@@ -23,18 +23,18 @@ Public Class SectionsTests
     Friend Shared Function Sections(ByVal last As String, ByVal design As Boolean) As RoadSection
         ProfileTests.Profile()
         If design Then
-            Session.Execute(400)
-            Session.Execute(400)
+            Session.Execute(ID_DESIGN_COORDINATES)
+            Session.Execute(ID_DESIGN_COORDINATES)
             Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
             Session.Click(surfaceFrm.ToolbarTopo.Items("Clearall"))
             For Each p() As Double In {New Double() {0, -100}, New Double() {300, -100}, New Double() {300, 200}, New Double() {0, 200}}
                 surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), 101)
             Next
-            Session.Execute(401)
+            Session.Execute(ID_DESIGN_CONTOURS)
             Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
             Session.Panel(Of DcontoursA)().btnApply.PerformClick()
         End If
-        Session.Execute(704)
+        Session.Execute(ID_ROADS_CROSS_SECTIONS)
         Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
         s.Roadselect.SelectedIndex = s.Roadselect.Items.Count - 1
         ' The dialogs' buttons are pressed once they are shown (what they open in turn is then answered too).
@@ -90,7 +90,7 @@ Public Class SectionsTests
         Session.Run(Sub()
                         Dim s As RoadSection = DesignedSections()
                         Assert.Equal({"101.000", "101.000", "101.000"}, Levels("basin1", "50").Skip(1).Take(3))
-                        Session.Execute(705)
+                        Session.Execute(ID_ROADS_EARTHWORKS)
                         Dim e As RoadEarthworks_frm = Session.Panel(Of RoadEarthworks_frm)()
                         e.Roadselect.SelectedIndex = e.Roadselect.Items.Count - 1
                         e.okbutton.PerformClick()
@@ -127,7 +127,7 @@ Public Class SectionsTests
         Session.Run(Sub()
                         DesignedSections() : DesignedSections()
                         Dim r() As String = Session.Rows(".rod", "select RoadName from roadslist order by indexput").Select(Function(x) x(0)).ToArray()
-                        Session.Execute(705)
+                        Session.Execute(ID_ROADS_EARTHWORKS)
                         Dim e As RoadEarthworks_frm = Session.Panel(Of RoadEarthworks_frm)()
                         e.Selectbut.PerformClick()
                         Dim l As CheckedListBox = Global.Alrevan.My.MyProject.Forms.RoadRepTag.RoadsList
@@ -274,7 +274,7 @@ Public Class SectionsTests
                         ProfileTests.Profile()
                         ' A road without a stored dese gets the default written back when chosen.
                         Session.Sql(".rod", "update roadslist set dese = null where indexput = (select max(indexput) from roadslist)")
-                        Session.Execute(706)
+                        Session.Execute(ID_ROADS_EXTRACT)
                         Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
                         s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
                         Dim p As GeneralParameters.Parameters
@@ -350,7 +350,7 @@ Public Class SectionsTests
                         Sections("50", False)
                         Dim edge As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {-10, -5, 0}, New Double() {60, -5, 0})
                         edge.Layer = "EDGE"
-                        Session.Execute(706)
+                        Session.Execute(ID_ROADS_EXTRACT)
                         Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
                         s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
                         s.TpStruc.set_TextMatrix(46, 1, "4")
@@ -376,7 +376,7 @@ Public Class SectionsTests
     Public Sub TypicalSavedAsTemplateComesBackAndEraseAllEmptiesTheTypicals()
         Session.Run(Sub()
                         ProfileTests.Profile()
-                        Session.Execute(706)
+                        Session.Execute(ID_ROADS_EXTRACT)
                         Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
                         Dim name As String = Path.Combine(Path.GetTempPath(), "tml" & Guid.NewGuid().ToString("N"))
                         Dim last() As String = {eworks.lastFileName, eworks.lastDirect}

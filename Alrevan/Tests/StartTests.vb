@@ -28,7 +28,7 @@ Public Class StartTests
     <Fact>
     Public Sub DispatcherOpensTheCommandsPanelDocked()
         Session.Run(Sub()
-                        Session.Execute(1017) ' Geometry, Locate point, by Azimuth
+                        Session.Execute(ID_GEOMETRY_LOCATE_POINT_BY_AZIMUTH)
                         Assert.NotNull(MODULE11.Locazi)
                         Assert.False(MODULE11.Locazi.TopLevel)
                         Assert.Same(Global.Alrevan.My.MyProject.Forms.ew, MODULE11.Locazi.TopLevelControl)
@@ -69,7 +69,7 @@ Public Class StartTests
     Public Sub ClosingTheWindowClosesTheVerticalAlignmentInstead()
         Session.Run(Sub()
                         RoadsTests.Alignment("").okbutton.PerformClick()
-                        Session.Execute(703)
+                        Session.Execute(ID_ROADS_VERTICAL_ALIGNMENT)
                         Dim editor As Form = RoadsVAList
                         ROADS.VertApply = 0 ' no Apply left pending (the editor would ask first)
                         Global.Alrevan.My.MyProject.Forms.ew.Close()

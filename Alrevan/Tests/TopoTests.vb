@@ -5,7 +5,7 @@ Public Class TopoTests
 
     ''' <summary>The topography points become the given ones (x, y, z): the list is cleared through its toolbar first.</summary>
     Friend Shared Sub TopoPoints(ByVal ParamArray xyz()() As Double)
-        Session.Execute(300)
+        Session.Execute(ID_TOPOGRAPHY_COORDINATES)
         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
         Session.Click(surfaceFrm.ToolbarTopo.Items("Clearall"))
         For i As Integer = 0 To xyz.Length - 1
@@ -18,7 +18,7 @@ Public Class TopoTests
         Session.Run(Sub()
                         ' The plane z = 100 + x / 10 over a square with its centre.
                         TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
                         c.intervals.Text = "1"
                         c.layer.PerformClick()
@@ -33,7 +33,7 @@ Public Class TopoTests
     Public Sub HeightsOutsideTheSurfaceComeFromNearbyPointsOnlyWhenAsked()
         Session.Run(Sub()
                         TopoPoints({0, 0, 100}, {100, 0, 110}, {0, 100, 100})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Session.Panel(Of TcontoursA)().layer.PerformClick()
                         ' Heights are kept in hundredths above the base level lh, the lowest point + 250.
                         Assert.Equal(350S, lh)
@@ -46,7 +46,7 @@ Public Class TopoTests
     ''' <summary>The plane z = 100 + x / 10 (corners and centre of 0..100) as the topography surface.</summary>
     Private Shared Sub TopoPlane()
         TopoPoints({0, 0, 100}, {100, 0, 110}, {100, 100, 110}, {0, 100, 100}, {50, 50, 105})
-        Session.Execute(301)
+        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
         Session.Panel(Of TcontoursA)().layer.PerformClick()
     End Sub
 
@@ -105,7 +105,7 @@ Public Class TopoTests
     Public Sub CtrlYErasesTheSelectedRowOnceAfterTheListIsOpenedAgain()
         Session.Run(Sub()
                         TopoPoints({10, 20, 30}, {40, 50, 60}, {70, 80, 90})
-                        Session.Execute(300)
+                        Session.Execute(ID_TOPOGRAPHY_COORDINATES)
                         surfaceFrm.SelectedRowByIndex(2, False)
                         Press(surfaceFrm.CoorListTopo, Keys.Control Or Keys.Y)
                         Assert.Equal({"P1 10.000 20.000 30.000", "P3 70.000 80.000 90.000"}, Names())
@@ -177,7 +177,7 @@ Public Class TopoTests
                             Toolbar("Update")
                             Assert.Equal("45", surfaceFrm.CoorListTopo.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "P1").SubItems(5).Text)
                             ' File › Save writes it into the .tco, columns 77-85.
-                            Session.Execute(102)
+                            Session.Execute(ID_FILE_SAVE)
                             Assert.Equal("45", Mid(File.ReadAllLines(Session.ProjectFile(".tco")).Single(Function(l) l.StartsWith("P1 ")), 77).Trim())
                         Finally
                             acadapp.ActiveDocument.ModelSpace.Item(acadapp.ActiveDocument.ModelSpace.Count - 1).Delete()
@@ -191,7 +191,7 @@ Public Class TopoTests
     Public Sub ScanOfNamesFindsThePointsNameText()
         Session.Run(Sub()
                         For Each s As String In {"Topo", "Design"}
-                            Session.Execute(If(s = "Topo", 300, 400))
+                            Session.Execute(If(s = "Topo", ID_TOPOGRAPHY_COORDINATES, ID_DESIGN_COORDINATES))
                             Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
                             Toolbar("Clearall")
                             ' N1 (20, 30) and N2 (60, 35) typed into the list: Enter on the last row adds a blank one after it.
@@ -280,16 +280,16 @@ Public Class TopoTests
     Public Sub DesignContoursBuildTheDesignSurface()
         Session.Run(Sub()
                         TopoPlane()
-                        Session.Execute(400)
+                        Session.Execute(ID_DESIGN_COORDINATES)
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         Toolbar("Clearall")
                         For Each p() As Double In {New Double() {0, 0}, New Double() {100, 0}, New Double() {100, 100}, New Double() {0, 100}}
                             surfaceFrm.AddRowToList("D" & p(0) & "_" & p(1), p(0), p(1), CSng(102 + p(1) / 50))
                         Next
-                        Session.Execute(401)
+                        Session.Execute(ID_DESIGN_CONTOURS)
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Panel(Of DcontoursA)().btnApply.PerformClick()
-                        Session.Execute(300)
+                        Session.Execute(ID_TOPOGRAPHY_COORDINATES)
                         Assert.Equal(4, File.ReadAllLines(Session.ProjectFile(".dor")).Count(Function(l) l.Trim() <> ""))
                         Assert.Equal(2, File.ReadAllLines(Session.ProjectFile(".dri")).Count(Function(l) l.Trim() <> ""))
                         Assert.Equal(103.0F, DXFpoints.GetHeightByXY(30, 50, GlobalEnums.SurfacesType.Design), 3)
@@ -304,7 +304,7 @@ Public Class TopoTests
     <Fact>
     Public Sub PlaneReportsItsArea()
         Session.Run(Sub()
-                        Session.Execute(302)
+                        Session.Execute(ID_TOPOGRAPHY_PLANES)
                         Dim t As TplanesA = Session.Panel(Of TplanesA)()
                         t.PlaneName.Text = "L1"
                         t.NewPlane.PerformClick()
@@ -321,7 +321,7 @@ Public Class TopoTests
     <Fact>
     Public Sub DesignPlaneIsDrawnWithItsNameAtItsCentre()
         Session.Run(Sub()
-                        Session.Execute(402)
+                        Session.Execute(ID_DESIGN_PLANES)
                         Dim d As DplanesA = Session.Panel(Of DplanesA)()
                         d.PlaneName.Text = "D1"
                         d.NewPlane.PerformClick()
@@ -342,7 +342,7 @@ Public Class TopoTests
     <Fact>
     Public Sub CodesAreSavedToTheLabelSet()
         Session.Run(Sub()
-                        Session.Execute(304)
+                        Session.Execute(ID_TOPOGRAPHY_CODES)
                         Dim c As CodesA = Session.Panel(Of CodesA)()
                         c.Code.Text = "TR" : c.Block.Text = "TREE" : c.Layer.Text = "TREES" : c.Color.Text = "3"
                         c.SetCode.PerformClick()
@@ -356,7 +356,7 @@ Public Class TopoTests
     Public Sub SectionListsTheHeightsAlongThePickedLine()
         Session.Run(Sub()
                         TopoPlane()
-                        Session.Execute(404)
+                        Session.Execute(ID_DESIGN_SECTION)
                         Dim s As TsectA = Session.Panel(Of TsectA)()
                         s.StepBox.Text = "25"
                         AcadStub.Input.Add(New Double() {0, 50, 0}, New Double() {100, 50, 0})
@@ -385,12 +385,12 @@ Public Class TopoTests
     <Fact>
     Public Sub View3DShowsTheTriangles()
         Session.Run(Sub()
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
                         c.Triangles.Checked = True
                         TopoPlane()
                         c.Triangles.Checked = False
-                        Session.Execute(405)
+                        Session.Execute(ID_DESIGN_3D_VIEW)
                         Session.Panel(Of D3viewA)().View.PerformClick()
                         Assert.True(Global.Alrevan.My.MyProject.Forms.d3viewpic.Visible)
                         Global.Alrevan.My.MyProject.Forms.d3viewpic.Close()
@@ -416,7 +416,7 @@ Public Class TopoTests
         Session.Run(Sub()
                         ' A roof: the ridge x = 50 at 110 falls to 100 at x = 0 and x = 100.
                         TopoPoints({0, 0, 100}, {0, 100, 100}, {50, 0, 110}, {50, 100, 110}, {100, 0, 100}, {100, 100, 100})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
                         c.layer.PerformClick()
                         Session.Click(c.ToolTcontours2.Items("Water"))
@@ -453,7 +453,7 @@ Public Class TopoTests
     Public Sub LocateModeTakesTheNearestPointsIntoTheBorder()
         Session.Run(Sub()
                         TopoPoints({20, 20, 100}, {80, 20, 106})
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         c.Clearall.PerformClick()
@@ -476,7 +476,7 @@ Public Class TopoTests
             Next
         Next
         TopoPoints(p.Concat(extra).ToArray())
-        Session.Execute(301)
+        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
         Session.Panel(Of TcontoursA)().layer.PerformClick()
     End Sub
 
@@ -506,8 +506,8 @@ Public Class TopoTests
                         ' A point at x = 0 counts as none in the line's grid, so the line starts at x = 10.
                         GridPlane({10, 15, 110}, {40, 15, 110})
                         Try
-                            PickLine(303, {10, 15}, {40, 15}).Exitbutton.PerformClick()
-                            Session.Execute(301)
+                            PickLine(ID_TOPOGRAPHY_LINES, {10, 15}, {40, 15}).Exitbutton.PerformClick()
+                            Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                             Session.Panel(Of TcontoursA)().layer.PerformClick()
                             Assert.Equal(110.0F, GetHeightDll3(ObjptrTopo, 20, 15, 0, 0, 10) / 100 + lh, 3)
                         Finally
@@ -521,7 +521,7 @@ Public Class TopoTests
     Public Sub TypedNamesGoIntoTheBreakLine()
         Session.Run(Sub()
                         TopoPoints({10, 20, 100}, {40, 60, 105}, {70, 20, 102})
-                        Session.Execute(303)
+                        Session.Execute(ID_TOPOGRAPHY_LINES)
                         Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
                         Try
                             Session.Click(b.ToolTBreakBottom.Items("NewL"))
@@ -544,10 +544,10 @@ Public Class TopoTests
     Public Sub ErasedLineLeavesTheList()
         Session.Run(Sub()
                         TopoPoints({10, 20, 100}, {40, 60, 105}, {70, 20, 102})
-                        Dim b As TbreaklineA = PickLine(303, {10, 20}, {40, 60})
+                        Dim b As TbreaklineA = PickLine(ID_TOPOGRAPHY_LINES, {10, 20}, {40, 60})
                         Try
                             ' The panel comes anew and reads its lines back: an empty first line, then the two picked.
-                            b = PickLine(303, {40, 60}, {70, 20})
+                            b = PickLine(ID_TOPOGRAPHY_LINES, {40, 60}, {70, 20})
                             b.lineslist.ClearSelected()
                             b.lineslist.SetSelected(1, True)
                             Session.Answer("", Sub(d) DirectCast(d, MessageForm).cmdYes.PerformClick())
@@ -564,7 +564,7 @@ Public Class TopoTests
     Public Sub LinesSavedAsDisReadBack()
         Session.Run(Sub()
                         TopoPoints({10, 20, 100}, {40, 60, 105})
-                        Dim b As TbreaklineA = PickLine(303, {10, 20}, {40, 60})
+                        Dim b As TbreaklineA = PickLine(ID_TOPOGRAPHY_LINES, {10, 20}, {40, 60})
                         Dim f As String = Path.Combine(AppPath, "lines.Dis")
                         Try
                             Session.Answer("Save As breaklines file", Sub(d) Session.ChooseFile(d, f))
@@ -601,7 +601,7 @@ Public Class TopoTests
                         Dim pl As Object = acadapp.ActiveDocument.ModelSpace.AddLightWeightPolyline(New Double() {10, 20, 30, 40, 50, 60})
                         pl.Layer = "BRK"
                         pl.Elevation = 7
-                        Session.Execute(303)
+                        Session.Execute(ID_TOPOGRAPHY_LINES)
                         Dim b As TbreaklineA = Session.Panel(Of TbreaklineA)()
                         Try
                             Session.Click(b.ToolTBreakUp.Items("Filter"))
@@ -634,7 +634,7 @@ Public Class TopoTests
         Session.Run(Sub()
                         ' On z = 100 + x / 10 + y / 20: (10, 10) at 101.5, (30, 20) at 104.
                         GridPlane()
-                        Dim b As TbreaklineA = PickLine(303, {10, 10}, {30, 20})
+                        Dim b As TbreaklineA = PickLine(ID_TOPOGRAPHY_LINES, {10, 10}, {30, 20})
                         Try
                             Session.Answer("Add dH", Sub(d)
                                                          d.Controls.OfType(Of TextBox)().First().Text = "1.5"
@@ -654,13 +654,13 @@ Public Class TopoTests
     <Fact>
     Public Sub DesignLinesReportGivesTheLength()
         Session.Run(Sub()
-                        Session.Execute(400)
+                        Session.Execute(ID_DESIGN_COORDINATES)
                         Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                         Toolbar("Clearall")
                         surfaceFrm.AddRowToList("R1", 1, 1, 100)
                         surfaceFrm.AddRowToList("R2", 4, 5, 100)
                         Try
-                            Dim b As TbreaklineA = PickLine(403, {1, 1}, {4, 5})
+                            Dim b As TbreaklineA = PickLine(ID_DESIGN_LINES, {1, 1}, {4, 5})
                             Session.Click(b.ToolTBreakBottom.Items("Report"))
                             b.Exitbutton.PerformClick()
                             Assert.Contains(File.ReadAllLines(Session.ProjectFile(".rptn")), Function(r) r.Contains("points: 2") AndAlso r.EndsWith("length: 5.00"))
@@ -668,7 +668,7 @@ Public Class TopoTests
                             File.Delete(Session.ProjectFile(".Dbl"))
                             tbreaknum = 0 : ReDim tbreak(0)
                             Global.Alrevan.My.MyProject.Forms.greport.Close()
-                            Session.Execute(400)
+                            Session.Execute(ID_DESIGN_COORDINATES)
                             Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
                             Toolbar("Clearall")
                         End Try
@@ -694,7 +694,7 @@ Public Class TopoTests
     <Fact>
     Public Sub BorderIsReadFromADisFile()
         Session.Run(Sub()
-                        Session.Execute(301)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
                         Dim c As TcontoursA = Session.Panel(Of TcontoursA)()
                         ' Border 1's corners as the lines panel saves a .dis file: x in columns 11-20, y in 21-30, the line's number from 43.
                         Dim f As String = Path.Combine(AppPath, "border.dis")

@@ -5,7 +5,7 @@ Public Class WallsTests
 
     ''' <summary>Adds a wall through the Walls List pane; gives its id and name.</summary>
     Friend Shared Function NewWall() As String()
-        Session.Execute(800)
+        Session.Execute(ID_WALLS_WALLS_LIST)
         Session.Panel(Of WallsListA)().Newbutton.PerformClick()
         Return Session.Rows(".rod", "select name, wallname from wallslist order by rowid").Last()
     End Function
@@ -13,7 +13,7 @@ Public Class WallsTests
     ''' <summary>A new wall in the walls vertical alignment with the levels top 105, base 100 at stations 0 and 10, typed in its wall data grid and left.</summary>
     Friend Shared Function WallLevels() As String()
         Dim w() As String = NewWall()
-        Session.Execute(802)
+        Session.Execute(ID_WALLS_VERTICAL_ALIGNMENT)
         RoadsVAList.cmbWallSelect.SelectedIndex = RoadsVAList.cmbWallSelect.Items.IndexOf(w(1))
         Dim g As SDFGrid.SDFlexGrid = Longtdu.sdflexWallData
         g.Rows = 4
@@ -26,7 +26,7 @@ Public Class WallsTests
 
     ''' <summary>Wall w (display name) in the Dimensions form with the typical a 0.3, b 2, c 0.5 (no batters) from station 0 to 10, applied.</summary>
     Private Shared Function Dimensioned(ByVal w As String) As Dimensions_frm
-        Session.Execute(803)
+        Session.Execute(ID_WALLS_DIMENSIONS)
         Dim d As Dimensions_frm = Application.OpenForms.OfType(Of Dimensions_frm)().First()
         d.Roadselect1.SelectedIndex = d.Roadselect1.Items.IndexOf(w)
         d.TypicalList.set_TextMatrix(1, 1, "0")
@@ -92,7 +92,7 @@ Public Class WallsTests
     Public Sub HorizontalAlignmentSavesTheWallsIPsAndLength()
         Session.Run(Sub()
                         Dim w() As String = NewWall()
-                        Session.Execute(801)
+                        Session.Execute(ID_WALLS_HORIZONTAL_ALIGNMENT)
                         Dim h As WallHorzA = Session.Panel(Of WallHorzA)()
                         h.Wallselect.SelectedIndex = h.Wallselect.Items.IndexOf(w(1))
                         h.IPGrid.Rows = 3
@@ -119,7 +119,7 @@ Public Class WallsTests
     Public Sub WallDxfDrawsTheWallLevels()
         Session.Run(Sub()
                         WallLevels()
-                        Session.Execute(1500)
+                        Session.Execute(ID_WALLS_VERTICAL_DXF)
                         Dim s As RoadScale = Application.OpenForms.OfType(Of RoadScale)().First()
                         Dim name As String = s.txtFile.Text
                         s.okbutton.PerformClick()
@@ -154,7 +154,7 @@ Public Class WallsTests
                         Dim d As Dimensions_frm = Dimensioned(w(1))
                         Dim id As String = d.TypicalList.get_TextMatrix(1, 5)
                         d.Close()
-                        Session.Execute(804)
+                        Session.Execute(ID_WALLS_QUANTITIES)
                         Dim q As WallQuantA = Session.Panel(Of WallQuantA)()
                         q.Wallselect.SelectedIndex = q.Wallselect.Items.IndexOf(w(1))
                         Assert.Equal(id & "|0.00|10.00|10.00|5.00|50.00|23.50", String.Join("|", Enumerable.Range(0, 7).Select(Function(k) q.QuantGrid.get_TextMatrix(1, k))))
@@ -164,7 +164,7 @@ Public Class WallsTests
     ''' <summary>A road (RoadsTests.Alignment) in the culverts pane with the culvert station 50, area 100 du., i 60 mm/hr, t 15 min, C 0.4, applied.</summary>
     Friend Shared Function Culverts() As RoadCulverts
         RoadsTests.Alignment("").okbutton.PerformClick()
-        Session.Execute(734)
+        Session.Execute(ID_ROADS_CULVERTS)
         Dim c As RoadCulverts = Session.Panel(Of RoadCulverts)()
         c.Roadselect.SelectedIndex = c.Roadselect.Items.Count - 1
         c.Coof.Text = "0.4"
@@ -215,7 +215,7 @@ Public Class WallsTests
                         GetType(RoadCulverts).GetMethod("Roadselect_Enter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {c.Roadselect, EventArgs.Empty})
                         c.Exitbutton.PerformClick()
                         Assert.Single(Session.Rows(".rod", "select distinct Station from RoadCulverts where RoadId = '" & road & "'"))
-                        Session.Execute(734)
+                        Session.Execute(ID_ROADS_CULVERTS)
                         c = Session.Panel(Of RoadCulverts)()
                         Assert.Equal("50", c.CulvertsList.get_TextMatrix(1, 1))
                         Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
