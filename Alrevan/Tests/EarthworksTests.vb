@@ -107,8 +107,8 @@ Public Class EarthworksTests
     ''' Planes Earthworks table (502/503) over z = 100 + x / 10 and a flat design at 101.
     ''' </summary>
     <Theory>
-    <InlineData(302, 502)>
-    <InlineData(402, 503)>
+    <InlineData(ID_TOPOGRAPHY_PLANES, ID_EARTHWORKS_TOPO_PLANES)>
+    <InlineData(ID_DESIGN_PLANES, ID_EARTHWORKS_DESIGN_PLANES)>
     Public Sub PlanesTableHoldsThePlanesCutFillAreaAndPerimeter(ByVal planes As Integer, ByVal earthworks As Integer)
         Session.Run(Sub()
                         Surfaces(101, {0, 0, 100}, {20, 0, 102}, {20, 20, 102}, {0, 20, 100})

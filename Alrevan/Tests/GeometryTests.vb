@@ -26,38 +26,38 @@ Public Class GeometryTests
     End Function
 
     <Theory>
-    <InlineData(1017, "0,0|90|100", "Point: X 100.000  Y 0.000")>
-    <InlineData(1010, "0,0|100,0", "Distance: 100.000")>
-    <InlineData(1009, "0,0|0,100|100,0", "Angle: 90.0000")>
-    <InlineData(1025, "0,0|90|100|10", "Point: X 100.000  Y -10.000")>
-    <InlineData(10311, "0,0|0,200|100|10", "Point: X 10.000  Y 100.000")>
-    <InlineData(1011, "0,0|70.7107|100,0|70.7107", "Right of A-B: X 50.000  Y -50.000")>
-    <InlineData(1012, "0,0|100,0||45|45", "Point: X 50.000  Y -50.000")>
-    <InlineData(1013, "0,100|100,0|0,-100|0|90|180", "Station: X 0.000  Y 0.000")>
-    <InlineData(1014, "-100,0|100,0|0,0|50", "Point 1: X 50.000  Y 0.000")>
-    <InlineData(1015, "0,0|100,100|0,100|100,0", "Point: X 50.000  Y 50.000")>
-    <InlineData(1016, "0,0|0,200|50", "Point: X 0.000  Y 50.000")>
-    <InlineData(1023, "10,20|5|-5", "Point: X 15.000  Y 15.000")>
-    <InlineData(1019, "0,0|100,0|30,-20", "Offset: 20.000")>
-    <InlineData(1021, "0,0|100,0|60", "Tangent length: 80.000")>
-    <InlineData(1003, "0,0|100,0|50", "Arc length: 157.080")>
-    <InlineData(1004, "0,100|100,0|0,-100", "Radius: 100.000")>
-    <InlineData(1002, "0,0|0,100|157.0796", "Point: X 100.000  Y 0.000")>
-    <InlineData(1005, "0,-100|0,0|100,0|50", "Center: X 50.000  Y -50.000")>
-    <InlineData(1006, "0,0|100,0|100", "Arc length: 104.720")>
-    <InlineData(1018, "0,0|0,100|90|100", "Point: X 100.000  Y 0.000")>
-    <InlineData(1020, "0,0|100,0|10", "From: X 0.000  Y -10.000")>
-    <InlineData(1024, "0,0|100,0|10|50,-100|50,100|10", "Point: X 60.000  Y -10.000")>
-    <InlineData(1026, "0,0|90|50,30|50", "Point 1: X 90.000  Y 0.000")>
+    <InlineData(ID_GEOMETRY_LOCATE_POINT_BY_AZIMUTH, "0,0|90|100", "Point: X 100.000  Y 0.000")>
+    <InlineData(ID_GEOMETRY_DISTANCE_AND_AZIMUTH, "0,0|100,0", "Distance: 100.000")>
+    <InlineData(ID_GEOMETRY_DISTANCE_AND_ANGLE, "0,0|0,100|100,0", "Angle: 90.0000")>
+    <InlineData(ID_GEOMETRY_DIST_OFFSET_AZIMUTH, "0,0|90|100|10", "Point: X 100.000  Y -10.000")>
+    <InlineData(ID_GEOMETRY_DIST_OFFS_2_POINTS, "0,0|0,200|100|10", "Point: X 10.000  Y 100.000")>
+    <InlineData(ID_GEOMETRY_INTERSECTION_2_DISTANCES, "0,0|70.7107|100,0|70.7107", "Right of A-B: X 50.000  Y -50.000")>
+    <InlineData(ID_GEOMETRY_INTERSECTION_2_ANGLES_DISTANCE, "0,0|100,0||45|45", "Point: X 50.000  Y -50.000")>
+    <InlineData(ID_GEOMETRY_INTERSECTION_3_ANGLES, "0,100|100,0|0,-100|0|90|180", "Station: X 0.000  Y 0.000")>
+    <InlineData(ID_GEOMETRY_INTERSECTION_LINE_ARC, "-100,0|100,0|0,0|50", "Point 1: X 50.000  Y 0.000")>
+    <InlineData(ID_GEOMETRY_INTERSECTION_LINE_LINE, "0,0|100,100|0,100|100,0", "Point: X 50.000  Y 50.000")>
+    <InlineData(ID_GEOMETRY_LOCATE_POINT_ON_LINE, "0,0|0,200|50", "Point: X 0.000  Y 50.000")>
+    <InlineData(ID_GEOMETRY_OFFSET_FROM_POINT, "10,20|5|-5", "Point: X 15.000  Y 15.000")>
+    <InlineData(ID_GEOMETRY_OFFSET_ON_LINE, "0,0|100,0|30,-20", "Offset: 20.000")>
+    <InlineData(ID_GEOMETRY_TANGENTS, "0,0|100,0|60", "Tangent length: 80.000")>
+    <InlineData(ID_GEOMETRY_ARC_2_POINTS, "0,0|100,0|50", "Arc length: 157.080")>
+    <InlineData(ID_GEOMETRY_ARC_3_POINTS, "0,100|100,0|0,-100", "Radius: 100.000")>
+    <InlineData(ID_GEOMETRY_ARC_CENTER_1_POINT, "0,0|0,100|157.0796", "Point: X 100.000  Y 0.000")>
+    <InlineData(ID_GEOMETRY_ARC_3_OUTSIDE_POINTS, "0,-100|0,0|100,0|50", "Center: X 50.000  Y -50.000")>
+    <InlineData(ID_GEOMETRY_ARC_SEGMENT, "0,0|100,0|100", "Arc length: 104.720")>
+    <InlineData(ID_GEOMETRY_LOCATE_POINT_BY_ANGLE, "0,0|0,100|90|100", "Point: X 100.000  Y 0.000")>
+    <InlineData(ID_GEOMETRY_PARALLEL_LINES, "0,0|100,0|10", "From: X 0.000  Y -10.000")>
+    <InlineData(ID_GEOMETRY_OFFSET_INTERSECTION, "0,0|100,0|10|50,-100|50,100|10", "Point: X 60.000  Y -10.000")>
+    <InlineData(ID_GEOMETRY_AZIMUTH_DIST_INTERSECTION, "0,0|90|50,30|50", "Point 1: X 90.000  Y 0.000")>
     Public Sub PanelGivesTheHandComputedResult(ByVal id As Integer, ByVal rows As String, ByVal expected As String)
         Session.Run(Sub() Assert.Contains(expected, Compute(id, rows).Result.Text))
     End Sub
 
     ''' <summary>The panels that read points named in the points list: a 100 m square P1 to P4.</summary>
     <Theory>
-    <InlineData(1001, "P1,P2,P3,P4", "Area: 10000.00")>
-    <InlineData(1007, "P1,P2,P3", "Total: 200.000")>
-    <InlineData(1027, "0,0|0,100|P2", "P2: 90.0000  100.000")>
+    <InlineData(ID_GEOMETRY_AREA, "P1,P2,P3,P4", "Area: 10000.00")>
+    <InlineData(ID_GEOMETRY_CONTINUOUS_DISTANCE, "P1,P2,P3", "Total: 200.000")>
+    <InlineData(ID_GEOMETRY_LADDER_TABLE, "0,0|0,100|P2", "P2: 90.0000  100.000")>
     Public Sub ListedPointsPanelGivesTheHandComputedResult(ByVal id As Integer, ByVal rows As String, ByVal expected As String)
         Session.Run(Sub()
                         TopoTests.TopoPoints({0, 0, 100}, {100, 0, 100}, {100, 100, 100}, {0, 100, 100})
