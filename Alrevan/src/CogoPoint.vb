@@ -60,7 +60,7 @@ Friend Class CogoPoint
     End Function
 
     Private Sub PName_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles PName.KeyPress
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             If Not Lookup(CogoPanel.PointsList(ParentForm)) Then PX.Focus()
         End If

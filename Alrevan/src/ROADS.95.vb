@@ -24,7 +24,7 @@ Partial Module ROADS
 
     ''' <summary>True while the Escape key is down (the user cancels a pick or prompt).</summary>
     Public Function EscPress() As Boolean
-        Return GetAsyncKeyState(27) < 0
+        Return GetAsyncKeyState(Keys.Escape) < 0
     End Function
 
     ''' <summary>

@@ -60,7 +60,7 @@ Public Module RoadCenterLine2
         Dim a As RoadCenterLine.Align = RoadCenterLine.Build(X, Y, clo, r, clo2, nIP)
         For i As Integer = 2 To nIP - 1
             If a.Overlap(i) > 0 Then
-                If MsgBox(convertstring("Road name", par.lang) & " : " & roadName & "  " & ip(i) & " " & convertstring("Cloto. in - Cloto. out overlap", par.lang) & Chr(13) &
+                If MsgBox(convertstring("Road name", par.lang) & " : " & roadName & "  " & ip(i) & " " & convertstring("Cloto. in - Cloto. out overlap", par.lang) & vbCr &
                           convertstring("Press OK to continue or Cancel to Abort", par.lang), MsgBoxStyle.OkCancel, "Warning!") = MsgBoxResult.Cancel Then Return 3
             End If
         Next
