@@ -12,13 +12,13 @@ Module LayersControlGlobals
     Public Layerscontrol As LayerscontrolA
 
     ' 1 when the layer slot holds a layer of the layers panel (slots 60 to 70 are symbol layers).
-    Public layerson(3000) As Short
+    Public layerson(MaxLayersNum) As Short
 
     ' Layer names, their names before editing, and their text styles, 1-based, as the settings
     ' dialog edits them.
-    Public layersnames(3000) As String
-    Public Oldlayersnames(3000) As String
-    Public LayersStyles(3000) As String
+    Public layersnames(MaxLayersNum) As String
+    Public Oldlayersnames(MaxLayersNum) As String
+    Public LayersStyles(MaxLayersNum) As String
 
     ' The layers of the pipelines section drawing (Id = 2 rows of the Layers table), and the
     ' CAD names they had in older projects, in the same order.
