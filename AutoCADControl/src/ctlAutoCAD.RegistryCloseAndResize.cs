@@ -7,7 +7,7 @@ using System.Windows.Forms;
 namespace AutoCADControl
 {
     /// <summary>
-    /// Named by the main program's Imports (ew.7.vb); it uses none of its members.
+    /// Named by the main program's Imports (ew.NewAndOpenSubs.vb); it uses none of its members.
     /// </summary>
     public static class CtlAutoCadProgress { }
 
