@@ -1194,8 +1194,10 @@ L1:
         Me.Close()
 
         Cursor.Current = Cursors.Default
-        ' Resume runs the failing statement again after the cleanup above, including Me.Close.
-        Resume
+        ' Error 55 runs the failing statement again once its files are closed. Any other error is
+        ' shown after the cleanup above, and the run ends.
+        If Err.Number = 55 Then Resume
+        MsgBox(Err.Description)
 
     End Sub
 
