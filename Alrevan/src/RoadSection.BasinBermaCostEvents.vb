@@ -724,7 +724,7 @@ L0:
 
     Private Sub CostT_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles CostT.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        Dim Sender1 As Object
+        Dim Sender1 As Object = Structure_Renamed
         Select Case ROADS.SenderOfCross
             Case 1
                 With Sender1
