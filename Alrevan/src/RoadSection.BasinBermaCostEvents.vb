@@ -651,7 +651,7 @@ L0:
     End Sub
 
     Private Sub CostT_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CostT.SelectedIndexChanged
-        Dim Sender1 As Object
+        Dim Sender1 As Object = Structure_Renamed
 
         On Error GoTo L0
 
