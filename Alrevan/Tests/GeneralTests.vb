@@ -110,4 +110,41 @@ Public Class GeneralTests
                         Assert.Equal(points, String.Join(" ", Tpontslist.Skip(2).Select(Function(p) Val(p.x) & "," & Val(p.y))))
                     End Sub)
     End Sub
+
+    ''' <summary>More than 15000 filtered topography points turn the topography point labels off (names, elevations); the design ones stay.</summary>
+    <Fact>
+    Public Sub FilteringMoreThan15000PointsTurnsTheTopographyLabelsOff()
+        Session.Run(Sub()
+                        Dim p, saved As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(saved)
+                        p = saved
+                        p.tpn = 1 : p.tpe = 1 : p.dpn = 1
+                        GlobalParams.generalParam.writeparameters(p)
+                        ' The filter counts its points across runs; the count is put back after.
+                        Dim total As Reflection.FieldInfo = GetType(GeneralFiltering).GetField("TotalPoints", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+                        Dim before As Object = total.GetValue(Nothing)
+                        acadapp.ActiveDocument.Layers.Add("MANY")
+                        Dim pl As Object = acadapp.ActiveDocument.ModelSpace.AddLightWeightPolyline(Enumerable.Range(0, 30002).Select(Function(i) CDbl(i)).ToArray())
+                        pl.Layer = "MANY"
+                        Try
+                            Session.Execute(ID_GENERAL_FILTERING)
+                            Dim f As EditFiltA = Session.Panel(Of EditFiltA)()
+                            f.Optionsbutton.PerformClick()
+                            Dim o As EditFiltOptionsA = Session.Panel(Of EditFiltOptionsA)()
+                            o.chk_ReducePolyPoints.Checked = False
+                            o.okbutton.PerformClick()
+                            f.LayesList.SetSelected(f.LayesList.Items.IndexOf("MANY"), True)
+                            f.type1.SetSelected(3, True)
+                            f.Op1.Checked = True
+                            f.Allbutton.PerformClick()
+                            GlobalParams.generalParam.readparameters(p)
+                            Assert.Equal({0, 0, 1}, {CInt(p.tpn), CInt(p.tpe), CInt(p.dpn)})
+                        Finally
+                            pl.Delete()
+                            TopoTests.TopoPoints({0, 0, 100})
+                            total.SetValue(Nothing, before)
+                            GlobalParams.generalParam.writeparameters(saved)
+                        End Try
+                    End Sub)
+    End Sub
 End Class

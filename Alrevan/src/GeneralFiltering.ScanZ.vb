@@ -312,9 +312,10 @@ error_Renamed:
             Case 1
             Case Else
                 ' Parameters are read before writing so only one group is zeroed. The T fields are
-                ' zeroed when current.value is True, and the D fields when it is False.
+                ' zeroed when the filter's Topography option is checked, and the D fields when not.
                 GlobalParams.generalParam.readparameters(params)
-                Select Case current.value
+                current = EditFilt.Op1
+                Select Case current.Checked
                     Case True
                         params.tpn = 0
                         params.tpe = 0
