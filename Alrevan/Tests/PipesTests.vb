@@ -274,6 +274,20 @@ Public Class PipesTests
                         Dim rows() As String = File.ReadAllLines(Session.ProjectFile(".erp"))
                         Assert.Equal("  PVC pipes", rows(1))
                         Assert.Equal({"|1      |200.00           |120.00      |", "|2      |300.00           |50.00       |"}, rows.Where(Function(l) l.StartsWith("|1 ") Or l.StartsWith("|2 ")))
+                        ' In Hebrew the report reads its own template, Lpipe-heb.prt, which is not there: the report ends, and no report is shown.
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        Dim lang As Short = p.lang
+                        p.lang = 1
+                        GlobalParams.generalParam.writeparameters(p)
+                        Try
+                            File.Delete(Session.ProjectFile(".erp"))
+                            r.Reportbutton.PerformClick()
+                            Assert.Equal("", r.txtReport.Text)
+                        Finally
+                            p.lang = lang
+                            GlobalParams.generalParam.writeparameters(p)
+                        End Try
                     End Sub)
     End Sub
     <Fact>

@@ -219,8 +219,8 @@ Module Reports
         Exit Sub
 ERR1:
         n2 = 0
-        ' Resume reruns the statement that raised the error.
-        Resume
+        ' Any error, such as a missing or short template, closes the open file and ends the report.
+        FileClose(3)
     End Sub
 
     Sub Pquantities(ByRef depth() As Single, ByRef num As Short, ByRef pID() As String, ByRef sel As Short)
