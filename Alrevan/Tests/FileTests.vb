@@ -171,6 +171,24 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ResetOfTheDefaultProjectErasesItsFilesAndCopiesThePrototype()
+        Session.Run(Sub()
+                        Dim saved As String = project
+                        Try
+                            project = Path.Combine(AppPath, "reset" & Guid.NewGuid().ToString("N").Substring(0, 6))
+                            File.WriteAllText(project & ".cl", "1 0 0 0")
+                            File.WriteAllText(project & ".tco", "")
+                            resetNONAMEMain()
+                            Assert.False(File.Exists(project & ".cl"))
+                            Assert.False(File.Exists(project & ".tco"))
+                            Assert.Equal(File.ReadAllBytes(Path.Combine(AppPath, "prototype.rod")), File.ReadAllBytes(project & ".rod"))
+                        Finally
+                            project = saved
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AddToZipPacksTheProjectThatExtractFromZipOpens()
         Session.Run(Sub()
                         Dim name As String = NewProject()

@@ -365,7 +365,6 @@ Err_Renamed:
 Err_Renamed:
     End Sub
     Public Sub resetNONAMEMain()
-        Dim LIST_A3 As Object
         Dim i As Short
         On Error GoTo err1
         LoggerDefs.g_AppLogger.Log("resetNONAMEMain", 1)
@@ -383,8 +382,8 @@ Err_Renamed:
                 ROADS.ws = Nothing
             End If
         End If
-        For i = 0 To LIST_A3.ListCount - 1 'Erase Cross section
-            Kill(project + "." + LIST_A3.list(i))
+        For i = 0 To ew.fileslist.Items.Count - 1 'Erase Cross section
+            Kill(project + "." + ew.fileslist.Items.Item(i))
         Next i
         Kill(project + "_ver*.dwg")
         Kill(project + ".rpt")
