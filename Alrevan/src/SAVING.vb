@@ -189,7 +189,7 @@ SaveError:
 
     Public Sub saveCL()
         'Salva coordinate per assegnare coordinate agli hotspot
-        Dim mycontrol, i As Object
+        Dim i As Object
         On Error GoTo SaveClerror
         If dosntload("definecl") = False Then
             FileClose(2)
@@ -203,7 +203,7 @@ SaveError:
                 FileOpen(4, project & ".pas", OpenMode.Output)
                 FileClose(4)
             End If
-            PrintLine(2, mycontrol("Coorlist").ListCount)
+            PrintLine(2, last_ip)
             For i = 1 To last_ip
                 PrintLine(2, ip_s(i).CoorName)
                 PrintLine(2, ip_s(i).Coorx)
@@ -221,7 +221,7 @@ SaveClerror:
         ' Error 9 is subscript out of range. The array is grown and Resume runs the failing
         ' statement again.
         If Err.Number = 9 Then
-            ReDim Preserve ip_s(mycontrol("Coorlist").ListCount + 100)
+            ReDim Preserve ip_s(last_ip + 100)
             Resume
         End If
         FileClose(2, 3)
