@@ -371,6 +371,32 @@ Public Class SectionsTests
                         Assert.Equal({"0 5.00 100.000 46", "50 5.00 101.000 46"}, Session.Rows(".rod", "select st, offset, elevation, indexput from " & Globalvalue & "structure1 order by st, indexput").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>
+    ''' Extracting only the 3rd and 4th sections (100, 150) of a road whose sections exist keeps every section once:
+    ''' the names table holds each station once, and the beside row of the chosen 150 stays.
+    ''' </summary>
+    <Fact>
+    Public Sub ExtractFromTheThirdSectionOnKeepsEachSectionOnce()
+        Session.Run(Sub()
+                        Sections("150", False)
+                        Session.Sql(".rod", "insert into " & Globalvalue & "beside (st, distcl) values ('150', '2')")
+                        Session.Execute(ID_ROADS_EXTRACT)
+                        Dim s As RoadSection = Global.Alrevan.My.MyProject.Forms.RoadSection
+                        s.Roadselect1.SelectedIndex = s.Roadselect1.Items.Count - 1
+                        s.TpStruc.set_TextMatrix(46, 1, "4") : s.TpStruc.set_TextMatrix(46, 8, "EDGE")
+                        s.Okbutton1.PerformClick()
+                        Session.Answer("Select sections to change", Sub(f)
+                                                                        Dim d As RoadSend = CType(f, RoadSend)
+                                                                        d.SectList.SetItemChecked(2, True) : d.SectList.SetItemChecked(3, True)
+                                                                        Session.Press(f, d.okbutton)
+                                                                    End Sub)
+                        Session.Answer("Warning!", Sub(f) Session.Press(f, CType(f, RoadDia).okbutton))
+                        Session.Answer(" Layout", Sub(f) Session.Press(f, CType(f, RoadLayout_frm).Exitbutton))
+                        Session.Click(s.ToolStrip3.Items("Extractb"))
+                        Assert.Equal({"0", "50", "100", "150"}, Session.Rows(".rod", "select st from " & Globalvalue & "names order by indexput").Select(Function(r) r(0)))
+                        Assert.Equal({"2"}, Session.Rows(".rod", "select distcl from " & Globalvalue & "beside where st = '150'").Select(Function(r) r(0)))
+                    End Sub)
+    End Sub
     ''' <summary>A typical section (offset 5, dH -0.1) saved as a template (Saveb), changed to offset 7 and opened again (openb) is stored at 5 anew; EraseAll empties the typicals.</summary>
     <Fact>
     Public Sub TypicalSavedAsTemplateComesBackAndEraseAllEmptiesTheTypicals()

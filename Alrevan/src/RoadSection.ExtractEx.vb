@@ -850,18 +850,20 @@ Partial Friend Class RoadSection
 		L0 = 0
 		ExtractMain(EntExc, ExBy, Right, Left, indD, flagexall)
 		ReDim ROWS8(indD)
-		For hh = StartIdx To indD
+		' Right, Names1, Rhome and Lhome all count the chosen sections from 1, as in a full
+		' extraction. StartIdx only offsets the INDEXPUT renumbering below.
+		For hh = 0 To indD
 			ROWS8(hh) = Right(hh).Station
 		Next
 		ReDim Names1(indD)
-		For hh = StartIdx To indD
+		For hh = 0 To indD
 			Names1(hh) = Right(hh).Name
 		Next
 		Rows8c = ROWS8.Clone()
 		' Compares the station and name lists kept before extraction with the new names. It splits
 		' them into new, kept, updated and deleted sections, and StDel receives the deleted
 		' stations.
-		arrangearraysnames(Rhome, Names1, NamesNew, NamesKeep, NamesUpd, NDel, NNew, NUpd, Lhome, StDel, StartIdx)
+		arrangearraysnames(Rhome, Names1, NamesNew, NamesKeep, NamesUpd, NDel, NNew, NUpd, Lhome, StDel, 0)
 		arrangearrays1byname(NamesNew, Right, RightNew, Left, LeftNew)
 		arrangearrays1byname(NamesUpd, Right, RightUpd, Left, LeftUpd)
 
