@@ -876,7 +876,7 @@ Partial Friend Class RoadSection
 		SqlSide = "delete * from  " & Trim(Globalvalue & "sideslope") & " where val(st) in ("
 		SqlLand = "delete * from  " & Trim(Globalvalue & "Land") & " where val(st) in ("
 		SqlBeside = "delete * from  " & Trim(Globalvalue & "beside") & " where val(st) in ("
-		SqlUtil = "delete * from  " & Trim(Globalvalue & "Utilities") & " val(st) in ("
+		SqlUtil = "delete * from  " & Trim(Globalvalue & "Utilities") & " where val(st) in ("
 		SqlNames = "delete * from  " & g & " where val(st) in ("
 		' Runs only when sections were removed, so a statement with an empty IN list is never
 		' executed.
@@ -890,13 +890,14 @@ Partial Friend Class RoadSection
 				SqlBeside = SqlBeside & "'" & CStr(StDel(jj)) & "',"
 				SqlUtil = SqlUtil & "'" & CStr(StDel(jj)) & "',"
 			Next
-			SqlNames = SqlNames & ")"
-			SqlDitchR = SqlDitchR & ")"
-			SqlDitchL = SqlDitchL & ")"
-			SqlBerma = SqlBerma & ")"
-			SqlLand = SqlLand & ")"
-			SqlBeside = SqlBeside & ")"
-			SqlUtil = SqlUtil & ")"
+			' The comma after the last station is dropped: stations 20 and 40 give "in ('20','40')".
+			SqlNames = Mid(SqlNames, 1, Len(SqlNames) - 1) & ")"
+			SqlDitchR = Mid(SqlDitchR, 1, Len(SqlDitchR) - 1) & ")"
+			SqlDitchL = Mid(SqlDitchL, 1, Len(SqlDitchL) - 1) & ")"
+			SqlBerma = Mid(SqlBerma, 1, Len(SqlBerma) - 1) & ")"
+			SqlLand = Mid(SqlLand, 1, Len(SqlLand) - 1) & ")"
+			SqlBeside = Mid(SqlBeside, 1, Len(SqlBeside) - 1) & ")"
+			SqlUtil = Mid(SqlUtil, 1, Len(SqlUtil) - 1) & ")"
 			db.Execute(SqlNames)
 			db.Execute(SqlDitchR)
 			db.Execute(SqlDitchL)
