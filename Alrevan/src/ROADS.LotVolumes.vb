@@ -506,6 +506,10 @@ errhandler:
                     Rs = db.OpenRecordset("select distinct road from roadslist")
                     Dim i As Short
                     If Rs.RecordCount > 0 Then
+                        ' DAO counts only the rows visited so far: MoveLast makes RecordCount the
+                        ' full total before it bounds the loop, and MoveFirst returns to the start.
+                        Rs.MoveLast()
+                        Rs.MoveFirst()
                         fiRest = Rs.Fields("road").Value
                         For i = 0 To Rs.RecordCount - 1
                             fiRest = Rs.Fields("road").Value
@@ -524,6 +528,8 @@ errhandler:
                     db = ws.OpenDatabase(trueProjectPath + ".pip")
                     Rs = db.OpenRecordset("select distinct pipes_id from pipes_list")
                     If Rs.RecordCount > 0 Then
+                        Rs.MoveLast()
+                        Rs.MoveFirst()
                         fiRest = Rs.Fields("pipes_id").Value
                         For i = 0 To Rs.RecordCount - 1
                             fiRest = Rs.Fields("pipes_id").Value
