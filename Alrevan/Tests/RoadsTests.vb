@@ -317,4 +317,16 @@ Public Class RoadsTests
                         Assert.Equal({"1", "0.00", "0.00", "366.00", "1590.00"}, row)
                     End Sub)
     End Sub
+
+    ''' <summary>The border of a road with no sections yet is read (no points), and the current road stays the one chosen.</summary>
+    <Fact>
+    Public Sub RouteBorderKeepsTheCurrentRoad()
+        Session.Run(Sub()
+                        Dim road() As String = NewRoad()
+                        ROADS.Globalvalue = road(0)
+                        Dim border() As Double
+                        Assert.True(ROADS.GetRouteBorder(border, road(0)))
+                        Assert.Equal(road(0), ROADS.Globalvalue)
+                    End Sub)
+    End Sub
 End Class

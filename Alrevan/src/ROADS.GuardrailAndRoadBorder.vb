@@ -255,6 +255,8 @@ Err_:
         Dim l As Short
 
 
+        ' The current road is kept here and set back before a successful return.
+        TempDesc = Globalvalue
         CreateBasicRoadModel(RoadTag)
         CLFILENAME = AppPath & "\CLview.cor"
         ReDim RBorder(100)
