@@ -160,6 +160,18 @@ Public Class RoadsTests
                     End Sub)
     End Sub
 
+    ''' <summary>The arc of a radius from a line's end is not drawn, and the reason is said, for no radius or for a side point on the line itself.</summary>
+    <Theory>
+    <InlineData("25,0|80,60|0", "No radius or no selected arc")>
+    <InlineData("25,0|80,0|40", "Can't create requested segment")>
+    Public Sub LineEdgeRadiusFitTellsWhyNoArcFits(ByVal answers As String, ByVal message As String)
+        Session.Run(Sub()
+                        Dim n As Integer = Session.Unanswered.Count
+                        Assert.Equal("", Tool(ID_ROADS_SEGMENTS_LINEEDGE_RADUIS_FITARC, "L 0 0 50 0", answers))
+                        Assert.Equal({AppVerName & ": " & message}, Session.Unanswered.Skip(n))
+                    End Sub)
+    End Sub
+
     ''' <summary>Grades +5% and -5% meeting at 200 with no curve: from 100 an eye 1.05 high sees an object 1.3 high 114 m ahead.</summary>
     <Fact>
     Public Sub VisibilityGivesTheSightDistanceOverACrest()

@@ -755,9 +755,7 @@ Partial Module ROADS
                     Exit Function
                 End If
 
-                ' No Ret_code is passed to this builder, so Ret_code keeps its initial 0 and
-                ' the next test always takes the import branch.
-                LineEdge_Radius_FitArc(ObjLine1, (CDbl(cloto)), Dline, en, el)
+                LineEdge_Radius_FitArc(Ret_code, ObjLine1, (CDbl(cloto)), Dline, en, el)
                 If Ret_code = errors Then
 
                     If language = 2 Then ConvertFileCommatoPeriod(AppPath & "\PART_CL.DXF")

@@ -376,9 +376,7 @@ Partial Module ROADS
 				VVV = MODULE11.icadDoc.Utility.GetPoint
 				PtX = VVV(0) : PtY = VVV(1)
 				If EscPress() Then Exit Function
-				' Res is not passed to this builder, so the check below sees whatever Res already
-				' holds, which here is 0.
-				RoadCenterLine.LineEdge_Radius_FitArc(LineA, Rd, scal, PtX, PtY)
+				RoadCenterLine.LineEdge_Radius_FitArc(Res, LineA, Rd, scal, PtX, PtY)
 				If Res = OkCode Then
 					Answ = AppPath + "\PART_CL.DXF"
 					If MODULE11.BricscadVersion Then

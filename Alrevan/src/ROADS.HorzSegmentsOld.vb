@@ -403,7 +403,7 @@ Partial Module ROADS
 
                 srado = acadapp.ActiveDocument.Utility.getstring(False, "Enter radius: ") : If EscPress() Then Exit Function
                 ' The radius arrives as Single and is widened to Double for this call.
-                RoadCenterLine.LineEdge_Radius_FitArc(l1, CDbl(srado), scala, v1, v2)
+                RoadCenterLine.LineEdge_Radius_FitArc(Inters, l1, CDbl(srado), scala, v1, v2)
                 ' This mode keeps the picked line and deletes nothing. It only imports the result.
                 If Inters = noError Then
                     '---- CONVERT CSV NUMBER FORMAT TO PERIOD----------

@@ -813,15 +813,19 @@ Partial Public Module RoadCenterLine
     End Sub
 
     ''' <summary>An arc of radius R leaving the end of the line nearer the side point, turning toward it and ending abreast of it.</summary>
-    Public Sub LineEdge_Radius_FitArc(ByRef l1 As RoadEXTRAC.Rline, ByVal R As Double, ByVal Dline As Single, ByVal sx As Double, ByVal sy As Double)
+    Public Sub LineEdge_Radius_FitArc(ByRef Ret As Object, ByRef l1 As RoadEXTRAC.Rline, ByVal R As Double, ByVal Dline As Single, ByVal sx As Double, ByVal sy As Double)
         OutBegin(Dline)
-        If l1.num < 2 Or R <= 0 Then Exit Sub
+        Ret = 2
+        If l1.num < 2 Then Exit Sub
+        Ret = 3
+        If R <= 0 Then Exit Sub
         Dim g As Leg = MakeLeg(l1, sx, sy)
         Dim s As Integer = Math.Sign(g.ry * (sx - g.Ex) - g.rx * (sy - g.Ey))
+        Ret = 1
         If s = 0 Then Exit Sub
         Dim cx As Double = g.Ex + s * R * g.ry, cy As Double = g.Ey - s * R * g.rx, a As Double = Ang(sx - cx, sy - cy)
         OutArc(cx, cy, g.Ex, g.Ey, cx + R * Math.Cos(a), cy + R * Math.Sin(a), s)
-        OutSave()
+        Ret = OutSave()
     End Sub
 
     ''' <summary>An arc leaving the end of the first line along it and tangent to the second line, which it meets.</summary>
