@@ -60,6 +60,10 @@ Partial Module ROADS
         End If
         ' The current grid row is saved here and restored after the full rebuild.
         br2 = My.Forms.RoadSection.SectionsList.row
+        ' With the block box ticked, only the selected rows m to k are erased and rebuilt.
+        d = My.Forms.RoadSection.block.Checked
+        m = My.Forms.RoadSection.SectionsList.row
+        k = My.Forms.RoadSection.SectionsList.RowSel
         Dim RF As New RoadWich
         RF.Which.BringToFront()
         RF.Which.SelectedIndex = 1
