@@ -341,4 +341,27 @@ Public Class RoadsTests
                         Assert.Equal(road(0), ROADS.Globalvalue)
                     End Sub)
     End Sub
+
+    ''' <summary>Get design all with the block box ticked rebuilds the selected section only: station 50 takes the design surface's 101 across again, station 0 keeps what it had.</summary>
+    <Fact>
+    Public Sub GetDesignAllWithBlockRebuildsOnlyTheSelectedSections()
+        Session.Run(Sub()
+                        Dim s As RoadSection = SectionsTests.DesignedSections()
+                        Dim levels As Func(Of String, String()) = Function(st) Session.Rows(".rod", "select elevation from " & ROADS.Globalvalue & "basin1 where st = '" & st & "' order by indexput").Select(Function(r) r(0)).ToArray()
+                        Dim kept() As String = levels("0").Select(Function(l) "99.000").ToArray()
+                        Session.Sql(".rod", "update " & ROADS.Globalvalue & "basin1 set elevation = '99.000' where st in ('0', '50')")
+                        s.block.Checked = True
+                        s.SectionsList.row = 2 : s.SectionsList.RowSel = 2
+                        Session.Answer("Select table", Sub(f)
+                                                           Dim w As RoadWich = CType(f, RoadWich)
+                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
+                                                           Session.Press(f, w.okbutton)
+                                                       End Sub)
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        s.block.Checked = False
+                        Assert.Equal({"101.000", "101.000", "101.000"}, levels("50"))
+                        Assert.Equal(kept, levels("0"))
+                    End Sub)
+    End Sub
 End Class

@@ -106,8 +106,8 @@ Partial Module ROADS
                 My.Forms.RoadSection.SectionsList.row = m
                 ' The last grid row is never cleared or rebuilt.
                 If m <> My.Forms.RoadSection.SectionsList.Rows - 1 Then
-                    db.Execute("delete * from  " & az & " where CDBL(st)='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
-                    db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
+                    db.Execute("delete * from  " & az & " where CDBL(st)='" & PortVal(My.Forms.RoadSection.SectionsList.Text) & "'")
+                    db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList.Text) & "'")
                     Call ClearSidesRow(W19, My.Forms.RoadSection.SectionsList.row)
                 End If
             ElseIf m < k Then
@@ -117,7 +117,7 @@ Partial Module ROADS
                     My.Forms.RoadSection.SectionsList.col = 2
                     If l <> My.Forms.RoadSection.SectionsList.Rows - 1 Then
                         db.Execute("delete * from  " & az & " where CDBL(st)='" & PortVal(My.Forms.RoadSection.SectionsList.Text) & "' ")
-                        db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
+                        db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList.Text) & "'")
                         Call ClearSidesRow(W19, My.Forms.RoadSection.SectionsList.row)
                     End If
                 Next l
@@ -127,9 +127,9 @@ Partial Module ROADS
                     My.Forms.RoadSection.SectionsList.row = l
                     If l <> My.Forms.RoadSection.SectionsList.Rows - 1 Then
                         My.Forms.RoadSection.SectionsList.col = 2
-                        db.Execute("delete * from  " & az & " where CDBL(st)='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
+                        db.Execute("delete * from  " & az & " where CDBL(st)='" & PortVal(My.Forms.RoadSection.SectionsList.Text) & "'")
                         Call ClearSidesRow(W19, My.Forms.RoadSection.SectionsList.row)
-                        db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList) & "'")
+                        db.Execute("update " & Globalvalue & "names set updatesect =" & dd & " where st='" & PortVal(My.Forms.RoadSection.SectionsList.Text) & "'")
                     End If
                 Next l
             End If
