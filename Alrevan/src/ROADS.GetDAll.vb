@@ -144,6 +144,11 @@ Partial Module ROADS
                 fp = 0
                 ge = 0
                 Call ReadFromFiles(bi, bj, bk, bp, bq, br, i, h, fp, ge)
+                ' The centre-line profile that Throw5 checks each point against, read as for the
+                ' full rebuild; cx and gr must start at zero.
+                cx = 0
+                gr = 0
+                Call RoadLongt.GetLongData(t, u, o, v, s, y, cx, w, x, z, j, i, h, gr)
                 ' Rows already deleted above stay deleted when this exit is taken.
                 If EXIT5 = True Then Exit Sub
 
