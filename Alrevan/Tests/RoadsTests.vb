@@ -352,24 +352,12 @@ Public Class RoadsTests
                         Session.Sql(".rod", "update " & ROADS.Globalvalue & "basin1 set elevation = '99.000' where st in ('0', '50')")
                         s.block.Checked = True
                         s.SectionsList.row = 2 : s.SectionsList.RowSel = 2
-                        Session.Answer("Select table", Sub(f)
-                                                           Dim w As RoadWich = CType(f, RoadWich)
-                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
-                                                           Session.Press(f, w.okbutton)
-                                                       End Sub)
-                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        SectionsTests.GetDesignAll(s)
                         Assert.Equal({"101.000", "101.000", "101.000"}, levels("50"))
                         Assert.Equal(kept, levels("0"))
                         ' Again with a 50 m tolerance from the centre-line profile (the Options' min/max): 101 is within it.
                         Session.Sql(".rod", "update roadslist set RELATE = 50 where road = '" & ROADS.Globalvalue & "'")
-                        Session.Answer("Select table", Sub(f)
-                                                           Dim w As RoadWich = CType(f, RoadWich)
-                                                           w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
-                                                           Session.Press(f, w.okbutton)
-                                                       End Sub)
-                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
-                        Session.Click(s.Toolbar6.Items("GetDall"))
+                        SectionsTests.GetDesignAll(s)
                         s.block.Checked = False
                         Assert.Equal({"101.000", "101.000", "101.000"}, levels("50"))
                     End Sub)

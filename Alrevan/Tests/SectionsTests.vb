@@ -6,6 +6,12 @@ Public Class SectionsTests
     ''' <summary>The sections of Sections("50", True) with the design surface taken across each (Designed G.L., Get design all).</summary>
     Friend Shared Function DesignedSections() As RoadSection
         Dim s As RoadSection = Sections("50", True)
+        GetDesignAll(s)
+        Return s
+    End Function
+
+    ''' <summary>Get design all on the sections shown, from the Designed G.L. table.</summary>
+    Friend Shared Sub GetDesignAll(ByVal s As RoadSection)
         Session.Answer("Select table", Sub(f)
                                            Dim w As RoadWich = CType(f, RoadWich)
                                            w.Which.SelectedIndex = w.Which.Items.IndexOf("Designed G.L.")
@@ -13,8 +19,7 @@ Public Class SectionsTests
                                        End Sub)
         Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
         Session.Click(s.Toolbar6.Items("GetDall"))
-        Return s
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The profile of ProfileTests.Profile (with a flat design surface at 101 when asked), its cross
