@@ -41,6 +41,24 @@ Public Class SharedRulesTests
         Assert.Equal(10.0, x(t3(1)))
     End Sub
 
+    ''' <summary>A cross is two lines: the drawing's lines and sequence keep both, one after the other.</summary>
+    <Fact>
+    Public Sub CrossKeepsBothOfItsLines()
+        Session.Run(Sub()
+                        Dim extents As DXFINVB.LogRECT = MODULE11.EXTENTS_MAX
+                        Try
+                            nDXFINVB.ninitDB(1)
+                            current.current_cross(10, 20, 3)
+                            Assert.Equal(2, nDXFINVB.nSeqID)
+                            Assert.Equal({1, 2}, {nDXFINVB.nSequence(1).EntityID, nDXFINVB.nSequence(2).EntityID})
+                            Assert.Equal({10.0F, 10.0F}, {nDXFINVB.nlines(1).EndPts.left_Renamed, nDXFINVB.nlines(1).EndPts.right_Renamed})
+                            Assert.Equal({20.0F, 20.0F}, {nDXFINVB.nlines(2).EndPts.Top, nDXFINVB.nlines(2).EndPts.bottom})
+                        Finally
+                            MODULE11.EXTENTS_MAX = extents
+                        End Try
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub NumbersAreTextWithAPointInAnyCulture()
         Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture

@@ -10,7 +10,7 @@ Module current
         ' ErrorCode tells the handler which array overflowed: it stays nonzero while Lines is
         ' written and is cleared before Sequence is touched.
         Dim ErrorCode As Object = 1
-        I += 1
+        nLineCount += 1 : I = nLineCount
         nlines(I).EndPts.left_Renamed = left_Renamed
         nlines(I).EndPts.Top = bottom
         nlines(I).EndPts.right_Renamed = right_Renamed
@@ -19,7 +19,7 @@ Module current
         nlines(I).EntityColor = colour
         nlines(I).Linetype = 0
         ErrorCode = 0
-        COUNT += 1
+        nSeqID += 1 : COUNT = nSeqID
         nSequence(COUNT).EntityType = LineType
         nSequence(COUNT).EntityID = I
         expandextents(left_Renamed, bottom)
