@@ -232,6 +232,18 @@ Public Class RoadsTests
                     End Sub)
     End Sub
 
+    ''' <summary>Roads › Junctions opens the junctions pane, which lists the project's roads.</summary>
+    <Fact>
+    Public Sub JunctionsOpensThePaneOfTheRoadsJunctions()
+        Session.Run(Sub()
+                        Dim road() As String = NewRoad()
+                        Session.Execute(ID_ROADS_JUNCTIONS)
+                        Dim j As JunctionsList = Session.Panel(Of JunctionsList)()
+                        Assert.NotNull(j)
+                        Assert.Contains(road(1), j.Roadselect.Items.Cast(Of String))
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub RotateBySingleLineTurnsThePickedBlocksAlongIt()
         Session.Run(Sub()

@@ -186,8 +186,8 @@ CatchZero:
         delete_all()
         Dim igen As GeneralParameters.Parameters
         generalParam.readparameters(igen)
-        Dim ijn
-        GlobalPanesHandle = ijn.hwnd
+        Dim ijn As JunctionsList = JunctionsList
+        GlobalPanesHandle = ijn.Handle.ToInt32
         PanesRight = DockingPaneManager.CreatePane(3, panesRightWidth, 170, DockingDirection.DockRightOf, Nothing)
         PanesRight.Title = convertstring("Junctions", igen.Lang)
         PanesRight.Options = PaneOptions.PaneNoHideable
