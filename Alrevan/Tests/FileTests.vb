@@ -266,6 +266,16 @@ Public Class FileTests
                     End Sub)
     End Sub
 
+    ''' <summary>Collaborate (the popup of the IFC and LandXML exports) is not Restore: it asks for no archive.</summary>
+    <Fact>
+    Public Sub CollaborateAsksForNoArchiveToRestore()
+        Session.Run(Sub()
+                        Dim n As Integer = Session.Unanswered.Count
+                        Session.Execute(ID_File_COLLABORATE)
+                        Assert.Empty(Session.Unanswered.Skip(n))
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
         Session.Run(Sub()

@@ -747,7 +747,7 @@ Partial Module MODULE11
     Public Const ID_FILE_EXTRACT_FROM_ZIP As Short = 108
     Public Const ID_FILE_CONFIGURATION As Short = 113
     Public Const ID_LAYERSSETTINGS As Short = 114
-    Public Const ID_FILE_RESTORE As Short = 134
+    Public Const ID_FILE_RESTORE As Short = 137
     ''' <summary>
     ''' The recent-file entries use 1 to 4, below every other command id here, so no other command
     ''' may take those four values.

@@ -55,7 +55,7 @@ Partial Friend Class ew
                 mnuFile_Extract_From_Zip()
 
 
-            Case 134
+            Case 137
                 mnuFile_Restore()
 
 
