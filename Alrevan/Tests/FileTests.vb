@@ -276,6 +276,16 @@ Public Class FileTests
                     End Sub)
     End Sub
 
+    ''' <summary>File › Import asks for the LandXML file (the dialog left unanswered, nothing more happens).</summary>
+    <Fact>
+    Public Sub ImportAsksForTheLandXmlFile()
+        Session.Run(Sub()
+                        Dim n As Integer = Session.Unanswered.Count
+                        Session.Execute(ID_FILE_IMPORT)
+                        Assert.Equal({"Import from LandXML"}, Session.Unanswered.Skip(n))
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
         Session.Run(Sub()

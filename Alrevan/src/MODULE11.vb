@@ -769,6 +769,7 @@ Partial Module MODULE11
     Public Const ID_File_COLLABORATE As Short = 134
     Public Const ID_FILE_EXPORT_TO_IFC As Short = 135
     Public Const ID_FILE_EXPORT_TO_LANDXML As Short = 136
+    Public Const ID_FILE_IMPORT As Short = 138
 
     Public Const ID_VIEW_TOOLBAR_STANDARD As Short = 200
     Public Const ID_VIEW_TOOLBAR_H_ALIGNMENT As Short = 203

@@ -15,7 +15,7 @@ Partial Friend Class ew
         Dim g4 As Object
         Dim OptionA As Object
         Dim OptionB As Object
-        Dim ImportId As Object
+        Dim ImportId As Object = ID_FILE_IMPORT
 
         ' This is set before the reset so that an error in the reset itself also reaches the
         ' handler.
