@@ -326,6 +326,21 @@ Public Class SectionsTests
                                      File.ReadAllLines(project & ".rco" & Mid(Globalvalue, 2)).Select(Function(l) String.Join(",", l.Split(","c).Skip(1).Take(3))))
                     End Sub)
     End Sub
+    ''' <summary>Create layout with Triangles makes the road surface; a height pick on the road (station 25, centre) shows its level 101 as the design height.</summary>
+    <Fact>
+    Public Sub CreateLayoutTrianglesGiveThePickedDesignHeightOnTheRoad()
+        Session.Run(Sub()
+                        Dim s As RoadSection = DesignedSections()
+                        Session.Answer(" Layout", Sub(f)
+                                                      CType(f, RoadLayout_frm).Lay.Checked = True : CType(f, RoadLayout_frm).Triangles.Checked = True
+                                                      Session.Press(f, CType(f, RoadLayout_frm).okbutton)
+                                                  End Sub)
+                        Session.Click(s.Toolbar5.Items("layout"))
+                        AcadStub.Input.Add(New Double() {25, 0, 0})
+                        Session.Execute(ID_PICK_HEIGHT)
+                        Assert.Equal("Height_D: 101.00", Global.Alrevan.My.MyProject.Forms.ew.sbStatusBar.Items(2).Text)
+                    End Sub)
+    End Sub
     ''' <summary>Clear empties the ground of the shown section (station 50); Get topo cuts it again from the surface: x = 50 across, 105.</summary>
     <Fact>
     Public Sub ClearAndGetTopoRedoTheGroundOfOneSection()

@@ -176,13 +176,13 @@ Partial Friend Class RoadLayout_frm
     End Sub
 
     ''' <summary>
-    ''' Writes the run's road surface to project.rcor/.rtri (points "x y z", z in hundredths above
-    ''' lh; triangles as 0-based point numbers) and loads it as ObjptrRoad.
+    ''' Writes the run's road surface to project.rcor/.rtri (points "x y z", z the level in metres,
+    ''' as the road heights are read; triangles as 0-based point numbers) and loads it as ObjptrRoad.
     ''' </summary>
     Public Sub CreateObjptrRoad()
         If rtT.Count = 0 Then Exit Sub
         Dim inv = Globalization.CultureInfo.InvariantCulture
-        File.WriteAllLines(project & ".rcor", Enumerable.Range(0, rtX.Count).Select(Function(i) DxfNum(rtX(i)) & " " & DxfNum(rtY(i)) & " " & ((rtZ(i) - lh) * 100).ToString("0.##", inv)))
+        File.WriteAllLines(project & ".rcor", Enumerable.Range(0, rtX.Count).Select(Function(i) DxfNum(rtX(i)) & " " & DxfNum(rtY(i)) & " " & rtZ(i).ToString("0.####", inv)))
         File.WriteAllLines(project & ".rtri", Enumerable.Range(0, rtT.Count \ 3).Select(Function(t) rtT(3 * t) & " " & rtT(3 * t + 1) & " " & rtT(3 * t + 2)))
         If ObjptrRoad <> 0 Then DestroyDll3(ObjptrRoad)
         ObjptrRoad = CreateDll3()
