@@ -225,6 +225,16 @@ Public Class WallsTests
                         Assert.Empty(Session.Rows(".rod", "select * from RoadCulverts where RoadId = '" & road & "'"))
                     End Sub)
     End Sub
+    ''' <summary>The pointer over the section drawing shows the elevation a click there writes: drawing Y + Wbas2.</summary>
+    <Fact>
+    Public Sub DimensionsShowTheElevationUnderThePointer()
+        Session.Run(Sub()
+                        Dim d As Dimensions_frm = Dimensioned(NewWall()(1))
+                        GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d.Pic, {New MouseEventArgs(MouseButtons.None, 0, 10, 20, 0)})
+                        Assert.EndsWith(", Elevation: " & makestring(d.Pic.IntToRealY(20) + Walls.Wbas2, False), d.CoordCross.Text)
+                        d.Close()
+                    End Sub)
+    End Sub
     ''' <summary>Switch view (button 33) on a typical when wall.dxf is not there yet: the section is drawn into wall.dxf.</summary>
     <Fact>
     Public Sub SwitchViewDrawsTheSectionWhenWallDxfIsMissing()

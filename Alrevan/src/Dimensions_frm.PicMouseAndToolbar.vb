@@ -156,6 +156,8 @@ ErrHandlerq:
 	Private Sub Pic_MouseMoveEvent(ByVal eventSender As System.Object, ByVal eventArgs As AxDXFINPro51.__DXF_MouseMoveEvent) Handles Pic.MouseMoveEvent
 		On Error Resume Next
 		Dim j0, i, ElevationLabel, StationLabel As Object
+		' The section is drawn 1:1 (i : j0), as the clicks read it: elevation = drawing Y + Wbas2.
+		i = 1 : j0 = 1
 		If Modebox.SelectedIndex = 1 Or Modebox.SelectedIndex = 2 Or Modebox1.SelectedIndex = 1 Or Modebox1.SelectedIndex = 2 Then
 			If Lastx1 <> -5000.55 Then
 				' new1 is cleared on scroll and when the pointer leaves the drawing. The next move
