@@ -352,6 +352,31 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>A point code of no block in the set takes the default block (Default_BlockIndex, 0-based), here the second code's, HT.</summary>
+    <Fact>
+    Public Sub ACodeOfNoBlockTakesTheDefaultBlock()
+        Session.Run(Sub()
+                        Session.Execute(ID_TOPOGRAPHY_CODES)
+                        Dim c As CodesA = Session.Panel(Of CodesA)()
+                        For Each b() As String In {New String() {"TR", "TREE"}, New String() {"HT", "HEIGHT"}}
+                            c.Code.Text = b(0) : c.Block.Text = b(1) : c.Layer.Text = b(1) : c.Color.Text = "2"
+                            c.SetCode.PerformClick()
+                        Next
+                        c.Save.PerformClick()
+                        OpenMainSet()
+                        Dim p, saved As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        saved = p
+                        p.Default_BlockIndex = CShort(Enumerable.Range(0, Myblockcount).First(Function(k) Trim(myblock(k).Code & "") = "HT"))
+                        GlobalParams.generalParam.writeparameters(p)
+                        Try
+                            Assert.Equal("HEIGHT", Trim(myblock(listlookup(myblock, Myblockcount, "NOSUCH") - 1).block))
+                        Finally
+                            GlobalParams.generalParam.writeparameters(saved)
+                        End Try
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub SectionListsTheHeightsAlongThePickedLine()
         Session.Run(Sub()

@@ -1193,8 +1193,8 @@ errenterblockintofile:
     ''' Returns a 1-based slot: index + 1 of the first block whose trimmed Code equals cod, or is a
     ''' case-insensitive prefix of it, so code "TREE" also matches "TREE12". 0 means no match; -1
     ''' means an empty set or an exception. A result above myblockcount, which only the last slot
-    ''' can give, is replaced by Default_BlockIndex as it stands, without the + 1. Callers subtract
-    ''' 1 to index myblock.
+    ''' can give, is replaced by the default block's slot, Default_BlockIndex + 1, as the callers
+    ''' do for 0 and -1. Callers subtract 1 to index myblock.
     ''' </summary>
     Function listlookup(ByRef myblock() As BlockType, ByRef myblockcount As Short, ByVal cod As String) As Short
         Dim index As Short
@@ -1219,7 +1219,7 @@ errenterblockintofile:
             If listlookup > myblockcount Then
 
                 Call GlobalParams.generalParam.readparameters(gParams)
-                listlookup = gParams.Default_BlockIndex
+                listlookup = gParams.Default_BlockIndex + 1
 
 
             End If
