@@ -377,6 +377,39 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>Point symbols of a label set other than Main clear the layer of each code's block before they are drawn again: B's LB, not C's LC.</summary>
+    <Fact>
+    Public Sub BlocksOfALabelSetClearTheLayerOfTheCodesOwnBlock()
+        Session.Run(Sub()
+                        Dim p, saved As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(saved)
+                        p = saved : p.labelset = "T49"
+                        Dim tco As String = project & ".tco", before() As String = If(File.Exists(tco), File.ReadAllLines(tco), Nothing)
+                        GlobalParams.generalParam.writeparameters(p)
+                        Try
+                            Session.Execute(ID_TOPOGRAPHY_CODES)
+                            Dim c As CodesA = Session.Panel(Of CodesA)()
+                            For Each b As String In {"A", "B", "C"}
+                                c.Code.Text = b : c.Block.Text = "S" & b : c.Layer.Text = "L" & b : c.Color.Text = "2"
+                                c.SetCode.PerformClick()
+                            Next
+                            c.Save.PerformClick()
+                            File.WriteAllLines(tco, {"Q1 10 20 100 B"})
+                            Dim ents As New List(Of Object)
+                            For Each l As String In {"LB", "LC"}
+                                Dim e As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {0, 0, 0}, New Double() {1, 1, 0})
+                                e.Layer = l : ents.Add(e)
+                            Next
+                            CreateBlocks(0, True, False)
+                            Assert.Equal({False, True}, ents.Select(Function(e) CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object)().Contains(e)))
+                            ents(1).Delete()
+                        Finally
+                            GlobalParams.generalParam.writeparameters(saved)
+                            If before Is Nothing Then File.Delete(tco) Else File.WriteAllLines(tco, before)
+                        End Try
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub SectionListsTheHeightsAlongThePickedLine()
         Session.Run(Sub()

@@ -691,12 +691,12 @@ GETERR:
         For pointscount = 1 To foundcount
             If (blockindex(pointscount) <> -1) And (blockindex(pointscount) <> 0) Then
                 If Not (usedblock(blockindex(pointscount))) Then
-                    If labelOrgset <> "MAIN" And labelOrgset <> "MAINHEB" Then Call ACAD_ClearLayer(Trim(myblock(blockindex(pointscount)).Layer), 1)
+                    If labelOrgset <> "MAIN" And labelOrgset <> "MAINHEB" Then Call ACAD_ClearLayer(Trim(myblock(blockindex(pointscount) - 1).Layer), 1)
                     usedblock(blockindex(pointscount)) = True
                 End If
             Else
                 blockindex(pointscount) = gParams.Default_BlockIndex + 1
-                If labelOrgset <> "MAIN" And labelOrgset <> "MAINHEB" Then Call ACAD_ClearLayer(Trim(myblock(blockindex(pointscount)).Layer), 1)
+                If labelOrgset <> "MAIN" And labelOrgset <> "MAINHEB" Then Call ACAD_ClearLayer(Trim(myblock(blockindex(pointscount) - 1).Layer), 1)
             End If
         Next pointscount
         Call ACAD_ClearLayer(Trim(myblock(gParams.Default_BlockIndex).Layer), 1)
