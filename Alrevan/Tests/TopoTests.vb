@@ -771,6 +771,32 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub OnlyTheFirstBorderOfADisFileIsRead()
+        Session.Run(Sub()
+                        ' Borders 1 and 2 as the lines panel saves them (the line's number from column 43); border 2 starts at (50, 50).
+                        Dim f As String = Path.Combine(AppPath, "borders.dis")
+                        File.WriteAllLines(f, {New Double() {20, 20, 1}, New Double() {80, 20, 1}, New Double() {80, 80, 1}, New Double() {50, 50, 2}, New Double() {60, 50, 2}}.Select(Function(p, i) String.Format("{0,6}    {1,10:0.00}{2,10:0.00} {3,9:0.00}  {4}", i + 1, p(0), p(1), 100, p(2))))
+                        ' Border 1, closed by its first point, in the topography and the design panel.
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
+                        Dim t As TcontoursA = Session.Panel(Of TcontoursA)()
+                        Session.Answer("Open", Sub(d) Session.ChooseFile(d, f))
+                        Session.Click(t.Load)
+                        Dim topo() As Double = tca_x.Skip(1).Take(t.Coorlist.Items.Count).ToArray()
+                        Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                        t.Clearall.PerformClick()
+                        Session.Execute(ID_DESIGN_CONTOURS)
+                        Dim c As DcontoursA = Session.Panel(Of DcontoursA)()
+                        Session.Answer("Open", Sub(d) Session.ChooseFile(d, f))
+                        Session.Click(c.ToolDcontours.Items("Load"))
+                        Dim design() As Double = dca_x.Skip(1).Take(c.Coorlist.Items.Count).ToArray()
+                        Session.Answer("Warning!", Sub(d) d.DialogResult = DialogResult.OK)
+                        Session.Click(c.ToolDcontours.Items("Clearall"))
+                        Assert.Equal({20.0, 80, 80, 20}, topo)
+                        Assert.Equal({20.0, 80, 80, 20}, design)
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SortPutsTheRowsInNameOrder()
         Session.Run(Sub()
                         TopoPoints()

@@ -466,8 +466,8 @@ L0:
 		FileClose(1)
 		FileOpen(1, XX, OpenMode.Input)
 		line = LineInput(1)
-		' The first line's number field names the border. Reading stops at end of file or after
-		' the first line whose number differs.
+		' The first line's number field names the border. Reading stops at end of file or at the
+		' first line whose number differs; that line starts the next border and is not stored.
 		startl = PortVal(Mid(line, recording.nost, recording.noend - recording.nost + 1))
 		f7 = startl
 		Coorlist.Items.Add("Bor" & Trim(Str(Coorlist.Items.Count + 1)))
@@ -481,6 +481,7 @@ L0:
 		Do Until EOF(1) Or startl <> f7
 			line = LineInput(1)
 			f7 = PortVal(Mid(line, recording.nost, recording.noend - recording.nost + 1))
+			If startl <> f7 Then Exit Do
 			Coorlist.Items.Add("Bor" & Trim(Str(Coorlist.Items.Count + 1)))
 			Time = Coorlist.Items.Count
 			findx = PortVal(Mid(line, recording.xst, recording.xend - recording.xst + 1))

@@ -518,11 +518,13 @@ LocalErrorHandler2:
         tca_y(LineNumber) = findY
         tca_lastx = findx
         tca_lasty = findY
-        ' The loop stops only after reading a line whose number differs from the one before, and
-        ' that line is still added. Example: point numbers 5, 5, 5, 7 give four border points.
+        ' The loop stops at the first line whose number differs from the first line's; that line
+        ' starts the next border and is not added. Example: point numbers 5, 5, 5, 7 give three
+        ' border points.
         Do While Not EOF(1) And smooth1 = LineNumber_Last
             text = LineInput(1)
             LineNumber_Last = PortVal(Mid(text, params.nost, params.noend - params.nost + 1))
+            If smooth1 <> LineNumber_Last Then Exit Do
             Coorlist.Items.Add("Bor" & Trim(Str(Coorlist.Items.Count + 1)))
             LineNumber = Coorlist.Items.Count
             findx = PortVal(Mid(text, params.xst, params.xend - params.xst + 1))
