@@ -798,6 +798,7 @@ L0:
 		checker(43) = 0
 		Exit Sub
 L0:
+		checker(43) = 0
 	End Sub
 
     Private Sub ToolDcontours_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolDcontours.ItemClicked
