@@ -797,6 +797,23 @@ Public Class TopoTests
     End Sub
 
     <Fact>
+    Public Sub OpenKeepsABreakLinesFileOfAVersionNotToUpgrade()
+        Session.Run(Sub()
+                        Dim name As String = FileTests.NewProject()
+                        ' The project's lines file (one line of two points) at 3.4 written with a decimal comma, as the lines'
+                        ' loaders expect: its version reads as "3", no version the upgrade knows.
+                        Dim lines() As String = {" 3,4 ", " 1 ", " 0 ", " 1 ", " 0 ", " 0 ", " 0 ", " 1 ", " 2 ", "P1", " 10 ", " 20 ", " 100 ", " 0 ", "P2", " 40 ", " 60 ", " 105 ", " 0 "}
+                        File.WriteAllLines(project & ".Tbl", lines)
+                        Try
+                            FileTests.OpenProject(name)
+                            Assert.Equal(lines, File.ReadAllLines(Session.ProjectFile(".Tbl")))
+                        Finally
+                            File.Delete(Session.ProjectFile(".Tbl"))
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SortPutsTheRowsInNameOrder()
         Session.Run(Sub()
                         TopoPoints()

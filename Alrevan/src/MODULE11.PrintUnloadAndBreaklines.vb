@@ -252,10 +252,10 @@ errt1:
             FileClose(1)
             FileOpen(1, project & tex2, OpenMode.Input)
             Input(1, vers)
-            ' A file already at 3.4, or holding only the version line, is left untouched.
-            ' Otherwise it is rewritten to a temp file, which is copied over the project file only
-            ' after both files are closed.
-            If vers <> "3.4" And Not EOF(1) Then
+            ' Only a 3.1, 3.2 or 3.3 file with lines after its version line is rewritten, to a
+            ' temp file that is copied over the project file only after both files are closed. Any
+            ' other file, one already at 3.4 among them, is left untouched.
+            If (vers = "3.1" Or vers = "3.2" Or vers = "3.3") And Not EOF(1) Then
                 FileClose(2)
                 FileOpen(2, AppPath & "\breaktemp.tmp", OpenMode.Output)
                 PrintLine(2, 3.4)
