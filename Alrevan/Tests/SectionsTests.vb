@@ -518,4 +518,25 @@ Public Class SectionsTests
                         Assert.Equal({"-20 105", "0 105", "20 105"}, Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "exist1 where st = '50' order by indexput").Select(Function(r) Val(r(0)) & " " & Val(r(1))))
                     End Sub)
     End Sub
+
+    ''' <summary>Cross sections to scale into a file that cannot be written (a folder in the way of cross.dxf) ends with the error's message.</summary>
+    <Fact>
+    Public Sub CrossSectionsToScaleReportAFileThatCannotBeWritten()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Dim name As String = Path.Combine(AppPath, "cross"), message As String = Nothing
+                        Directory.CreateDirectory(name & ".dxf")
+                        Session.Answer(" Cross sections to scale", Sub(f) Session.Press(f, CType(f, RoadScale).okbutton))
+                        Session.Answer("Export DXF", Sub(f) Session.ChooseFile(f, name))
+                        Session.Answer(AppVerName, Sub(m)
+                                                       message = CStr(m.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m))
+                                                       m.DialogResult = DialogResult.OK
+                                                   End Sub)
+                        ' Print to scale (22) of the sections' command bar.
+                        Dim e As New AxXtremeCommandBars._DCommandBarsEvents_ExecuteEvent(New XtremeCommandBars.CommandBarButton With {.Id = 22})
+                        GetType(RoadSection).GetMethod("CommandBars1_Execute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(s, {s.CommandBars1, e})
+                        Directory.Delete(name & ".dxf")
+                        Assert.StartsWith("Access to the path", message)
+                    End Sub)
+    End Sub
 End Class

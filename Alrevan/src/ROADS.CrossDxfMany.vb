@@ -212,14 +212,21 @@ Partial Module ROADS
         MODULE11.ProgressBarFinish()
         RoadSection.ProgressBarRoadSections.Visible = False
         Exit Sub
-        ' Every error resumes at the next statement. Error 53 is file not found, and 32755 closes
-        ' open files before resuming.
+        ' Error 53 is file not found, and 32755 closes open files; both resume at the next
+        ' statement. Any other error (a failed query, a drawing file that cannot be written) ends
+        ' the export with its message, the drawing file closed.
         Errorhandler:
         Select Case Err.Number
             Case 53
                 Resume Next
             Case 32755
                 FileClose()
+            Case Else
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppVerName)
+                FileClose(3) : CrossFile = ""
+                If Not rs Is Nothing Then rs.Close()
+                MODULE11.ProgressBarFinish()
+                Exit Sub
         End Select
         Resume Next
     End Sub
