@@ -338,6 +338,26 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub QuantitiesReportListsMoreThanTwentyMaterials()
+        Session.Run(Sub()
+                        Dim name As String = UniqueName("D")
+                        Dim id As String = NewPipeline(name, "Drainage")
+                        ' 22 manholes 10 m apart: 21 pipes of 200, each of a material of its own (A1 to A21).
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, manholes_material) values " &
+                                        String.Join(", ", Enumerable.Range(1, 22).Select(Function(i) "(" & id & ", 'M" & i & "', " & (i - 1) * 10 & ", 200, 'A" & Math.Min(i, 21) & "')")))
+                        Session.Execute(ID_PIPELINES_REPORTS)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        r.cmbType.SelectedIndex = 1
+                        For i As Integer = 0 To r.listPipes.Items.Count - 1
+                            r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
+                        Next
+                        r.cmbReport.SelectedIndex = 1
+                        r.Reportbutton.PerformClick()
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Assert.Equal({"200", "10.00"}, rows(rows.IndexOf("  Material: A21") + 2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Take(2))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
         Session.Run(Sub()
                         Dim id As String = Nothing

@@ -628,13 +628,18 @@ ERR1:
         Exit Sub
 
 ERR1:
-        ' Error 9 (subscript out of range) grows VStation and Vangl by 20 and retries the failing
+        ' Error 9 (subscript out of range) past the end of VStation grows VStation and Vangl by 20,
+        ' and past the end of the materials grows m_reportitem_Array by 20, and retries the failing
         ' statement. Any other error ends the file with *** and closes it.
-        If Err.Number = 9 Then
+        If Err.Number = 9 AndAlso numdia > numpipes Then
             numpipes = numpipes + 20
             ReDim Preserve VStation(numpipes)
             ReDim Preserve Vangl(numpipes)
             Resume 'error end of array
+        End If
+        If Err.Number = 9 AndAlso nmat > UBound(m_reportitem_Array) Then
+            ReDim Preserve m_reportitem_Array(nmat + 20)
+            Resume
         End If
         PrintLine(3, "***")
         FileClose(3)
