@@ -358,6 +358,32 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub QuantitiesReportCountsADeepDropOnAShorterPipeline()
+        Session.Run(Sub()
+                        Dim names() As String = {UniqueName("S"), UniqueName("S")}
+                        Dim a As String = NewPipeline(names(0), "Sewage"), b As String = NewPipeline(names(1), "Sewage")
+                        ' Five manholes on the first pipeline, three on the second, whose M2 drops 3 m (drops from 0.5 m are counted).
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, il_rt) values " &
+                                        String.Join(", ", Enumerable.Range(0, 5).Select(Function(i) "(" & a & ", 'M" & i & "', " & i * 10 & ", 200, null)")) &
+                                        ", (" & b & ", 'M1', 0, 200, null), (" & b & ", 'M2', 10, 200, '3'), (" & b & ", 'M3', 20, 200, null)")
+                        Session.Sql(".pip", "insert into pipes_types (pipes_type, external_drop) values ('Sewage', 50)")
+                        Try
+                            Session.Execute(ID_PIPELINES_REPORTS)
+                            Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                            r.cmbType.SelectedIndex = 0
+                            For i As Integer = 0 To r.listPipes.Items.Count - 1
+                                r.listPipes.SetItemChecked(i, names.Contains(CStr(r.listPipes.Items(i))))
+                            Next
+                            r.cmbReport.SelectedIndex = 1
+                            r.Reportbutton.PerformClick()
+                        Finally
+                            Session.Sql(".pip", "delete from pipes_types where pipes_type = 'Sewage'")
+                        End Try
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Assert.Equal({"200", "<=3.00:", "1"}, rows(rows.IndexOf("  Drops: 1") + 1).Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
         Session.Run(Sub()
                         Dim id As String = Nothing

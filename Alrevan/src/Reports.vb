@@ -594,7 +594,7 @@ ERR1:
                                 ' number of depth steps grows here. The size rows stay as
                                 ' allocated.
                                 If ns2.GetLength(1) <= level Then
-                                    ReDim Preserve ns2(nr2, level)
+                                    ReDim Preserve ns2(UBound(ns2, 1), level)
                                 End If
                                 'increase the count of the size and depth
                                 ns2(ofs, level) = ns2(ofs, level) + 1
