@@ -384,6 +384,32 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub QuantitiesReportCountsEachDropUnderItsOwnDiameter()
+        Session.Run(Sub()
+                        Dim names() As String = {UniqueName("S"), UniqueName("S")}
+                        Dim a As String = NewPipeline(names(0), "Sewage"), b As String = NewPipeline(names(1), "Sewage")
+                        ' Three manholes on each pipeline; M1 and M2 drop 1 m, on pipes of 200 and 300, then of 400 and 500.
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, il_rt) values " &
+                                        "(" & a & ", 'M1', 0, 200, '1'), (" & a & ", 'M2', 10, 300, '1'), (" & a & ", 'M3', 20, null, null), " &
+                                        "(" & b & ", 'M1', 0, 400, '1'), (" & b & ", 'M2', 10, 500, '1'), (" & b & ", 'M3', 20, null, null)")
+                        Session.Sql(".pip", "insert into pipes_types (pipes_type, external_drop) values ('Sewage', 50)")
+                        Try
+                            Session.Execute(ID_PIPELINES_REPORTS)
+                            Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                            r.cmbType.SelectedIndex = 0
+                            For i As Integer = 0 To r.listPipes.Items.Count - 1
+                                r.listPipes.SetItemChecked(i, names.Contains(CStr(r.listPipes.Items(i))))
+                            Next
+                            r.cmbReport.SelectedIndex = 1
+                            r.Reportbutton.PerformClick()
+                        Finally
+                            Session.Sql(".pip", "delete from pipes_types where pipes_type = 'Sewage'")
+                        End Try
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Assert.Equal({"200 <=1.00: 1", "300 <=1.00: 1", "400 <=1.00: 1", "500 <=1.00: 1"}, rows.Skip(rows.IndexOf("  Drops: 4") + 1).Take(4).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
         Session.Run(Sub()
                         Dim id As String = Nothing

@@ -560,6 +560,8 @@ ERR1:
         Next n1
         ofs = 0
         If Seperator > 0 Then
+            ' ns2 holds a row per drop diameter in datum; it is still empty here.
+            If UBound(ns2, 1) < num_datums Then ReDim ns2(num_datums, UBound(ns2, 2))
             For M1 = 0 To PipeNr
                 If BigDia(M1) <> 0 Then
                     PipeID = pipes.GetpipesID(pipes.pipesdb, pID(M1), isrect(M1))
@@ -567,7 +569,7 @@ ERR1:
                     pipes.Getdat2(pipes.pipesdb, PipeID, C1, MET1, C2, Slopes, LaPipe, ramp_height, SlobeMeasurment, Tabs, TabsMaterial, tabAngles)
                     For n1 = 0 To nr2 - 1
                         If MET1(n1) <> "" AndAlso Math.Abs(CSng(MET1(n1))) >= Seperator Then
-                            For idx = 1 To nr2 - 1
+                            For idx = 1 To num_datums
                                 If diameter1(n1) = datum(idx) Then
                                     Exit For
                                 End If
