@@ -410,6 +410,28 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub WaterQuantitiesReportSumsAMaterialThatChangesMoreThanTwentyTimes()
+        Session.Run(Sub()
+                        Dim name As String = UniqueName("W")
+                        Dim id As String = NewPipeline(name, "Water Supply")
+                        ' 22 design points 10 m apart, in PVC and steel by turns: 21 changes of material.
+                        Session.Sql(".pip", "insert into design (pipes_id, station, elevation, dh, diam, matName) values " &
+                                        String.Join(", ", Enumerable.Range(0, 22).Select(Function(i) "(" & id & ", " & i * 10 & ", 100, 1.5, 100, '" & If(i Mod 2 = 0, "PVC", "Steel") & "')")))
+                        Session.Execute(ID_PIPELINES_REPORTS)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        r.cmbType.SelectedIndex = 2
+                        For i As Integer = 0 To r.listPipes.Items.Count - 1
+                            r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
+                        Next
+                        r.cmbReport.SelectedIndex = 1
+                        r.Reportbutton.PerformClick()
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim Fields = Function(m As String) rows(rows.IndexOf("  Material: " & m) + 2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Take(2)
+                        Assert.Equal({"100", "100.00"}, Fields("PVC"))
+                        Assert.Equal({"100", "110.00"}, Fields("Steel"))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
         Session.Run(Sub()
                         Dim id As String = Nothing

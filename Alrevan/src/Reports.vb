@@ -856,6 +856,12 @@ ERR1:
         FileClose(3)
         Exit Sub
 ERR1:
+        ' Error 9 (subscript out of range) past the end of name_of_mat grows it by 20 and retries
+        ' the failing statement.
+        If Err.Number = 9 AndAlso LastTrenchdepth > UBound(name_of_mat) Then
+            ReDim Preserve name_of_mat(LastTrenchdepth + 20)
+            Resume
+        End If
         PrintLine(3, "***")
         FileClose(3)
     End Sub
