@@ -261,6 +261,25 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub PipeLengthsReportCountsAsStandardTheFirstPipeWithoutAMaterial()
+        Session.Run(Sub()
+                        Dim id As String = NewPipeline(UniqueName("D"), "Drainage")
+                        ' No material on any manhole: the pipes of 315 (0 to 40) and 250 (40 to 100) are Standard.
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter) values " &
+                                        "(" & id & ", 'M1', 0, 315), (" & id & ", 'M2', 40, 250), (" & id & ", 'M3', 100, null)")
+                        Session.Execute(ID_PIPELINES_REPORTS)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        r.cmbType.SelectedIndex = 1
+                        r.cmbReport.SelectedIndex = 2
+                        r.Reportbutton.PerformClick()
+                        ' The pipes go again: the lengths report of the next tests would list them.
+                        Session.Sql(".pip", "delete from manholes where pipes_id = " & id)
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim standard = rows.Skip(rows.IndexOf("  Standard pipes") + 1).TakeWhile(Function(l) l <> "").Select(Function(l) l.Split("|"c))
+                        Assert.Contains({"315.00", "40.00"}, standard.Where(Function(f) f.Length > 3).Select(Function(f) {f(2).Trim(), f(3).Trim()}))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub PipeLengthsReportSumsThePipesOfEachDiameter()
         Session.Run(Sub()
                         Dim id As String = NewPipeline(UniqueName("D"), "Drainage")

@@ -96,9 +96,10 @@ Module Reports
                             If matA(n2) = "" Then matA(n2) = matA(n2 - 1)
                         Next
                     Else
+                        ' A blank material is counted as "Standard", which is C1(0).
+                        If matB(0) = "" Then matB(0) = "Standard"
                         For n2 = 1 To nr2 - 2
                             If diameter1(n2) = 0 Then diameter1(n2) = diameter1(n2 - 1)
-                            ' A blank material is counted as "Standard", which is C1(0).
                             If matB(n2) = "" Then matB(n2) = "Standard"
                         Next
                     End If
