@@ -109,6 +109,25 @@ namespace IfcExport.Tests
         }
 
         [Fact]
+        public void ExportToIfc_writes_a_two_size_manhole_with_no_height_ground_or_bottom()
+        {
+            string project = MakeProject();
+            using (var db = new SqliteConnection("Data Source=" + project + ".pip"))
+            {
+                db.Open();
+                Exec(db, "UPDATE manholes SET height = NULL, ground = NULL, il_lt = NULL, manhole_IL = '' WHERE manholes_name = @p0", "M1");
+            }
+            var control = new ctlIfcExport();
+            control.Init(project);
+            string ifc = Path.Combine(Path.GetDirectoryName(project), "out.ifc");
+            var message = ResultMessageId.None;
+
+            Assert.True(Answer(ifc, () => control.ExportToIfc(ref message), out bool shown));
+
+            Assert.Equal(4, File.ReadAllLines(ifc).Count(l => l.Contains("IFCBUILDINGELEMENTPROXY(")));
+        }
+
+        [Fact]
         public void ExportToLandXML_writes_the_checked_surface()
         {
             string project = MakeProject();

@@ -703,11 +703,20 @@ namespace IfcExport
         {
             ManHole3d mhmesh = new ManHole3d() { };
 
-            mhmesh.manholeGround = Convert.ToDouble(mh.Ground);
-            mhmesh.manholeCenterHeight = Convert.ToDouble(mh.Height);
+            if (!string.IsNullOrEmpty(mh.Ground))
+            {
+                mhmesh.manholeGround = Convert.ToDouble(mh.Ground);
+            }
+            if (!string.IsNullOrEmpty(mh.Height))
+            {
+                mhmesh.manholeCenterHeight = Convert.ToDouble(mh.Height);
+            }
             mhmesh.bottom.manholeCenterX = Convert.ToDouble(mh.X);
             mhmesh.bottom.manholeCenterY = Convert.ToDouble(mh.Y);
-            mhmesh.bottom.manholeCenterZ = Convert.ToDouble(mh.Z);
+            if (!string.IsNullOrEmpty(mh.Z))
+            {
+                mhmesh.bottom.manholeCenterZ = Convert.ToDouble(mh.Z);
+            }
 
             // Math.Sin and Math.Cos take radians, so Azimut and AngleRotate are used as radians.
             double azimut = Convert.ToDouble(mh.Azimut); // angle to the NORTH
