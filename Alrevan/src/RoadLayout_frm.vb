@@ -33,6 +33,7 @@ Partial Friend Class RoadLayout_frm
 LL:
 
         If Rsname.RecordCount Then
+            Rsname.MoveLast() : Rsname.MoveFirst()
             ReDim st3(0)
             num2 = 0
             With Rsname
@@ -406,7 +407,7 @@ L1:
         Count6 = 0
         Roadnumber = Rsname.RecordCount
         If Rsname.RecordCount Then
-            Rsname.MoveNext()
+            Rsname.MoveLast()
             Rsname.MoveFirst()
         End If
 
@@ -474,6 +475,7 @@ L1:
                 GetSect4(uuu, 1)
 
                 RSNAme1 = db.OpenRecordset("select distinct * from  centerlines  where road='" & Replace(selectionD, "'", "''") & "'")
+                If Not RSNAme1.EOF Then RSNAme1.MoveLast()
                 ' A road with fewer than two centerline rows is not drawn. The Else branch marks
                 ' all its layers off and adds them to cil.
                 If Not (RSNAme1.RecordCount < 2) Then
