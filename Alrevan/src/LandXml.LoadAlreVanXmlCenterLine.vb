@@ -199,12 +199,14 @@ ErrHandler:
         ' New alignments are numbered after the roads already in the project. i is incremented
         ' before each CoordGeom, so the first one gets dol + 1.
         If dol > 0 Then i = dol
+        ' g again counts the roads of earlier Alignments elements, so each child reads its own slot.
+        g = 0
         For n = 1 To doctemp.documentElement.childNodes.length
             If doctemp.documentElement.childNodes(n - 1).baseName = "Alignments" Then
                 master = doctemp.documentElement.childNodes(n - 1)
                 For m = 0 To master.childNodes.length - 1
 
-                    If allxmlgr.ROADS(m + 1).selected = True Then
+                    If allxmlgr.ROADS(g + m + 1).selected = True Then
                         Select Case master.childNodes(m).baseName
                             Case "Alignment"
 
@@ -232,6 +234,7 @@ ErrHandler:
                         End Select
                     End If
                 Next m
+                g = g + master.childNodes.length
 
             End If
         Next n
