@@ -539,4 +539,32 @@ Public Class SectionsTests
                         Assert.StartsWith("Access to the path", message)
                     End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Update design by the structure's sub layers at station 0, on ground g across: a structure at top t with points at -10 (slot 22, the
+    ''' outermost), -1 and the centre, the outer two under 50 cm of one template. Its bottom b = t - 0.5 lies under the ground, so each outer
+    ''' point gets a step back up to t in the next slot out; the step at -1 pushes the point at -10 past slot 22, and it is written all the same.
+    ''' </summary>
+    <Theory>
+    <InlineData("100.000", "100.300", "99.800")>
+    Public Sub UpdateDesignBySubLayersWritesEveryPointOfTheSection(ByVal g As String, ByVal t As String, ByVal b As String)
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        Dim tml As String = "'T" & Globalvalue & "'"
+                        Session.Sql(".rod", "update " & Globalvalue & "exist1 set elevation = '" & g & "' where st = '0'")
+                        Session.Sql(".rod", "insert into RoadMaterialsTemplates (tmlid, NameTml, matid, material, thick) values (1, " & tml & ", 1, 'Asphalt', 50)")
+                        For Each p As String() In {New String() {"23", "-10", tml}, New String() {"40", "-1", tml}, New String() {"41", "0", "null"}}
+                            Session.Sql(".rod", "insert into " & Globalvalue & "structure1 (st, offset, elevation, indexput, layers) values ('0', '" & p(1) & "', '" & t & "', " & p(0) & ", " & p(2) & ")")
+                        Next
+                        Session.Answer("Send to sections", Sub(f)
+                                                               CType(f, RoadSend).SectList.SetItemChecked(0, True)
+                                                               Session.Press(f, CType(f, RoadSend).okbutton)
+                                                           End Sub)
+                        Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.ToolStrip1.Items("UpdateDesign"))
+                        ' Then the section is closed on the ground right of the centre.
+                        Assert.Equal({"-10.00 " & t, "-10.00 " & b, "-1.00 " & t, "-1.00 " & b, "0.00 " & b},
+                                     Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "basin1 where st = '0' order by indexput").Take(5).Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
 End Class

@@ -88,8 +88,8 @@ Partial Module ROADS
                                 RoadSect.OnSect(KatoMatavas, KatoKoromatos, subsections(nsubsections).offset(indexput + 1), off1, 0)
                                 If subsections(nsubsections).Elev(indexput + 1) < off1 Then
                                     ' The step point takes one more slot, so every later point
-                                    ' shifts one slot outward; only slots 22 to 58 are ever
-                                    ' written to the table.
+                                    ' shifts one slot outward, and the outermost ones can pass
+                                    ' slot 22.
                                     subsections(nsubsections).INDEXPUT(indexput) = subsections(nsubsections).INDEXPUT(indexput + 1) - 1
                                     subsections(nsubsections).offset(indexput) = subsections(nsubsections).offset(indexput + 1)
                                     subsections(nsubsections).Elev(indexput) = subsections(nsubsections).Elev(indexput + 1) + (subsects(i).Layers_Renamed(j).thickness - subsects(i).Layers_Renamed(j - 1).thickness)
@@ -184,10 +184,11 @@ err_:
         On Error GoTo ERR_
         For hh = 1 To numst
             ' Stored INDEXPUT is slot + 1, so 23 to 59 here is exactly slots 22 to 58, the range
-            ' rebuilt below.
+            ' rebuilt below. Step points can push the outermost points past slot 22 or 58, so
+            ' every filled slot is written.
             db.Execute("DELETE * FROM " & Road & "basin1 WHERE st ='" & desst(hh).st & "' and indexput >22 and indexput <60 ")
             Dim temprs As DAO.Recordset = db.OpenRecordset("select * from " & Road & "basin1")
-            For jj = 22 To 58
+            For jj = 0 To 80
                 ' A slot with zero offset counts as empty and is skipped, except the centre slot
                 ' 40.
                 If (desst(hh).offset(jj) <> 0 And desst(hh).Elev(jj)) Or (desst(hh).offset(jj) = 0 And jj = 40) Then
