@@ -544,9 +544,11 @@ Public Class SectionsTests
     ''' Update design by the structure's sub layers at station 0, on ground g across: a structure at top t with points at -10 (slot 22, the
     ''' outermost), -1 and the centre, the outer two under 50 cm of one template. Its bottom b = t - 0.5 lies under the ground, so each outer
     ''' point gets a step back up to t in the next slot out; the step at -1 pushes the point at -10 past slot 22, and it is written all the same.
+    ''' Levels within half a metre of 0 are kept too.
     ''' </summary>
     <Theory>
     <InlineData("100.000", "100.300", "99.800")>
+    <InlineData("0.100", "0.400", "-0.100")>
     Public Sub UpdateDesignBySubLayersWritesEveryPointOfTheSection(ByVal g As String, ByVal t As String, ByVal b As String)
         Session.Run(Sub()
                         Dim s As RoadSection = Sections("50", False)

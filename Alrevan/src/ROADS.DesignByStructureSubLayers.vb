@@ -191,7 +191,7 @@ err_:
             For jj = 0 To 80
                 ' A slot with zero offset counts as empty and is skipped, except the centre slot
                 ' 40.
-                If (desst(hh).offset(jj) <> 0 And desst(hh).Elev(jj)) Or (desst(hh).offset(jj) = 0 And jj = 40) Then
+                If (desst(hh).offset(jj) <> 0 And desst(hh).Elev(jj) <> 0) Or (desst(hh).offset(jj) = 0 And jj = 40) Then
 
                     With temprs
                         .AddNew()
