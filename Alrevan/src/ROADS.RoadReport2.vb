@@ -114,6 +114,8 @@ Partial Module ROADS
         Dim wCode() As Short
         Dim STH() As Short
         Dim nSectD As Short
+        Dim dwL, dwR As Single
+        Dim lcut, rcut As Boolean
         '
         SectArray(Road, SectH, ysect, nsectH, False)
         EndChain = ysect(nsectH)
@@ -739,6 +741,9 @@ Partial Module ROADS
             nguide = nsectH
             For j1 = 1 To nsectH
                 Call GetSectallData(Road, ysect(j1), VJunct, HJunct, wW, wC, wCode, VolDet, db, vold, uditches, 0)
+                ' wJ and Wd1 take the section's left and right ditch areas, the ditches no wider
+                ' than MaxDitchwidth that the main table left out.
+                Call DitchEarthBySection(ysect(j1), VJunct, HJunct, wW, wC, wJ(j1), Wd1(j1), dwL, dwR, ParamC.MaxDitchwidth, lcut, rcut)
                 ' onv and onh become 1 when any section has a positive wJ or Wd1. They decide
                 ' which junction sides are reported.
                 If wJ(j1) > 0 Then onv = 1
