@@ -356,6 +356,32 @@ Public Class PipesTests
                         Assert.Equal({"400", "20.00"}, Fields(rows.IndexOf("  Sleeves by diameter") + 1))
                     End Sub)
     End Sub
+    ''' <summary>The quantities report (cmbReport 1) of the named pipelines of the type at cmbType's index, as the lines of project.erp.</summary>
+    Private Shared Function QuantitiesReport(ByVal type As Integer, ByVal ParamArray names() As String) As List(Of String)
+        Session.Execute(ID_PIPELINES_REPORTS)
+        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+        r.cmbType.SelectedIndex = type
+        For i As Integer = 0 To r.listPipes.Items.Count - 1
+            r.listPipes.SetItemChecked(i, names.Contains(CStr(r.listPipes.Items(i))))
+        Next
+        r.cmbReport.SelectedIndex = 1
+        r.Reportbutton.PerformClick()
+        Return File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+    End Function
+
+    ''' <summary>The drops of the quantities report of two new sewage pipelines a and b (drops from 0.5 m counted), with the manholes the given values make of their ids.</summary>
+    Private Shared Function DropsReport(ByVal manholes As Func(Of String, String, String)) As List(Of String)
+        Dim names() As String = {UniqueName("S"), UniqueName("S")}
+        Dim a As String = NewPipeline(names(0), "Sewage"), b As String = NewPipeline(names(1), "Sewage")
+        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, il_rt) values " & manholes(a, b))
+        Session.Sql(".pip", "insert into pipes_types (pipes_type, external_drop) values ('Sewage', 50)")
+        Try
+            Dim rows As List(Of String) = QuantitiesReport(0, names)
+            Return rows.Skip(rows.FindIndex(Function(l) l.StartsWith("  Drops: "))).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToList()
+        Finally
+            Session.Sql(".pip", "delete from pipes_types where pipes_type = 'Sewage'")
+        End Try
+    End Function
     <Fact>
     Public Sub QuantitiesReportListsMoreThanTwentyMaterials()
         Session.Run(Sub()
@@ -364,68 +390,19 @@ Public Class PipesTests
                         ' 22 manholes 10 m apart: 21 pipes of 200, each of a material of its own (A1 to A21).
                         Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, manholes_material) values " &
                                         String.Join(", ", Enumerable.Range(1, 22).Select(Function(i) "(" & id & ", 'M" & i & "', " & (i - 1) * 10 & ", 200, 'A" & Math.Min(i, 21) & "')")))
-                        Session.Execute(ID_PIPELINES_REPORTS)
-                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
-                        r.cmbType.SelectedIndex = 1
-                        For i As Integer = 0 To r.listPipes.Items.Count - 1
-                            r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
-                        Next
-                        r.cmbReport.SelectedIndex = 1
-                        r.Reportbutton.PerformClick()
-                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim rows As List(Of String) = QuantitiesReport(1, name)
                         Assert.Equal({"200", "10.00"}, rows(rows.IndexOf("  Material: A21") + 2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Take(2))
                     End Sub)
     End Sub
     <Fact>
-    Public Sub QuantitiesReportCountsADeepDropOnAShorterPipeline()
+    Public Sub QuantitiesReportCountsDropsUnderTheirOwnDiameters()
         Session.Run(Sub()
-                        Dim names() As String = {UniqueName("S"), UniqueName("S")}
-                        Dim a As String = NewPipeline(names(0), "Sewage"), b As String = NewPipeline(names(1), "Sewage")
-                        ' Five manholes on the first pipeline, three on the second, whose M2 drops 3 m (drops from 0.5 m are counted).
-                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, il_rt) values " &
-                                        String.Join(", ", Enumerable.Range(0, 5).Select(Function(i) "(" & a & ", 'M" & i & "', " & i * 10 & ", 200, null)")) &
-                                        ", (" & b & ", 'M1', 0, 200, null), (" & b & ", 'M2', 10, 200, '3'), (" & b & ", 'M3', 20, 200, null)")
-                        Session.Sql(".pip", "insert into pipes_types (pipes_type, external_drop) values ('Sewage', 50)")
-                        Try
-                            Session.Execute(ID_PIPELINES_REPORTS)
-                            Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
-                            r.cmbType.SelectedIndex = 0
-                            For i As Integer = 0 To r.listPipes.Items.Count - 1
-                                r.listPipes.SetItemChecked(i, names.Contains(CStr(r.listPipes.Items(i))))
-                            Next
-                            r.cmbReport.SelectedIndex = 1
-                            r.Reportbutton.PerformClick()
-                        Finally
-                            Session.Sql(".pip", "delete from pipes_types where pipes_type = 'Sewage'")
-                        End Try
-                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
-                        Assert.Equal({"200", "<=3.00:", "1"}, rows(rows.IndexOf("  Drops: 1") + 1).Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
-                    End Sub)
-    End Sub
-    <Fact>
-    Public Sub QuantitiesReportCountsEachDropUnderItsOwnDiameter()
-        Session.Run(Sub()
-                        Dim names() As String = {UniqueName("S"), UniqueName("S")}
-                        Dim a As String = NewPipeline(names(0), "Sewage"), b As String = NewPipeline(names(1), "Sewage")
-                        ' Three manholes on each pipeline; M1 and M2 drop 1 m, on pipes of 200 and 300, then of 400 and 500.
-                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, diameter, il_rt) values " &
-                                        "(" & a & ", 'M1', 0, 200, '1'), (" & a & ", 'M2', 10, 300, '1'), (" & a & ", 'M3', 20, null, null), " &
-                                        "(" & b & ", 'M1', 0, 400, '1'), (" & b & ", 'M2', 10, 500, '1'), (" & b & ", 'M3', 20, null, null)")
-                        Session.Sql(".pip", "insert into pipes_types (pipes_type, external_drop) values ('Sewage', 50)")
-                        Try
-                            Session.Execute(ID_PIPELINES_REPORTS)
-                            Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
-                            r.cmbType.SelectedIndex = 0
-                            For i As Integer = 0 To r.listPipes.Items.Count - 1
-                                r.listPipes.SetItemChecked(i, names.Contains(CStr(r.listPipes.Items(i))))
-                            Next
-                            r.cmbReport.SelectedIndex = 1
-                            r.Reportbutton.PerformClick()
-                        Finally
-                            Session.Sql(".pip", "delete from pipes_types where pipes_type = 'Sewage'")
-                        End Try
-                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
-                        Assert.Equal({"200 <=1.00: 1", "300 <=1.00: 1", "400 <=1.00: 1", "500 <=1.00: 1"}, rows.Skip(rows.IndexOf("  Drops: 4") + 1).Take(4).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))))
+                        ' Five manholes on a, three on b, whose M2 drops 3 m: b is shorter than a.
+                        Assert.Equal({"Drops: 1", "200 <=3.00: 1"}, DropsReport(Function(a, b) String.Join(", ", Enumerable.Range(0, 5).Select(Function(i) "(" & a & ", 'M" & i & "', " & i * 10 & ", 200, null)")) &
+                                                                                               ", (" & b & ", 'M1', 0, 200, null), (" & b & ", 'M2', 10, 200, '3'), (" & b & ", 'M3', 20, 200, null)").Take(2))
+                        ' Three manholes on each; M1 and M2 drop 1 m, on pipes of 200 and 300, then of 400 and 500.
+                        Assert.Equal({"Drops: 4", "200 <=1.00: 1", "300 <=1.00: 1", "400 <=1.00: 1", "500 <=1.00: 1"}, DropsReport(Function(a, b) "(" & a & ", 'M1', 0, 200, '1'), (" & a & ", 'M2', 10, 300, '1'), (" & a & ", 'M3', 20, null, null), " &
+                                                                                                                                            "(" & b & ", 'M1', 0, 400, '1'), (" & b & ", 'M2', 10, 500, '1'), (" & b & ", 'M3', 20, null, null)").Take(5))
                     End Sub)
     End Sub
     <Fact>
@@ -436,15 +413,7 @@ Public Class PipesTests
                         ' 22 design points 10 m apart, in PVC and steel by turns: 21 changes of material.
                         Session.Sql(".pip", "insert into design (pipes_id, station, elevation, dh, diam, matName) values " &
                                         String.Join(", ", Enumerable.Range(0, 22).Select(Function(i) "(" & id & ", " & i * 10 & ", 100, 1.5, 100, '" & If(i Mod 2 = 0, "PVC", "Steel") & "')")))
-                        Session.Execute(ID_PIPELINES_REPORTS)
-                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
-                        r.cmbType.SelectedIndex = 2
-                        For i As Integer = 0 To r.listPipes.Items.Count - 1
-                            r.listPipes.SetItemChecked(i, CStr(r.listPipes.Items(i)) = name)
-                        Next
-                        r.cmbReport.SelectedIndex = 1
-                        r.Reportbutton.PerformClick()
-                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim rows As List(Of String) = QuantitiesReport(2, name)
                         Dim Fields = Function(m As String) rows(rows.IndexOf("  Material: " & m) + 2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Take(2)
                         Assert.Equal({"100", "100.00"}, Fields("PVC"))
                         Assert.Equal({"100", "110.00"}, Fields("Steel"))
