@@ -286,6 +286,20 @@ Public Class FileTests
                     End Sub)
     End Sub
 
+    ''' <summary>Loading a LandXML centerline file keeps the roads list when a road after the first has its centerline.</summary>
+    <Fact>
+    Public Sub LoadingACenterLineFileKeepsTheRoadsList()
+        Session.Run(Sub()
+                        NewProject()
+                        RoadsTests.NewRoad()
+                        RoadsTests.Alignment("").okbutton.PerformClick()
+                        Dim xml As String = Path.Combine(AppPath, "centerline.xml")
+                        File.WriteAllText(xml, "<LandXML/>")
+                        LandXml.LoadAlreVanXMLCenterLine(xml)
+                        Assert.Equal(2, Session.Rows(".rod", "select road from roadslist").Count)
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
         Session.Run(Sub()

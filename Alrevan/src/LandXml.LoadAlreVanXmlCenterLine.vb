@@ -146,6 +146,7 @@ ErrHandler:
                 End If
                 oPrp.Close()
                 oPrp = Nothing
+                oDbsArr.MoveNext()
             Next
             If dol = 0 Then  'this is an old project with no names of roads
                 ROADS.db.Execute("delete * from roadslist")
