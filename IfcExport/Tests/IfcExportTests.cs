@@ -78,6 +78,12 @@ namespace IfcExport.Tests
         public void ExportToIfc_writes_the_checked_pipelines_and_surface_as_well_formed_ifc()
         {
             string project = MakeProject();
+            using (var db = new SqliteConnection("Data Source=" + project + ".pip"))
+            {
+                db.Open();
+                Exec(db, "UPDATE pipes_list SET pipes_name = @p0", @"P'1\A");
+                Exec(db, "UPDATE manholes SET manholes_name = @p0 WHERE manholes_name = 'M1'", "M'1");
+            }
             var control = new ctlIfcExport();
             control.Init(project);
             string ifc = Path.Combine(Path.GetDirectoryName(project), "out.ifc");
@@ -99,7 +105,10 @@ namespace IfcExport.Tests
                 Assert.DoesNotMatch(@"[(,]\s*[,)]", body);
                 foreach (Match reference in Regex.Matches(body, @"#(\d+)")) Assert.Contains(reference.Groups[1].Value, ids);
             }
-            Assert.Contains(lines, l => l.Contains("'Pipeline P1','Pipeline - Sewage'"));
+            // A quote or a backslash in a name is doubled, as ISO 10303-21 writes them inside a string.
+            Assert.Contains(lines, l => l.Contains(@"'Pipeline P''1\\A','Pipeline - Sewage'"));
+            Assert.Contains(lines, l => l.Contains("'M''1','Manhole'"));
+            Assert.Contains(lines, l => l.Contains("IFCLABEL('M''1')"));
             Assert.Equal(4, lines.Count(l => l.Contains("IFCBUILDINGELEMENTPROXY("))); // the pipe, two manholes, the surface
             // The pipe runs due north: its first ring lies 0.15 around M1's (1000, 2000, 100.5).
             var ring = lines.SkipWhile(l => !l.Contains("'Pipe segment'")).Where(l => l.Contains("IFCCARTESIANPOINT")).Take(24)

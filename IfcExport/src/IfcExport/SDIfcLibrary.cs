@@ -478,6 +478,14 @@ namespace IfcExport
             string fixedStringProperty1 = string.Format("{0:0.000}", doubleValue);
             return fixedStringProperty1;
         }
+        /// <summary>
+        /// The text to write between the quotes of a STEP string (ISO 10303-21): a quote is
+        /// written as two quotes and a backslash as two backslashes. Null gives "".
+        /// </summary>
+        public static string StepString(string text)
+        {
+            return (text ?? "").Replace("\\", "\\\\").Replace("'", "''");
+        }
         public List<ProxyProperty> CreateProxyProperties_PipeSegment(IfcDabaBase.Pipe pipe)
         {
             List<ProxyProperty> proxyPropertyList = new List<ProxyProperty>()
@@ -954,7 +962,7 @@ namespace IfcExport
                 allFileLines.Add($"#{ifcRelAggregates3_8989}=IFCRELAGGREGATES('RlAg{lastTickForIfcGUID}',#{ifcIdOwnerHistory},$,$,#{ifcBuilding_3456789012},(#{ifcBuildingStorey_8989}));");
                
                 lastTickForIfcGUID++;
-                allFileLines.Add($"#{ifcBuildingStorey_8989}=IFCBUILDINGSTOREY('Pipe{lastTickForIfcGUID}',#{ifcIdOwnerHistory},'Pipeline {pipeLineItemWithProxies.PipeLineItemName}','Pipeline - {pipeLineItemWithProxies.PipeLineType}',$,#{ifcIdOwnerHistory_LocalPlacement_for_IfcBuildingStorey_8989},$,$,.ELEMENT.,0.);");
+                allFileLines.Add($"#{ifcBuildingStorey_8989}=IFCBUILDINGSTOREY('Pipe{lastTickForIfcGUID}',#{ifcIdOwnerHistory},'Pipeline {StepString(pipeLineItemWithProxies.PipeLineItemName)}','Pipeline - {pipeLineItemWithProxies.PipeLineType}',$,#{ifcIdOwnerHistory_LocalPlacement_for_IfcBuildingStorey_8989},$,$,.ELEMENT.,0.);");
                 allFileLines.Add($"#{ifcIdOwnerHistory_LocalPlacement_for_IfcBuildingStorey_8989}=IFCLOCALPLACEMENT(#{ifcIdOwnerHistory_LocalPlacement_for_IfcSite},#{ifcAxis2Placement3D_First});");
 
                 comment = "/**Aggregating building-element-proxies (pipes, manholes etc) into ground-floor:**/";
@@ -1125,7 +1133,7 @@ namespace IfcExport
                 allFileLines.Add($"#{ifcRelAggregates3_8989}=IFCRELAGGREGATES('RlAg{lastTickForIfcGUID}',#5,$,$,#20,(#{ifcBuildingStorey_8989}));");
                 
                 lastTickForIfcGUID++;
-                allFileLines.Add($"#{ifcBuildingStorey_8989}=IFCBUILDINGSTOREY('Pipe{lastTickForIfcGUID}',#5,'Pipeline {pipeLineItemWithProxies.PipeLineItemName}','Pipeline - {pipeLineItemWithProxies.PipeLineType}',$,#{ifcLocalPlacement_21_1},$,$,.ELEMENT.,0.);");
+                allFileLines.Add($"#{ifcBuildingStorey_8989}=IFCBUILDINGSTOREY('Pipe{lastTickForIfcGUID}',#5,'Pipeline {StepString(pipeLineItemWithProxies.PipeLineItemName)}','Pipeline - {pipeLineItemWithProxies.PipeLineType}',$,#{ifcLocalPlacement_21_1},$,$,.ELEMENT.,0.);");
                 allFileLines.Add($"#{ifcLocalPlacement_21_1}=IFCLOCALPLACEMENT(#21,#13);");
 
 
@@ -1308,7 +1316,7 @@ namespace IfcExport
                 allFileLines.Add($"#{ifcRelAggregates3_8989}=IFCRELAGGREGATES('RlAg{lastTickForIfcGUID}',#5,$,$,#20,(#{ifcBuildingStorey_8989}));");
                 
                 lastTickForIfcGUID++;
-                allFileLines.Add($"#{ifcBuildingStorey_8989}=IFCBUILDINGSTOREY('Pipe{lastTickForIfcGUID}',#5,'Pipeline {pipeLineItemWithProxies.PipeLineItemName}','Pipeline - {pipeLineItemWithProxies.PipeLineType}',$,#{ifcLocalPlacement_21_1},$,$,.ELEMENT.,0.);");
+                allFileLines.Add($"#{ifcBuildingStorey_8989}=IFCBUILDINGSTOREY('Pipe{lastTickForIfcGUID}',#5,'Pipeline {StepString(pipeLineItemWithProxies.PipeLineItemName)}','Pipeline - {pipeLineItemWithProxies.PipeLineType}',$,#{ifcLocalPlacement_21_1},$,$,.ELEMENT.,0.);");
                 allFileLines.Add($"#{ifcLocalPlacement_21_1}=IFCLOCALPLACEMENT(#21,#13);");
 
 
@@ -1496,7 +1504,7 @@ namespace IfcExport
             string row1 = $"#{id_rel1}= IFCRELCONTAINEDINSPATIALSTRUCTURE('r4px{lastTickForIfcGUID}',#{idOwnerHistory},$,$,(#{id_proxy}),#{idOfBuildingElementStorey});"; 
             //
             lastTickForIfcGUID++;
-            string row2 = $"#{id_proxy}= IFCBUILDINGELEMENTPROXY('prox{lastTickForIfcGUID}',#{idOwnerHistory},'{proxy.proxyName}','{proxy.proxyDescription}',$,#{id_localP},#{id_shape1},$,$);";             
+            string row2 = $"#{id_proxy}= IFCBUILDINGELEMENTPROXY('prox{lastTickForIfcGUID}',#{idOwnerHistory},'{StepString(proxy.proxyName)}','{StepString(proxy.proxyDescription)}',$,#{id_localP},#{id_shape1},$,$);";             
             lastTickForIfcGUID++;
             string row3 = $"#{id_testType}= IFCBUILDINGELEMENTPROXYTYPE('PxTp{lastTickForIfcGUID}',#{idOwnerHistory},'','',$,$,$,$,$,.NOTDEFINED.);";             
             lastTickForIfcGUID++;
@@ -1562,7 +1570,7 @@ namespace IfcExport
                 proxyOut.stringsForIfc.Add(rowProp1);
 
                 lastTickForIfcGUID++;
-                string rowProp2 = $"#{id_propertyHead2}= IFCPROPERTYSET('PrSt{lastTickForIfcGUID}',#{idOwnerHistory},'{IfcBuildingElementProxyPropertyInOneSet.propertySetName}',$,(#";
+                string rowProp2 = $"#{id_propertyHead2}= IFCPROPERTYSET('PrSt{lastTickForIfcGUID}',#{idOwnerHistory},'{StepString(IfcBuildingElementProxyPropertyInOneSet.propertySetName)}',$,(#";
                 int controlValue = IfcBuildingElementProxyPropertyInOneSet.ifcProxyProperties.Count - 1;
                 for (int k = 0; k < IfcBuildingElementProxyPropertyInOneSet.ifcProxyProperties.Count; k++)
                 {
@@ -1585,9 +1593,9 @@ namespace IfcExport
                         }
                     }
 
-                    // The name and value are placed inside quotes as they are, so a quote
-                    // character in either ends the STEP string early.
-                    string rowProp3 = $"#{id_singleValue}= IFCPROPERTYSINGLEVALUE('{proxyProperty.PropertyName}',$,IFCLABEL('{proxyProperty.PropertyValue}'),$);";  //=IFCPROPERTYSINGLEVALUE('Name',$,IFCLABEL('0.160'),$);
+                    // The name and value are placed inside quotes with StepString, so a quote
+                    // or a backslash in either stays inside the STEP string.
+                    string rowProp3 = $"#{id_singleValue}= IFCPROPERTYSINGLEVALUE('{StepString(proxyProperty.PropertyName)}',$,IFCLABEL('{StepString(proxyProperty.PropertyValue)}'),$);";  //=IFCPROPERTYSINGLEVALUE('Name',$,IFCLABEL('0.160'),$);
                     proxyOut.stringsForIfc.Add(rowProp3);
 
                     // Ids are chained as "#a,#b,...": each middle item adds ",#", and the last one
@@ -1622,7 +1630,7 @@ namespace IfcExport
             lastTickForIfcGUID++;
             string row1 = $"#{id_rel1}= IFCRELCONTAINEDINSPATIALSTRUCTURE('r4px{lastTickForIfcGUID}',#5,$,$,(#{id_proxy}),#{idOfBuildingElementStorey});";
             lastTickForIfcGUID++;
-            string row2 = $"#{id_proxy}= IFCBUILDINGELEMENTPROXY('prox{lastTickForIfcGUID}',#5,'{proxy.proxyName}','{proxy.proxyDescription}',$,#{id_localP},#{id_shape1},$,$);";
+            string row2 = $"#{id_proxy}= IFCBUILDINGELEMENTPROXY('prox{lastTickForIfcGUID}',#5,'{StepString(proxy.proxyName)}','{StepString(proxy.proxyDescription)}',$,#{id_localP},#{id_shape1},$,$);";
             lastTickForIfcGUID++;
             string row3 = $"#{id_testType}= IFCBUILDINGELEMENTPROXYTYPE('PxTp{lastTickForIfcGUID}',#5,'','',$,$,$,$,$,.NOTDEFINED.);";
             lastTickForIfcGUID++;
@@ -1681,7 +1689,7 @@ namespace IfcExport
                 proxyOut.stringsForIfc.Add(rowProp1);
 
                 lastTickForIfcGUID++;
-                string rowProp2 = $"#{id_propertyHead2}= IFCPROPERTYSET('PrSt{lastTickForIfcGUID}',#5,'{IfcBuildingElementProxyPropertyInOneSet.propertySetName}',$,(#";
+                string rowProp2 = $"#{id_propertyHead2}= IFCPROPERTYSET('PrSt{lastTickForIfcGUID}',#5,'{StepString(IfcBuildingElementProxyPropertyInOneSet.propertySetName)}',$,(#";
                 int controlValue = IfcBuildingElementProxyPropertyInOneSet.ifcProxyProperties.Count - 1;
                 for (int k = 0; k < IfcBuildingElementProxyPropertyInOneSet.ifcProxyProperties.Count; k++)
                 {
@@ -1702,7 +1710,7 @@ namespace IfcExport
                         }
                     }
 
-                    string rowProp3 = $"#{id_singleValue}= IFCPROPERTYSINGLEVALUE('{proxyProperty.PropertyName}',$,IFCLABEL('{proxyProperty.PropertyValue}'),$);";  //=IFCPROPERTYSINGLEVALUE('Name',$,IFCLABEL('0.160'),$);
+                    string rowProp3 = $"#{id_singleValue}= IFCPROPERTYSINGLEVALUE('{StepString(proxyProperty.PropertyName)}',$,IFCLABEL('{StepString(proxyProperty.PropertyValue)}'),$);";  //=IFCPROPERTYSINGLEVALUE('Name',$,IFCLABEL('0.160'),$);
                     proxyOut.stringsForIfc.Add(rowProp3);
 
                     if (k != controlValue) { rowProp2 = rowProp2 + $"{id_singleValue},#"; }
