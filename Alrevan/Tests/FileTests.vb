@@ -300,6 +300,17 @@ Public Class FileTests
                     End Sub)
     End Sub
 
+    ''' <summary>The points of a point list, read for LandXML, come back with success.</summary>
+    <Fact>
+    Public Sub PointsOfAPointListAreReadWithSuccess()
+        Session.Run(Sub()
+                        Dim points As New List(Of MyTopo.TDpoints) From {New MyTopo.TDpoints With {.name = "P1", .x = "100", .y = "200", .z = "10", .code = "5", .angle = "0"}}
+                        Dim n() As String = Nothing, x() As Double = Nothing, y() As Double = Nothing, h() As Double = Nothing, c() As Single = Nothing, a() As Short = Nothing
+                        Assert.True(LandXml.GetPointsFromPointList(points, n, x, y, h, c, a))
+                        Assert.Equal({"P1", "100", "200", "10", "5"}, {n(0), CStr(x(0)), CStr(y(0)), CStr(h(0)), CStr(c(0))})
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub ViewToolbarsStandardHidesAndShowsTheStandardBar()
         Session.Run(Sub()

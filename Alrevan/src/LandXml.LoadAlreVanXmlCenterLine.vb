@@ -290,6 +290,7 @@ ErrHandler:
                     angle(loopIndex) = CShort(gAngle)
                 End If
             Next
+            noError = True
         Catch ex As Exception
         End Try
 
