@@ -129,6 +129,10 @@ Public Class PipesTests
                         h.modeboxcab.SelectedIndex = 1
                         EarthworksTests.Settle()
                         Assert.Equal({"30.00", "30", "4"}, {2, 5, 6}.Select(Function(c) h.Cablemanholes.get_TextMatrix(1, c)))
+                        ' Back to its IP view and OK: the line keeps B1 and B2 through the saves.
+                        h.Combo2.SelectedIndex = 0
+                        h.okbutton.PerformClick()
+                        Assert.Equal({"B1 0 0", "B2 100 0"}, Session.Rows(".pip", "select ip, center_x, center_y from cables_center where pipes_id = (select pipes_id from pipes_list where pipes_name = '" & cables & "') order by ip").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
     <Fact>
@@ -810,7 +814,7 @@ Public Class PipesTests
                         s.btnExit.PerformClick()
                     End Sub)
     End Sub
-    ''' <summary>The crossing types G, a record without a type, then E: the Types form lists G and E, then its blank row; a clearance typed as text: OK refuses it with a message, and the stored crossing types stay as they were.</summary>
+    ''' <summary>The crossing types G, a record without a type, then E: the Types form lists G and E, then its blank row; a clearance typed as text: OK refuses it with a message, and the stored crossing types stay as they were; then OK keeps G and E.</summary>
     <Fact>
     Public Sub CrossingTypesAfterARecordWithoutATypeAreListedAndStayWhenAClearanceIsNotANumber()
         Session.Run(Sub()
@@ -832,10 +836,21 @@ Public Class PipesTests
                         ' As the Crossings pane's Types button opens it.
                         Call New Crossings_status().ShowDialog()
                         Dim kept As List(Of String()) = Session.Rows(".pip", "select type, round(cross_min, 2) from cross_type")
+                        ' Every clearance a number: OK writes the listed types back.
+                        Session.Answer(" Options", Sub(f)
+                                                       Dim t As Crossings_status = DirectCast(f, Crossings_status)
+                                                       t.BeginInvoke(New MethodInvoker(Sub()
+                                                                                           t.okbutton.PerformClick()
+                                                                                           If t.Visible Then t.Exitbutton.PerformClick()
+                                                                                       End Sub))
+                                                   End Sub)
+                        Call New Crossings_status().ShowDialog()
+                        Dim saved As List(Of String()) = Session.Rows(".pip", "select type, round(cross_min, 2) from cross_type")
                         Session.Sql(".pip", "delete from cross_type")
                         Assert.Equal({"G Gas", "E Electric", " "}, shown)
                         Assert.Equal({"G 0.4", " 0.2", "E 0.6"}, kept.Select(Function(r) r(0) & " " & r(1)))
                         Assert.EndsWith("must be a number.", Session.Unanswered.Last())
+                        Assert.Equal({"G 0.4", "E 0.6"}, saved.Select(Function(r) r(0) & " " & r(1)))
                     End Sub)
     End Sub
 End Class

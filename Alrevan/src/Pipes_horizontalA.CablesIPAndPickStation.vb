@@ -238,6 +238,7 @@ err_:
 		Exit Function
 
 err_:
+		MsgBox(Err.Description)
 		If Not rs2 Is Nothing Then rs2.Close()
 	End Function
 	Private Sub rtPref_Leave( ByVal eventSender As System.Object,  ByVal eventArgs As System.EventArgs)

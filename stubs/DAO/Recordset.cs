@@ -92,7 +92,8 @@ namespace DAO
 
         public void MoveFirst() { if (RecordCount == 0) throw NoCurrent(); Go(Step(-1, 1)); }
         public void MoveLast(int Options = 0) { if (RecordCount == 0) throw NoCurrent(); Go(Step(rows.Count, -1)); }
-        public void MoveNext() { if (EOF) throw NoCurrent(); Go(Math.Min(Step(pos, 1), rows.Count)); }
+        // As in DAO, a move from the last remaining record just deleted goes to EOF (no error).
+        public void MoveNext() { if (pos >= rows.Count || rows.Count == 0) throw NoCurrent(); Go(Math.Min(Step(pos, 1), rows.Count)); }
         public void MovePrevious() { if (BOF) throw NoCurrent(); Go(Math.Max(Step(pos, -1), -1)); }
         public void Move(int Rows, object StartBookmark = null)
         {
