@@ -129,10 +129,12 @@ Public Class PipesTests
                         h.modeboxcab.SelectedIndex = 1
                         EarthworksTests.Settle()
                         Assert.Equal({"30.00", "30", "4"}, {2, 5, 6}.Select(Function(c) h.Cablemanholes.get_TextMatrix(1, c)))
-                        ' Back to its IP view and OK: the line keeps B1 and B2 through the saves.
+                        ' Back to its IP view and OK, B2 named as the last design point: the line keeps B1 and B2 through the saves, B2 at that point.
+                        Dpontslist.Add(New MyTopo.TDpoints With {.name = "B2", .x = "100", .y = "10", .z = ""})
                         h.Combo2.SelectedIndex = 0
                         h.okbutton.PerformClick()
-                        Assert.Equal({"B1 0 0", "B2 100 0"}, Session.Rows(".pip", "select ip, center_x, center_y from cables_center where pipes_id = (select pipes_id from pipes_list where pipes_name = '" & cables & "') order by ip").Select(Function(r) String.Join(" ", r)))
+                        Dpontslist.RemoveAt(Dpontslist.Count - 1)
+                        Assert.Equal({"B1 0 0", "B2 100 10"}, Session.Rows(".pip", "select ip, center_x, center_y from cables_center where pipes_id = (select pipes_id from pipes_list where pipes_name = '" & cables & "') order by ip").Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
     <Fact>

@@ -342,14 +342,14 @@ Module AcadFunctions
         End Try
     End Function
 
-    ''' <summary>The names of the points in the list, 1-based; Count receives how many.</summary>
+    ''' <summary>The names of the points in the list, 0-based as Points; Count receives how many.</summary>
     Public Sub fillPointsName(ByVal Points As Object, ByRef Names() As String, ByRef Count As Integer)
         Count = 0
         ReDim Names(0)
         If Points Is Nothing Then Exit Sub
         ReDim Names(Points.Count)
         For i As Integer = 0 To Points.Count - 1
-            Names(i + 1) = CStr(Points.Item(i).name)
+            Names(i) = CStr(Points.Item(i).name)
         Next
         Count = Points.Count
     End Sub
