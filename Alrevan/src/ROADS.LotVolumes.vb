@@ -523,6 +523,8 @@ errhandler:
                     End If
                     Rs.Close()
                     db.Close()
+                    Rs = Nothing
+                    db = Nothing
                     ' The .pip file is opened whenever the .rod file exists. If it fails, control
                     ' goes to the Catch after the road drawings have already been copied.
                     db = ws.OpenDatabase(trueProjectPath + ".pip")
