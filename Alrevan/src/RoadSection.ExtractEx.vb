@@ -886,6 +886,7 @@ Partial Friend Class RoadSection
 				SqlDitchR = SqlDitchR & "'" & CStr(StDel(jj)) & "',"
 				SqlDitchL = SqlDitchL & "'" & CStr(StDel(jj)) & "',"
 				SqlBerma = SqlBerma & "'" & CStr(StDel(jj)) & "',"
+				SqlSide = SqlSide & "'" & CStr(StDel(jj)) & "',"
 				SqlLand = SqlLand & "'" & CStr(StDel(jj)) & "',"
 				SqlBeside = SqlBeside & "'" & CStr(StDel(jj)) & "',"
 				SqlUtil = SqlUtil & "'" & CStr(StDel(jj)) & "',"
@@ -895,6 +896,7 @@ Partial Friend Class RoadSection
 			SqlDitchR = Mid(SqlDitchR, 1, Len(SqlDitchR) - 1) & ")"
 			SqlDitchL = Mid(SqlDitchL, 1, Len(SqlDitchL) - 1) & ")"
 			SqlBerma = Mid(SqlBerma, 1, Len(SqlBerma) - 1) & ")"
+			SqlSide = Mid(SqlSide, 1, Len(SqlSide) - 1) & ")"
 			SqlLand = Mid(SqlLand, 1, Len(SqlLand) - 1) & ")"
 			SqlBeside = Mid(SqlBeside, 1, Len(SqlBeside) - 1) & ")"
 			SqlUtil = Mid(SqlUtil, 1, Len(SqlUtil) - 1) & ")"
@@ -902,6 +904,7 @@ Partial Friend Class RoadSection
 			db.Execute(SqlDitchR)
 			db.Execute(SqlDitchL)
 			db.Execute(SqlBerma)
+			db.Execute(SqlSide)
 			db.Execute(SqlLand)
 			db.Execute(SqlBeside)
 			db.Execute(SqlUtil)
