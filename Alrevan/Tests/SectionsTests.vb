@@ -569,4 +569,17 @@ Public Class SectionsTests
                                      Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "basin1 where st = '0' order by indexput").Take(5).Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>WRITEDATA rewrites a station's rows from its slots: slots 40 (0, 101) and 46 (5, 100.5) at 50 become rows 41 and 47, and 47 keeps its layer.</summary>
+    <Fact>
+    Public Sub WriteDataRewritesTheRowsOfTheStation()
+        Session.Run(Sub()
+                        Sections("50", False)
+                        Session.Sql(".rod", "insert into " & Globalvalue & "structure1 (st, offset, elevation, indexput, layers) values ('50', '3', '100', 47, 'EDGE')")
+                        Dim off(80), ele(80) As Single, cov(80) As Short
+                        For r As Integer = 0 To 80 : ele(r) = -5000 : Next
+                        ele(40) = 101 : off(46) = 5 : ele(46) = 100.5
+                        ROADS.WRITEDATA(off, ele, "50", cov, Globalvalue & "structure1")
+                        Assert.Equal({"0 101 41 ", "5 100.5 47 EDGE"}, Session.Rows(".rod", "select offset, elevation, indexput, layers from " & Globalvalue & "structure1 where st = '50' order by indexput").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
 End Class

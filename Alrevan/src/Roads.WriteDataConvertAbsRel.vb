@@ -49,22 +49,22 @@ Partial Module ROADS
                 If Not ele(R) = -5000 Then
                     .AddNew()
                     If offset(R) = -5000 Then
-                        .offset = 0
+                        .Fields("offset").Value = 0
                     Else
-                        .offset = offset(R)
+                        .Fields("offset").Value = offset(R)
                     End If
                     If ele(R) = -5000 Then
-                        .Elevation = 0
+                        .Fields("Elevation").Value = 0
                     Else
-                        .Elevation = ele(R)
+                        .Fields("Elevation").Value = ele(R)
                     End If
-                    .st = St1
+                    .Fields("st").Value = St1
                     If UCase(Tab1) <> UCase(Globalvalue & "exist1") Then
-                        .Cover = COver1(R)
+                        .Fields("Cover").Value = COver1(R)
                     End If
                     .Fields("INDEXPUT").Value = R + 1
-                    If A(R) <> "" Then .wallblock = A(R)
-                    If Bl(R) <> "" Then .Layers = Bl(R)
+                    If A(R) <> "" Then .Fields("wallblock").Value = A(R)
+                    If Bl(R) <> "" Then .Fields("Layers").Value = Bl(R)
                     .update()
                 End If
             Next R
