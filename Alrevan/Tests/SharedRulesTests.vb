@@ -59,6 +59,17 @@ Public Class SharedRulesTests
                     End Sub)
     End Sub
 
+    ''' <summary>A line drawn straight into the CAD runs from (left, bottom) to (right, top).</summary>
+    <Fact>
+    Public Sub PolylineRunsFromItsFirstCornerToItsSecond()
+        Session.Run(Sub()
+                        current.Current_polyline(1.0, 2.0, 3.0, 4.0, 7)
+                        Dim l As Object = CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object).Last()
+                        l.Delete()
+                        Assert.Equal({1.0, 2.0, 0, 3.0, 4.0, 0}, CType(l.StartPoint, Double()).Concat(CType(l.EndPoint, Double())))
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub NumbersAreTextWithAPointInAnyCulture()
         Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture

@@ -59,9 +59,10 @@ OutOfBounds:
                 icadDoc.Utility.SetVariable("USERR3", 0)
                 icadDoc.Utility.SetVariable("USERR4", 0)
                 icadDoc.Utility.SetVariable("USERR5", 0)
+                ' Xp is the start point (left, bottom) and Yp the end point (right, top).
                 Xp(0) = left_Renamed
-                Yp(0) = bottom
-                Xp(1) = right_Renamed
+                Xp(1) = bottom
+                Yp(0) = right_Renamed
                 Yp(1) = Top
                 Coordinate = icadDoc.ModelSpace.AddLine(Xp, Yp)
                 Coordinate.update()
@@ -69,8 +70,8 @@ OutOfBounds:
             Else
                 AcadFunctions.SetUnused()
                 Xp(0) = left_Renamed
-                Yp(0) = bottom
-                Xp(1) = right_Renamed
+                Xp(1) = bottom
+                Yp(0) = right_Renamed
                 Yp(1) = Top
                 Coordinate = acadapp.ActiveDocument.ModelSpace.AddLine(Xp, Yp)
                 AppActivate("AutoCAD")
