@@ -156,6 +156,12 @@ Public Class EarthworksTests
                         Dim r As List(Of String) = Global.Alrevan.My.MyProject.Forms.greport.Listnew.Items.Cast(Of String).ToList()
                         Assert.Equal({100.0, 100.0, 100.0, 100.0}, r.Skip(7).Take(4).Select(Function(l) Val(l.Split("|"c)(4))))
                         Assert.Equal({0.0, 400.0}, r.First(Function(l) l.Contains("|Total")).Split("|"c).Skip(3).Take(2).Select(Function(v) Val(v)))
+                        ' Locate table draws the report on EWtable, from its title to the ratio under the volumes inside the border.
+                        AcadStub.Input.Add(New Double() {100, 0})
+                        g.Locate.PerformClick()
+                        Dim texts As List(Of String) = Entities("EWtable", "TEXT").Select(Function(t) t("1").Trim()).ToList()
+                        Assert.Contains("Grids Earthworks - Computed grid = 10.00 * 10.00", texts)
+                        Assert.Contains("Cut/Fill ratio: 0.00", texts)
                         ' A step below 1 is raised to 1: cells of 1 by 10 m, each filling 10.
                         g.Xsteps.Text = "0.5"
                         g.reportbutton.PerformClick()

@@ -66,9 +66,11 @@ Partial Module eworks
         Loop
         FileClose(2)
         'fix tabl-set the topline at 9m (for 6 inside volalveoles)
+        ' The report's lines are written right-trimmed, so a line (a rule under the border's
+        ' volumes) may end before column 73.
         For p1 = 2 To tablc - 1
             Mid(tabl(p1), 1, 1) = " "
-            Mid(tabl(p1), 73, 1) = " "
+            If Len(tabl(p1)) >= 73 Then Mid(tabl(p1), 73, 1) = " "
         Next
         Call GlobalParams.generalParam.readparameters(par)
         'translate to current language (1 = Hebrew)
@@ -492,13 +494,14 @@ errDescription:
 
         ' Error 9 or 91 grows tabl by 30 entries past tablc and volalveyc by one, then Resume
         ' retries the failing statement. So both arrays grow on demand instead of being sized
-        ' ahead. Any other error number ends the sub here.
+        ' ahead. Any other error is shown in a message and ends the sub here.
         Select Case Err.Number
             Case 9, 91
                 ReDim Preserve tabl(tablc + 30)
                 ReDim Preserve volalveyc(UBound(volalveyc) + 1)
                 Resume
             Case Else
+                MsgBox(Err.Description, MsgBoxStyle.Critical, AppVerName)
                 FileClose(3)
         End Select
     End Sub
