@@ -410,6 +410,43 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>A border picked open (Esc, not Close) into empty arrays, as in a new project, is closed by the contours' Apply: topography and design.</summary>
+    <Fact>
+    Public Sub BorderPickedOpenIsClosedByApply()
+        Session.Run(Sub()
+                        TopoPlane()
+                        Dim square() As Object = {New Double() {20, 20, 0}, New Double() {80, 20, 0}, New Double() {80, 80, 0}, New Double() {20, 80, 0}}
+                        Dim t As TcontoursA = Session.Panel(Of TcontoursA)()
+                        t.btnClose.PerformClick()
+                        File.Delete(project & ".tca")
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
+                        t = Session.Panel(Of TcontoursA)()
+                        AcadStub.Input.Add(square)
+                        t.Modebox.SelectedIndex = 2
+                        WaitCad()
+                        t.layer.PerformClick()
+                        Dim topo As Integer = t.Coorlist.Items.Count
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        t.Clearall.PerformClick()
+                        t.layer.PerformClick()
+                        Session.Execute(ID_DESIGN_CONTOURS)
+                        Dim c As DcontoursA = Session.Panel(Of DcontoursA)()
+                        c.btnClose.PerformClick()
+                        File.Delete(project & ".dca")
+                        Session.Execute(ID_DESIGN_CONTOURS)
+                        c = Session.Panel(Of DcontoursA)()
+                        AcadStub.Input.Add(square)
+                        c.Modebox.SelectedIndex = 2
+                        WaitCad()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        c.btnApply.PerformClick()
+                        Dim design As Integer = c.Coorlist.Items.Count
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(c.ToolDcontours.Items("Clearall"))
+                        Assert.Equal({5, 5}, {topo, design})
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub SectionListsTheHeightsAlongThePickedLine()
         Session.Run(Sub()

@@ -261,10 +261,12 @@ L1:
 			findx = dca_x(1)
 			findY = dca_y(1)
             ' An open border is closed by appending a copy of the first point under the first
-            ' item's name. For example, A, B, C becomes A, B, C, A.
+            ' item's name. For example, A, B, C becomes A, B, C, A. Arrays that end at the last
+            ' point (as pick mode leaves them) grow by the one slot.
             If findx <> dca_x(object2) Or findY <> dca_y(object2) Then
                 item = 1
                 object2 = object2 + 1
+                If UBound(dca_x) < object2 Then ReDim Preserve dca_x(object2) : ReDim Preserve dca_y(object2)
                 dca_x(object2) = findx
                 dca_y(object2) = findY
                 dca_lastx = findx

@@ -263,10 +263,12 @@ LocalErrorHandler:
             findx = tca_x(1)
             findY = tca_y(1)
             ' If the last point differs from the first, the first point is appended as a closing
-            ' point and a line is drawn for the closing segment.
+            ' point and a line is drawn for the closing segment. Arrays that end at the last point
+            ' (as pick mode leaves them) grow by the one slot.
             If findx <> tca_x(itemsCoorlist) Or findY <> tca_y(itemsCoorlist) Then
                 indexStart = 1
                 itemsCoorlist = itemsCoorlist + 1
+                If UBound(tca_x) < itemsCoorlist Then ReDim Preserve tca_x(itemsCoorlist), tca_y(itemsCoorlist)
                 tca_x(itemsCoorlist) = findx
                 tca_y(itemsCoorlist) = findY
                 tca_lastx = findx
