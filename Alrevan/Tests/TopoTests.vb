@@ -410,6 +410,37 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>A symbol of the Main set with no attribute definitions is written as a whole block: BLOCK, its line, ENDBLK.</summary>
+    <Fact>
+    Public Sub BlocksOfTheMainSetEndEvenWithoutAttributes()
+        Session.Run(Sub()
+                        Dim p, saved As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(saved)
+                        p = saved : p.labelset = "MAIN"
+                        Dim tco As String = project & ".tco", before() As String = If(File.Exists(tco), File.ReadAllLines(tco), Nothing)
+                        GlobalParams.generalParam.writeparameters(p)
+                        ' The Main set's folder, as the program is installed with it.
+                        Directory.CreateDirectory(Path.Combine(AppPath, "Codes", "MAIN"))
+                        Try
+                            Session.Execute(ID_TOPOGRAPHY_CODES)
+                            Dim c As CodesA = Session.Panel(Of CodesA)()
+                            c.Code.Text = "B" : c.Block.Text = "SB" : c.Layer.Text = "LB" : c.FileN.Text = "SB.dwg" : c.Color.Text = "2"
+                            c.SetCode.PerformClick()
+                            c.Save.PerformClick()
+                            ' The symbol where the import reads it (spelt codes, one folder with Codes where case counts).
+                            Directory.CreateDirectory(Path.Combine(AppPath, "codes", "MAIN"))
+                            File.WriteAllLines(Path.Combine(AppPath, "codes", "MAIN", "SB.dxf"), {"0", "SECTION", "2", "ENTITIES", "0", "LINE", "8", "0", "10", "0", "20", "0", "11", "1", "21", "1", "0", "ENDSEC", "0", "EOF"})
+                            File.WriteAllLines(tco, {"Q1 10 20 100 B"})
+                            CreateBlocks(0, True, False)
+                            Dim l() As String = File.ReadAllLines(Path.Combine(AppPath, "importit.dxf")).Select(Function(s) s.Trim()).ToArray()
+                            Assert.Equal(l.Count(Function(s) s = "BLOCK"), l.Count(Function(s) s = "ENDBLK"))
+                        Finally
+                            GlobalParams.generalParam.writeparameters(saved)
+                            If before Is Nothing Then File.Delete(tco) Else File.WriteAllLines(tco, before)
+                        End Try
+                    End Sub)
+    End Sub
+
     ''' <summary>A border picked open (Esc, not Close) into empty arrays, as in a new project, is closed by the contours' Apply: topography and design.</summary>
     <Fact>
     Public Sub BorderPickedOpenIsClosedByApply()

@@ -1124,7 +1124,8 @@ GETERR:
 
 
         ' Copies pairs until a 0/ENDSEC or 0/ENDBLK and writes ENDBLK in its place. The block
-        ' definition therefore always closes with ENDBLK, whichever end is met first.
+        ' definition therefore always closes with ENDBLK, whichever end is met first, and also
+        ' when the file ends first (a MAIN symbol without ATTDEF is read to its end by the skip).
         Do While Not EOF(20) And Not finishIt
             If Val(myvalue) = 0 And (mykey = "ATTDEF") Then 'get all the attribution tag for those block without codes
                 With blockAttrib
@@ -1176,6 +1177,10 @@ GETERR:
             mykey = LineInput(20)
 
         Loop
+        If Not finishIt Then
+            PrintLine((slotnumber), "0")
+            PrintLine((slotnumber), "ENDBLK")
+        End If
         FileClose(20)
         enterblockintofile = True
         Exit Function
