@@ -326,16 +326,23 @@ Public Class SectionsTests
                                      File.ReadAllLines(project & ".rco" & Mid(Globalvalue, 2)).Select(Function(l) String.Join(",", l.Split(","c).Skip(1).Take(3))))
                     End Sub)
     End Sub
-    ''' <summary>Create layout with Triangles makes the road surface; a height pick on the road (station 25, centre) shows its level 101 as the design height.</summary>
+    ''' <summary>
+    ''' Create layout with Triangles makes the road surface; a height pick on the road (station 25, centre) shows its level 101 as the design height.
+    ''' Both sections are labelled with their station (layer 10), station 50 too with no hide1 in its names row.
+    ''' </summary>
     <Fact>
     Public Sub CreateLayoutTrianglesGiveThePickedDesignHeightOnTheRoad()
         Session.Run(Sub()
                         Dim s As RoadSection = DesignedSections()
+                        Session.Sql(".rod", "update " & Globalvalue & "names set hide1 = null where st = '50'")
                         Session.Answer(" Layout", Sub(f)
                                                       CType(f, RoadLayout_frm).Lay.Checked = True : CType(f, RoadLayout_frm).Triangles.Checked = True
                                                       Session.Press(f, CType(f, RoadLayout_frm).okbutton)
                                                   End Sub)
                         Session.Click(s.Toolbar5.Items("layout"))
+                        Dim n As Integer = Session.Rows(".rod", "select road from roadslist").FindIndex(Function(r) r(0) = Globalvalue)
+                        Dim l10() As String = File.ReadAllLines(project & ".l" & (RoadsLayer + n * Rod_Lr + 10))
+                        Assert.Equal({"0.00", "50.00"}, Enumerable.Range(0, l10.Length).Where(Function(i) l10(i) = "TEXT").Select(Function(i) l10(i + 12)))
                         AcadStub.Input.Add(New Double() {25, 0, 0})
                         Session.Execute(ID_PICK_HEIGHT)
                         Assert.Equal("Height_D: 101.00", Global.Alrevan.My.MyProject.Forms.ew.sbStatusBar.Items(2).Text)

@@ -38,7 +38,7 @@ LL:
             num2 = 0
             With Rsname
                 For i As Short = 1 To .RecordCount
-                    If IsDBNull(.Fields("hide1").Value) Or .Fields("hide1").Value <> "*" Then
+                    If IsDBNull(.Fields("hide1").Value) OrElse .Fields("hide1").Value <> "*" Then
                         If Not IsDBNull(.Fields("st").Value) Then
                             num2 = num2 + 1
                             ReDim Preserve st3(num2)
