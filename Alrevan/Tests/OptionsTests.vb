@@ -52,6 +52,30 @@ Public Class OptionsTests
                     End Sub)
     End Sub
 
+    ''' <summary>OK after a visit to the roads tab closes both road pages, the horizontal one too, and clears their fields.</summary>
+    <Fact>
+    Public Sub OkClosesBothRoadPages()
+        Session.Run(Sub()
+                        Dim p As GeneralParameters.Parameters
+                        GlobalParams.generalParam.readparameters(p)
+                        ReDim p.stat(7) ' the roads tab reads the statistics flags
+                        GlobalParams.generalParam.writeparameters(p)
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
+                        Dim o As Options = Nothing, page As Form = Nothing
+                        Dim field As Reflection.FieldInfo = GetType(Options).GetField("pageOptionsRoadsHorizontal", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        Session.Answer(" Options", Sub(f)
+                                                       o = DirectCast(f, Options)
+                                                       o.TabStrip1.Item(4).Selected = True
+                                                       page = DirectCast(field.GetValue(o), Form)
+                                                       o.cmd_ok.PerformClick()
+                                                   End Sub)
+                        Session.Click(Session.Panel(Of TcontoursA)().Status)
+                        Assert.NotNull(page)
+                        Assert.Null(field.GetValue(o))
+                        Assert.True(page.IsDisposed)
+                    End Sub)
+    End Sub
+
     ''' <summary>An offset that is not a number leaves the stored coordinate systems as they were, those after it included.</summary>
     <Fact>
     Public Sub CoordinateSystemsStayWhenAnOffsetIsNotANumber()

@@ -309,6 +309,7 @@ Partial Public Class Options
         If Not IsNothing(pageOptionsEarthworks) Then pageOptionsEarthworks.Close() : pageOptionsEarthworks = Nothing
         If Not IsNothing(pageOptionsGeneral) Then pageOptionsGeneral.Close() : pageOptionsGeneral = Nothing
         If Not IsNothing(pageOptionsRoads) Then pageOptionsRoads.Close() : pageOptionsRoads = Nothing
+        If Not IsNothing(pageOptionsRoadsHorizontal) Then pageOptionsRoadsHorizontal.Close() : pageOptionsRoadsHorizontal = Nothing
         If Not IsNothing(pageOptionsWalls) Then pageOptionsWalls.Close() : pageOptionsWalls = Nothing
         If Not IsNothing(pageOptionsPipes) Then pageOptionsPipes.Close() : pageOptionsPipes = Nothing
     End Sub
