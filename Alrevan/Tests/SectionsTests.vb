@@ -67,6 +67,11 @@ Public Class SectionsTests
                         Assert.Equal({"100.000", "101.000", "101.500", "101.000"}, Enumerable.Range(1, 4).Select(Function(r) s.SectionsList.get_TextMatrix(r, 3)))
                         ' Station 150 runs north along x = 100: offset -20 lies at x = 80, +20 at x = 120.
                         Assert.Equal({"108.000", "110.000", "112.000"}, Levels("exist1", "150"))
+                        ' A curve length of "4d" on a point with no diam of its own takes the diam given before it: 4 * 1000 * 0.025 = 100, as typed in full.
+                        Session.Sql(".rod", "update longdes set diam = case indexput when 1 then '1000' end, tt = case indexput when 2 then '4d' else tt end")
+                        s.SectionsList.set_TextMatrix(3, 3, "")
+                        s.SectionsList_Leave(s.SectionsList, EventArgs.Empty)
+                        Assert.Equal("101.500", s.SectionsList.get_TextMatrix(3, 3))
                     End Sub)
     End Sub
 

@@ -396,6 +396,8 @@ err_:
                     s1 = rec.Fields(2).Value
                     estrationtemp(tempid1) = CDbl(ConvertPoint(s1))
                 End If
+                ' Fdia keeps the last diam given, for a "d" height on a point with no diam of its own.
+                If Not IsDBNull(rec.Fields("diam").Value) Then Fdia = rec.Fields("diam").Value
                 If Not IsDBNull(rec.Fields(3).Value) Then
                     z1 = rec.Fields(3).Value
                     If InStr(1, z1, "d") Or InStr(1, z1, "D") Then
