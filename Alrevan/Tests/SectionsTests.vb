@@ -528,6 +528,14 @@ Public Class SectionsTests
                         File.Delete(name)
                         Assert.Equal({"50"}, Session.Rows(".rod", "select distinct st from " & Globalvalue & "exist1").Select(Function(r) r(0)))
                         Assert.Equal({"-20 105", "0 105", "20 105"}, Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "exist1 where st = '50' order by indexput").Select(Function(r) Val(r(0)) & " " & Val(r(1))))
+                        ' Ground and design of stations 0 and 50 as a CS-out file (offset and level in hundredths): the design of 50, the last line, is loaded too.
+                        File.WriteAllLines(name, {"1  A               0 -2000 10000  2000 10000", "2  A               0 -1000 10100  1000 10100", "1  A            5000 -2000 10500  2000 10500", "2  A            5000 -1000 10100  1000 10100"})
+                        Session.Answer("Open", Sub(f) Session.ChooseFile(f, name, 2))
+                        Session.Answer("Warning", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(s.Toolbar5.Items("Loadfrom_button"))
+                        eworks.lastFileName = last(0) : eworks.lastDirect = last(1)
+                        File.Delete(name)
+                        Assert.Equal({"-10 101", "10 101"}, Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "basin1 where st = '50' order by indexput").Select(Function(r) Val(r(0)) & " " & Val(r(1))))
                     End Sub)
     End Sub
 

@@ -142,9 +142,9 @@ readnext:
             cs = cs * 100
         End If
 
-        ' A change of station, or end of file, closes the section gathered so far: points are
-        ' sorted, a names row is added, and FillData writes the layers.
-        If cs <> fx0 Or EOF(3) Then
+        ' A change of station closes the section gathered so far: points are sorted, a names row
+        ' is added, and FillData writes the layers. The last station is written after the loop.
+        If cs <> fx0 Then
             Dim m1, e1 As Short
             If EOF(3) Then
                 ' Bubble sort of the first 81 ground points by offset, carrying Elev and INDEXPUT
@@ -287,6 +287,7 @@ readnext:
         End Select
 loop111:
         If Not EOF(3) Then GoTo readnext
+        FillData(ii, Section3, bc, Section2, aw, Section1)
 
         ' Reopened so the grid is rebuilt from what was stored.
         au.Close()
