@@ -380,60 +380,57 @@ Public Class TopoTests
     ''' <summary>Point symbols of a label set other than Main clear the layer of each code's block before they are drawn again: B's LB, not C's LC.</summary>
     <Fact>
     Public Sub BlocksOfALabelSetClearTheLayerOfTheCodesOwnBlock()
-        Session.Run(Sub()
-                        Dim p, saved As GeneralParameters.Parameters
-                        GlobalParams.generalParam.readparameters(saved)
-                        p = saved : p.labelset = "T49"
-                        Dim tco As String = project & ".tco", before() As String = If(File.Exists(tco), File.ReadAllLines(tco), Nothing)
-                        GlobalParams.generalParam.writeparameters(p)
-                        Try
-                            Session.Execute(ID_TOPOGRAPHY_CODES)
-                            Dim c As CodesA = Session.Panel(Of CodesA)()
-                            For Each b As String In {"A", "B", "C"}
-                                c.Code.Text = b : c.Block.Text = "S" & b : c.Layer.Text = "L" & b : c.Color.Text = "2"
-                                c.SetCode.PerformClick()
-                            Next
-                            c.Save.PerformClick()
-                            File.WriteAllLines(tco, {"Q1 10 20 100 B"})
-                            Dim ents As New List(Of Object)
-                            For Each l As String In {"LB", "LC"}
-                                Dim e As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {0, 0, 0}, New Double() {1, 1, 0})
-                                e.Layer = l : ents.Add(e)
-                            Next
-                            CreateBlocks(0, True, False)
-                            Assert.Equal({False, True}, ents.Select(Function(e) CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object)().Contains(e)))
-                            ents(1).Delete()
-                        Finally
-                            GlobalParams.generalParam.writeparameters(saved)
-                            If before Is Nothing Then File.Delete(tco) Else File.WriteAllLines(tco, before)
-                        End Try
-                    End Sub)
+        WithLabelSet("T49", Sub(tco)
+                                Session.Execute(ID_TOPOGRAPHY_CODES)
+                                Dim c As CodesA = Session.Panel(Of CodesA)()
+                                For Each b As String In {"A", "B", "C"}
+                                    c.Code.Text = b : c.Block.Text = "S" & b : c.Layer.Text = "L" & b : c.Color.Text = "2"
+                                    c.SetCode.PerformClick()
+                                Next
+                                c.Save.PerformClick()
+                                File.WriteAllLines(tco, {"Q1 10 20 100 B"})
+                                Dim ents As New List(Of Object)
+                                For Each l As String In {"LB", "LC"}
+                                    Dim e As Object = acadapp.ActiveDocument.ModelSpace.AddLine(New Double() {0, 0, 0}, New Double() {1, 1, 0})
+                                    e.Layer = l : ents.Add(e)
+                                Next
+                                CreateBlocks(0, True, False)
+                                Assert.Equal({False, True}, ents.Select(Function(e) CType(acadapp.ActiveDocument.ModelSpace, IEnumerable).Cast(Of Object)().Contains(e)))
+                                ents(1).Delete()
+                            End Sub)
     End Sub
 
     ''' <summary>A symbol of the Main set with no attribute definitions is written as a whole block: BLOCK, its line, ENDBLK.</summary>
     <Fact>
     Public Sub BlocksOfTheMainSetEndEvenWithoutAttributes()
+        WithLabelSet("MAIN", Sub(tco)
+                                 ' The Main set's folder, as the program is installed with it.
+                                 Directory.CreateDirectory(Path.Combine(AppPath, "Codes", "MAIN"))
+                                 Session.Execute(ID_TOPOGRAPHY_CODES)
+                                 Dim c As CodesA = Session.Panel(Of CodesA)()
+                                 c.Code.Text = "B" : c.Block.Text = "SB" : c.Layer.Text = "LB" : c.FileN.Text = "SB.dwg" : c.Color.Text = "2"
+                                 c.SetCode.PerformClick()
+                                 c.Save.PerformClick()
+                                 ' The symbol where the import reads it (spelt codes, one folder with Codes where case counts).
+                                 Directory.CreateDirectory(Path.Combine(AppPath, "codes", "MAIN"))
+                                 File.WriteAllLines(Path.Combine(AppPath, "codes", "MAIN", "SB.dxf"), {"0", "SECTION", "2", "ENTITIES", "0", "LINE", "8", "0", "10", "0", "20", "0", "11", "1", "21", "1", "0", "ENDSEC", "0", "EOF"})
+                                 File.WriteAllLines(tco, {"Q1 10 20 100 B"})
+                                 CreateBlocks(0, True, False)
+                                 Dim l() As String = File.ReadAllLines(Path.Combine(AppPath, "importit.dxf")).Select(Function(s) s.Trim()).ToArray()
+                                 Assert.Equal(l.Count(Function(s) s = "BLOCK"), l.Count(Function(s) s = "ENDBLK"))
+                             End Sub)
+    End Sub
+
+    ''' <summary>Runs body in a session under the label set given; the settings and the project's .tco, whose path body takes, are put back after.</summary>
+    Private Shared Sub WithLabelSet(ByVal labelset As String, ByVal body As Action(Of String))
         Session.Run(Sub()
                         Dim p, saved As GeneralParameters.Parameters
                         GlobalParams.generalParam.readparameters(saved)
-                        p = saved : p.labelset = "MAIN"
+                        p = saved : p.labelset = labelset
                         Dim tco As String = project & ".tco", before() As String = If(File.Exists(tco), File.ReadAllLines(tco), Nothing)
                         GlobalParams.generalParam.writeparameters(p)
-                        ' The Main set's folder, as the program is installed with it.
-                        Directory.CreateDirectory(Path.Combine(AppPath, "Codes", "MAIN"))
                         Try
-                            Session.Execute(ID_TOPOGRAPHY_CODES)
-                            Dim c As CodesA = Session.Panel(Of CodesA)()
-                            c.Code.Text = "B" : c.Block.Text = "SB" : c.Layer.Text = "LB" : c.FileN.Text = "SB.dwg" : c.Color.Text = "2"
-                            c.SetCode.PerformClick()
-                            c.Save.PerformClick()
-                            ' The symbol where the import reads it (spelt codes, one folder with Codes where case counts).
-                            Directory.CreateDirectory(Path.Combine(AppPath, "codes", "MAIN"))
-                            File.WriteAllLines(Path.Combine(AppPath, "codes", "MAIN", "SB.dxf"), {"0", "SECTION", "2", "ENTITIES", "0", "LINE", "8", "0", "10", "0", "20", "0", "11", "1", "21", "1", "0", "ENDSEC", "0", "EOF"})
-                            File.WriteAllLines(tco, {"Q1 10 20 100 B"})
-                            CreateBlocks(0, True, False)
-                            Dim l() As String = File.ReadAllLines(Path.Combine(AppPath, "importit.dxf")).Select(Function(s) s.Trim()).ToArray()
-                            Assert.Equal(l.Count(Function(s) s = "BLOCK"), l.Count(Function(s) s = "ENDBLK"))
+                            body(tco)
                         Finally
                             GlobalParams.generalParam.writeparameters(saved)
                             If before Is Nothing Then File.Delete(tco) Else File.WriteAllLines(tco, before)
