@@ -425,6 +425,23 @@ Public Class PipesTests
                         Assert.Equal({"100", "110.00"}, Fields("Steel"))
                     End Sub)
     End Sub
+    ''' <summary>The fields of the first row of the material in a quantities report: diameter, length and the lengths of the depths.</summary>
+    Private Shared Function MaterialRow(ByVal rows As List(Of String), ByVal material As String) As String()
+        Return rows(rows.IndexOf("  Material: " & material) + 2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+    <Fact>
+    Public Sub WaterQuantitiesReportTakesTheGroundEveryTwentyMetresOfAPipelineMeasuredFartherApart()
+        Session.Run(Sub()
+                        Dim name As String = UniqueName("W")
+                        Dim id As String = NewPipeline(name, "Water Supply")
+                        ' Design points 50 m apart at level 100, PVC from 0 and steel from 100; the ground at 102, so 2 m deep.
+                        Session.Sql(".pip", "insert into design (pipes_id, station, elevation, dh, diam, matName) values (" & id & ", 0, 100, 1.5, 100, 'PVC'), (" &
+                                        id & ", 50, 100, 1.5, 100, null), (" & id & ", 100, 100, 1.5, 100, 'Steel'), (" & id & ", 150, 100, 1.5, 100, null)")
+                        Session.Sql(".pip", "insert into existing_ground (pipes_id, ground_station, ground_elevation) values (" & id & ", 0, 102), (" & id & ", 150, 102)")
+                        Dim rows As List(Of String) = QuantitiesReport(2, name)
+                        Assert.Equal({"100", "100.00", "0.00", "100.00"}, MaterialRow(rows, "PVC").Take(4))
+                    End Sub)
+    End Sub
     <Fact>
     Public Sub ReversePipelineTurnsTheManholesAroundAndRestationsThem()
         Session.Run(Sub()

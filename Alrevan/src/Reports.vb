@@ -697,6 +697,7 @@ ERR1:
                 If inlet1(nr2 - 1) / nr2 > inlet1(nr2 - 1) / 20 Then 'Ground was not measured every 20m
                     Call GetGroundEvery20(inlet1, PipeID, nr2, GroundDepth, trenchdepth, inlet2, METname1)
                     HaveToCreateGround = True
+                    nr2 = nr2 + 1
                 Else 'Measured by line and not by point
                     i1 = 0
                     ' Where the trench depth changes at point i1 + 1, the new value is moved one
@@ -889,13 +890,13 @@ ERR1:
         Else
             Call pipes.GetdatGround(pipes.pipesdb, pipesid, k, x, y2, GlobalEnums.SurfacesType.Topography)
         End If
-        Dim size As Double = st(UBound(st))
+        Dim size As Double = st(nr2 - 1)
         ReDim ResArray(size / 5)
         jj = 0
         numgo = 0
         ' This merges a 20 m grid with the original stations. A grid point that falls exactly on a
         ' station is not repeated. For example, stations 0, 30 and 50 give 0, 20, 30, 40, 50.
-        For m = 1 To UBound(st)
+        For m = 1 To nr2 - 1
             While jj < st(m)
                 ResArray(numgo) = jj
                 jj = jj + 20
