@@ -430,7 +430,7 @@ Public Class PipesTests
         Return rows(rows.IndexOf("  Material: " & material) + 2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
     <Fact>
-    Public Sub WaterQuantitiesReportTakesTheGroundEveryTwentyMetresOfAPipelineMeasuredFartherApart()
+    Public Sub WaterQuantitiesReportTakesTheGroundEveryTwentyMetresOnlyOfAPipelineMeasuredFartherApart()
         Session.Run(Sub()
                         Dim name As String = UniqueName("W")
                         Dim id As String = NewPipeline(name, "Water Supply")
@@ -440,6 +440,12 @@ Public Class PipesTests
                         Session.Sql(".pip", "insert into existing_ground (pipes_id, ground_station, ground_elevation) values (" & id & ", 0, 102), (" & id & ", 150, 102)")
                         Dim rows As List(Of String) = QuantitiesReport(2, name)
                         Assert.Equal({"100", "100.00", "0.00", "100.00"}, MaterialRow(rows, "PVC").Take(4))
+                        ' Points 10 m apart, 2.5 m deep and no ground: the depths are the design's.
+                        name = UniqueName("W")
+                        id = NewPipeline(name, "Water Supply")
+                        Session.Sql(".pip", "insert into design (pipes_id, station, elevation, dh, diam, matName) values " &
+                                        String.Join(", ", Enumerable.Range(0, 4).Select(Function(i) "(" & id & ", " & i * 10 & ", 100, 2.5, 100, 'PVC')")))
+                        Assert.Equal({"100", "30.00", "0.00", "0.00", "30.00"}, MaterialRow(QuantitiesReport(2, name), "PVC").Take(5))
                     End Sub)
     End Sub
     <Fact>

@@ -694,7 +694,7 @@ ERR1:
                     METname1(0) = " " 'none underscore
                 End If
                 'create ground every 20 meters
-                If inlet1(nr2 - 1) / nr2 > inlet1(nr2 - 1) / 20 Then 'Ground was not measured every 20m
+                If inlet1(nr2 - 1) / nr2 > 20 Then 'Ground was not measured every 20m
                     Call GetGroundEvery20(inlet1, PipeID, nr2, GroundDepth, trenchdepth, inlet2, METname1)
                     HaveToCreateGround = True
                     nr2 = nr2 + 1
@@ -781,7 +781,7 @@ ERR1:
                         If METname1(0) = "" Then
                             METname1(0) = " "
                         End If
-                        If inlet1(nr2 - 1) / nr2 > inlet1(nr2 - 1) / 20 Then 'Ground was not measured every 20m
+                        If inlet1(nr2 - 1) / nr2 > 20 Then 'Ground was not measured every 20m
                             Call GetGroundEvery20(inlet1, PipeID, nr2, GroundDepth, trenchdepth, inlet2, METname1)
                             HaveToCreateGround = True
                             ' GetGroundEvery20 returns nr2 as the last index, and adding 1 makes
