@@ -440,6 +440,8 @@ Public Class PipesTests
                         Session.Sql(".pip", "insert into existing_ground (pipes_id, ground_station, ground_elevation) values (" & id & ", 0, 102), (" & id & ", 150, 102)")
                         Dim rows As List(Of String) = QuantitiesReport(2, name)
                         Assert.Equal({"100", "100.00", "0.00", "100.00"}, MaterialRow(rows, "PVC").Take(4))
+                        ' The points at 50 and 150 have no material: their pipes are of the material before them, once.
+                        Assert.Equal({"100", "50.00"}, MaterialRow(rows, "Steel").Take(2))
                         ' Points 10 m apart, 2.5 m deep and no ground: the depths are the design's.
                         name = UniqueName("W")
                         id = NewPipeline(name, "Water Supply")

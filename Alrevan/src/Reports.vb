@@ -807,7 +807,7 @@ ERR1:
                         ' Here segment n1 runs from point n1 - 1 to point n1, so index 0 only
                         ' serves as a start point.
                         For n1 = 1 To nr2 - 1
-                            If METname1(n1) = "" Then METname1(n1) = name_of_mat(n2)
+                            If METname1(n1) = "" Then METname1(n1) = METname1(n1 - 1)
                             If trenchdepth(n1) = 0 Then
                                 trenchdepth(n1) = trenchdepth(n1 - 1)
                             End If
