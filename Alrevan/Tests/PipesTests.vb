@@ -316,6 +316,26 @@ Public Class PipesTests
                     End Sub)
     End Sub
     <Fact>
+    Public Sub PipeLengthsReportSumsTheRectangularPipesOfEachSize()
+        Session.Run(Sub()
+                        Dim id As String = NewPipeline(UniqueName("D"), "Drainage")
+                        Session.Sql(".pip", "update pipes_list set pipes_profile = 'Rect.' where pipes_id = " & id)
+                        Session.Sql(".pip", "insert into manholes (pipes_id, manholes_name, manholes_st, profile_size) values " &
+                                        "(" & id & ", 'M1', 0, '100x50'), (" & id & ", 'M2', 50, '100x50'), (" & id & ", 'M3', 150, '200x50'), (" & id & ", 'M4', 170, null)")
+                        Session.Execute(ID_PIPELINES_REPORTS)
+                        Dim r As Pipes_reportsA = Session.Panel(Of Pipes_reportsA)()
+                        r.cmbType.SelectedIndex = 1
+                        r.cmbReport.SelectedIndex = 2
+                        r.Reportbutton.PerformClick()
+                        ' The pipeline goes again: the lengths report of the next tests would list it.
+                        Session.Sql(".pip", "delete from manholes where pipes_id = " & id)
+                        Session.Sql(".pip", "update pipes_list set pipes_profile = 'Round' where pipes_id = " & id)
+                        Dim rows As List(Of String) = File.ReadAllLines(Session.ProjectFile(".erp")).ToList()
+                        Dim rect = rows.Skip(rows.IndexOf("  Rect. pipes") + 1).Select(Function(l) l.Split("|"c)).Where(Function(f) f.Length > 3).Select(Function(f) {f(2).Trim(), f(3).Trim()})
+                        Assert.Equal({New String() {"100x50", "150.00"}, New String() {"200x50", "20.00"}}, rect.Where(Function(f) f(0).Contains("x")))
+                    End Sub)
+    End Sub
+    <Fact>
     Public Sub UnitsControlKeepsTheUnitOfEachTypesSizes()
         Session.Run(Sub()
                         Session.Execute(ID_PIPELINES_PIPELINES_LIST)

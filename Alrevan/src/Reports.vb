@@ -69,6 +69,7 @@ Module Reports
             MatPrint = False
             nmet = 0
             Array.Clear(METLEN, 0, METLEN.Length)
+            Array.Clear(RECTLEN, 0, RECTLEN.Length)
             rs = pipesdb.OpenRecordset("select pipes_id,pipes_profile from pipes_list where pipes_type =" & PipeType, DAO.RecordsetTypeEnum.dbOpenDynaset)
             ' With no pipes of this type, the file is closed without the "***" line.
             If rs.RecordCount = 0 Then
@@ -213,6 +214,26 @@ Module Reports
             FileClose(3)
             Exit Sub
         End If
+        ' The rectangular pipes are totalled by profile size (RECTLEN, cleared in each pass as
+        ' METLEN, so the last pass's totals stand) and written in a table of their own.
+        PrintLine(3)
+        If gparam.lang = 1 Then
+            PrintLine(3, "  " & "צנורות " & "Rect.")
+        Else
+            PrintLine(3, "  " & "Rect." & " pipes")
+        End If
+        For k = 1 To 5
+            PrintLine(3, METS2(k))
+        Next k
+        For n = 1 To nmet
+            If RECTLEN(n) <> 0 Then
+                h = CStr(n)
+                c = metNAMES(n)
+                amaterial = makestring(RECTLEN(n), False)
+                PrintLine(3, Mid(DIVIDER, 1, 1) & h & Mid(DIVIDER, 1 + Len(n), 8 - Len(h)) & c & Mid(DIVIDER, 9 + Len(c) + 1, 18 - Len(c)) & amaterial & Mid(DIVIDER, 28 + Len(amaterial)))
+                PrintLine(3, BEGSECT)
+            End If
+        Next n
         PrintLine(3, "")
         PrintLine(3, "***")
         FileClose(3)
