@@ -374,6 +374,7 @@ Partial Friend Class RoadSection
 			If ss55.RecordCount = 0 Then
 				ss55 = db.OpenRecordset("select distinct *  from " & FileE1 & " WHERE trim(st)='" & Trim(station2.Text) & "' ORDER BY INDEXPUT")
 			End If
+			If Not ss55.EOF Then ss55.MoveLast() : ss55.MoveFirst()
 
 			For ia11 = 0 To ss55.RecordCount - 1
 
