@@ -191,6 +191,7 @@ Partial Friend Class RoadSection
 		RR44 = sects.OpenRecordset
 		sects.Close()
 		sects = Nothing
+		If Not RR44.EOF Then RR44.MoveLast() : RR44.MoveFirst()
 		If Not RR44.RecordCount = 0 Then Ext1 = 1
 
 		'sections
