@@ -1168,7 +1168,11 @@ Partial Friend Class RoadSection
 					RR44.MoveLast()
 					RR44.AddNew()
 					RR44.Fields("Elevation").Value = Left(ee).dH(L0) + ElevC
-					RR44.Fields("offset").Value = makestring(Left(ee).offset(L0), False)
+					If Left(ee).offset(L0) = -5000 Then
+						RR44.Fields("offset").Value = ""
+					Else
+						RR44.Fields("offset").Value = makestring(Left(ee).offset(L0), False)
+					End If
 					RR44.Fields("st").Value = Left(ee).Station
 					If Left(ee).WALL(L0) <> "" Then
 						RR44.Fields("wallblock").Value = Left(ee).WALL(L0)
