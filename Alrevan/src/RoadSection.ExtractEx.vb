@@ -446,6 +446,8 @@ Partial Friend Class RoadSection
 								RestoreACADWindow(10)
 							End If
 							If BricscadVersion Then
+								NLines = 0
+								NLPOINTS = 0
 								ReDim Preserve Lines(BricsSet.count)
 								UU = (15) / (BricsSet.count)
 								tuld22 = BricsSet.count
@@ -533,6 +535,10 @@ Partial Friend Class RoadSection
 
 									End Select
 								Next
+								enttemp.enttemp(Indeximen - 1, ia).Lines = CopyArray(Lines)
+								enttemp.enttemp(Indeximen - 1, ia).nline = NLines
+								enttemp.enttemp(Indeximen - 1, ia).Earcs = CopyArray(arc)
+								enttemp.enttemp(Indeximen - 1, ia).narcs = NLPOINTS
 							Else
 								NLines = 0
 								NLPOINTS = 0
@@ -668,11 +674,11 @@ Partial Friend Class RoadSection
 									End Select
 
 								Next
-								' The layer is recorded in this slot so later rows of the same
-								' typical on the same layer reuse these entities.
-								enttemp.enttemp(Indeximen - 1, ia).Layer = widthlayer
-								enttemp.nameoflayer(Indeximen - 1) = widthlayer
 							End If
+							' The layer is recorded in this slot so later rows of the same
+							' typical on the same layer reuse these entities.
+							enttemp.enttemp(Indeximen - 1, ia).Layer = widthlayer
+							enttemp.nameoflayer(Indeximen - 1) = widthlayer
 
 						Else
 
