@@ -475,6 +475,36 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>A border point whose x PrintLine follows with fewer than four spaces (11 characters) comes back when the contours panel opens again: topography and design.</summary>
+    <Fact>
+    Public Sub BorderOfWideCoordinatesComesBackWhenThePanelOpensAgain()
+        Session.Run(Sub()
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
+                        Dim t As TcontoursA = Session.Panel(Of TcontoursA)()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        t.Clearall.PerformClick()
+                        t.Coordeal.Text = "1234567.891 20"
+                        Press(t.Coordeal, Keys.Enter)
+                        t.btnClose.PerformClick()
+                        Session.Execute(ID_TOPOGRAPHY_CONTOURS)
+                        Dim topo() As Double = {tca_x(1), tca_y(1)}
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Panel(Of TcontoursA)().Clearall.PerformClick()
+                        Session.Execute(ID_DESIGN_CONTOURS)
+                        Dim c As DcontoursA = Session.Panel(Of DcontoursA)()
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(c.ToolDcontours.Items("Clearall"))
+                        c.Coordeal.Text = "1234567.891 20"
+                        Press(c.Coordeal, Keys.Enter)
+                        c.btnClose.PerformClick()
+                        Session.Execute(ID_DESIGN_CONTOURS)
+                        Dim design() As Double = {dca_x(1), dca_y(1)}
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Session.Click(Session.Panel(Of DcontoursA)().ToolDcontours.Items("Clearall"))
+                        Assert.Equal({1234567.891, 20, 1234567.891, 20}, topo.Concat(design))
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub SectionListsTheHeightsAlongThePickedLine()
         Session.Run(Sub()

@@ -90,9 +90,10 @@ Partial Friend Class DcontoursA
 				If Not EOF(1) Then
 					Input(1, line)
 					' Each point line holds x and y written by PrintLine with a run of spaces
-					' between them. The first piece of the split is therefore x and the last is y,
-					' whatever the run length.
-					Dim parts() As String = Split(line, "    ")
+					' between them (one to fourteen, to the next print zone). The first piece of
+					' the split on single spaces is therefore x and the last is y, whatever the run
+					' length.
+					Dim parts() As String = Split(Trim(line), " ")
 					dca_x(Time) = parts(0)
 					dca_y(Time) = parts(UBound(parts))
 				End If

@@ -89,10 +89,10 @@ LocalErrorHandler:
                 i = i + 1
                 If Not EOF(1) Then
                     Input(1, text)
-                    ' The line is split on four spaces and only the first and last pieces are
-                    ' kept, so blank pieces from wider padding between the two numbers are
-                    ' ignored.
-                    tempo = Split(text, "    ")
+                    ' The line is split on single spaces and only the first and last pieces are
+                    ' kept, so blank pieces from the padding between the two numbers (one to
+                    ' fourteen spaces, to the next print zone) are ignored.
+                    tempo = Split(Trim(text), " ")
                     If i > tca_x.Length - 1 Then
                         tca_x.Resize(i + 10)
                         tca_y.Resize(i + 10)
