@@ -400,7 +400,7 @@ Public Class TopoTests
                             End Sub)
     End Sub
 
-    ''' <summary>A symbol of the Main set with no attribute definitions is written as a whole block: BLOCK, its line, ENDBLK.</summary>
+    ''' <summary>A symbol of the Main set with no attribute definitions is written as a whole block: BLOCK, its line, ENDBLK; one whose file is missing, as an empty block.</summary>
     <Fact>
     Public Sub BlocksOfTheMainSetEndEvenWithoutAttributes()
         WithLabelSet("MAIN", Sub(tco)
@@ -408,13 +408,16 @@ Public Class TopoTests
                                  Directory.CreateDirectory(Path.Combine(AppPath, "Codes", "MAIN"))
                                  Session.Execute(ID_TOPOGRAPHY_CODES)
                                  Dim c As CodesA = Session.Panel(Of CodesA)()
-                                 c.Code.Text = "B" : c.Block.Text = "SB" : c.Layer.Text = "LB" : c.FileN.Text = "SB.dwg" : c.Color.Text = "2"
-                                 c.SetCode.PerformClick()
+                                 For Each b As String In {"B", "C"}
+                                     c.Code.Text = b : c.Block.Text = "S" & b : c.Layer.Text = "L" & b : c.FileN.Text = "S" & b & ".dwg" : c.Color.Text = "2"
+                                     c.SetCode.PerformClick()
+                                 Next
                                  c.Save.PerformClick()
                                  ' The symbol where the import reads it (spelt codes, one folder with Codes where case counts).
                                  Directory.CreateDirectory(Path.Combine(AppPath, "codes", "MAIN"))
                                  File.WriteAllLines(Path.Combine(AppPath, "codes", "MAIN", "SB.dxf"), {"0", "SECTION", "2", "ENTITIES", "0", "LINE", "8", "0", "10", "0", "20", "0", "11", "1", "21", "1", "0", "ENDSEC", "0", "EOF"})
-                                 File.WriteAllLines(tco, {"Q1 10 20 100 B"})
+                                 File.WriteAllLines(tco, {"Q1 10 20 100 B", "Q2 30 40 100 C"})
+                                 Session.Answer(AppVerName, Sub(f) f.DialogResult = DialogResult.OK)
                                  CreateBlocks(0, True, False)
                                  Dim l() As String = File.ReadAllLines(Path.Combine(AppPath, "importit.dxf")).Select(Function(s) s.Trim()).ToArray()
                                  Assert.Equal(l.Count(Function(s) s = "BLOCK"), l.Count(Function(s) s = "ENDBLK"))

@@ -1186,10 +1186,15 @@ GETERR:
         Exit Function
 errenterblockintofile:
         ' Only a missing file (53) is reported. In every error case the function returns Nothing
-        ' instead of True.
+        ' instead of True. The BLOCK header is already written, so unless the copy wrote its
+        ' ENDBLK the block is closed here (empty when the symbol file is missing).
         If Err.Number = 53 Then
             MsgBox(Trim(myblock.FileN) & " " & _
                 convertstring("file not found", gParams.lang), 16, AppVerName)
+        End If
+        If Not finishIt Then
+            PrintLine((slotnumber), "0")
+            PrintLine((slotnumber), "ENDBLK")
         End If
 
     End Function
