@@ -508,6 +508,20 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>The style of a layer is Nothing, not an error, when the project's database cannot be opened.</summary>
+    <Fact>
+    Public Sub StyleOfALayerIsNothingWithoutTheProjectsDatabase()
+        Session.Run(Sub()
+                        Dim kept As String = project
+                        project = Path.Combine(AppPath, "none")
+                        Try
+                            Assert.Null(GetStyleByLayer(LayersName("EWcontoursH")))
+                        Finally
+                            project = kept
+                        End Try
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub SectionListsTheHeightsAlongThePickedLine()
         Session.Run(Sub()

@@ -1384,7 +1384,7 @@ sortmyblockerr:
 
 errGetStyleByLayer:
         Err.Clear()
-        curDB.Close()
+        If Not curDB Is Nothing Then curDB.Close()
         wks_Renamed.Close()
         curDB = Nothing
         wks_Renamed = Nothing
