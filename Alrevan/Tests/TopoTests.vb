@@ -508,6 +508,30 @@ Public Class TopoTests
                     End Sub)
     End Sub
 
+    ''' <summary>Design names at automatic scale take it from the design points' own extents (150 m: 1:250, text 1) when the topography names layer is on and its symbols layer off.</summary>
+    <Fact>
+    Public Sub DesignNamesTakeTheScaleOfTheirOwnExtents()
+        Session.Run(Sub()
+                        Session.Execute(ID_DESIGN_COORDINATES)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Toolbar("Clearall")
+                        surfaceFrm.AddRowToList("D1", 0, 0, 100)
+                        surfaceFrm.AddRowToList("D2", 150, 150, 100)
+                        Dim layers() As Integer = {LayersName("Topopointsnames"), LayersName("Topopointssymbols")}
+                        Dim kept() As Short = {isLayerOn(layers(0)), isLayerOn(layers(1)), layersScaleIndex(LayersName("Designpointsnames"))}
+                        isLayerOn(layers(0)) = 1 : isLayerOn(layers(1)) = 0 : layersScaleIndex(LayersName("Designpointsnames")) = 0
+                        Try
+                            updateDesignpoints()
+                            CreatePoints(LayersName("Designpointsnames"), 1, 0, 0, 0, 0, 0, 0, False, False, 0)
+                            Assert.Equal({"1", "1"}, EarthworksTests.Entities("Designpointsnames", "TEXT").Select(Function(e) e("40")))
+                        Finally
+                            isLayerOn(layers(0)) = kept(0) : isLayerOn(layers(1)) = kept(1) : layersScaleIndex(LayersName("Designpointsnames")) = kept(2)
+                            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                            Toolbar("Clearall")
+                        End Try
+                    End Sub)
+    End Sub
+
     ''' <summary>The style of a layer is Nothing, not an error, when the project's database cannot be opened.</summary>
     <Fact>
     Public Sub StyleOfALayerIsNothingWithoutTheProjectsDatabase()

@@ -1467,8 +1467,8 @@ errGetStyleByLayer:
 
         ' The coordinate file is scanned only when the scale must be derived. That happens for
         ' topo points with automatic scale, or for design points with automatic scale while the
-        ' topo names layer is off.
-        If ((Layer = LayersName("Topopointsnames")) And (layersScaleIndex(LayersName("Topopointsnames")) < 1)) Or ((Layer = LayersName("Designpointsnames")) And (layersScaleIndex(LayersName("Designpointsnames")) < 1) And (isLayerOn(LayersName("Topopointsnames")) = 0)) Then
+        ' topo symbols layer is off (with it on, the drawing-wide extents are used below).
+        If ((Layer = LayersName("Topopointsnames")) And (layersScaleIndex(LayersName("Topopointsnames")) < 1)) Or ((Layer = LayersName("Designpointsnames")) And (layersScaleIndex(LayersName("Designpointsnames")) < 1) And (isLayerOn(LayersName("Topopointssymbols")) = 0)) Then
             ' The extents start inverted at ±3e7 so the first point sets all four sides. With no
             ' usable point they stay inverted.
             extentsStruct.left_Renamed = 3.0E+7
