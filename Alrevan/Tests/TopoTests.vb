@@ -997,4 +997,22 @@ Public Class TopoTests
                         End Try
                     End Sub)
     End Sub
+
+    ''' <summary>The names of the points that a code entry ("C:" and the code) expands to in the mode.</summary>
+    Private Shared Function CodePoints(ByVal entry As String, ByVal mode As Short) As String()
+        Dim found As Ebordertype
+        surfaceFrm.AnalyzeCODEexpand(entry, found, mode)
+        Return Enumerable.Range(1, found.num).Select(Function(i) found.points(i).Name).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CodeExpandsToThePointsOfThatCode()
+        Session.Run(Sub()
+                        TopoPoints()
+                        surfaceFrm.AddRowToList("K1", 1, 2, 100, "KB")
+                        surfaceFrm.AddRowToList("K2", 3, 4, 100, "XX")
+                        ' The code matches whatever its case.
+                        Assert.Equal({"K1"}, CodePoints("C:kb", 1))
+                    End Sub)
+    End Sub
 End Class

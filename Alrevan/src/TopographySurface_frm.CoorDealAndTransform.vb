@@ -504,7 +504,7 @@ err:
         Resume Next
     End Sub
 
-    Friend Sub AnalyzeCODEexpand(ByVal strng As String, ByVal tempcoor As Ebordertype, ByVal searchmode As Short)
+    Friend Sub AnalyzeCODEexpand(ByVal strng As String, ByRef tempcoor As Ebordertype, ByVal searchmode As Short)
         On Error GoTo addeditem
         If Len(strng) > 2 Then
             Dim params As GeneralParameters.Parameters
