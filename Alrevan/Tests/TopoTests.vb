@@ -1013,6 +1013,17 @@ Public Class TopoTests
                         surfaceFrm.AddRowToList("K2", 3, 4, 100, "XX")
                         ' The code matches whatever its case.
                         Assert.Equal({"K1"}, CodePoints("C:kb", 1))
+                        Session.Execute(ID_DESIGN_COORDINATES)
+                        Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                        Toolbar("Clearall")
+                        surfaceFrm.AddRowToList("D1", 5, 6, 100, "KB")
+                        Try
+                            ' Mode 2 gives each point of the code once, the design points first.
+                            Assert.Equal({"D1", "K1"}, CodePoints("C:KB", 2))
+                        Finally
+                            Session.Answer("Warning!", Sub(f) f.DialogResult = DialogResult.OK)
+                            Toolbar("Clearall")
+                        End Try
                     End Sub)
     End Sub
 End Class

@@ -540,9 +540,11 @@ err:
                         End If
                     Next
                 Case 2, 3
-                    ' The same scan runs on both passes, so in modes 2 and 3 every matching point
-                    ' is appended twice.
+                    ' Modes 2 and 3 search both lists: the design points on the first pass and the
+                    ' topography points on the second. The design list is Nothing from
+                    ' SurfaceFormUnload until the design points are opened; it counts as empty.
                     For i As Short = 1 To 2
+                        Dim pointsList As List(Of MyTopo.TDpoints) = If(i = 1, If(Dpontslist, New List(Of MyTopo.TDpoints)), Tpontslist)
                         If PortVal(CSng(params.sst)) = 0 Or (PortVal(CSng(params.send)) - PortVal(CSng(params.sst))) <= 0 Then
                             params.sst = 41
                             params.send = 50
@@ -551,10 +553,10 @@ err:
                         Dim strng2 As String = GetRight(strng, strng.Length - 2)
                         Dim j As Integer
                         Dim cod1 As String
-                        For j = 0 To currentCoorList.Items.Count - 1
-                            cod1 = currentPointsList(j).code
+                        For j = 0 To pointsList.Count - 1
+                            cod1 = pointsList(j).code
                             If UCase(strng2) = UCase(cod1) Then
-                                CoorFindFromList(currentPointsList(j))
+                                CoorFindFromList(pointsList(j))
                                 If findx <> -5000.555 And findy <> -5000.555 Then
 
                                     tempcoor.num = tempcoor.num + 1
