@@ -59,6 +59,28 @@ Public Class SharedRulesTests
                     End Sub)
     End Sub
 
+    ''' <summary>A DXF polyline loads as its segments, and the drawing sequence leads to each, first to last.</summary>
+    <Fact>
+    Public Sub DxfPolylineKeepsEverySegmentInSequence()
+        Session.Run(Sub()
+                        Dim f As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+                        ' A polyline of n segments from (0, 0) along x; the x where the sequence's first and last segments start.
+                        Dim ends = Function(n As Integer) As Single()
+                                       File.WriteAllLines(f, {"0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "0", "70", "0"}.Concat(Enumerable.Range(0, n + 1).SelectMany(Function(i) {"0", "VERTEX", "8", "0", "10", CStr(i), "20", "0"})).Concat({"0", "SEQEND", "0", "ENDSEC", "0", "EOF"}))
+                                       nDXFINVB.ninitDB(1)
+                                       Assert.Equal(CShort(True), nDXFINVB.nloadDXF(f))
+                                       Assert.Equal(n, nDXFINVB.nSeqID)
+                                       Return {nDXFINVB.nPolynlines(nDXFINVB.nSequence(1).EntityID).EndPts.left_Renamed, nDXFINVB.nPolynlines(nDXFINVB.nSequence(n).EntityID).EndPts.left_Renamed}
+                                   End Function
+                        Try
+                            Assert.Equal({0.0F, 2.0F}, ends(3))
+                        Finally
+                            nDXFINVB.ninitDB(1)
+                            File.Delete(f)
+                        End Try
+                    End Sub)
+    End Sub
+
     ''' <summary>A line drawn straight into the CAD runs from (left, bottom) to (right, top).</summary>
     <Fact>
     Public Sub PolylineRunsFromItsFirstCornerToItsSecond()

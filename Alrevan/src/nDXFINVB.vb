@@ -2367,7 +2367,7 @@ lerror:
         nNL.Value = vbLf & vbCr
         nInNum = FreeFile()
 
-        FileOpen(nInNum, ngInFileName, OpenMode.Input)
+        FileOpen(nInNum, ngInFileName, OpenMode.Input, , OpenShare.LockWrite)
 
         nDXFFileSize = LOF(nInNum)
 
@@ -2524,7 +2524,7 @@ fault_report:
         MakeSureFileIsDXF = False
         Dim fnum As Integer
         fnum = FreeFile()
-        FileOpen(fnum, ngInFileName, OpenMode.Input)
+        FileOpen(fnum, ngInFileName, OpenMode.Input, , OpenShare.LockWrite)
         Do While Not EOF(fnum)
             nl = LineInput(fnum)
             If Trim(nl) = "SECTION" Then
