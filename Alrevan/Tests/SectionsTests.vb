@@ -589,6 +589,20 @@ Public Class SectionsTests
                                      Session.Rows(".rod", "select offset, elevation from " & Globalvalue & "basin1 where st = '0' order by indexput").Take(5).Select(Function(r) String.Join(" ", r)))
                     End Sub)
     End Sub
+    ''' <summary>With levels relative to the design, the Basin rows hold steps up and down from row 41, saved as running sums and row 41 once: 41 (0, 1) and 42 (5, -0.5) over 100 at 50 give 41 (0, 101) and 42 (5, 100.5).</summary>
+    <Fact>
+    Public Sub UpdateRelateSavesTheStepsFromRow41WithRow41Once()
+        Session.Run(Sub()
+                        Dim s As RoadSection = Sections("50", False)
+                        s.station2.Text = "50" : s.Elevation1.Text = "100"
+                        For r As Integer = 1 To s.Basin.Rows - 1
+                            For c As Integer = 1 To 5 : s.Basin.set_TextMatrix(r, c, "") : Next
+                        Next
+                        s.Basin.set_TextMatrix(41, 1, "0") : s.Basin.set_TextMatrix(41, 2, "1") : s.Basin.set_TextMatrix(42, 1, "5") : s.Basin.set_TextMatrix(42, 2, "-0.5")
+                        ROADS.UpdateRelate(s.Basin, "Basin1")
+                        Assert.Equal({"0 101 41", "5 100.5 42"}, Session.Rows(".rod", "select offset, elevation, indexput from " & Globalvalue & "basin1 where st = '50' order by indexput").Select(Function(r) String.Join(" ", r)))
+                    End Sub)
+    End Sub
     ''' <summary>WRITEDATA rewrites a station's rows from its slots: slots 40 (0, 101) and 46 (5, 100.5) at 50 become rows 41 and 47, and 47 keeps its layer.</summary>
     <Fact>
     Public Sub WriteDataRewritesTheRowsOfTheStation()

@@ -417,7 +417,8 @@ ERR9:
 
         If CNTM2 <> 1 Then
             For klz = 1 To CNTM2 - 1
-                If L4(klz) <> 0 Then
+                ' Row 41 only starts this pass's running sums; the first pass has saved it.
+                If L4(klz) <> 0 And L4(klz) <> 41 Then
                     RS1.AddNew()
                     RS1.Fields.Item(0).Value = ConvertPoint(Trim(RoadSection.station2.Text))
                     RS1.Fields.Item(1).Value = (PreVSt2(klz))
