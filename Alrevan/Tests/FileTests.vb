@@ -300,6 +300,19 @@ Public Class FileTests
                     End Sub)
     End Sub
 
+    ''' <summary>Loading a centerline file that is not XML says why it failed.</summary>
+    <Fact>
+    Public Sub LoadingACenterLineFileThatIsNotXmlSaysWhy()
+        Session.Run(Sub()
+                        NewProject()
+                        Dim xml As String = Path.Combine(AppPath, "centerline.xml")
+                        File.WriteAllText(xml, "not xml")
+                        Dim n As Integer = Session.Unanswered.Count
+                        LandXml.LoadAlreVanXMLCenterLine(xml)
+                        Assert.Single(Session.Unanswered.Skip(n))
+                    End Sub)
+    End Sub
+
     ''' <summary>The points of a point list, read for LandXML, come back with success.</summary>
     <Fact>
     Public Sub PointsOfAPointListAreReadWithSuccess()

@@ -241,7 +241,7 @@ ErrHandler:
         Next n
         Exit Sub
 ErrHandler:
-        Err()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
     Public Sub makesectstr(ByRef txt As String, ByRef sect As CROSS, ByRef num As Short)
         On Error GoTo ErrHandler
