@@ -173,12 +173,15 @@ Public Class ProfileTests
                         Session.Answer("Save table as section", Sub(f) Session.ChooseFile(f, file))
                         Session.Click(RoadsVAList.Toolbar1.Items("Saveas_button"))
                         d.Rows = 1 : d.Rows = 2
+                        ' The apply that follows the load (Update all chosen last) rebuilds the changed ditches.
+                        VertApply = 2 : ChangeRDitchInVer = True
                         Session.Answer("Import Section", Sub(f) Session.ChooseFile(f, file))
                         Session.Answer("Warnning", Sub(f) f.DialogResult = DialogResult.OK)
                         Session.Answer("Select table", designed)
                         Session.Click(RoadsVAList.Toolbar1.Items("Loadfrom_button"))
                         Assert.Equal({"0", "100", "178.54"}, Enumerable.Range(1, 3).Select(Function(r) Val(d.get_TextMatrix(r, 1)).ToString()))
                         Assert.Equal(100, Val(d.get_TextMatrix(2, 4)))
+                        Assert.False(ChangeRDitchInVer)
                     End Sub)
     End Sub
     ''' <summary>Offsets 10 m left and right on the ground z = 100 + y / 10: the road runs east from (0, 0), so its left side is north (station 25 at 101) and its right south (99).</summary>

@@ -445,8 +445,9 @@ l0:
         ObT.Redraw = True
         obd.Redraw = True
         Longtdu.BringToFront()
-        ' Restores the row that was selected in obd before the apply.
-        obd.row = iy
+        ' Restores the row that was selected in obd before the apply, or its last row when the
+        ' blank rows removed above took that row away.
+        obd.row = Math.Min(iy, CShort(obd.rows - 1))
         Longtdu.Design.Redraw = True
         Longtdu.Utilities.Redraw = True
         Cursor.Current = Cursors.Default
