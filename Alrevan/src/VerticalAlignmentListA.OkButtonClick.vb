@@ -497,7 +497,7 @@ l3:
             m = m + 1
             rs.Close()
             AddTosmooth()
-            If m < 3 Then GoTo l0
+            If m < 3 Then Resume l0
         End If
         UnloadProgbar()
         Cursor.Current = Cursors.Default
